@@ -1,0 +1,166 @@
+using System;
+using System.Text;
+using System.Windows.Forms;
+using System.Drawing.Printing;
+using GARDENOR;
+using ICSharpCode.TextEditor;
+using ICSharpCode.TextEditor.Document;
+using ICSharpCode.TextEditor.TextView;
+using DevComponents.DotNetBar;
+
+
+public interface IDocumentTab
+{
+	/// <summary>
+	/// Returns an IDocumentTab rather than void, so callers use the returned instance as the open
+	/// tab.
+	/// </summary>
+	IDocumentTab Open(string p0, string p1, DevComponents.DotNetBar.TabControl p2, System.Windows.Forms.ContextMenuStrip p3, string p4, GARDENOR.cSettings p5);
+	void Activate();
+
+	void Deactivate();
+
+	void Show2();
+
+	void Hide();
+
+	void Save();
+
+	void Reload();
+
+	void Close();
+
+	void Undo2();
+
+	void Redo();
+
+	 void OpenFile(string p0);
+
+	 void SaveFile2(string p0);
+
+	void Print();
+
+	void ShowPrintPreview();
+
+	bool IsModified();
+
+	void ResetModified();
+
+	System.Text.Encoding GetEncoding();
+
+	 void SetEncoding(System.Text.Encoding p0);
+
+	bool GetAutoIndent();
+
+	 void SetAutoIndent(bool p0);
+
+	bool GetWordWrap();
+
+	 void SetWordWrap(bool p0);
+
+	 bool GetShowLineNumbers();
+
+	 void SetShowLineNumbers(bool p0);
+
+	 bool GetShowSpaces();
+
+	 void SetShowSpaces(bool p0);
+
+	 bool GetShowTabs();
+
+	 void SetShowTabs(bool p0);
+
+	 bool GetShowEol();
+
+	 void SetShowEol(bool p0);
+
+	 bool GetFoldingEnabled();
+
+	 void SetFoldingEnabled(bool p0);
+
+	 string GetFileName();
+
+
+	 void SetFileName(string p0);
+
+	PrintDocument GetPrintDocument();
+
+	 void SetPrintDocument(PrintDocument p0);
+
+	 TextEditorControl GetEditor();
+
+	 void SetEditor(TextEditorControl p0);
+
+	/// <summary>
+	/// The active editor is the one that edit commands act on. It can be any of the main, split,
+	/// preview or diff editors below.
+	/// </summary>
+	TextEditorControl GetActiveEditor();
+
+	void SetActiveEditor(TextEditorControl p0);
+
+	TextEditorControl GetSplitEditor();
+
+	void SetSplitEditor(TextEditorControl p0);
+
+	TextEditorControl GetPreviewEditor();
+
+	 void SetPreviewEditor(TextEditorControl p0);
+
+	TextEditorControl GetDiffEditor();
+
+	void SetDiffEditor(TextEditorControl p0);
+
+	 TabItem GetTab();
+
+	 void SetTab(TabItem p0);
+
+	 TabControlPanel GetTabPanel();
+
+	void SetTabPanel(TabControlPanel p0);
+
+	DevComponents.DotNetBar.TabControl GetTabControl();
+
+	void SetTabControl(DevComponents.DotNetBar.TabControl p0);
+
+	/// <summary>
+	/// Each Add call has a matching Remove. Remove must receive the same delegate instance that was
+	/// added, or the handler stays attached.
+	/// </summary>
+	void AddColorLineHandler(ColorLineHandler p0);
+
+	 void RemoveColorLineHandler(ColorLineHandler p0);
+
+	void AddDrawWordHandler(DrawWordHandler p0);
+
+	 void RemoveDrawWordHandler(DrawWordHandler p0);
+
+	void AddClosedHandler(EventHandler p0);
+
+	void RemoveClosedHandler(EventHandler p0);
+
+	void AddMouseClickHandler(MouseEventHandler p0);
+
+	void RemoveMouseClickHandler(MouseEventHandler p0);
+
+	 void AddActivatedHandler(EventHandler p0);
+
+	 void RemoveActivatedHandler(EventHandler p0);
+
+	 void AddModifiedChangedHandler(EventHandler p0);
+
+	 void RemoveModifiedChangedHandler(EventHandler p0);
+
+	/// <summary>
+	/// This is a separate member from IsModified. Keep both if the interface changes.
+	/// </summary>
+	bool IsDirty();
+
+	void Dispose2();
+
+	 void SetLinkedTab(IDocumentTab p0);
+
+	 void Validate();
+
+	bool IsValid();
+}

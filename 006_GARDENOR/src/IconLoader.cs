@@ -1,0 +1,37 @@
+using System;
+using System.Runtime.InteropServices;
+using System.Drawing;
+
+public sealed partial class IconLoader {
+
+    public static System.Drawing.Icon LoadFileIcon(string pth, IconSize id, bool open)
+    {
+        // The structure is passed by ref and filled in by the call; its marshalled size is passed
+        // so the callee knows how much it may write.
+        al.ShellFileInfo SHFI = default(al.ShellFileInfo);
+        UInt32 flags = 272;
+        if (open) flags += 32768;
+        if (id == IconSize.Small) flags += 1;
+        al.azj(pth, 128, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
+        // The icon is cloned before the handle is released, so the returned Icon keeps its own
+        // copy after the native handle is freed.
+        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.azm).Clone();
+        dn.ddh(SHFI.azm);
+        return icon;
+    }
+
+    public static System.Drawing.Icon LoadSystemIcon(IconSize id, IconVariant size)
+    {
+        uint flags = 272;
+        if (size == IconVariant.Open) flags += 2;
+        if (id == IconSize.Small) flags += 1;
+        al.ShellFileInfo SHFI = new al.ShellFileInfo();
+        // Only the system directory path is queried here, so the icon returned is that of a folder
+        // and never that of a particular file.
+        al.azj(Environment.SystemDirectory, 16, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
+        System.Drawing.Icon.FromHandle(SHFI.azm);
+        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.azm).Clone();
+        dn.ddh(SHFI.azm);
+        return icon;
+    }
+}

@@ -1,0 +1,554 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.IO;
+using System.Text;
+using System.Windows.Forms;
+using GARDENOR;
+
+public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonForm
+{
+	/// <summary>
+	/// Dispatches on the profile's integer open mode: 10 and 20 open one file in a listed or
+	/// grouped tab, 5 opens one file with highlighting or three files in a session tab, 6 always
+	/// needs three files, and any other value opens one or two files in an indexed tab. Every path
+	/// returns the created editor, or null when a required path is missing.
+	/// </summary>
+	private IDocumentTab OpenDocument(string MyEditType, string FilePath, string FilePath2, string FilePath3, object tp1, object tp2, object tp3, object tp4)
+	{
+		GARDENOR.cSettings MTSDUI = new GARDENOR.cSettings(MyEditType);
+		// This read discards its result; only the open-mode read below drives the branching.
+		MTSDUI.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753089964), 4);
+		int OpenMode = MTSDUI.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
+		string EncMode = ProfileCombo.Text;
+		DevComponents.DotNetBar.TabControl tabStrip = documentTabs;
+		DocumentTag tpl;
+		// Modes 10 and 20 mark the tag as changed and rely on ResetModified afterwards so the
+		// editor itself starts unmodified.
+		if ((OpenMode == 10)) {
+			if ((FilePath == null)) {
+				return null;
+			}
+			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
+			EditorTabPage frmTextEditor = CreateUntitledListedTab(tabTitle, tabStrip);
+			// The Create*Tab helpers leave the new tab selected, so SelectedTab.Tag is read here
+			// as the tag of the new page; selecting another tab in between would overwrite the
+			// wrong tag.
+			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tpl.FilePath = FilePath;
+			tpl.IsChanged = true;
+			tpl.Description = EncMode;
+			// GetLastWriteTimeUtc runs before ReadAllText, so a file that vanished is not reported
+			// here but by the read on the next line.
+			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+			frmTextEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
+			frmTextEditor.SetFilePath(FilePath);
+			frmTextEditor.SetShowEol(true);
+			tpl.Editor = frmTextEditor;
+			documentTabs.SelectedTab.Tag = tpl;
+			documentTabs.Refresh();
+			secondaryTabs.Refresh();
+			activeDocument = frmTextEditor;
+			activeTab = documentTabs.SelectedTab;
+			frmTextEditor.ResetModified();
+			documentTabs.Refresh();
+			UpdateMenuState();
+			RefreshCommandStates();
+			UpdateTabSpecificItems();
+			return frmTextEditor;
+		}
+		if ((OpenMode == 20)) {
+			if ((FilePath == null)) {
+				return null;
+			}
+			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
+			EditorTab4 frmRichEditor = CreateUntitledGroupedTab(tabTitle, tabStrip);
+			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tpl.FilePath = FilePath;
+			tpl.IsChanged = true;
+			tpl.Description = EncMode;
+			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+			frmRichEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
+			frmRichEditor.SetTitle(FilePath);
+			frmRichEditor.SetShowEol(true);
+			tpl.Editor = frmRichEditor;
+			documentTabs.SelectedTab.Tag = tpl;
+			documentTabs.Refresh();
+			secondaryTabs.Refresh();
+			activeDocument = frmRichEditor;
+			activeTab = documentTabs.SelectedTab;
+			frmRichEditor.ResetModified();
+			documentTabs.Refresh();
+			UpdateMenuState();
+			RefreshCommandStates();
+			UpdateTabSpecificItems();
+			return frmRichEditor;
+		}
+		if ((OpenMode == 5)) {
+			// Exactly one path selects the plain single-file editor; any other combination falls
+			// to the three-file session below, which still returns null unless all three paths are
+			// present.
+			if (((FilePath != null) && ((FilePath2 == null) && (FilePath3 == null)))) {
+				string tabTitle = System.IO.Path.GetFileName(FilePath);
+				EditorTab5 frmTextEditor = CreateUntitledDocumentTab(tabTitle, tabStrip);
+				// Code page 1252 is fixed for this editor, independent of the profile selected in
+				// ProfileCombo.
+				frmTextEditor.SetEncoding(System.Text.Encoding.GetEncoding(1252));
+				frmTextEditor.OpenFile(FilePath);
+				frmTextEditor.SetShowEol(false);
+				LoadColorSlots();
+				if ((highlightItem.Checked)) {
+					// Highlighting and folding both load the same profile-named file under the
+					// startup folder, so both depend on ProfileName being set.
+					frmTextEditor.GetDocument().HighlightingStrategy = new IniHighlighter((Application.StartupPath + StringResources.GetResourceString(-753116580) + ProfileName + StringResources.GetResourceString(-753103392)));
+				}
+				if ((foldingItem.Checked)) {
+					IniFoldingStrategy fs = new IniFoldingStrategy();
+					fs.LoadPatterns((Application.StartupPath + StringResources.GetResourceString(-753116580) + ProfileName + StringResources.GetResourceString(-753103392)));
+					frmTextEditor.GetDocument().FoldingManager.FoldingStrategy = fs;
+					// UpdateFoldings is called right after the strategy changes so the fold
+					// markers match the new strategy without waiting for an edit.
+					frmTextEditor.GetDocument().FoldingManager.UpdateFoldings(null, null);
+				} else {
+					frmTextEditor.GetDocument().FoldingManager.FoldingStrategy = null;
+					frmTextEditor.GetDocument().FoldingManager.UpdateFoldings(null);
+				}
+				frmTextEditor.SetShowEol(false);
+				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+				tpl.FilePath = FilePath;
+				tpl.FileName = FilePath;
+				tpl.Title = null;
+				tpl.Comment = null;
+				tpl.Author = null;
+				// Unlike the other modes, this path marks the tag unchanged and leaves tab refresh
+				// and menu updates to the caller.
+				tpl.IsChanged = false;
+				tpl.Description = ProfileCombo.Text;
+				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+				tpl.Editor = frmTextEditor;
+				frmTextEditor.ResetModified();
+				return frmTextEditor;
+			} else {
+				if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {
+					return null;
+				}
+				EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
+				// Mode 5 and mode 6 build the same three-file session and differ only in editor
+				// index (2 here, 1 in mode 6) and in mode 6 also setting status and note texts.
+				editCon.SetEditorIndex(2);
+				editCon.SetPageCount(3);
+				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+				tpl.FilePath = FilePath;
+				tpl.IsChanged = true;
+				tpl.Description = EncMode;
+				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+				tpl.FileName = FilePath;
+				tpl.Title = FilePath2;
+				tpl.Comment = null;
+				tpl.Author = null;
+				editCon.SetHeader(System.IO.File.ReadAllText(FilePath));
+				editCon.SetFirstFilePath(FilePath);
+				editCon.SetFooter(System.IO.File.ReadAllText(FilePath2));
+				editCon.SetSecondFilePath(FilePath2);
+				editCon.SetStatus(System.IO.File.ReadAllText(FilePath3));
+				editCon.SetThirdFilePath(FilePath3);
+				// The tp1..tp4 tabs passed in are removed only after the replacement tab is
+				// filled, so a failing file read leaves the originals open.
+				if (tp1 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+				}
+				if (tp2 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+				}
+				if (tp3 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+				}
+				if (tp4 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+				}
+				// ReloadEditor runs after all three texts and paths are set, so the view is built
+				// from the complete set.
+				editCon.ReloadEditor();
+				editCon.SetShowEol(false);
+				documentTabs.Refresh();
+				UpdateMenuState();
+				RefreshCommandStates();
+				UpdateTabSpecificItems();
+				return editCon;
+			}
+		} else if ((OpenMode == 6)) {
+			if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {
+				return null;
+			}
+			EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
+			editCon.SetEditorIndex(1);
+			editCon.SetPageCount(3);
+			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tpl.FilePath = FilePath;
+			tpl.IsChanged = true;
+			tpl.Description = EncMode;
+			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+			tpl.FileName = FilePath;
+			tpl.Title = FilePath2;
+			tpl.Comment = null;
+			tpl.Author = null;
+			editCon.SetHeader(System.IO.File.ReadAllText(FilePath));
+			editCon.SetFirstFilePath(FilePath);
+			editCon.SetFooter(System.IO.File.ReadAllText(FilePath2));
+			editCon.SetSecondFilePath(FilePath2);
+			editCon.SetStatus(System.IO.File.ReadAllText(FilePath3));
+			editCon.SetThirdFilePath(FilePath3);
+			editCon.SetStatusText(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+			editCon.SetNoteText(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+			if (tp1 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+			}
+			if (tp2 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+			}
+			if (tp3 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+			}
+			if (tp4 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+			}
+			editCon.ReloadEditor();
+			editCon.SetShowEol(false);
+			documentTabs.Refresh();
+			UpdateMenuState();
+			RefreshCommandStates();
+			UpdateTabSpecificItems();
+			return editCon;
+		} else {
+			EditorTab3 tmp = null;
+			// With no second path the tab title uses only the first file name; the modes below
+			// that read FilePath2 (1, 2 and 4) then read a null path and throw.
+			if ((FilePath2 == null)) {
+				tmp = CreateUntitledIndexedTab(StringResources.GetResourceString(-753118270) + System.IO.Path.GetFileName(FilePath), tabStrip);
+			} else {
+				tmp = CreateUntitledIndexedTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118634) + System.IO.Path.GetFileName(FilePath2)), tabStrip);
+			}
+			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tpl.FilePath = FilePath;
+			tpl.IsChanged = true;
+			tpl.Description = EncMode;
+			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+			tpl.Editor = tmp;
+			tpl.FileName = FilePath;
+			tpl.Title = FilePath2;
+			tpl.Comment = null;
+			tpl.Author = null;
+			// An open mode with no branch below still gets an indexed tab, but with no option,
+			// lists or text set.
+			if ((OpenMode == 1)) {
+				tmp.SetOption(DiffControl.DiffMode.G1);
+				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
+				tmp.SetHeaderText(FilePath);
+				tmp.SetFooterText(FilePath2);
+				tmp.SetCaption(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetLabel(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+			} else if ((OpenMode == 2)) {
+				tmp.SetOption(DiffControl.DiffMode.G2);
+				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
+				tmp.SetHeaderText(FilePath);
+				tmp.SetFooterText(FilePath2);
+				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				// Block numbers run from start to end inclusive here; with the defaults 0 and -1
+				// the loop does not run at all.
+				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
+				for (int i = cBlockStart; (i <= (cBlockEnd + 0)); i++) {
+					string tmple = MTSDUI.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
+					// Each iteration expands the same template with the block number, so start 3
+					// and end 5 add three entries numbered 3, 4 and 5.
+					tmple = tmple.Replace(StringResources.GetResourceString(-753122943), i.ToString());
+					tmp.GetRecentFiles().Add(tmple);
+				}
+				// Entries numbered 1 to 9 are appended after the block entries, skipping empty
+				// ones, so the list order is block entries first.
+				for (int i = 1; (i <= 9); i++) {
+					string tmpStr = MTSDUI.ReadString(StringResources.GetResourceString(-753122946), i.ToString(), string.Empty);
+					if ((tmpStr != string.Empty)) {
+						tmp.GetRecentFiles().Add(tmpStr);
+					}
+				}
+				// The filter is set a second time after the list is built.
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+			} else if ((OpenMode == 3)) {
+				tmp.SetOption(DiffControl.DiffMode.G3);
+				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
+				tmp.SetHeaderText(FilePath);
+				tmp.SetDefaultExtension(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
+				tmp.SetEncodingName(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
+				tmp.SetStartupPath(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
+				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
+				// In modes 3 and 4 the end bound is exclusive, unlike mode 2: start 3 and end 5
+				// yield only 3 and 4.
+				for (int i = cBlockStart; (i < cBlockEnd); i++) {
+					string tmple = MTSDUI.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
+					tmple = tmple.Replace(StringResources.GetResourceString(-753123047), i.ToString());
+					tmp.GetRecentFiles().Add(tmple);
+				}
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetFileName(System.IO.File.ReadAllText(FilePath));
+			} else if ((OpenMode == 4)) {
+				tmp.SetOption(DiffControl.DiffMode.G4);
+				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
+				tmp.SetHeaderText(FilePath);
+				tmp.SetFooterText(FilePath2);
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104543), -1);
+				for (int i = cBlockStart; (i < cBlockEnd); i++) {
+					string tmpl1 = MTSDUI.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122884), string.Empty);
+					string tmpl2 = MTSDUI.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122869), string.Empty);
+					tmpl1 = tmpl1.Replace(StringResources.GetResourceString(-753122943), i.ToString());
+					tmpl2 = tmpl2.Replace(StringResources.GetResourceString(-753122943), i.ToString());
+					string[] tmps = {
+						tmpl1,
+						tmpl2
+					};
+					// Each group is a pair of templates expanded with the same block number.
+					tmp.GetFileGroups().Add(tmps);
+				}
+				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+			}
+			// Layout is refreshed once after the mode-specific setup and before the old tabs are
+			// removed.
+			tmp.RefreshLayout();
+			tmp.SetShowEol(false);
+			if ((tp1 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+			}
+			if ((tp2 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+			}
+			if ((tp3 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+			}
+			if ((tp4 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+			}
+			documentTabs.Refresh();
+			UpdateMenuState();
+			RefreshCommandStates();
+			UpdateTabSpecificItems();
+			return tmp;
+		}
+	}
+	private void ShowFindDialog(object sender, System.EventArgs e)
+	{
+		// Each of the four file lists gets its own CollectOpenFiles result rather than one shared
+		// list.
+		ProfileDialog tmpOpen = new ProfileDialog();
+		tmpOpen.SetFirstFiles(CollectOpenFiles());
+		tmpOpen.SetSecondFiles(CollectOpenFiles());
+		tmpOpen.SetThirdFiles(CollectOpenFiles());
+		tmpOpen.SetFourthFiles(CollectOpenFiles());
+		tmpOpen.SetFilter(string.Empty);
+		tmpOpen.appSettings = settings;
+		// Settings are assigned before ApplyPatternSelection so the selection can use them.
+		tmpOpen.ApplyPatternSelection();
+		if ((tmpOpen.ShowDialog() == DialogResult.OK)) {
+			CreateDocument(tmpOpen);
+		}
+	}
+	private void ShowReplaceDialog(object sender, System.EventArgs e)
+	{
+		ProfileDialog tmpOpen = new ProfileDialog();
+		tmpOpen.SetFirstFiles(CollectOpenFiles());
+		tmpOpen.SetSecondFiles(CollectOpenFiles());
+		tmpOpen.SetThirdFiles(CollectOpenFiles());
+		tmpOpen.SetFourthFiles(CollectOpenFiles());
+		tmpOpen.appSettings = settings;
+		tmpOpen.ApplyPatternSelection();
+		// This dialog differs from the find dialog only in the filter and in setting it after
+		// ApplyPatternSelection.
+		tmpOpen.SetFilter(StringResources.GetResourceString(-753078040));
+		if ((tmpOpen.ShowDialog() == DialogResult.OK)) {
+			CreateDocument(tmpOpen);
+		}
+	}
+	private void HandleClosing(object sender, System.ComponentModel.CancelEventArgs e)
+	{
+	}
+	private void RunFirstTool(object sender, System.EventArgs e)
+	{
+		if ((activeTab != null)) {
+			DocumentTag tmpPage = (DocumentTag)activeTab.Tag;
+			// A tab with an empty description, as set from the profile combo at open time, runs no
+			// tool.
+			if (tmpPage.Description == string.Empty) {
+				return;
+			}
+			string baseDir = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753074290), string.Empty);
+			if (string.IsNullOrEmpty(baseDir)) {
+				return;
+			}
+			string filePath = tmpPage.FilePath;
+			// The target is the configured base folder joined with the folder FindGDBDir derives
+			// from the tab's file path.
+			string target = baseDir + StringResources.GetResourceString(-753104483) + DbDir.clsFunctions.FindGDBDir(baseDir, filePath, string.Empty);
+			cIniFile.clsIniFile ini = new cIniFile.clsIniFile(Application.StartupPath + StringResources.GetResourceString(-753137273));
+			string program = ini.GetString(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105290), string.Empty);
+			// All three tools share one open-mode key; only the program key differs between them.
+			int openMode = ini.GetInteger(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105255), 0);
+			StartTool(openMode, program, target);
+		}
+	}
+	private void RunSecondTool(object sender, System.EventArgs e)
+	{
+		if ((activeTab != null)) {
+			DocumentTag tmpPage = (DocumentTag)activeTab.Tag;
+			if (tmpPage.Description == string.Empty) {
+				return;
+			}
+			string baseDir = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753074274), string.Empty);
+			if (string.IsNullOrEmpty(baseDir)) {
+				return;
+			}
+			string filePath = tmpPage.FilePath;
+			string target = baseDir + StringResources.GetResourceString(-753104483) + DbDir.clsFunctions.FindGDBDir(baseDir, filePath, string.Empty);
+			cIniFile.clsIniFile ini = new cIniFile.clsIniFile(Application.StartupPath + StringResources.GetResourceString(-753137273));
+			int openMode = ini.GetInteger(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105255), 0);
+			string program = ini.GetString(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105257), string.Empty);
+			StartTool(openMode, program, target);
+		}
+	}
+	private void RunThirdTool(object sender, System.EventArgs e)
+	{
+		if ((activeTab != null)) {
+			DocumentTag tmpPage = (DocumentTag)activeTab.Tag;
+			if (tmpPage.Description == string.Empty) {
+				return;
+			}
+			string baseDir = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753074258), string.Empty);
+			if (string.IsNullOrEmpty(baseDir)) {
+				return;
+			}
+			string filePath = tmpPage.FilePath;
+			string target = baseDir + StringResources.GetResourceString(-753104483) + DbDir.clsFunctions.FindGDBDir(baseDir, filePath, string.Empty);
+			cIniFile.clsIniFile ini = new cIniFile.clsIniFile(Application.StartupPath + StringResources.GetResourceString(-753137273));
+			int openMode = ini.GetInteger(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105255), 0);
+			string program = ini.GetString(StringResources.GetResourceString(-753122874), StringResources.GetResourceString(-753105197), string.Empty);
+			StartTool(openMode, program, target);
+		}
+	}
+	/// <summary>
+	/// Mode 0 runs the program with the target as its argument; mode 1 hands the target to the
+	/// shell with a verb. Any other mode does nothing. Start failures are shown as a message rather
+	/// than thrown.
+	/// </summary>
+	private void StartTool(int openMode, string program, string target)
+	{
+		System.Diagnostics.Process proc;
+		switch (openMode) {
+			case 0:
+				proc = new System.Diagnostics.Process();
+				proc.StartInfo.FileName = program;
+				proc.StartInfo.Arguments = target;
+				try {
+					proc.Start();
+				} catch (System.Exception ex) {
+					MessageBox.Show(ex.Message, StringResources.GetResourceString(-753082888), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				}
+				break;
+			case 1:
+				proc = new System.Diagnostics.Process();
+				proc.StartInfo.UseShellExecute = true;
+				proc.StartInfo.FileName = target;
+				proc.StartInfo.Arguments = string.Empty;
+				proc.StartInfo.Verb = StringResources.GetResourceString(-753122859);
+				try {
+					proc.Start();
+				} catch (System.Exception ex) {
+					MessageBox.Show(ex.Message, StringResources.GetResourceString(-753082888), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				}
+				break;
+		}
+	}
+	private void ShowSqlDirectory(object sender, System.EventArgs e)
+	{
+		SQLDir.frmSQLDIR tmpFrm = new SQLDir.frmSQLDIR();
+		tmpFrm.Mode = default(SQLDir.frmSQLDIR.Modes);
+		tmpFrm.ShowDialog(this);
+	}
+	private void ShowLicenseDialog(object sender, System.EventArgs e)
+	{
+		InputDialog tmpInput = new InputDialog();
+		tmpInput.SetPasswordMasked(true);
+		// The dialog opens only when the lowercased input matches the resource string.
+		if ((tmpInput.Prompt(StringResources.GetResourceString(-753122834), StringResources.GetResourceString(-753122830), StringResources.GetResourceString(-753121789), StringResources.GetResourceString(-753121706)).ToLower() == StringResources.GetResourceString(-753121694))) {
+			DatabaseSettingsForm frmSettings = new DatabaseSettingsForm();
+			frmSettings.ShowDialog(this);
+		}
+	}
+	private void ToggleDataView(object sender, System.EventArgs e)
+	{
+		// Toggles the data view: creates one docked at 520 pixels on the right when none exists,
+		// otherwise saves pending changes and removes it.
+		GARDENOR.SqlDataView view = FindDataView(activeTab);
+		if ((view == null)) {
+			// This assumes an active tab; with no tab open, activeTab.Tag throws.
+			GARDENOR.SqlDataView newView = new GARDENOR.SqlDataView(((DocumentTag)activeTab.Tag).FilePath, ProfileCombo.Text);
+			newView.Parent = activeDocument.GetTabPanel();
+			newView.Dock = DockStyle.Right;
+			newView.Width = 520;
+			return;
+		}
+		if (view.HasChanges()) {
+			view.SaveChanges();
+		}
+		view.RemoveFromParent();
+	}
+	private void ToggleBookmark(object sender, System.EventArgs e)
+	{
+		// A column of -1 means no mark is set; the first call records the caret, the second
+		// selects between the mark and the caret and clears the mark.
+		if (bookmarked.Column != -1) {
+			ICSharpCode.TextEditor.TextLocation p1 = activeDocument.GetEditor().ActiveTextAreaControl.Caret.Position;
+			// The two positions are swapped when needed so the selection always runs from the
+			// earlier location to the later one.
+			if (bookmarked > p1) {
+				ICSharpCode.TextEditor.TextLocation temp = new ICSharpCode.TextEditor.TextLocation(bookmarked.Column, bookmarked.Line);
+				bookmarked = p1;
+				p1 = temp;
+			}
+			activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SetSelection(bookmarked, p1);
+			bookmarked = new ICSharpCode.TextEditor.TextLocation(-1, -1);
+			activeDocument.GetEditor().Document.BookmarkManager.Clear();
+		} else {
+			bookmarked = activeDocument.GetEditor().ActiveTextAreaControl.Caret.Position;
+			LastBookmark = new ICSharpCode.TextEditor.Document.Bookmark(activeDocument.GetEditor().Document, bookmarked);
+			activeDocument.GetEditor().Document.BookmarkManager.AddMark(LastBookmark);
+		}
+		// Both toggle items mirror whether a mark is currently set.
+		SqlExplainButton.Checked = (bookmarked.Column != -1);
+		ExportJsonItem.Checked = (SqlExplainButton.Checked);
+		activeDocument.Redo();
+	}
+	protected override void Dispose(bool disposing)
+	{
+		// Components is disposed only on explicit disposal, not from a finalizer.
+		if (disposing && (Components != null)) {
+			Components.Dispose();
+		}
+		base.Dispose(disposing);
+	}
+}

@@ -1,0 +1,586 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Globalization;
+using System.IO;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using GARDENOR;
+using BraroNia;
+
+public sealed partial class ScriptInputForm : Form
+{
+	private TextBox[] fieldTextBoxes;
+
+	private ArrayList scriptLines = new ArrayList();
+	public string FirstOutput = string.Empty;
+
+	public string SecondOutput = string.Empty;
+
+	public string ThirdOutput = string.Empty;
+
+	public string FourthOutput = string.Empty;
+	private Label[] fieldLabels;
+	private Label[] shortcutLabels;
+	private GARDENOR.cLanguage.CLanguage language;
+	private GARDENOR.cSettings settings;
+	private bool decimalKeyPressed;
+
+	public ScriptInputForm()
+	{
+		InitializeComponent();
+		settings = new GARDENOR.cSettings(AppPaths.biy() + "NcEdit.ini");
+		language = new GARDENOR.cLanguage.CLanguage();
+		language.LanguageFile = Application.StartupPath + "\\" + settings.ReadString("System", "Language", "hu-HU") + ".xml";
+		language.Translate(this);
+	}
+
+	public bool LoadFile(string cad)
+	{
+		string text = string.Empty;
+		Text = Path.GetFileNameWithoutExtension(cad);
+		titleLabel.Text = Text;
+		fieldTextBoxes = new TextBox[50];
+		fieldLabels = new Label[50];
+		shortcutLabels = new Label[50];
+		scriptLines.AddRange(File.ReadAllLines(cad, Encoding.Default));
+		int num = 0;
+		foreach (string text2 in scriptLines)
+		{
+			num++;
+			if (text2.StartsWith("#"))
+			{
+				scriptLines.RemoveRange(0, num);
+				break;
+			}
+			Match match = Regex.Match(text2.ToUpper(), "#PICTURE=(.*)");
+			if (match.Success && !string.IsNullOrEmpty(match.Groups[2].Value))
+			{
+				text = Path.GetDirectoryName(cad) + "\\" + match.Groups[2].Value;
+				if (File.Exists(text))
+				{
+					try
+					{
+						pictureBox.Visible = true;
+						pictureBox.Load(text);
+					}
+					catch (Exception)
+					{
+					}
+				}
+			}
+			match = Regex.Match(text2, "ED\\((\\d{1,5}),(.*?),(.*?),(.*?)\\)");
+			if (match.Success)
+			{
+				int num2 = Convert.ToInt16(match.Groups[1].Value);
+				if (match.Groups[2].Value != string.Empty)
+				{
+					fieldLabels[num2] = new Label();
+					fieldLabels[num2].Parent = panelFields;
+					fieldLabels[num2].Location = new Point(50, num2 * 25 + 3 - 25);
+					fieldLabels[num2].Visible = true;
+					fieldLabels[num2].Text = match.Groups[2].Value;
+					fieldLabels[num2].TabStop = false;
+					fieldLabels[num2].TabIndex = num2;
+					fieldLabels[num2].AutoSize = true;
+					fieldTextBoxes[num2] = new TextBox();
+					fieldTextBoxes[num2].Parent = panelFields;
+					fieldTextBoxes[num2].Location = new Point(280, num2 * 25 + 3 - 25);
+					fieldTextBoxes[num2].Visible = true;
+					fieldTextBoxes[num2].Text = match.Groups[3].Value;
+					fieldTextBoxes[num2].Name = "TB" + num2.ToString();
+					fieldTextBoxes[num2].KeyUp += Field_KeyUp;
+					fieldTextBoxes[num2].KeyDown += Field_KeyDown;
+					fieldTextBoxes[num2].KeyPress += Field_KeyPress;
+					fieldTextBoxes[num2].TabIndex = 20 + num2;
+					fieldTextBoxes[num2].Tag = match.Groups[4].Value;
+					shortcutLabels[num2] = new Label();
+					shortcutLabels[num2].Parent = panelFields;
+					shortcutLabels[num2].Location = new Point(260, num2 * 25 + 3 - 25);
+					shortcutLabels[num2].Visible = true;
+					shortcutLabels[num2].Text = match.Groups[4].Value;
+					shortcutLabels[num2].TabStop = false;
+					shortcutLabels[num2].TabIndex = num2;
+					shortcutLabels[num2].AutoSize = true;
+				}
+			}
+			else
+			{
+				match = Regex.Match(text2, "E\\((\\d{1,5}),(.*?),(.*)\\)");
+				if (match.Success)
+				{
+					int num3 = Convert.ToInt16(match.Groups[1].Value);
+					if (match.Groups[2].Value != string.Empty)
+					{
+						fieldLabels[num3] = new Label();
+						fieldLabels[num3].Parent = panelFields;
+						fieldLabels[num3].Location = new Point(50, num3 * 25 + 3 - 25);
+						fieldLabels[num3].Visible = true;
+						fieldLabels[num3].Text = match.Groups[2].Value;
+						fieldLabels[num3].TabStop = false;
+						fieldLabels[num3].TabIndex = num3;
+						fieldLabels[num3].AutoSize = true;
+						fieldTextBoxes[num3] = new TextBox();
+						fieldTextBoxes[num3].Parent = panelFields;
+						fieldTextBoxes[num3].Location = new Point(280, num3 * 25 + 3 - 25);
+						fieldTextBoxes[num3].Visible = true;
+						fieldTextBoxes[num3].Text = match.Groups[3].Value;
+						fieldTextBoxes[num3].Name = "TB" + num3.ToString();
+						fieldTextBoxes[num3].KeyUp += Field_KeyUp;
+						fieldTextBoxes[num3].KeyDown += Field_KeyDown;
+						fieldTextBoxes[num3].KeyPress += Field_KeyPress;
+						fieldTextBoxes[num3].TabIndex = 20 + num3;
+					}
+				}
+				else
+				{
+					match = Regex.Match(text2, "E\\((\\d{1,5}),(.*)\\)");
+					if (match.Success)
+					{
+						int num4 = Convert.ToInt16(match.Groups[1].Value);
+						if (match.Groups[2].Value != string.Empty)
+						{
+							fieldLabels[num4] = new Label();
+							fieldLabels[num4].Parent = panelFields;
+							fieldLabels[num4].Location = new Point(50, num4 * 25 + 3 - 25);
+							fieldLabels[num4].Visible = true;
+							fieldLabels[num4].Text = match.Groups[2].Value;
+							fieldLabels[num4].TabStop = false;
+							fieldLabels[num4].TabIndex = num4;
+							fieldLabels[num4].AutoSize = true;
+							fieldTextBoxes[num4] = new TextBox();
+							fieldTextBoxes[num4].Parent = panelFields;
+							fieldTextBoxes[num4].Location = new Point(280, num4 * 25 + 3 - 25);
+							fieldTextBoxes[num4].Visible = true;
+							fieldTextBoxes[num4].Name = "TB" + num4.ToString();
+							fieldTextBoxes[num4].KeyUp += Field_KeyUp;
+							fieldTextBoxes[num4].KeyDown += Field_KeyDown;
+							fieldTextBoxes[num4].KeyPress += Field_KeyPress;
+							fieldTextBoxes[num4].TabIndex = 20 + num4;
+						}
+					}
+				}
+			}
+		}
+		if (text == string.Empty)
+		{
+			pictureBox.Visible = false;
+			Width = 502;
+		}
+		return true;
+	}
+
+	public static bool IsCellReference(string str)
+	{
+		Regex regex = new Regex("^-*[0-9,\\.]+$", RegexOptions.IgnoreCase | RegexOptions.Compiled | RegexOptions.IgnorePatternWhitespace);
+		if (!regex.Match(str).Success)
+		{
+			return false;
+		}
+		return true;
+	}
+
+	private string FormatLine(string str, bool ztrim)
+	{
+		if (ztrim)
+		{
+			return string.Empty;
+		}
+		if (str != string.Empty)
+		{
+			return str + "\r\n";
+		}
+		return string.Empty;
+	}
+
+	private void PrintButton_Click(object sender, EventArgs e)
+	{
+		string[] array = BuildOutputs();
+		if (!string.IsNullOrEmpty(array[0]))
+		{
+			FirstOutput = array[0];
+			Clipboard.SetText(array[0]);
+		}
+		if (!string.IsNullOrEmpty(array[1]))
+		{
+			SecondOutput = array[1];
+		}
+		if (!string.IsNullOrEmpty(array[2]))
+		{
+			ThirdOutput = array[2];
+		}
+		if (!string.IsNullOrEmpty(array[3]))
+		{
+			FourthOutput = array[3];
+		}
+		DialogResult = DialogResult.OK;
+		Close();
+	}
+
+	private string[] BuildOutputs()
+	{
+		bool flag = true;
+		bool ztrim = false;
+		int oFFSET_0 = 10;
+		int oFFSET_1 = 10;
+		int num = 0;
+		int num2 = 0;
+		int num3 = 0;
+		string dec = ".";
+		string[] array = new string[4]
+		{
+			string.Empty,
+			string.Empty,
+			string.Empty,
+			string.Empty
+		};
+		clsExpressionParser clsExpressionParser = new clsExpressionParser();
+		string[] array2 = new string[99];
+		for (int i = 0; i < fieldTextBoxes.Length; i++)
+		{
+			if (fieldTextBoxes[i] != null)
+			{
+				array2[i] = fieldTextBoxes[i].Text;
+			}
+		}
+		foreach (string item in scriptLines)
+		{
+			string name = string.Empty;
+			string value = string.Empty;
+			ztrim = false;
+			num2++;
+			string StrNorm = item;
+			if (StrNorm.IndexOf(">FEJ") != -1)
+			{
+				num3 = 0;
+				ztrim = false;
+			}
+			else if (StrNorm.IndexOf(">LAB1") != -1)
+			{
+				num3 = 1;
+				ztrim = false;
+			}
+			else if (StrNorm.IndexOf(">LAB2") != -1)
+			{
+				num3 = 2;
+				ztrim = false;
+			}
+			else if (StrNorm.IndexOf(">LAB3") != -1)
+			{
+				num3 = 3;
+				ztrim = false;
+			}
+			else
+			{
+				if (StrNorm.IndexOf("#BE") != -1)
+				{
+					flag = true;
+					ztrim = true;
+				}
+				if (!flag)
+				{
+					array[num3] += FormatLine(StrNorm, ztrim);
+					continue;
+				}
+				if (StrNorm.IndexOf("#KI") != -1)
+				{
+					flag = false;
+					ztrim = false;
+					continue;
+				}
+				string input = StrNorm;
+				Match match = Regex.Match(input, "OFFSET_0=(\\d{1,4})", RegexOptions.IgnoreCase);
+				if (match.Success)
+				{
+					oFFSET_0 = Convert.ToInt32(match.Groups[1].Value);
+					StrNorm = Regex.Replace(input, "OFFSET_0=(\\d{1,4})", string.Empty);
+				}
+				match = Regex.Match(StrNorm, "OFFSET_1=(\\d{1,4})", RegexOptions.IgnoreCase);
+				if (match.Success)
+				{
+					oFFSET_1 = Convert.ToInt32(match.Groups[1].Value);
+					StrNorm = Regex.Replace(StrNorm, "OFFSET_1=(\\d{1,4})", string.Empty);
+				}
+				match = Regex.Match(StrNorm, "PRECARET=(\\d{1,4})", RegexOptions.IgnoreCase);
+				if (match.Success)
+				{
+					num = Convert.ToInt32(match.Groups[1].Value);
+					StrNorm = Regex.Replace(StrNorm, "PRECARET=(\\d{1,4})", string.Empty);
+				}
+				match = Regex.Match(StrNorm, "DEC=(\\d{1,4})", RegexOptions.IgnoreCase);
+				if (match.Success)
+				{
+					dec = match.Groups[1].Value.ToString();
+					StrNorm = Regex.Replace(StrNorm, "DEC=(\\d{1,4})", string.Empty);
+				}
+				bool flag2 = true;
+				while (flag2)
+				{
+					flag2 = false;
+					StrNorm = StrNorm.Replace(",", ".");
+					StrNorm = StrNorm.Replace("$TIZED", "^2");
+					StrNorm = StrNorm.Replace("$HARMAD", "^3");
+					match = Regex.Match(StrNorm, "C\\((E|ED)\\[(\\d{1,4})\\]=(.*)\\)", RegexOptions.IgnoreCase);
+					if (match.Success)
+					{
+						name = match.Groups[2].Value;
+						value = match.Groups[3].Value;
+						while (match.Success)
+						{
+							match = Regex.Match(value, "\\[(\\d{1,4})\\]");
+							if (match.Success)
+							{
+								int index = Convert.ToInt32(match.Groups[1].Value);
+								value = value.Replace("[" + match.Groups[1].Value + "]", array2[index]);
+							}
+						}
+						double num4 = clsExpressionParser.ParseExpression(ref value, false);
+						if (clsExpressionParser.ConstExists(ref name))
+						{
+							clsExpressionParser.RemoveConstant(ref name);
+						}
+						clsExpressionParser.AddConstant(ref name, ref num4);
+						StrNorm = Regex.Replace(StrNorm, "C\\((E|ED)\\[(\\d{1,4})\\]=(.*)\\)", string.Empty, RegexOptions.IgnoreCase);
+						flag2 = true;
+					}
+					match = Regex.Match(StrNorm, "\\*(IF|IFNOT)\\((E|ED)\\[(\\d{1,5})\\](>|<|=|#)(.*?)\\*\\)(.*)$", RegexOptions.IgnoreCase);
+					if (match.Success)
+					{
+						int num5 = 0;
+						if (match.Groups[5].Value == "=")
+						{
+							num5 = 1;
+						}
+						if (match.Groups[5].Value == ">")
+						{
+							num5 = 3;
+						}
+						if (match.Groups[5].Value == "<")
+						{
+							num5 = 2;
+						}
+						if (match.Groups[5].Value == "#")
+						{
+							num5 = 4;
+						}
+						name = match.Groups[4].Value;
+						value = match.Groups[6].Value;
+						if (IsCellReference(name))
+						{
+							name = fieldTextBoxes[Convert.ToInt32(name)].Text;
+						}
+						double num6 = clsExpressionParser.ParseExpression(ref name, false);
+						bool flag3 = true;
+						switch (num5)
+						{
+						case 1:
+							if (num6 == Convert.ToDouble(value))
+							{
+								flag3 = false;
+							}
+							break;
+						case 2:
+							if (num6 > Convert.ToDouble(value))
+							{
+								flag3 = false;
+							}
+							break;
+						case 3:
+							if (num6 < Convert.ToDouble(value))
+							{
+								flag3 = false;
+							}
+							break;
+						case 4:
+							if (num6 != Convert.ToDouble(value))
+							{
+								flag3 = false;
+							}
+							break;
+						}
+						if (match.Groups[3].Value == "IFNOT")
+						{
+							flag3 = !flag3;
+						}
+						if (flag3)
+						{
+							if (match.Index > 0)
+							{
+								StrNorm = StrNorm.Substring(0, match.Index);
+								break;
+							}
+							StrNorm = string.Empty;
+							break;
+						}
+						StrNorm = StrNorm.Replace(match.Groups[0].Value, string.Empty);
+						flag2 = true;
+					}
+					match = Regex.Match(StrNorm, "¤(.*?)¤", RegexOptions.IgnoreCase);
+					if (!match.Success)
+					{
+						continue;
+					}
+					string input2 = match.Groups[2].Value;
+					bool flag4 = false;
+					if (input2.StartsWith("#"))
+					{
+						flag4 = true;
+						input2 = input2.Substring(1);
+					}
+					for (match = Regex.Match(input2, "\\[(\\d{1,4})\\]"); match.Success; match = Regex.Match(input2, "\\[(\\d{1,4})\\]"))
+					{
+						int num7 = Convert.ToInt32(match.Groups[1].Value);
+						string text = "E" + num7.ToString();
+						if (clsExpressionParser.ConstExists(ref text))
+						{
+							clsExpressionParser.RemoveConstant(ref text);
+						}
+						double value2 = 0d;
+						NumberFormatInfo numberFormatInfo = new NumberFormatInfo();
+						numberFormatInfo.NumberDecimalSeparator = ".";
+						NumberStyles style = NumberStyles.Any;
+						if (double.TryParse(fieldTextBoxes[num7].Text, out value2))
+						{
+							clsExpressionParser.AddConstant(ref text, ref value2);
+							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
+						}
+						else if (double.TryParse(fieldTextBoxes[num7].Text, style, numberFormatInfo, out value2))
+						{
+							clsExpressionParser.AddConstant(ref text, ref value2);
+							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
+						}
+						else
+						{
+							MessageBox.Show("[" + match.Groups[1].Value + "] formázás hiba!" + num2, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							input2 = input2.Replace("[" + match.Groups[1].Value + "]", string.Empty);
+						}
+					}
+					double num8 = clsExpressionParser.ParseExpression(ref input2, false);
+					string text2;
+					if (flag4)
+					{
+						text2 = ((int)num8).ToString();
+					}
+					else
+					{
+						NumberFormatInfo numberFormatInfo2 = new NumberFormatInfo();
+						numberFormatInfo2.NumberDecimalSeparator = dec;
+						string format = "F";
+						for (int j = 0; j < num; j++)
+						{
+							format += "0";
+						}
+						text2 = num8.ToString(format, numberFormatInfo2);
+					}
+					Regex regex = new Regex("¤(.*?)¤");
+					StrNorm = regex.Replace(StrNorm, text2, 1);
+					flag2 = true;
+				}
+				while (StrNorm.IndexOf("#SORKOZ") != -1)
+				{
+					StrNorm = StrNorm.Replace("#SORKOZ", oFFSET_0.ToString());
+					oFFSET_0 += oFFSET_1;
+				}
+				array[num3] += FormatLine(StrNorm, ztrim);
+			}
+		}
+		for (int k = 0; k < 4; k++)
+		{
+			array[k] = array[k].Replace("$DATUM", DateTime.Now.ToShortDateString());
+			array[k] = array[k].Replace("$IDO", DateTime.Now.ToShortTimeString());
+			array[k] = array[k].Replace("$EV", DateTime.Now.Year.ToString());
+			array[k] = array[k].Replace("$HONAP", DateTime.Now.Month.ToString());
+			array[k] = array[k].Replace("$NAP", DateTime.Now.Day.ToString());
+			for (Match match = Regex.Match(array[k], "\\[(\\d{1,3})\\]"); match.Success; match = Regex.Match(array[k], "\\[(\\d{1,3})\\]"))
+			{
+				if (match.Success)
+				{
+					if (!string.IsNullOrEmpty(match.Groups[1].Value))
+					{
+						int num10 = Convert.ToInt32(match.Groups[1].Value);
+						if (num10 < fieldTextBoxes.Length)
+						{
+							if (fieldTextBoxes[num10] != null)
+							{
+								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", fieldTextBoxes[num10].Text);
+							}
+							else
+							{
+								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
+							}
+						}
+						else
+						{
+							MessageBox.Show("Hiba a [" + match.Groups[1].Value + "] indexnél!" + num2, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
+						}
+					}
+				}
+			}
+			array[k] = array[k].Replace("pr", "[");
+			array[k] = array[k].Replace("fd", "]");
+			array[k] = array[k].Replace("$TIZED", "²");
+			array[k] = array[k].Replace("$HARMAD", "³");
+			array[k] = array[k].Replace(",", ".");
+		}
+		return array;
+	}
+
+	private void Field_KeyUp(object sender, KeyEventArgs e)
+	{
+		if (e.KeyCode == Keys.Return)
+		{
+			TextBox textBox = (TextBox)sender;
+			Control nextControl = panelFields.GetNextControl(textBox, forward: true);
+			if (nextControl == null)
+			{
+				printButton.Focus();
+				e.Handled = true;
+			}
+			else
+			{
+				e.Handled = true;
+				nextControl.Focus();
+			}
+		}
+	}
+
+	private void Field_KeyDown(object sender, KeyEventArgs e)
+	{
+		if (e.KeyCode == Keys.Decimal && settings.ReadBool("System", "DecimalPointToComma", false))
+		{
+			decimalKeyPressed = true;
+		}
+	}
+
+	private void Field_KeyPress(object sender, KeyPressEventArgs e)
+	{
+		if (e.KeyChar >= 'a' && e.KeyChar <= 'z' && settings.ReadBool("System", "CapitalizeBarcodeScannerInput", false))
+		{
+			e.KeyChar -= ' ';
+		}
+		if (decimalKeyPressed)
+		{
+			if (e.KeyChar == ',' && settings.ReadBool("System", "DecimalPointToComma", false))
+			{
+				e.KeyChar = '.';
+			}
+			decimalKeyPressed = false;
+		}
+		if (e.KeyChar == '\r')
+		{
+			e.KeyChar = '\0';
+			e.Handled = true;
+		}
+	}
+
+	private void Form_KeyDown(object sender, KeyEventArgs e)
+	{
+		if (e.KeyCode == Keys.F12)
+		{
+			DialogResult = DialogResult.Ignore;
+		}
+	}
+}
