@@ -8,7 +8,7 @@ using System.Windows.Forms;
 /// user's application data; the callers reach it under several names and join file names to
 /// it with +, so every folder name ends with a separator.
 /// </summary>
-internal static partial class AppPaths
+public static partial class AppPaths
 {
     private const string FolderName = "GARDENOR";
 

@@ -5,7 +5,7 @@ using System.Globalization;
 /// this one decodes nothing and returns the id itself as text, so keys, file names and
 /// captions stay distinct and stable.
 /// </summary>
-internal static class StringResources
+public static class StringResources
 {
     public static string GetResourceString(int id)
     {
