@@ -37,6 +37,11 @@ Partial Public Class clsMazak
     XNET = 70
     EIA = 50
     SMART = 51
+    ' Names the program uses; CheckFileFormat gives none of them but C_FORMAT_UNKNOWN.
+    SHOPTURN = 52
+    SMOOTH = 53
+    C_FORMAT_PM = 54
+    C_FORMAT_UNKNOWN = NOT_VALID
   End Enum
 
   Public Shared Function MakeBinaryString(ByVal sData As String, _
