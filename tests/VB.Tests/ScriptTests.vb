@@ -1,0 +1,46 @@
+Imports BraroNia
+
+Public Class ScriptTests
+
+    ''' <summary>
+    ''' Runs a script through ScriptInterpreter.Tolka and collects what it hands to the host
+    ''' function REPORT, and the errors it raises.
+    ''' </summary>
+    Private Shared Function RunScript(ByVal sScript As String, ByRef errors As List(Of String)) As List(Of String)
+        Dim reports As New List(Of String)
+        Dim errs As New List(Of String)
+        Dim si As New ScriptInterpreter
+        si.AddFunc("REPORT", 1)
+        AddHandler si.UserFunction, Sub(f As String, p As String(), ByRef r As String) reports.Add(p(0))
+        AddHandler si.OnError, Sub(e As ScriptInterpreter.ERRORS, line As Integer) errs.Add(e.ToString & "@" & line)
+        si.Tolka(sScript)
+        errors = errs
+        Return reports
+    End Function
+
+    <Fact>
+    Public Sub ScriptEvaluatesExpressionsThroughTheParser()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript("a = 1.5" & vbCrLf & "B = (A + 2.5) * -2 ^ 2" & vbCrLf & "REPORT(b)", errs)
+        Assert.Empty(errs)
+        Assert.Equal(-16.0, Double.Parse(r.Single, Globalization.CultureInfo.InvariantCulture))
+    End Sub
+
+    <Fact>
+    Public Sub ParserKeepsPrecedenceCultureAndNames()
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("sv-SE")
+        Try
+            Dim p As New clsExpressionParser
+            p.AddConstant("FORM.X", 4)
+            Assert.Equal(10.5, p.ParseExpression("2 + form.x * 2.125", False))
+            Assert.Equal(-9.0, p.ParseExpression("-3^2", True))
+            Assert.Equal(0.25, p.ParseExpression("2^-(1+1)", True))
+            Assert.Throws(Of ArgumentException)(Function() p.ParseExpression("FORM.Y + 1", True))
+            Assert.ThrowsAny(Of Exception)(Function() p.ParseExpression("(1 + 2", True))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
+End Class
