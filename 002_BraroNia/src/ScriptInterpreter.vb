@@ -948,12 +948,12 @@ ThisLine:
 
                             Dim temp As Integer = LineNum
                             BreakFlag = False
-                            ' The body repeats until EXIT DO or END runs inside it.
+                            ' The body repeats until EXIT DO or END runs inside it, or an error stops it.
                             Do
                                 Tolka(sDoCode)
-                            Loop Until BreakFlag
+                            Loop Until BreakFlag OrElse bErr
 
-                            LineNum = temp + 1
+                            LineNum = temp
 
                         Case "DUMPVARS"
                             Dim sVars As String = ""
@@ -1029,7 +1029,7 @@ ThisLine:
                                 Tolka(sForCode)
                                 If BreakFlag Then Exit For
                             Next
-                            LineNum = temp + 1
+                            LineNum = temp
 
                         Case "GOTO"
                             Dim label As String = GetToken(sLine)
@@ -1106,7 +1106,7 @@ ThisLine:
 
                             Dim temp As Integer = LineNum
 
-                            LineNum = temp + 1
+                            LineNum = temp
 
                         ' Height is set to the lowest control bottom plus 40.
                         Case "FORM.SHOW"

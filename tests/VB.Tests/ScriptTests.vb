@@ -43,4 +43,24 @@ Public Class ScriptTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub StatementsAfterLoopNextAndEndSubRun()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript(String.Join(vbCrLf, "N = 0", "DO", "N = N + 1", "IF N > 2 THEN EXIT DO", "LOOP", "REPORT(N)",
+                                      "FOR I = 1 TO 3", "N = N + I", "NEXT", "REPORT(N)",
+                                      "SUB SKIPPED", "REPORT(99)", "END SUB", "REPORT(N + 1)"), errs)
+        Assert.Empty(errs)
+        Assert.Equal({3.0, 9.0, 10.0}, r.Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub ErrorInsideDoEndsTheScript()
+        Dim errs As List(Of String) = Nothing
+        Dim r As List(Of String) = Nothing
+        Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, "DO", "X = 1", "X = NOSUCH(1)", "LOOP", "REPORT(1)"), errs))
+        Assert.True(run.Wait(10000))
+        Assert.Empty(r)
+        Assert.Equal({"MISSING_FUNCTION@2"}, errs)
+    End Sub
+
 End Class
