@@ -1,0 +1,968 @@
+// Stand-in for the ICSharpCode.TextEditor library (customised build), which can't be had here.
+// The document model: text, lines, undo/redo, bookmarks, text markers, folding markers and
+// selections. Own code written from the program's calls; only the members it uses.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Text;
+
+namespace ICSharpCode.TextEditor.Document
+{
+    public enum LineViewerStyle
+    {
+        None,
+        FullRow
+    }
+
+    public interface ISegment
+    {
+        int Offset { get; }
+        int Length { get; }
+    }
+
+    /// <summary>One line of the document: Offset and Length of its text, without the line break.</summary>
+    public sealed class LineSegment : ISegment
+    {
+        internal LineSegment(int lineNumber, int offset, int length, int delimiterLength)
+        {
+            LineNumber = lineNumber;
+            Offset = offset;
+            Length = length;
+            DelimiterLength = delimiterLength;
+        }
+
+        public int LineNumber { get; internal set; }
+        public int Offset { get; internal set; }
+        public int Length { get; internal set; }
+        public int DelimiterLength { get; internal set; }
+
+        public int TotalLength
+        {
+            get { return Length + DelimiterLength; }
+        }
+
+        /// <summary>The highlighted words of the line, filled by the highlighting strategy; null until marked.</summary>
+        public List<TextWord> Words { get; set; }
+
+        public override string ToString()
+        {
+            return "[Line " + LineNumber + ": " + Offset + ", " + Length + "]";
+        }
+    }
+
+    public interface IDocument
+    {
+        string TextContent { get; set; }
+        int TextLength { get; }
+        int TotalNumberOfLines { get; }
+        bool ReadOnly { get; set; }
+        IList<LineSegment> LineSegmentCollection { get; }
+        IHighlightingStrategy HighlightingStrategy { get; set; }
+        FoldingManager FoldingManager { get; }
+        MarkerStrategy MarkerStrategy { get; }
+        BookmarkManager BookmarkManager { get; }
+        UndoStack UndoStack { get; }
+        event EventHandler DocumentChanged;
+        LineSegment GetLineSegment(int lineNumber);
+        LineSegment GetLineSegmentForOffset(int offset);
+        int GetLineNumberForOffset(int offset);
+        string GetText(int offset, int length);
+        string GetText(ISegment segment);
+        char GetCharAt(int offset);
+        void Insert(int offset, string text);
+        void Remove(int offset, int length);
+        void Replace(int offset, int length, string text);
+        TextLocation OffsetToPosition(int offset);
+        int PositionToOffset(TextLocation p);
+        void RequestUpdate(TextAreaUpdate update);
+    }
+
+    /// <summary>The text and its lines. Every change goes through Replace, which records it for undo.</summary>
+    public sealed class DefaultDocument : IDocument
+    {
+        private string text = string.Empty;
+        private List<LineSegment> lines = new List<LineSegment>();
+        private IHighlightingStrategy highlightingStrategy;
+
+        public DefaultDocument()
+        {
+            FoldingManager = new FoldingManager(this);
+            MarkerStrategy = new MarkerStrategy(this);
+            BookmarkManager = new BookmarkManager(this);
+            UndoStack = new UndoStack(this);
+            SplitLines();
+        }
+
+        public event EventHandler DocumentChanged;
+
+        public bool ReadOnly { get; set; }
+        public FoldingManager FoldingManager { get; private set; }
+        public MarkerStrategy MarkerStrategy { get; private set; }
+        public BookmarkManager BookmarkManager { get; private set; }
+        public UndoStack UndoStack { get; private set; }
+
+        public IHighlightingStrategy HighlightingStrategy
+        {
+            get { return highlightingStrategy; }
+            set
+            {
+                highlightingStrategy = value;
+                ClearWords();
+            }
+        }
+
+        /// <summary>The whole text. Setting it replaces the text without an undo step and clears the undo history.</summary>
+        public string TextContent
+        {
+            get { return text; }
+            set
+            {
+                ApplyChange(0, text.Length, value ?? string.Empty);
+                UndoStack.ClearAll();
+            }
+        }
+
+        public int TextLength
+        {
+            get { return text.Length; }
+        }
+
+        public int TotalNumberOfLines
+        {
+            get { return lines.Count; }
+        }
+
+        public IList<LineSegment> LineSegmentCollection
+        {
+            get { return lines.AsReadOnly(); }
+        }
+
+        public LineSegment GetLineSegment(int lineNumber)
+        {
+            if (lineNumber < 0 || lineNumber >= lines.Count)
+            {
+                throw new ArgumentOutOfRangeException("lineNumber", lineNumber, "0 <= lineNumber < " + lines.Count);
+            }
+            return lines[lineNumber];
+        }
+
+        public int GetLineNumberForOffset(int offset)
+        {
+            if (offset < 0 || offset > text.Length)
+            {
+                throw new ArgumentOutOfRangeException("offset", offset, "0 <= offset <= " + text.Length);
+            }
+            int lo = 0;
+            int hi = lines.Count - 1;
+            while (lo < hi)
+            {
+                int mid = (lo + hi + 1) / 2;
+                if (lines[mid].Offset <= offset)
+                {
+                    lo = mid;
+                }
+                else
+                {
+                    hi = mid - 1;
+                }
+            }
+            return lo;
+        }
+
+        public LineSegment GetLineSegmentForOffset(int offset)
+        {
+            return lines[GetLineNumberForOffset(offset)];
+        }
+
+        public string GetText(int offset, int length)
+        {
+            return text.Substring(offset, length);
+        }
+
+        public string GetText(ISegment segment)
+        {
+            return GetText(segment.Offset, segment.Length);
+        }
+
+        public char GetCharAt(int offset)
+        {
+            return text[offset];
+        }
+
+        public void Insert(int offset, string text)
+        {
+            Replace(offset, 0, text);
+        }
+
+        public void Remove(int offset, int length)
+        {
+            Replace(offset, length, string.Empty);
+        }
+
+        public void Replace(int offset, int length, string newText)
+        {
+            newText = newText ?? string.Empty;
+            if (offset < 0 || length < 0 || offset + length > text.Length)
+            {
+                throw new ArgumentOutOfRangeException("offset", offset, "0 <= offset, offset + length <= " + text.Length);
+            }
+            string oldText = text.Substring(offset, length);
+            UndoStack.Push(offset, oldText, newText);
+            ApplyChange(offset, length, newText);
+        }
+
+        /// <summary>Changes the text without touching the undo history (used by undo and redo themselves).</summary>
+        internal void ApplyChange(int offset, int length, string newText)
+        {
+            int oldLineCount = lines.Count;
+            int firstLine = GetLineNumberForOffset(offset);
+            text = text.Substring(0, offset) + newText + text.Substring(offset + length);
+            SplitLines();
+            int lineDelta = lines.Count - oldLineCount;
+            MarkerStrategy.Shift(offset, length, newText.Length);
+            BookmarkManager.Shift(firstLine, lineDelta);
+            EventHandler handler = DocumentChanged;
+            if (handler != null)
+            {
+                handler(this, EventArgs.Empty);
+            }
+        }
+
+        public TextLocation OffsetToPosition(int offset)
+        {
+            int line = GetLineNumberForOffset(offset);
+            return new TextLocation(offset - lines[line].Offset, line);
+        }
+
+        public int PositionToOffset(TextLocation p)
+        {
+            if (p.Y >= lines.Count)
+            {
+                return text.Length;
+            }
+            if (p.Y < 0)
+            {
+                return 0;
+            }
+            LineSegment line = lines[p.Y];
+            return line.Offset + Math.Max(0, Math.Min(p.X, line.Length));
+        }
+
+        public void RequestUpdate(TextAreaUpdate update)
+        {
+            // The views repaint from the document on their next paint; nothing is queued.
+        }
+
+        private void ClearWords()
+        {
+            foreach (LineSegment line in lines)
+            {
+                line.Words = null;
+            }
+        }
+
+        /// <summary>Rebuilds the line list; \r\n, \n and \r each end a line. The last line has no break.</summary>
+        private void SplitLines()
+        {
+            List<LineSegment> result = new List<LineSegment>();
+            int start = 0;
+            int i = 0;
+            while (i < text.Length)
+            {
+                char c = text[i];
+                if (c == '\r' || c == '\n')
+                {
+                    int delimiter = (c == '\r' && i + 1 < text.Length && text[i + 1] == '\n') ? 2 : 1;
+                    result.Add(new LineSegment(result.Count, start, i - start, delimiter));
+                    i += delimiter;
+                    start = i;
+                }
+                else
+                {
+                    i++;
+                }
+            }
+            result.Add(new LineSegment(result.Count, start, text.Length - start, 0));
+            lines = result;
+        }
+    }
+
+    /// <summary>Undo and redo of document changes; changes between StartUndoGroup and EndUndoGroup undo as one step.</summary>
+    public sealed class UndoStack
+    {
+        private sealed class Operation
+        {
+            public int Offset;
+            public string OldText;
+            public string NewText;
+        }
+
+        private readonly DefaultDocument document;
+        private readonly List<List<Operation>> undo = new List<List<Operation>>();
+        private readonly List<List<Operation>> redo = new List<List<Operation>>();
+        private List<Operation> group;
+        private int groupDepth;
+
+        internal UndoStack(DefaultDocument document)
+        {
+            this.document = document;
+        }
+
+        public bool CanUndo
+        {
+            get { return undo.Count > 0; }
+        }
+
+        public bool CanRedo
+        {
+            get { return redo.Count > 0; }
+        }
+
+        public void StartUndoGroup()
+        {
+            if (groupDepth == 0)
+            {
+                group = new List<Operation>();
+            }
+            groupDepth++;
+        }
+
+        public void EndUndoGroup()
+        {
+            if (groupDepth == 0)
+            {
+                throw new InvalidOperationException("EndUndoGroup without StartUndoGroup");
+            }
+            groupDepth--;
+            if (groupDepth == 0)
+            {
+                if (group.Count > 0)
+                {
+                    undo.Add(group);
+                }
+                group = null;
+            }
+        }
+
+        public void ClearAll()
+        {
+            undo.Clear();
+            redo.Clear();
+        }
+
+        internal void Push(int offset, string oldText, string newText)
+        {
+            Operation op = new Operation { Offset = offset, OldText = oldText, NewText = newText };
+            redo.Clear();
+            if (groupDepth > 0)
+            {
+                group.Add(op);
+            }
+            else
+            {
+                undo.Add(new List<Operation> { op });
+            }
+        }
+
+        /// <summary>Undoes the last step and returns the offset where it ended, or -1 when there was nothing to undo.</summary>
+        public int Undo()
+        {
+            if (undo.Count == 0)
+            {
+                return -1;
+            }
+            List<Operation> step = undo[undo.Count - 1];
+            undo.RemoveAt(undo.Count - 1);
+            int caret = -1;
+            for (int i = step.Count - 1; i >= 0; i--)
+            {
+                Operation op = step[i];
+                document.ApplyChange(op.Offset, op.NewText.Length, op.OldText);
+                caret = op.Offset + op.OldText.Length;
+            }
+            redo.Add(step);
+            return caret;
+        }
+
+        /// <summary>Redoes the last undone step and returns the offset where it ended, or -1.</summary>
+        public int Redo()
+        {
+            if (redo.Count == 0)
+            {
+                return -1;
+            }
+            List<Operation> step = redo[redo.Count - 1];
+            redo.RemoveAt(redo.Count - 1);
+            int caret = -1;
+            foreach (Operation op in step)
+            {
+                document.ApplyChange(op.Offset, op.OldText.Length, op.NewText);
+                caret = op.Offset + op.NewText.Length;
+            }
+            undo.Add(step);
+            return caret;
+        }
+    }
+
+    public enum TextMarkerType
+    {
+        Invisible,
+        SolidBlock,
+        Underlined,
+        WaveLine
+    }
+
+    /// <summary>A coloured range of text: a block behind it or a line under it.</summary>
+    public class TextMarker : ISegment
+    {
+        public TextMarker(int offset, int length, TextMarkerType textMarkerType)
+            : this(offset, length, textMarkerType, Color.Red)
+        {
+        }
+
+        public TextMarker(int offset, int length, TextMarkerType textMarkerType, Color color)
+        {
+            Offset = offset;
+            Length = length;
+            TextMarkerType = textMarkerType;
+            Color = color;
+        }
+
+        public TextMarker(int offset, int length, TextMarkerType textMarkerType, Color color, Color foreColor)
+            : this(offset, length, textMarkerType, color)
+        {
+            ForeColor = foreColor;
+            OverrideForeColor = true;
+        }
+
+        public int Offset { get; set; }
+        public int Length { get; set; }
+        public TextMarkerType TextMarkerType { get; private set; }
+        public Color Color { get; private set; }
+        public Color ForeColor { get; private set; }
+        public bool OverrideForeColor { get; private set; }
+        public string ToolTip { get; set; }
+    }
+
+    public sealed class MarkerStrategy
+    {
+        private readonly List<TextMarker> markers = new List<TextMarker>();
+
+        internal MarkerStrategy(IDocument document)
+        {
+            Document = document;
+        }
+
+        public IDocument Document { get; private set; }
+
+        public IEnumerable<TextMarker> TextMarker
+        {
+            get { return markers; }
+        }
+
+        public void AddMarker(TextMarker item)
+        {
+            markers.Add(item);
+        }
+
+        public void RemoveMarker(TextMarker item)
+        {
+            markers.Remove(item);
+        }
+
+        public void RemoveAll(Predicate<TextMarker> match)
+        {
+            markers.RemoveAll(match);
+        }
+
+        /// <summary>The markers that overlap the range [offset, offset + length).</summary>
+        public List<TextMarker> GetMarkers(int offset, int length)
+        {
+            List<TextMarker> result = new List<TextMarker>();
+            foreach (TextMarker m in markers)
+            {
+                if (m.Offset < offset + length && m.Offset + m.Length > offset)
+                {
+                    result.Add(m);
+                }
+            }
+            return result;
+        }
+
+        internal void Shift(int offset, int removed, int inserted)
+        {
+            for (int i = markers.Count - 1; i >= 0; i--)
+            {
+                TextMarker m = markers[i];
+                if (m.Offset >= offset + removed)
+                {
+                    m.Offset += inserted - removed;
+                }
+                else if (m.Offset + m.Length > offset)
+                {
+                    // A change inside the marker cuts it back to the part before the change.
+                    m.Length = Math.Max(0, offset - m.Offset);
+                    if (m.Length == 0)
+                    {
+                        markers.RemoveAt(i);
+                    }
+                }
+            }
+        }
+    }
+
+    /// <summary>A marked line.</summary>
+    public class Bookmark
+    {
+        public Bookmark(IDocument document, TextLocation location)
+            : this(document, location, true)
+        {
+        }
+
+        public Bookmark(IDocument document, TextLocation location, bool isEnabled)
+        {
+            Document = document;
+            Location = location;
+            IsEnabled = isEnabled;
+        }
+
+        public IDocument Document { get; set; }
+        public TextLocation Location { get; set; }
+        public bool IsEnabled { get; set; }
+
+        public int LineNumber
+        {
+            get { return Location.Line; }
+        }
+
+        public int ColumnNumber
+        {
+            get { return Location.Column; }
+        }
+    }
+
+    public sealed class BookmarkManager
+    {
+        private readonly List<Bookmark> marks = new List<Bookmark>();
+
+        internal BookmarkManager(IDocument document)
+        {
+            Document = document;
+        }
+
+        public IDocument Document { get; private set; }
+
+        public IList<Bookmark> Marks
+        {
+            get { return marks; }
+        }
+
+        public void AddMark(Bookmark mark)
+        {
+            marks.Add(mark);
+        }
+
+        public void RemoveMark(Bookmark mark)
+        {
+            marks.Remove(mark);
+        }
+
+        public void Clear()
+        {
+            marks.Clear();
+        }
+
+        public bool IsMarked(int lineNr)
+        {
+            return marks.Exists(m => m.LineNumber == lineNr);
+        }
+
+        /// <summary>
+        /// The first enabled bookmark after the given line, wrapping round to the first one; null
+        /// when there is none.
+        /// </summary>
+        public Bookmark GetNextMark(int curLineNr)
+        {
+            Bookmark next = null;
+            Bookmark first = null;
+            foreach (Bookmark m in marks)
+            {
+                if (!m.IsEnabled)
+                {
+                    continue;
+                }
+                if (m.LineNumber > curLineNr && (next == null || m.LineNumber < next.LineNumber))
+                {
+                    next = m;
+                }
+                if (first == null || m.LineNumber < first.LineNumber)
+                {
+                    first = m;
+                }
+            }
+            return next ?? first;
+        }
+
+        /// <summary>The last enabled bookmark before the given line, wrapping round to the last one.</summary>
+        public Bookmark GetPrevMark(int curLineNr)
+        {
+            Bookmark prev = null;
+            Bookmark last = null;
+            foreach (Bookmark m in marks)
+            {
+                if (!m.IsEnabled)
+                {
+                    continue;
+                }
+                if (m.LineNumber < curLineNr && (prev == null || m.LineNumber > prev.LineNumber))
+                {
+                    prev = m;
+                }
+                if (last == null || m.LineNumber > last.LineNumber)
+                {
+                    last = m;
+                }
+            }
+            return prev ?? last;
+        }
+
+        internal void Shift(int afterLine, int lineDelta)
+        {
+            if (lineDelta == 0)
+            {
+                return;
+            }
+            foreach (Bookmark m in marks)
+            {
+                if (m.LineNumber > afterLine)
+                {
+                    m.Location = new TextLocation(m.Location.Column, Math.Max(afterLine, m.LineNumber + lineDelta));
+                }
+            }
+        }
+    }
+
+    /// <summary>The kind of a fold. Values beyond the named ones are allowed and kept as given.</summary>
+    public enum FoldType
+    {
+        Unspecified,
+        MemberBody,
+        Region,
+        TypeBody
+    }
+
+    /// <summary>A foldable range from (StartLine, StartColumn) to the end of EndLine.</summary>
+    public class FoldMarker : ISegment
+    {
+        public FoldMarker(IDocument document, int startLine, int startColumn, int endLine, FoldType foldType)
+            : this(document, startLine, startColumn, endLine, EndColumnOf(document, endLine), foldType)
+        {
+        }
+
+        public FoldMarker(IDocument document, int startLine, int startColumn, int endLine, int endColumn, FoldType foldType)
+        {
+            Document = document;
+            // A line past the end (as a fold running to the last line may give) is held at the last line.
+            StartLine = Math.Min(startLine, document.TotalNumberOfLines - 1);
+            StartColumn = startColumn;
+            EndLine = Math.Min(endLine, document.TotalNumberOfLines - 1);
+            EndColumn = endColumn;
+            FoldType = foldType;
+            FoldText = "...";
+        }
+
+        private static int EndColumnOf(IDocument document, int endLine)
+        {
+            int line = Math.Max(0, Math.Min(endLine, document.TotalNumberOfLines - 1));
+            return document.GetLineSegment(line).Length;
+        }
+
+        public IDocument Document { get; private set; }
+        public int StartLine { get; private set; }
+        public int StartColumn { get; private set; }
+        public int EndLine { get; private set; }
+        public int EndColumn { get; private set; }
+        public FoldType FoldType { get; private set; }
+        public bool IsFolded { get; set; }
+        public string FoldText { get; set; }
+
+        public int Offset
+        {
+            get { return Document.PositionToOffset(new TextLocation(StartColumn, StartLine)); }
+        }
+
+        public int Length
+        {
+            get { return Document.PositionToOffset(new TextLocation(EndColumn, EndLine)) - Offset; }
+        }
+    }
+
+    public interface IFoldingStrategy
+    {
+        List<FoldMarker> GenerateFoldMarkers(IDocument document, string fileName, object parseInformation);
+    }
+
+    public sealed class FoldingManager
+    {
+        private List<FoldMarker> foldMarker = new List<FoldMarker>();
+
+        internal FoldingManager(IDocument document)
+        {
+            Document = document;
+        }
+
+        public IDocument Document { get; private set; }
+
+        public IFoldingStrategy FoldingStrategy { get; set; }
+
+        public IList<FoldMarker> FoldMarker
+        {
+            get { return foldMarker; }
+        }
+
+        public event EventHandler FoldingsChanged;
+
+        /// <summary>Asks the folding strategy for the folds again; without a strategy there are none.</summary>
+        public void UpdateFoldings(string fileName, object parseInfo)
+        {
+            List<FoldMarker> newMarkers = FoldingStrategy == null ? null : FoldingStrategy.GenerateFoldMarkers(Document, fileName, parseInfo);
+            UpdateFoldings(newMarkers);
+        }
+
+        public void UpdateFoldings(List<FoldMarker> newFoldings)
+        {
+            List<FoldMarker> result = newFoldings ?? new List<FoldMarker>();
+            // A fold that was folded stays folded when the same range comes back.
+            foreach (FoldMarker m in result)
+            {
+                FoldMarker old = foldMarker.Find(o => o.IsFolded && o.StartLine == m.StartLine && o.EndLine == m.EndLine);
+                if (old != null)
+                {
+                    m.IsFolded = true;
+                }
+            }
+            foldMarker = result;
+            EventHandler handler = FoldingsChanged;
+            if (handler != null)
+            {
+                handler(this, EventArgs.Empty);
+            }
+        }
+
+        public List<FoldMarker> GetFoldingsContainsLineNumber(int lineNumber)
+        {
+            return foldMarker.FindAll(m => m.StartLine < lineNumber && lineNumber <= m.EndLine);
+        }
+
+        /// <summary>True when the line is hidden inside a folded fold.</summary>
+        public bool IsLineVisible(int lineNumber)
+        {
+            foreach (FoldMarker m in foldMarker)
+            {
+                if (m.IsFolded && m.StartLine < lineNumber && lineNumber <= m.EndLine)
+                {
+                    return false;
+                }
+            }
+            return true;
+        }
+    }
+
+    public interface ISelection
+    {
+        TextLocation StartPosition { get; }
+        TextLocation EndPosition { get; }
+        int Offset { get; }
+        int EndOffset { get; }
+        int Length { get; }
+        string SelectedText { get; }
+        bool IsEmpty { get; }
+    }
+
+    public sealed class DefaultSelection : ISelection
+    {
+        private readonly IDocument document;
+
+        public DefaultSelection(IDocument document, TextLocation startPosition, TextLocation endPosition)
+        {
+            this.document = document;
+            StartPosition = startPosition;
+            EndPosition = endPosition;
+        }
+
+        public TextLocation StartPosition { get; private set; }
+        public TextLocation EndPosition { get; private set; }
+
+        public int Offset
+        {
+            get { return document.PositionToOffset(StartPosition); }
+        }
+
+        public int EndOffset
+        {
+            get { return document.PositionToOffset(EndPosition); }
+        }
+
+        public int Length
+        {
+            get { return EndOffset - Offset; }
+        }
+
+        public bool IsEmpty
+        {
+            get { return StartPosition == EndPosition; }
+        }
+
+        public string SelectedText
+        {
+            get { return Length <= 0 ? string.Empty : document.GetText(Offset, Length); }
+        }
+    }
+
+    /// <summary>The selection of one view. There is at most one selection, held in SelectionCollection.</summary>
+    public sealed class SelectionManager
+    {
+        private readonly IDocument document;
+        private readonly List<ISelection> selectionCollection = new List<ISelection>();
+
+        internal SelectionManager(IDocument document)
+        {
+            this.document = document;
+        }
+
+        public event EventHandler SelectionChanged;
+
+        public List<ISelection> SelectionCollection
+        {
+            get { return selectionCollection; }
+        }
+
+        public bool HasSomethingSelected
+        {
+            get { return selectionCollection.Count > 0 && !selectionCollection[0].IsEmpty; }
+        }
+
+        public string SelectedText
+        {
+            get
+            {
+                StringBuilder sb = new StringBuilder();
+                foreach (ISelection s in selectionCollection)
+                {
+                    sb.Append(s.SelectedText);
+                }
+                return sb.ToString();
+            }
+        }
+
+        public void SetSelection(TextLocation startPosition, TextLocation endPosition)
+        {
+            if (endPosition < startPosition)
+            {
+                TextLocation t = startPosition;
+                startPosition = endPosition;
+                endPosition = t;
+            }
+            SetSelection(new DefaultSelection(document, Clamp(startPosition), Clamp(endPosition)));
+        }
+
+        public void SetSelection(ISelection selection)
+        {
+            selectionCollection.Clear();
+            if (selection != null)
+            {
+                selectionCollection.Add(selection);
+            }
+            OnSelectionChanged();
+        }
+
+        public void ClearSelection()
+        {
+            if (selectionCollection.Count > 0)
+            {
+                selectionCollection.Clear();
+                OnSelectionChanged();
+            }
+        }
+
+        /// <summary>
+        /// Grows (or shrinks) the selection from oldPosition to newPosition, the way a shift-move
+        /// of the caret does. Without a selection, one is made between the two positions.
+        /// </summary>
+        public void ExtendSelection(TextLocation oldPosition, TextLocation newPosition)
+        {
+            if (oldPosition == newPosition)
+            {
+                return;
+            }
+            TextLocation anchor = oldPosition;
+            if (HasSomethingSelected)
+            {
+                ISelection s = selectionCollection[0];
+                if (oldPosition == s.StartPosition)
+                {
+                    anchor = s.EndPosition;
+                }
+                else if (oldPosition == s.EndPosition)
+                {
+                    anchor = s.StartPosition;
+                }
+            }
+            SetSelection(anchor, newPosition);
+        }
+
+        /// <summary>The start of the line after the given one, or the end of the document on the last line.</summary>
+        public TextLocation NextValidPosition(int line)
+        {
+            if (line < document.TotalNumberOfLines - 1)
+            {
+                return new TextLocation(0, line + 1);
+            }
+            int last = document.TotalNumberOfLines - 1;
+            return new TextLocation(document.GetLineSegment(last).Length, last);
+        }
+
+        public bool IsSelected(int offset)
+        {
+            foreach (ISelection s in selectionCollection)
+            {
+                if (offset >= s.Offset && offset < s.EndOffset)
+                {
+                    return true;
+                }
+            }
+            return false;
+        }
+
+        /// <summary>Deletes the selected text and returns its start offset, or -1 when nothing is selected.</summary>
+        public int RemoveSelectedText()
+        {
+            if (!HasSomethingSelected)
+            {
+                return -1;
+            }
+            ISelection s = selectionCollection[0];
+            int offset = s.Offset;
+            int length = s.Length;
+            ClearSelection();
+            document.Remove(offset, length);
+            return offset;
+        }
+
+        private TextLocation Clamp(TextLocation p)
+        {
+            int line = Math.Max(0, Math.Min(p.Line, document.TotalNumberOfLines - 1));
+            int column = Math.Max(0, Math.Min(p.Column, document.GetLineSegment(line).Length));
+            return new TextLocation(column, line);
+        }
+
+        private void OnSelectionChanged()
+        {
+            EventHandler handler = SelectionChanged;
+            if (handler != null)
+            {
+                handler(this, EventArgs.Empty);
+            }
+        }
+    }
+}
