@@ -435,7 +435,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     private void RemoveTrailingSection()
     {
-        string[] lines = File.ReadAllLines(settings.Path);
+        // On a first start there is no settings file yet; it is written below with no lines.
+        string[] lines = File.Exists(settings.Path) ? File.ReadAllLines(settings.Path) : new string[0];
         List<string> kept = new List<string>();
         bool inSection = false;
         for (int i = 0; i < lines.Length; i++)

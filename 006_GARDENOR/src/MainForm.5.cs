@@ -22,8 +22,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// </summary>
     private void ApplyEditorSettings(TextEditorControl editor, DocumentTag documentTag)
     {
-        // Styles this.MainEditor rather than the editor argument; the argument is only checked for
-        // null. Both arguments must be non-null or nothing is changed.
+        // Both arguments must be non-null or nothing is changed.
         Console.WriteLine(StringResources.GetResourceString(-753118869));
 
         if (editor == null)
@@ -48,20 +47,20 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
         // Suspends repainting until EndUpdate, so the strategy, colour and font changes show as
         // one repaint.
-        this.MainEditor.BeginUpdate();
+        editor.BeginUpdate();
 
         // With highlighting on, rules come from the profile's pattern file under the startup
         // folder. With it off, an empty highlighter is used that only sets the plain text colour.
         if (this.highlightItem.Checked)
         {
-            this.MainEditor.Document.HighlightingStrategy = new IniHighlighter(System.Windows.Forms.Application.StartupPath + StringResources.GetResourceString(-753116580) + this.ProfileName + StringResources.GetResourceString(-753103392));
+            editor.Document.HighlightingStrategy = new IniHighlighter(System.Windows.Forms.Application.StartupPath + StringResources.GetResourceString(-753116580) + this.ProfileName + StringResources.GetResourceString(-753103392));
         }
         else
         {
             IniHighlighter providers = new IniHighlighter(string.Empty);
             // ColorTranslator.FromOle takes 0x00BBGGRR, so 0x808080 is mid grey in any byte order.
             providers.SetTextColor(ColorTranslator.FromOle(this.fileSettings.ReadInteger(section, StringResources.GetResourceString(-753092915), 0x808080)));
-            this.MainEditor.Document.HighlightingStrategy = providers;
+            editor.Document.HighlightingStrategy = providers;
         }
 
         // AccentColor and the foreground of the first colour set share one key and the default 0,
@@ -71,41 +70,41 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         // The background key with default 0xFFFFFF (white) is shared by every two-colour set here,
         // so all these spans get one background.
         HighlightColor highlightColors = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103637), 0)), ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103617), 0xffffff)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103982), highlightColors);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104823), highlightColors);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103613), highlightColors);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103982), highlightColors);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104823), highlightColors);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103613), highlightColors);
 
         HighlightColor highlightColors1 = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103598), 0x808080)), ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103617), 0xffffff)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104774), highlightColors1);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104755), highlightColors1);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104774), highlightColors1);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104755), highlightColors1);
 
         // Foreground and background read the same key, so text in this span takes the same colour
         // as its background.
         HighlightColor highlightColors2 = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103598), 0x808080)), ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103598), 0x808080)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104787), highlightColors2);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104787), highlightColors2);
 
         // OLE byte order: the default 0xC08000 gives red 0x00, green 0x80, blue 0xC0, which is
         // RGB(0, 128, 192).
         HighlightColor highlightColors3 = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103577), 0xC08000)), ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103617), 0xffffff)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103552), highlightColors3);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753103552), highlightColors3);
 
         // Foreground only, with no background colour given. The default 0xC0C0C0 is light grey.
         HighlightColor highlightColors4 = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103530), 0xC0C0C0)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104857), highlightColors4);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104857), highlightColors4);
 
         // The default 0x40 sets only the low byte, which is red in OLE order, giving RGB(64, 0,
         // 0).
         HighlightColor highlightColors5 = new HighlightColor(ColorTranslator.FromOle(this.settings.ReadInteger(section, StringResources.GetResourceString(-753103493), 0x40)), false, false);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104731), highlightColors5);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104750), highlightColors5);
-        this.MainEditor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104714), highlightColors5);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104731), highlightColors5);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104750), highlightColors5);
+        editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104714), highlightColors5);
 
         // The font is replaced only when its name or size differs, so repeat calls do not create a
         // new Font or re-measure the text. The size is read as a whole number, so fractional sizes
         // compare as changed.
-        if (this.MainEditor.Font.Name != settings.ReadString(section, StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)) || this.MainEditor.Font.Size != settings.ReadInteger(section, StringResources.GetResourceString(-753103442), 12))
+        if (editor.Font.Name != settings.ReadString(section, StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)) || editor.Font.Size != settings.ReadInteger(section, StringResources.GetResourceString(-753103442), 12))
         {
-            this.MainEditor.Font = new Font(settings.ReadString(section, StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)), settings.ReadInteger(section, StringResources.GetResourceString(-753103442), 12));
+            editor.Font = new Font(settings.ReadString(section, StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)), settings.ReadInteger(section, StringResources.GetResourceString(-753103442), 12));
         }
 
         if (this.foldingItem.Checked)
@@ -113,26 +112,26 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             // Folding patterns come from the same profile file as the highlighting rules.
             IniFoldingStrategy foldings = new IniFoldingStrategy();
             foldings.LoadPatterns(System.Windows.Forms.Application.StartupPath + StringResources.GetResourceString(-753116580) + this.ProfileName + StringResources.GetResourceString(-753103392));
-            this.MainEditor.Document.FoldingManager.FoldingStrategy = foldings;
+            editor.Document.FoldingManager.FoldingStrategy = foldings;
             // The two-argument overload computes new folds through the strategy just set.
-            this.MainEditor.Document.FoldingManager.UpdateFoldings(null, null);
+            editor.Document.FoldingManager.UpdateFoldings(null, null);
         }
         else
         {
-            this.MainEditor.Document.FoldingManager.FoldingStrategy = null;
+            editor.Document.FoldingManager.FoldingStrategy = null;
             // With no strategy, this clears any folds left from before.
-            this.MainEditor.Document.FoldingManager.UpdateFoldings(null);
+            editor.Document.FoldingManager.UpdateFoldings(null);
         }
 
         // Tokens are marked again before EndUpdate so the repaint uses the new colours; with no
         // marking the old colours would stay until the next edit.
-        this.MainEditor.Document.HighlightingStrategy.MarkTokens(this.MainEditor.Document);
+        editor.Document.HighlightingStrategy.MarkTokens(editor.Document);
 
-        this.MainEditor.EndUpdate();
+        editor.EndUpdate();
 
         Console.WriteLine(StringResources.GetResourceString(-753092898));
 
-        this.MainEditor.Refresh();
+        editor.Refresh();
     }
 
     /// <summary>
@@ -630,7 +629,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             {
                 // Opens the written files as one tab. The image path is not passed, and in the
                 // single-file types text and data are null.
-                IDocumentTab document = this.OpenDocument(templatePath, basePath, textPath, dataPath, null, null, null, null);
+                IDocumentTab document = this.OpenDocument(templatePath, basePath, textPath, dataPath, (object)null, null, null, null);
                 string toolTipText = string.Empty;
 
                 if (document is EditorTab2)

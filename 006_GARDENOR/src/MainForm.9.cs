@@ -193,7 +193,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         string FileName = string.Concat(Application.StartupPath, StringResources.GetResourceString(-753120824));
         if (File.Exists(FileName))
         {
-            BraroNia.clsMTSDSE Value = new BraroNia.clsMTSDSE();
+            BraroNia.ScriptInterpreter Value = new BraroNia.ScriptInterpreter();
             Value.OnError += OnScriptError;
             Value.UserFunction += OnScriptUserFunction;
             // The script directory is set to the script's own folder, so paths inside the script
@@ -210,7 +210,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         string FileName = string.Concat(Application.StartupPath, StringResources.GetResourceString(-753120790));
         if (File.Exists(FileName))
         {
-            BraroNia.clsMTSDSE Value = new BraroNia.clsMTSDSE();
+            BraroNia.ScriptInterpreter Value = new BraroNia.ScriptInterpreter();
             Value.OnError += OnScriptError;
             Value.UserFunction += OnScriptUserFunction;
             Value.ScriptPath = Path.GetDirectoryName(FileName);
@@ -224,7 +224,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         string FileName = string.Concat(Application.StartupPath, StringResources.GetResourceString(-753120252));
         if (File.Exists(FileName))
         {
-            BraroNia.clsMTSDSE Value = new BraroNia.clsMTSDSE();
+            BraroNia.ScriptInterpreter Value = new BraroNia.ScriptInterpreter();
             Value.OnError += OnScriptError;
             Value.UserFunction += OnScriptUserFunction;
             Value.ScriptPath = Path.GetDirectoryName(FileName);

@@ -15,8 +15,6 @@ using DbDir;
 
 using TabControl = DevComponents.DotNetBar.TabControl;
 
-namespace NcEdit
-{
     public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonForm
     {
 
@@ -595,4 +593,3 @@ namespace NcEdit
             return this.OpenDocument(dialog.GetSelectedSettingsPath(), dialog.GetFirstSelectedPath(), dialog.GetSecondSelectedPath(), dialog.GetThirdSelectedPath(), dialog.GetFirstSelectedValue(), dialog.GetSecondSelectedValue(), dialog.GetThirdSelectedValue(), dialog.GetFourthSelectedValue());
         }
     }
-}
