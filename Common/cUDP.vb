@@ -75,11 +75,11 @@ Namespace cUDPSock
         End Sub
 
         ''' <summary>
-        ''' Sends to RemoteHost:RemotePort, from the bound socket if there is one.
+        ''' Sends to RemoteHost:RemotePort from the bound socket; without one, Err is raised.
         ''' </summary>
         Public Sub Send(ByVal data() As Byte)
             Try
-                If Sock Is Nothing Then Bind()
+                If Sock Is Nothing Then Throw New ObjectDisposedException("cUDP", "Not bound, or closed.")
                 Dim ip As IPAddress = Nothing
                 If Not IPAddress.TryParse(RemoteHost, ip) Then ip = Dns.GetHostAddresses(RemoteHost)(0)
                 Sock.Send(data, data.Length, New IPEndPoint(ip, RemotePort))

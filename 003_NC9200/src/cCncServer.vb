@@ -673,6 +673,10 @@ Public Class cCncServer
 
         saTexts = language.GetTexts("CncServer")
 
+        ' Rows are sent cut after each LF, and a received program ends at EOT.
+        Settings.sEOB = vbLf
+        Settings.sRecEOFChar = EOT
+
         TCP = New cTCPSock.TCPClient
         ' The fast channel gets a send buffer ten times larger, 84800 bytes.
         TCP.SendBufferSize = 8480
