@@ -1,0 +1,212 @@
+// Stand-in for the DevComponents DotNetBar UI library (not available here): style enums and
+// style objects. Styling members only store their value; nothing is drawn from them.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace DevComponents.DotNetBar
+{
+    public enum eCornerType { Inherit, Square, Rounded, Diagonal }
+    public enum eDotNetBarStyle { OfficeXP, Office2003, VS2005, Office2007, Office2010, Windows7, Metro, Office2013, OfficeMobile2014, StyleManagerControlled = 9 }
+    public enum eButtonColor { Default, Blue, Orange, OrangeWithBackground = 3, BlueWithBackground, BlueOrb, Office2007WithBackground }
+    public enum eBorderType { None, SingleLine = 1, DoubleLine, Sunken, Raised, Etched, Bump, RaisedInner = 7 }
+    [Flags]
+    public enum eBorderSide { None = 0, Left = 1, Right = 2, Top = 4, Bottom = 8, All = 15 }
+    public enum eColorSchemePart
+    {
+        None, BarBackground, BarBackground2, BarDockedBorder, MenuBackground, MenuBackground2,
+        PanelBorder, PanelText, PanelBackground2, ItemText = 40, PanelBackground = 51
+    }
+    public enum eTooltipColor { Default, Yellow, Lemon, Office2007 }
+    public enum eTabItemColor { Default, Blue }
+    public enum eTabStripStyle { Flat, Office2007Document, Office2010BackstageTab = 11 }
+    public enum eTabStripAlignment { Top, Bottom, Left, Right }
+    public enum eTabLayoutType { FitContainer, FixedWithNavigationBox, MultilineWithNavigationBox, MultilineNoNavigationBox }
+    public enum eSuperTabStyle { Office2007, Office2010BackstageBlue }
+    public enum eTabCloseButtonPosition { Left, Right }
+    public enum eImagePosition { Left, Right, Top, Bottom }
+    public enum eButtonStyle { Default, TextOnlyAlways, ImageAndText }
+    public enum eHorizontalItemsAlignment { Left, Center, Right }
+    public enum eVerticalItemsAlignment { Top, Middle, Bottom }
+    public enum eOrientation { Horizontal, Vertical }
+    public enum eHotTrackingStyle { Default, Color, Image, None }
+    public enum ePopupAnimation { ManagerControlled, None, Slide, Fade, Random, SystemDefault }
+    public enum eStyle { Office2007Blue, Office2010Blue, OfficeMobile2014 }
+    public enum eBackgroundImagePosition { Stretch, Center, Tile, Top }
+
+    /// <summary>Keyboard shortcuts: each value is the WinForms key combination it stands for.</summary>
+    public enum eShortcut
+    {
+        None = 0,
+        CtrlA = Keys.Control | Keys.A, CtrlD = Keys.Control | Keys.D, CtrlE = Keys.Control | Keys.E,
+        CtrlF = Keys.Control | Keys.F, CtrlN = Keys.Control | Keys.N, CtrlO = Keys.Control | Keys.O,
+        CtrlP = Keys.Control | Keys.P, CtrlS = Keys.Control | Keys.S, CtrlW = Keys.Control | Keys.W,
+        CtrlZ = Keys.Control | Keys.Z,
+        F5 = Keys.F5, F8 = Keys.F8, F11 = Keys.F11, F12 = Keys.F12
+    }
+
+    /// <summary>Style of an element: stored only.</summary>
+    [TypeConverter(typeof(ExpandableObjectConverter))]
+    public class ElementStyle : Component
+    {
+        public ElementStyle() { }
+        public ElementStyle(Color textColor) { TextColor = textColor; }
+        public eCornerType CornerType { get; set; }
+        public string Class { get; set; } = "";
+        public eColorSchemePart BackColorSchemePart { get; set; }
+        public eColorSchemePart BackColor2SchemePart { get; set; }
+        public Font Font { get; set; }
+        public string Name { get; set; } = "";
+        public Color TextColor { get; set; }
+        public Color BackColor { get; set; }
+        public Color BackColor2 { get; set; }
+    }
+
+    /// <summary>A colour given directly or by a colour scheme part.</summary>
+    [TypeConverter(typeof(ExpandableObjectConverter))]
+    public class ItemStyleColor
+    {
+        public Color Color { get; set; }
+        public eColorSchemePart ColorSchemePart { get; set; }
+    }
+
+    /// <summary>Style of a panel or its title bar: stored only.</summary>
+    [TypeConverter(typeof(ExpandableObjectConverter))]
+    public class ItemStyle
+    {
+        public StringAlignment Alignment { get; set; }
+        public ItemStyleColor BackColor1 { get; } = new ItemStyleColor();
+        public ItemStyleColor BackColor2 { get; } = new ItemStyleColor();
+        public ItemStyleColor BorderColor { get; } = new ItemStyleColor();
+        public ItemStyleColor ForeColor { get; } = new ItemStyleColor();
+        public eBorderType Border { get; set; }
+        public eBorderSide BorderSide { get; set; }
+        public int GradientAngle { get; set; }
+        public Image BackgroundImage { get; set; }
+        public eBackgroundImagePosition BackgroundImagePosition { get; set; }
+    }
+
+    public class BackgroundColorBlend
+    {
+        public BackgroundColorBlend() { }
+        public BackgroundColorBlend(Color color, float position) { Color = color; Position = position; }
+        public Color Color { get; set; }
+        public float Position { get; set; }
+    }
+
+    public class BackgroundColorBlendCollection : List<BackgroundColorBlend> { }
+
+    /// <summary>Colours of a tab strip: stored only.</summary>
+    public class TabColorScheme
+    {
+        public Color TabBackground { get; set; }
+        public Color TabBackground2 { get; set; }
+        public Color TabItemBackground { get; set; }
+        public Color TabItemBackground2 { get; set; }
+        public BackgroundColorBlendCollection TabItemBackgroundColorBlend { get; } = new BackgroundColorBlendCollection();
+        public BackgroundColorBlendCollection TabItemHotBackgroundColorBlend { get; } = new BackgroundColorBlendCollection();
+        public BackgroundColorBlendCollection TabItemSelectedBackgroundColorBlend { get; } = new BackgroundColorBlendCollection();
+        public Color TabItemBorder { get; set; }
+        public Color TabItemSelectedBackground { get; set; }
+        public Color TabItemSelectedBackground2 { get; set; }
+        public Color TabItemSelectedBorder { get; set; }
+        public Color TabItemSelectedBorderDark { get; set; }
+        public Color TabItemSelectedBorderLight { get; set; }
+        public Color TabPanelBackground { get; set; }
+        public Color TabPanelBackground2 { get; set; }
+        public Color TabPanelBorder { get; set; }
+    }
+
+    /// <summary>Application-wide visual style: stored only.</summary>
+    public class StyleManager : Component
+    {
+        public StyleManager() { }
+        public StyleManager(IContainer container) { container?.Add(this); }
+        public eStyle ManagerStyle { get; set; }
+        public Metro.ColorTables.MetroColorGeneratorParameters MetroColorParameters { get; set; }
+    }
+
+    /// <summary>Tooltip text of a rich tooltip.</summary>
+    public class SuperTooltipInfo
+    {
+        public SuperTooltipInfo() { }
+        public SuperTooltipInfo(string headerText, string footerText, string bodyText, Image bodyImage, Image footerImage, eTooltipColor color)
+        {
+            HeaderText = headerText; FooterText = footerText; BodyText = bodyText;
+            BodyImage = bodyImage; FooterImage = footerImage; Color = color;
+        }
+        public string HeaderText { get; set; }
+        public string FooterText { get; set; }
+        public string BodyText { get; set; }
+        public Image BodyImage { get; set; }
+        public Image FooterImage { get; set; }
+        public eTooltipColor Color { get; set; }
+    }
+
+    /// <summary>Holds the tooltip of each component; a control's tooltip is shown with a WinForms ToolTip,
+    /// an item's becomes its Tooltip text.</summary>
+    public class SuperTooltip : Component
+    {
+        private readonly ToolTip tip = new ToolTip();
+        private readonly Dictionary<IComponent, SuperTooltipInfo> infos = new Dictionary<IComponent, SuperTooltipInfo>();
+        public SuperTooltip() { }
+        public SuperTooltip(IContainer container) { container?.Add(this); }
+        public SuperTooltipInfo DefaultTooltipSettings { get; set; }
+        public string LicenseKey { get; set; }
+        public Size MinimumTooltipSize { get; set; }
+
+        public void SetSuperTooltip(IComponent component, SuperTooltipInfo info)
+        {
+            if (component == null) return;
+            if (info == null) infos.Remove(component); else infos[component] = info;
+            string text = info == null ? null : string.Join(Environment.NewLine, new[] { info.HeaderText, info.BodyText, info.FooterText }).Trim();
+            if (component is Control c) tip.SetToolTip(c, text);
+            else if (component is BaseItem item) item.Tooltip = text;
+        }
+
+        public SuperTooltipInfo GetSuperTooltip(IComponent component)
+        {
+            SuperTooltipInfo info;
+            return component != null && infos.TryGetValue(component, out info) ? info : null;
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) tip.Dispose();
+            base.Dispose(disposing);
+        }
+    }
+
+    /// <summary>Texts of the ribbon's own menus and dialogs: stored only.</summary>
+    public class RibbonSystemText
+    {
+        public string MaximizeRibbonText { get; set; }
+        public string MinimizeRibbonText { get; set; }
+        public string QatAddItemText { get; set; }
+        public string QatCustomizeMenuLabel { get; set; }
+        public string QatCustomizeText { get; set; }
+        public string QatDialogAddButton { get; set; }
+        public string QatDialogCancelButton { get; set; }
+        public string QatDialogCaption { get; set; }
+        public string QatDialogCategoriesLabel { get; set; }
+        public string QatDialogOkButton { get; set; }
+        public string QatDialogPlacementCheckbox { get; set; }
+        public string QatDialogRemoveButton { get; set; }
+        public string QatPlaceAboveRibbonText { get; set; }
+        public string QatPlaceBelowRibbonText { get; set; }
+        public string QatRemoveItemText { get; set; }
+    }
+}
+
+namespace DevComponents.DotNetBar.Metro.ColorTables
+{
+    /// <summary>Base colours of the Metro style: stored only.</summary>
+    public struct MetroColorGeneratorParameters
+    {
+        public MetroColorGeneratorParameters(Color canvasColor, Color baseColor) { CanvasColor = canvasColor; BaseColor = baseColor; }
+        public Color CanvasColor { get; set; }
+        public Color BaseColor { get; set; }
+    }
+}
