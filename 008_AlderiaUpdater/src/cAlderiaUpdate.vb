@@ -183,7 +183,7 @@ Public Class CAlderiaUpdate
         Dim AWrite As Integer
         Dim BuffS As String
         Dim UploadString As String
-        Dim bufferArray(128) As Byte
+        Dim bufferArray(127) As Byte
         Dim retries As Integer
         Dim i As Integer
         Dim pos As Integer
