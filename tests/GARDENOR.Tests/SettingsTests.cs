@@ -30,7 +30,7 @@ namespace GARDENOR.Tests
             Assert.Equal("Consolas", reopened.ReadString("editor", "FONT", "x"));
             Assert.Equal(12, reopened.ReadInteger("Editor", "Size", 0));
             Assert.True(reopened.ReadBool("Other", "Confirm", false));
-            Assert.Equal(new[] { "[Editor]", "Font=Consolas", "Size=12", "[Other]", "Confirm=True" }, File.ReadAllLines(path));
+            Assert.Equal(new[] { "[Editor]", "Font=Consolas", "Size=12", "[Other]", "Confirm=1" }, File.ReadAllLines(path));
         }
 
         [Fact]

@@ -1,41 +1,39 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Text;
+
 namespace GARDENOR
 {
     /// <summary>
     /// An INI file read and written by section and key (the colour-rule and folding-pattern
-    /// files). It keeps the same file form as cSettings and hands the work on to it.
+    /// files): Common's cIniFile.clsIniFile, which it hands on to, plus erasing a whole section.
     /// </summary>
-    public class cIni
+    public class cIni : cIniFile.clsIniFile
     {
-        private readonly cSettings file;
+        private readonly string path;
 
-        public cIni(string path)
+        public cIni(string path) : base(path)
         {
-            file = new cSettings(path);
+            this.path = path;
         }
 
-        public string GetString(string section, string key, string defaultValue)
-        {
-            return file.ReadString(section, key, defaultValue);
-        }
-
-        public bool GetBoolean(string section, string key, bool defaultValue)
-        {
-            return file.ReadBool(section, key, defaultValue);
-        }
-
-        public void WriteString(string section, string key, string value)
-        {
-            file.WriteString(section, key, value);
-        }
-
-        public void WriteBoolean(string section, string key, bool value)
-        {
-            file.WriteBool(section, key, value);
-        }
-
+        /// <summary>Removes a section with all its keys; a missing file or section is left alone.</summary>
         public void EraseSection(string section)
         {
-            file.EraseSection(section);
+            if (string.IsNullOrEmpty(path) || !File.Exists(path))
+                return;
+            List<string> kept = new List<string>();
+            bool inSection = false;
+            foreach (string line in File.ReadAllLines(path, Encoding.Default))
+            {
+                string t = line.Trim();
+                if (t.StartsWith("[") && t.EndsWith("]"))
+                    inSection = string.Equals(t.Substring(1, t.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase);
+                if (!inSection)
+                    kept.Add(line);
+            }
+            File.WriteAllLines(path, kept.ToArray(), Encoding.Default);
         }
     }
 }

@@ -1,22 +1,20 @@
 using System;
-using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
 using System.Reflection;
-using System.Text;
 using System.Windows.Forms;
 
 namespace GARDENOR
 {
     /// <summary>
-    /// A settings file in INI form: [section] lines followed by key=value lines. Every read opens
-    /// the file anew and every write rewrites it, so several instances on one file stay in step.
-    /// A missing file, section or key gives the default; an empty path reads defaults and writes
+    /// A settings file in INI form, read and written through Common's cIniFile.clsIniFile: a
+    /// missing file, section or key gives the default. An empty path reads defaults and writes
     /// nothing.
     /// </summary>
     public class cSettings
     {
         private string path;
+        private cIniFile.clsIniFile file;
 
         public cSettings(string path)
         {
@@ -26,84 +24,71 @@ namespace GARDENOR
         public string Path
         {
             get { return path; }
-            set { path = NormalizePath(value); }
+            set
+            {
+                path = NormalizePath(value);
+                file = new cIniFile.clsIniFile(path);
+            }
         }
 
         // Callers join Windows-style relative parts ("\\x.ini") to the folders; on other systems
-        // they are turned into the native separator.
-        internal static string NormalizePath(string value)
+        // they are turned into the native separator, so the folder can be made before a write.
+        private static string NormalizePath(string value)
         {
             if (string.IsNullOrEmpty(value) || System.IO.Path.DirectorySeparatorChar == '\\')
                 return value ?? string.Empty;
-            string p = value.Replace('\\', System.IO.Path.DirectorySeparatorChar);
-            string doubled = new string(System.IO.Path.DirectorySeparatorChar, 2);
-            while (p.IndexOf(doubled, StringComparison.Ordinal) > 0)
-                p = p.Replace(doubled, System.IO.Path.DirectorySeparatorChar.ToString());
+            string p = value.Replace('\\', '/');
+            while (p.Contains("//"))
+                p = p.Replace("//", "/");
             return p;
         }
 
         public string ReadString(string section, string key, string defaultValue)
         {
-            string value = Lookup(section, key);
-            return value ?? defaultValue;
+            return file.GetString(section, key, defaultValue);
         }
 
         public int ReadInteger(string section, string key, int defaultValue)
         {
-            int result;
-            string value = Lookup(section, key);
-            if (value != null && int.TryParse(value.Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out result))
-                return result;
-            return defaultValue;
+            return file.GetInteger(section, key, defaultValue);
         }
 
         public bool ReadBool(string section, string key, bool defaultValue)
         {
-            string value = Lookup(section, key);
-            if (value == null)
-                return defaultValue;
-            value = value.Trim();
-            bool b;
-            if (bool.TryParse(value, out b))
-                return b;
-            int i;
-            if (int.TryParse(value, NumberStyles.Integer, CultureInfo.InvariantCulture, out i))
-                return i != 0;
-            return defaultValue;
+            return file.GetBoolean(section, key, defaultValue);
         }
 
         public void WriteString(string section, string key, string value)
         {
-            Store(section, key, value ?? string.Empty);
+            if (PrepareWrite())
+                file.WriteString(section, key, value ?? string.Empty);
         }
 
         public void WriteInteger(string section, string key, int value)
         {
-            Store(section, key, value.ToString(CultureInfo.InvariantCulture));
+            if (PrepareWrite())
+                file.WriteInteger(section, key, value);
         }
 
         public void WriteBool(string section, string key, bool value)
         {
-            Store(section, key, value ? "True" : "False");
+            if (PrepareWrite())
+                file.WriteBoolean(section, key, value);
         }
 
-        /// <summary>Removes a whole section with its keys.</summary>
-        public void EraseSection(string section)
+        private bool PrepareWrite()
         {
-            List<string> lines = ReadLines();
-            if (lines == null)
-                return;
-            int start = FindSection(lines, section);
-            if (start < 0)
-                return;
-            int end = SectionEnd(lines, start);
-            lines.RemoveRange(start, end - start);
-            WriteLines(lines);
+            if (string.IsNullOrEmpty(path))
+                return false;
+            string folder = System.IO.Path.GetDirectoryName(path);
+            if (!string.IsNullOrEmpty(folder))
+                Directory.CreateDirectory(folder);
+            return true;
         }
 
         /// <summary>
         /// Puts the stored value of <paramref name="key"/> into a control: a control with a
-        /// Checked property takes a bool, any other its Text.
+        /// Checked property (check box, radio button) takes a bool, any other its Text.
         /// </summary>
         public void LoadSetting(string key, Control control, string section, bool defaultValue)
         {
@@ -111,17 +96,15 @@ namespace GARDENOR
             if (checkedProperty != null)
                 checkedProperty.SetValue(control, ReadBool(section, key, defaultValue), null);
             else
-                control.Text = ReadString(section, key, defaultValue.ToString());
+                control.Text = ReadString(section, key, defaultValue.ToString(CultureInfo.InvariantCulture));
         }
 
         public void LoadSetting(string key, Control control, string section, string defaultValue)
         {
             PropertyInfo checkedProperty = CheckedProperty(control);
+            bool isTrue;
             if (checkedProperty != null)
-            {
-                bool b;
-                checkedProperty.SetValue(control, ReadBool(section, key, bool.TryParse(defaultValue, out b) && b), null);
-            }
+                checkedProperty.SetValue(control, ReadBool(section, key, bool.TryParse(defaultValue, out isTrue) && isTrue), null);
             else
                 control.Text = ReadString(section, key, defaultValue);
         }
@@ -140,118 +123,6 @@ namespace GARDENOR
         {
             PropertyInfo p = control.GetType().GetProperty("Checked", BindingFlags.Public | BindingFlags.Instance);
             return (p != null && p.PropertyType == typeof(bool) && p.CanWrite) ? p : null;
-        }
-
-        private string Lookup(string section, string key)
-        {
-            List<string> lines = ReadLines();
-            if (lines == null)
-                return null;
-            int start = FindSection(lines, section);
-            if (start < 0)
-                return null;
-            int end = SectionEnd(lines, start);
-            for (int i = start + 1; i < end; i++)
-            {
-                string k, v;
-                if (SplitEntry(lines[i], out k, out v) && string.Equals(k, key, StringComparison.OrdinalIgnoreCase))
-                    return v;
-            }
-            return null;
-        }
-
-        private void Store(string section, string key, string value)
-        {
-            if (string.IsNullOrEmpty(path))
-                return;
-            List<string> lines = ReadLines() ?? new List<string>();
-            int start = FindSection(lines, section);
-            if (start < 0)
-            {
-                lines.Add("[" + section + "]");
-                lines.Add(key + "=" + value);
-                WriteLines(lines);
-                return;
-            }
-            int end = SectionEnd(lines, start);
-            for (int i = start + 1; i < end; i++)
-            {
-                string k, v;
-                if (SplitEntry(lines[i], out k, out v) && string.Equals(k, key, StringComparison.OrdinalIgnoreCase))
-                {
-                    lines[i] = k + "=" + value;
-                    WriteLines(lines);
-                    return;
-                }
-            }
-            // Insert after the last non-blank line of the section.
-            int at = end;
-            while (at > start + 1 && lines[at - 1].Trim().Length == 0)
-                at--;
-            lines.Insert(at, key + "=" + value);
-            WriteLines(lines);
-        }
-
-        private List<string> ReadLines()
-        {
-            if (string.IsNullOrEmpty(path) || !File.Exists(path))
-                return null;
-            try
-            {
-                return new List<string>(File.ReadAllLines(path, Encoding.Default));
-            }
-            catch (IOException)
-            {
-                return null;
-            }
-            catch (UnauthorizedAccessException)
-            {
-                return null;
-            }
-        }
-
-        private void WriteLines(List<string> lines)
-        {
-            string folder = System.IO.Path.GetDirectoryName(path);
-            if (!string.IsNullOrEmpty(folder))
-                Directory.CreateDirectory(folder);
-            File.WriteAllLines(path, lines.ToArray(), Encoding.Default);
-        }
-
-        private static int FindSection(List<string> lines, string section)
-        {
-            for (int i = 0; i < lines.Count; i++)
-            {
-                string t = lines[i].Trim();
-                if (t.StartsWith("[") && t.EndsWith("]")
-                    && string.Equals(t.Substring(1, t.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase))
-                    return i;
-            }
-            return -1;
-        }
-
-        private static int SectionEnd(List<string> lines, int start)
-        {
-            int i = start + 1;
-            while (i < lines.Count && !lines[i].TrimStart().StartsWith("["))
-                i++;
-            return i;
-        }
-
-        private static bool SplitEntry(string line, out string key, out string value)
-        {
-            key = value = null;
-            string t = line.TrimStart();
-            if (t.StartsWith(";") || t.StartsWith("#"))
-                return false;
-            int eq = line.IndexOf('=');
-            if (eq < 0)
-                return false;
-            key = line.Substring(0, eq).Trim();
-            value = line.Substring(eq + 1);
-            if (value.Length >= 2 && value[0] == '"' && value[value.Length - 1] == '"')
-                value = value.Substring(1, value.Length - 2);
-            return true;
         }
     }
 }
