@@ -1,5 +1,4 @@
 using System;
-using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
 using System.Windows.Forms;
@@ -27,7 +26,7 @@ namespace DWHelp
             {
                 Process.Start(target);
             }
-            catch (Exception ex) when (ex is Win32Exception || ex is FileNotFoundException || ex is InvalidOperationException)
+            catch (Exception)
             {
                 MessageBox.Show(target, title, MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
