@@ -558,6 +558,12 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// </summary>
     public IDocumentTab OpenWithTab(string PEx, string by, string Nex, DevComponents.DotNetBar.TabControl TX, IDocumentTab OX)
     {
+        // Mazak programs (any recognised format but plain ISO code) take the viewer's open path.
+        MazView.clsMazak.cMazFormat format = MazView.clsMazak.CheckFileFormat(PEx);
+        if (format != MazView.clsMazak.cMazFormat.C_FORMAT_UNKNOWN && format != MazView.clsMazak.cMazFormat.EIA)
+        {
+            return OpenFileAsDocument(PEx, by, Nex, TX, null);
+        }
         return OpenDocument(PEx, null, null, null, by, Nex, TX, OX);
     }
 

@@ -1,0 +1,406 @@
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DevComponents.DotNetBar;
+using ICSharpCode.TextEditor;
+using Xunit;
+
+/// <summary>
+/// Runs the program as Launcher starts it (licence checks, then MainForm) on its own UI thread.
+/// A timer answers the modal dialogs the code raises, and records each one; once the main window
+/// is up, the test's script runs on the UI thread and the window is closed afterwards.
+/// </summary>
+internal sealed class ProgramRun
+{
+    public readonly List<string> Dialogs = new List<string>();
+    /// <summary>Answers a modal dialog; null leaves it to the default (No for message boxes, Cancel otherwise).</summary>
+    public Func<Form, DialogResult?> Answer = f => null;
+    public MainForm Form;
+
+    public static readonly string SettingsFile = AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504);
+    public static readonly string Section = StringResources.GetResourceString(-753104491);
+
+    /// <summary>Starts from no settings file, as on a first start; the settings given are written first.</summary>
+    public static void FreshSettings(Action<GARDENOR.cSettings> write = null)
+    {
+        File.Delete(SettingsFile);
+        if (write != null)
+            write(new GARDENOR.cSettings(SettingsFile));
+    }
+
+    public void Run(Action<ProgramRun> script)
+    {
+        Exception failure = null;
+        Thread thread = new Thread(() =>
+        {
+            System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
+            answerer.Tick += (s, e) => AnswerDialogs();
+            answerer.Start();
+            System.Windows.Forms.Timer starter = new System.Windows.Forms.Timer { Interval = 200 };
+            starter.Tick += (s, e) =>
+            {
+                MainForm main = Application.OpenForms.OfType<MainForm>().FirstOrDefault();
+                if (main == null || !main.Visible || Application.OpenForms.Cast<Form>().Any(f => f.Modal))
+                    return;
+                starter.Stop();
+                Form = main;
+                try { script(this); }
+                catch (Exception ex) { failure = ex; }
+                Answer = f => null;
+                if (!main.IsDisposed)
+                    main.Close();
+                if (!main.IsDisposed)
+                    Application.ExitThread();
+            };
+            starter.Start();
+            try
+            {
+                typeof(MainForm).Assembly.GetType("Launcher").GetMethod("Main", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null);
+            }
+            catch (Exception ex) { failure = failure ?? ex; }
+            answerer.Stop();
+            FileStream lockStream = (FileStream)typeof(MainForm).Assembly.GetType("Launcher").GetField("logStream").GetValue(null);
+            if (lockStream != null)
+                lockStream.Close();
+        });
+        thread.SetApartmentState(ApartmentState.STA);
+        thread.Start();
+        Assert.True(thread.Join(120000), "the program did not end");
+        if (failure != null)
+            throw new Exception("script failed", failure);
+    }
+
+    private void AnswerDialogs()
+    {
+        foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
+        {
+            if (f is MainForm || !f.Visible || !f.Modal)
+                continue;
+            bool messageBox = f.GetType().Name == "MessageBoxForm";
+            FieldInfo textField = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+            Dialogs.Add(f.GetType().Name + "|" + f.Text + "|" + (textField != null ? textField.GetValue(f) : string.Empty));
+            DialogResult? answer = Answer(f);
+            if (answer == null && f.GetType().Name == "DialogForm")
+                answer = DialogResult.Cancel;
+            f.DialogResult = answer ?? (messageBox ? DialogResult.No : DialogResult.Cancel);
+        }
+    }
+
+    // Reaching into the form as its own handlers do.
+    public T Get<T>(string field)
+    {
+        return (T)typeof(MainForm).GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Form);
+    }
+
+    public object Call(string method, params object[] args)
+    {
+        return typeof(MainForm).GetMethods(BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance)
+            .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(Form, args);
+    }
+
+    /// <summary>Clicks a ribbon item the way a user does: only when it is enabled.</summary>
+    public void Click(string item)
+    {
+        BaseItem target = Get<BaseItem>(item);
+        Assert.True(target.Enabled, item + " is disabled");
+        if (target is CheckBoxItem)
+        {
+            ((CheckBoxItem)target).Checked = !((CheckBoxItem)target).Checked;
+            target.RaiseClick();
+        }
+        else
+            target.GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, null);
+    }
+
+    public DevComponents.DotNetBar.TabControl Tabs { get { return Get<DevComponents.DotNetBar.TabControl>("documentTabs"); } }
+    public IDocumentTab Document { get { return Get<IDocumentTab>("activeDocument"); } }
+    public TextEditorControl Editor { get { return Document.GetEditor(); } }
+
+    /// <summary>Opens a file by dropping it on the window.</summary>
+    public void Drop(string path)
+    {
+        DataObject data = new DataObject(DataFormats.FileDrop, new string[] { path });
+        Call("OnDragDropFile", Form, new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
+    }
+
+    /// <summary>Fills the standard file dialog with a path and presses its open button.</summary>
+    public static DialogResult? ChooseFile(Form dialog, string path)
+    {
+        if (dialog.GetType().Name != "DialogForm")
+            return null;
+        dialog.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
+        dialog.Controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+        return DialogResult.OK;
+    }
+}
+
+[Collection("MainForm")]
+public class MainFormTests
+{
+    private const string Program = "N10 G0 X1.5 Y2\nn20 g1 x2,5 f100\n\nN30 T1 M6\nN40 T2 M6\nN50 M30\n";
+
+    private static string NcFile(string text = Program)
+    {
+        string path = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".nc");
+        File.WriteAllText(path, text);
+        return path;
+    }
+
+    [Fact]
+    public void FirstStartOpensTheMainWindowWithItsRibbon()
+    {
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Run(r =>
+        {
+            Assert.True(r.Get<RibbonControl>("ribbon").Visible);
+            Assert.Equal(0, r.Tabs.Tabs.Count);
+        });
+        // Licence fallback notice and the about box, no start-up error.
+        Assert.DoesNotContain(run.Dialogs, d => d.Contains("Exception"));
+        Assert.Contains(run.Dialogs, d => d.StartsWith("AboutForm"));
+        Assert.True(File.Exists(ProgramRun.SettingsFile));
+    }
+
+    [Fact]
+    public void NewOpensAnUntitledEmptyTab()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Click("NewButton");
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            Assert.True(r.Tabs.Visible);
+            Assert.Equal(string.Empty, r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void OpenInEditionZeroUsesTheFileDialog()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 0));
+        ProgramRun run = new ProgramRun();
+        run.Answer = f => ProgramRun.ChooseFile(f, path);
+        run.Run(r =>
+        {
+            r.Click("OpenButton");
+            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal(path, ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
+        });
+    }
+
+    [Fact]
+    public void EditCommandsActOnTheTabText()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Click("NewButton");
+            r.Editor.ActiveTextAreaControl.TextArea.InsertString("G0 X1");
+            Assert.Equal("G0 X1", r.Document.GetFileName());
+            r.Click("FindButton");          // select all
+            r.Click("ZoomInButton");        // cut
+            Assert.Equal(string.Empty, r.Document.GetFileName());
+            r.Click("ZoomResetButton");     // paste
+            r.Click("ZoomResetButton");
+            Assert.Equal("G0 X1G0 X1", r.Document.GetFileName());
+            r.Click("FindButton");
+            r.Click("ZoomOutButton");       // copy
+            r.Click("ZoomMenuButton");      // delete
+            Assert.Equal(string.Empty, r.Document.GetFileName());
+            r.Click("SelectAllButton");     // undo
+            Assert.Equal("G0 X1G0 X1", r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void ViewTogglesSwitchTheEditorDisplay()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(path);
+            bool lineNumbers = r.Editor.ShowLineNumbers, eol = r.Editor.ShowEOLMarkers, spaces = r.Editor.ShowSpaces;
+            r.Click("lineNumbersItem");
+            r.Click("wordWrapItem");
+            r.Click("StatusBarCheck");
+            Assert.NotEqual(lineNumbers, r.Editor.ShowLineNumbers);
+            Assert.NotEqual(eol, r.Editor.ShowEOLMarkers);
+            Assert.NotEqual(spaces, r.Editor.ShowSpaces);
+            r.Get<ButtonItem>("foldingItem").Checked = false;
+            r.Click("foldingItem");
+            Assert.Null(r.Editor.Document.FoldingManager.FoldingStrategy);
+            r.Get<ButtonItem>("foldingItem").Checked = true;
+            r.Click("foldingItem");
+            Assert.NotNull(r.Editor.Document.FoldingManager.FoldingStrategy);
+            r.Click("highlightItem");
+            Assert.IsType<IniHighlighter>(r.Editor.Document.HighlightingStrategy);
+        });
+    }
+
+    [Fact]
+    public void TextToolsRewriteTheProgramInOneUndoStep()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(path);
+            BackgroundWorker worker = new BackgroundWorker { WorkerReportsProgress = true };
+            int errors = 0;
+            foreach (string tool in new[] { "ProfileDeleteButton", "ProfileRenameButton", "ProfileImportButton", "ProfileExportButton", "CheckUpdatesButton" })
+            {
+                string before = r.Document.GetFileName();
+                r.Click(tool);
+                string expected = tool == "ProfileDeleteButton" ? AppPaths.ExpandNc(before, worker)
+                    : tool == "ProfileRenameButton" ? AppPaths.CompressNc(before, worker)
+                    : tool == "ProfileImportButton" ? AppPaths.Capitalize(before, worker)
+                    : tool == "ProfileExportButton" ? AppPaths.RemoveEmptyLines(before, worker, ref errors)
+                    : AppPaths.SetDecimalPoint(before, ".", worker, ref errors);
+                Assert.Equal(expected, r.Document.GetFileName());
+                r.Click("SelectAllButton");
+                Assert.Equal(before, r.Document.GetFileName());
+                r.Click(tool);
+            }
+            Assert.DoesNotContain("n20", r.Document.GetFileName());
+            Assert.DoesNotContain("\n\n", r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void HexDumpOpensANewTab()
+    {
+        string path = NcFile("AB");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(path);
+            r.Call("OnKeyDown", r.Form, new KeyEventArgs(Keys.H | Keys.Control | Keys.Alt));
+            Assert.Equal(2, r.Tabs.Tabs.Count);
+            Assert.Contains("AB", r.Document.GetFileName());
+            Assert.NotEqual("AB", r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void RecentFilesReopenAfterARestart()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r => r.Drop(path));
+        new ProgramRun().Run(r =>
+        {
+            ButtonItem recent = r.Get<ButtonItem>("PasteButton").SubItems.OfType<ButtonItem>().First(i => i.Name == path);
+            recent.RaiseClick();
+            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+    }
+
+    [Fact]
+    public void AFileChangedOnDiskIsReloadedWhenAnswered()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Run(r =>
+        {
+            r.Drop(path);
+            File.WriteAllText(path, "N10 M30\n");
+            File.SetLastWriteTimeUtc(path, DateTime.UtcNow.AddMinutes(1));
+            r.Answer = f => DialogResult.Yes;
+            r.Call("RefreshOnActivate", r.Form, EventArgs.Empty);
+            Assert.Equal("N10 M30\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+    }
+
+    [Fact]
+    public void SaveAndSaveAsRefuseWithoutALicence()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Run(r =>
+        {
+            r.Drop(path);
+            r.Editor.ActiveTextAreaControl.TextArea.InsertString("X");
+            int before = r.Dialogs.Count;
+            r.Click("SaveButton");
+            r.Click("OutdentButton");
+            Assert.Equal(before + 2, r.Dialogs.Count);
+        });
+        Assert.Equal(Program, File.ReadAllText(path));
+    }
+
+    [Fact]
+    public void ClosingAModifiedTabAsksToSave()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Click("NewButton");
+            r.Editor.ActiveTextAreaControl.TextArea.InsertString("G1");
+            int before = r.Dialogs.Count;
+            r.Answer = f => DialogResult.Cancel;
+            r.Click("TrimSpacesButton");
+            Assert.Equal(before + 1, r.Dialogs.Count);
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            r.Answer = f => DialogResult.No;
+            r.Click("TrimSpacesButton");
+            Assert.Equal(0, r.Tabs.Tabs.Count);
+        });
+    }
+
+    [Fact]
+    public void CloseAllThenExit()
+    {
+        ProgramRun.FreshSettings();
+        bool closed = false;
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(NcFile());
+            r.Drop(NcFile());
+            Assert.Equal(2, r.Tabs.Tabs.Count);
+            r.Click("IndentButton");
+            Assert.Equal(0, r.Tabs.Tabs.Count);
+            r.Click("PrintButton");
+            closed = r.Form.IsDisposed || !r.Form.Visible;
+        });
+        Assert.True(closed);
+    }
+
+    [Fact]
+    public void PrintPreviewLaysOutThePages()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(NcFile(string.Concat(Enumerable.Repeat(Program, 40))));
+            System.Drawing.Printing.PrintDocument document = r.Get<System.Drawing.Printing.PrintDocument>("PrintDocument");
+            System.Drawing.Printing.PreviewPrintController preview = new System.Drawing.Printing.PreviewPrintController();
+            document.PrintController = preview;
+            document.Print();
+            Assert.True(preview.GetPreviewPageInfo().Length > 1);
+        });
+    }
+
+    [Fact]
+    public void AboutBoxAndHelpOpen()
+    {
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Run(r =>
+        {
+            int before = r.Dialogs.Count(d => d.StartsWith("AboutForm"));
+            r.Click("LowercaseButton");
+            Assert.Equal(before + 1, r.Dialogs.Count(d => d.StartsWith("AboutForm")));
+            r.Click("UppercaseButton");
+        });
+    }
+}
