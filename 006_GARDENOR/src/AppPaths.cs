@@ -356,8 +356,9 @@ public static partial class AppPaths
     }
 
     /// <summary>
-    /// The target name a program file names for itself: its first line that is neither empty nor
-    /// a tape start (%), trimmed. Null when the file can't be read or names nothing.
+    /// The target name a program file names for itself, from its first line that is neither empty
+    /// nor a tape start (%): the text of a leading comment ("(FOLDER\\NAME.NC)"), else the first
+    /// word ("O1000"). Null when the file can't be read or names nothing.
     /// </summary>
     public static string bjf(string path)
     {
@@ -367,8 +368,12 @@ public static partial class AppPaths
         foreach (string line in content.Split('\n'))
         {
             string t = line.Trim();
-            if (t.Length > 0 && t != "%")
-                return t;
+            if (t.Length == 0 || t == "%")
+                continue;
+            int end = t[0] == '(' ? t.IndexOf(')') : t.IndexOfAny(new char[] { ' ', '\t', '(', ';' });
+            string name = t[0] == '(' ? t.Substring(1, (end < 0 ? t.Length : end) - 1) : (end < 0 ? t : t.Substring(0, end));
+            name = name.Trim();
+            return name.Length > 0 ? name : null;
         }
         return null;
     }
