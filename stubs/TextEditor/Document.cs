@@ -14,6 +14,14 @@ namespace ICSharpCode.TextEditor.Document
         FullRow
     }
 
+    /// <summary>How Enter indents the new line: not at all, or like the line before (Smart does the same here).</summary>
+    public enum IndentStyle
+    {
+        None,
+        Auto,
+        Smart
+    }
+
     public interface ISegment
     {
         int Offset { get; }

@@ -115,7 +115,13 @@ namespace ICSharpCode.TextEditor
             {
                 return 0;
             }
-            return TextRenderer.MeasureText(Expand(s), Font, new Size(int.MaxValue, int.MaxValue), DrawFlags).Width;
+            // A closing character is measured along, so that trailing blanks count too.
+            return Math.Max(0, MeasureRaw(Expand(s) + "|") - MeasureRaw("|"));
+        }
+
+        private int MeasureRaw(string s)
+        {
+            return TextRenderer.MeasureText(s, Font, new Size(int.MaxValue, int.MaxValue), DrawFlags).Width;
         }
 
         /// <summary>The x offset (from the start of the text, unscrolled) of a column of a line.</summary>
@@ -749,6 +755,23 @@ namespace ICSharpCode.TextEditor
             caret.Position = end;
         }
 
+        /// <summary>The leading blanks of the caret line, which a new line gets unless IndentStyle is None.</summary>
+        private string Indentation()
+        {
+            if (motherTextEditorControl.IndentStyle == IndentStyle.None)
+            {
+                return string.Empty;
+            }
+            LineSegment line = Document.GetLineSegment(caret.Line);
+            int end = line.Offset;
+            int limit = Math.Min(line.Offset + line.Length, caret.Offset);
+            while (end < limit && (Document.GetCharAt(end) == ' ' || Document.GetCharAt(end) == '\t'))
+            {
+                end++;
+            }
+            return Document.GetText(line.Offset, end - line.Offset);
+        }
+
         private void AfterCaretMove()
         {
             motherTextAreaControl.ScrollToCaret();
@@ -899,7 +922,7 @@ namespace ICSharpCode.TextEditor
                     }
                     break;
                 case Keys.Enter:
-                    InsertString(LineTerminator);
+                    InsertString(LineTerminator + Indentation());
                     break;
                 case Keys.Tab:
                     InsertString("\t");

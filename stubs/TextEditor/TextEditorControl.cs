@@ -102,6 +102,14 @@ namespace ICSharpCode.TextEditor
         public bool ShowVRuler { get; set; }
         public LineViewerStyle LineViewerStyle { get; set; }
 
+        private IndentStyle indentStyle = IndentStyle.Auto;
+
+        public IndentStyle IndentStyle
+        {
+            get { return indentStyle; }
+            set { indentStyle = value; }
+        }
+
         public bool IsInUpdate
         {
             get { return updateLevel > 0; }
@@ -339,7 +347,11 @@ namespace ICSharpCode.TextEditor
         {
             get
             {
-                yield return primaryTextArea;
+                // Empty while the base constructor runs, before the first view exists.
+                if (primaryTextArea != null)
+                {
+                    yield return primaryTextArea;
+                }
                 if (secondaryTextArea != null)
                 {
                     yield return secondaryTextArea;
