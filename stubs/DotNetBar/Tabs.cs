@@ -2,8 +2,8 @@
 // control is a strip of tab buttons (a ToolStrip) above the selected tab's panel; a close button
 // on the strip asks to close the selected tab.
 using System;
+using System.Collections;
 using System.Collections.Generic;
-using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
@@ -49,44 +49,48 @@ namespace DevComponents.DotNetBar
     }
 
     /// <summary>The tabs of a tab control.</summary>
-    public class TabsCollection : Collection<TabItem>
+    public class TabsCollection : CollectionBase, IEnumerable<TabItem>
     {
         private readonly TabControl owner;
 
         internal TabsCollection(TabControl owner) { this.owner = owner; }
 
-        public void AddRange(BaseItem[] items) { foreach (BaseItem item in items) Add((TabItem)item); }
-
-        public void AddRange(TabItem[] items) { foreach (TabItem item in items) Add(item); }
+        public TabItem this[int index] { get { return (TabItem)List[index]; } }
 
         public TabItem this[string name] { get { return this.FirstOrDefault(t => t.Name == name); } }
 
-        protected override void InsertItem(int index, TabItem item)
+        public int Add(TabItem item) { return List.Add(item); }
+
+        public void AddRange(BaseItem[] items) { foreach (BaseItem item in items) Add((TabItem)item); }
+
+        public void Insert(int index, TabItem item) { List.Insert(index, item); }
+
+        public void Remove(TabItem item) { List.Remove(item); }
+
+        public bool Contains(TabItem item) { return List.Contains(item); }
+
+        public int IndexOf(TabItem item) { return List.IndexOf(item); }
+
+        IEnumerator<TabItem> IEnumerable<TabItem>.GetEnumerator() { return InnerList.Cast<TabItem>().ToList().GetEnumerator(); }
+
+        protected override void OnInsertComplete(int index, object value) { owner.OnTabAdded((TabItem)value); }
+
+        protected override void OnRemoveComplete(int index, object value) { owner.OnTabRemoved((TabItem)value); }
+
+        private TabItem[] clearing;
+
+        protected override void OnClear() { clearing = InnerList.Cast<TabItem>().ToArray(); }
+
+        protected override void OnClearComplete()
         {
-            base.InsertItem(index, item);
-            owner.OnTabAdded(item);
+            foreach (TabItem item in clearing) owner.OnTabRemoved(item);
+            clearing = null;
         }
 
-        protected override void RemoveItem(int index)
+        protected override void OnSetComplete(int index, object oldValue, object newValue)
         {
-            TabItem item = this[index];
-            base.RemoveItem(index);
-            owner.OnTabRemoved(item);
-        }
-
-        protected override void ClearItems()
-        {
-            TabItem[] items = this.ToArray();
-            base.ClearItems();
-            foreach (TabItem item in items) owner.OnTabRemoved(item);
-        }
-
-        protected override void SetItem(int index, TabItem item)
-        {
-            TabItem old = this[index];
-            base.SetItem(index, item);
-            owner.OnTabRemoved(old);
-            owner.OnTabAdded(item);
+            owner.OnTabRemoved((TabItem)oldValue);
+            owner.OnTabAdded((TabItem)newValue);
         }
     }
 
