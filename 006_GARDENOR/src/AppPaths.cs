@@ -357,7 +357,7 @@ public static partial class AppPaths
 
     /// <summary>
     /// The target name a program file names for itself, from its first line that is neither empty
-    /// nor a tape start (%): the text of a leading comment ("(FOLDER\\NAME.NC)"), else the first
+    /// nor a tape start (%): the text of a leading comment ("(FOLDER\NAME.NC)"), else the first
     /// word ("O1000"). Null when the file can't be read or names nothing.
     /// </summary>
     public static string bjf(string path)
