@@ -78,6 +78,10 @@ public sealed class AlignedEditorsControl : UserControl {
     /// </summary>
     private int paneCount = 4;
 
+    public int VisiblePaneCount {
+        get { return paneCount; }
+    }
+
     public AlignedEditorsControl() {
         InitializeComponent();
     }
@@ -279,11 +283,6 @@ public sealed class AlignedEditorsControl : UserControl {
             editor4.Visible = false;
         }
 
-        editor1.TextChanged += new EventHandler(Editor1TextChanged);
-        editor2.TextChanged += new EventHandler(Editor2TextChanged);
-        editor3.TextChanged += new EventHandler(Editor3TextChanged);
-        editor4.TextChanged += new EventHandler(Editor4TextChanged);
-
         // Cleared before the layout and alignment below, which set and clear the flag again
         // themselves.
         updating = false;
@@ -421,11 +420,10 @@ public sealed class AlignedEditorsControl : UserControl {
         bool skipLine = false;
 
         foreach (string line in lines) {
-            if (line.StartsWith("#")) {
-                // Convert.ToInt32 throws FormatException when the character after '#' is not a
-                // digit. That means every line starting with '#' has to be a header with a digit
-                // there.
-                int offset = Convert.ToInt32(line.Substring(1, 1)); // Offset is always one character
+            // A header is '#' and a digit, or the hash line that BuildMultiTabString writes.
+            bool hashLine = line.StartsWith("#ACTIVETEXTHASH");
+            if (hashLine || (line.Length > 1 && line[0] == '#' && char.IsDigit(line[1]))) {
+                int offset = hashLine ? 0 : Convert.ToInt32(line.Substring(1, 1)); // Offset is always one character
 
                 if (offset > maxOffset) {
                     maxOffset = offset;
@@ -486,7 +484,8 @@ public sealed class AlignedEditorsControl : UserControl {
                         editor4.Enabled = true;
                         break;
                 }
-                currentString = string.Empty;
+                // The saved hash starts on its header line, right after the marker.
+                currentString = hashLine ? line.Substring(15) + "\r\n" : string.Empty;
                 currentOffset = offset;
             }
             // Lines starting with "#!SEC" never enter a body. Every other line is added with CRLF

@@ -126,15 +126,15 @@ public sealed class DiffControl : UserControl
 	}
 
 	/// <summary>
-	/// The result comes from the focused editor in Text, Html and Ini mode, and from the rebuilt
-	/// combined file in Cnt mode. When no editor has focus, GetActiveEditor returns null.
+	/// The result comes from the focused editor in Text, Html and Ini mode, or from the left one
+	/// when no editor has focus, and from the rebuilt combined file in Cnt mode.
 	/// </summary>
 	private string ReadResultText()
 	{
 		string result;
 		if (this.Mode == DiffMode.Text || this.Mode == DiffMode.Html || this.Mode == DiffMode.Ini)
 		{
-			result = this.GetActiveEditor().Text;
+			result = (this.GetActiveEditor() ?? this.leftText).Text;
 		}
 		else if (this.Mode == DiffMode.Cnt)
 		{
@@ -156,7 +156,7 @@ public sealed class DiffControl : UserControl
 		if (this.Mode == DiffMode.Text || this.Mode == DiffMode.Html || this.Mode == DiffMode.Ini)
 		{
 			this.suppressEvents = true;
-			this.GetActiveEditor().Text = text;
+			(this.GetActiveEditor() ?? this.leftText).Text = text;
 			this.suppressEvents = false;
 			this.RefreshDiff();
 		}
@@ -170,10 +170,6 @@ public sealed class DiffControl : UserControl
 			}, StringSplitOptions.None);
 			this.sectionResult = this.ParseSections(linedata);
 			this.rightText.Visible = true;
-			// These handlers are also added in the Load handler, so each call can add another
-			// subscription. Both handlers return early while suppressEvents is set.
-			this.leftText.TextChanged += this.OnLeftTextChanged;
-			this.rightText.TextChanged += this.OnRightTextChanged;
 			this.suppressEvents = false;
 			this.LayoutColumns(null, null);
 			this.RefreshDiff();
@@ -2218,6 +2214,21 @@ public sealed class DiffControl : UserControl
 		Html,
 		Cnt,
 		Ini,
-		Custom
+		Custom,
+		// The names MainForm uses. G1-G4 are the open modes 1-4. Cnt keeps the two sides in one
+		// file, so the single-file names (Binary, Hex, LIBRARY) are Cnt; the two-file names are
+		// the modes that keep each side in its own file.
+		G1 = Text,
+		G2 = Html,
+		G3 = Cnt,
+		G4 = Ini,
+		Binary = Cnt,
+		Hex = Cnt,
+		LIBRARY = Cnt,
+		TwoWay = Html,
+		ThreeWay = Ini,
+		Merge = Text,
+		MULTIMODE = Html,
+		TWOMODE = Ini
 	}
 }

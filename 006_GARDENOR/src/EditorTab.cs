@@ -417,6 +417,122 @@ sealed class EditorTab : IDocumentTab
 	{
 	}
 	
+	public void SetLinkedTab(IDocumentTab other)
+	{
+		SyncWith(other);
+	}
+	
+	public void CopyStateFrom(IDocumentTab other)
+	{
+		SyncWith(other);
+	}
+	
+	public bool NeedsDataView()
+	{
+		return false;
+	}
+	
+	public void SetSmartIndent(bool value)
+	{
+		textEditorControl1_Main.IndentStyle = value ? ICSharpCode.TextEditor.Document.IndentStyle.Smart : ICSharpCode.TextEditor.Document.IndentStyle.Auto;
+	}
+	
+	public void SetIndentOption(bool value)
+	{
+		SetSmartIndent(value);
+	}
+	
+	// Split views exist only in EditorTab5.
+	public void Activate()
+	{
+	}
+	
+	public void Deactivate()
+	{
+	}
+	
+	public void Show2()
+	{
+	}
+	
+	// Hide, Save, Reload, Close and Undo2 are select all, cut, copy, paste and delete, as in the
+	// other tabs.
+	public void Hide()
+	{
+		TextArea area = textEditorControl1_Main.ActiveTextAreaControl.TextArea;
+		area.SelectionManager.SetSelection(new TextLocation(0, 0), area.Document.OffsetToPosition(area.Document.TextLength));
+	}
+	
+	public void Save()
+	{
+		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
+	}
+	
+	public void Reload()
+	{
+		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
+	}
+	
+	public void Close()
+	{
+		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
+	}
+	
+	public void Undo2()
+	{
+		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
+	}
+	
+	public void ShowPrintPreview()
+	{
+	}
+	
+	public System.Drawing.Printing.PrintDocument GetPrintDocument()
+	{
+		return textEditorControl1_Main.PrintDocument;
+	}
+	
+	public void SetPrintDocument(System.Drawing.Printing.PrintDocument value)
+	{
+	}
+	
+	// The tab has one editor: it is the active one, and there is no split, preview or diff editor.
+	public TextEditorControl GetActiveEditor()
+	{
+		return textEditorControl1_Main;
+	}
+	
+	public void SetActiveEditor(TextEditorControl value)
+	{
+	}
+	
+	public TextEditorControl GetSplitEditor()
+	{
+		return null;
+	}
+	
+	public void SetSplitEditor(TextEditorControl value)
+	{
+	}
+	
+	public TextEditorControl GetPreviewEditor()
+	{
+		return null;
+	}
+	
+	public void SetPreviewEditor(TextEditorControl value)
+	{
+	}
+	
+	public TextEditorControl GetDiffEditor()
+	{
+		return null;
+	}
+	
+	public void SetDiffEditor(TextEditorControl value)
+	{
+	}
+	
 	private void lsvPbNotT_DoubleClick(object sender, EventArgs e)
 	{
 		// A double-click on empty space leaves no selection, so nothing is inserted.

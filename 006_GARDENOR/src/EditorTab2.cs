@@ -294,7 +294,7 @@ internal sealed class EditorTab2 : IDocumentTab
         return ((this.editorControl != null) && this.editorControl.GetShowTabs());
     }
 
-    public void SetShowTabs(bool value)
+    public void SetShowLineNumbers(bool value)
     {
         if (this.editorControl != null)
         {
@@ -320,7 +320,7 @@ internal sealed class EditorTab2 : IDocumentTab
         return ((this.editorControl != null) && this.editorControl.GetShowBackgroundLines());
     }
 
-    public void SetShowBackgroundLines(bool value)
+    public void SetShowTabs(bool value)
     {
         if (this.editorControl != null)
         {
@@ -827,6 +827,70 @@ internal sealed class EditorTab2 : IDocumentTab
         {
             this.tabPanel.Dispose();
         }
+    }
+
+    /// <summary>
+    /// Deletes the active pane's selection. Does nothing when there is no active editor.
+    /// </summary>
+    public void Undo2()
+    {
+        if (this.GetEditor() != null)
+        {
+            this.GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
+        }
+    }
+
+    public void Print()
+    {
+    }
+
+    public void ShowPrintPreview()
+    {
+    }
+
+    public System.Drawing.Printing.PrintDocument GetPrintDocument()
+    {
+        return null;
+    }
+
+    public void SetPrintDocument(System.Drawing.Printing.PrintDocument value)
+    {
+    }
+
+    /// <summary>
+    /// Takes over the text, the options and the unsaved-changes flag of another tab.
+    /// </summary>
+    public void SetLinkedTab(IDocumentTab other)
+    {
+        this.SetFileName(other.GetFileName());
+        this.SetShowTabs(other.GetShowTabs());
+        this.SetShowSpaces(other.GetShowSpaces());
+        this.SetAutoIndent(other.GetAutoIndent());
+        this.SetShowLineNumbers(other.GetShowLineNumbers());
+        this.SetWordWrap(other.GetWordWrap());
+        this.SetShowEol(other.GetShowEol());
+    }
+
+    public void CopyStateFrom(IDocumentTab other)
+    {
+        this.SetLinkedTab(other);
+    }
+
+    public bool NeedsDataView()
+    {
+        return false;
+    }
+
+    /// <summary>
+    /// The panes have no indent option; the pane control sets the options of all panes.
+    /// </summary>
+    public void SetSmartIndent(bool value)
+    {
+    }
+
+    public void SetIndentOption(bool value)
+    {
+        this.SetSmartIndent(value);
     }
 
     /// <summary>

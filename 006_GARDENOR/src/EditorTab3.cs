@@ -8,7 +8,7 @@ using System.IO;
 using System.Text;
 using System.Windows.Forms;
 using DevComponents.DotNetBar;
-using ICSharpCode.TextEditor.TextView;
+using static ICSharpCode.TextEditor.TextView;
 using GARDENOR;
 
 
@@ -589,6 +589,62 @@ internal sealed class EditorTab3 : IDocumentTab
     public void SetStartupPath(String value)
     {
         _editorNC.CommonSectionPattern = value;
+    }
+
+    /// <summary>
+    /// Deletes the active pane's selection. Does nothing when there is no active editor.
+    /// </summary>
+    public void Undo2()
+    {
+        if (this.GetEditor() != null)
+        {
+            this.GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
+        }
+    }
+
+    public System.Drawing.Printing.PrintDocument GetPrintDocument()
+    {
+        return null;
+    }
+
+    public void SetPrintDocument(System.Drawing.Printing.PrintDocument value)
+    {
+    }
+
+    /// <summary>
+    /// Takes over the text, the options and the unsaved-changes flag of another tab.
+    /// </summary>
+    public void SetLinkedTab(IDocumentTab other)
+    {
+        this.SetFileName(other.GetFileName());
+        this.SetShowTabs(other.GetShowTabs());
+        this.SetShowSpaces(other.GetShowSpaces());
+        this.SetAutoIndent(other.GetAutoIndent());
+        this.SetShowLineNumbers(other.GetShowLineNumbers());
+        this.SetWordWrap(other.GetWordWrap());
+        this.SetShowEol(other.GetShowEol());
+    }
+
+    public void CopyStateFrom(IDocumentTab other)
+    {
+        this.SetLinkedTab(other);
+    }
+
+    public bool NeedsDataView()
+    {
+        return false;
+    }
+
+    /// <summary>
+    /// The panes have no indent option; the pane control sets the options of all panes.
+    /// </summary>
+    public void SetSmartIndent(bool value)
+    {
+    }
+
+    public void SetIndentOption(bool value)
+    {
+        this.SetSmartIndent(value);
     }
 
     public void Validate()

@@ -10,7 +10,7 @@ using ColorLineHandler = ICSharpCode.TextEditor.TextView.ColorLineHandler;
 using DrawWordHandler = ICSharpCode.TextEditor.TextView.DrawWordHandler;
 
 /// <summary>
-/// One tab of the tabbed editor. It wraps a MergeView, and most IDocumentTab members forward to it
+/// One tab of the tabbed editor. It wraps an AlignedEditorsControl, and most IDocumentTab members forward to it
 /// or to its active pane under names that differ from what the member does.
 /// </summary>
 internal sealed class EditorTab4 : IDocumentTab
@@ -19,7 +19,7 @@ internal sealed class EditorTab4 : IDocumentTab
     private DevComponents.DotNetBar.TabItem tabItem;
     private DevComponents.DotNetBar.TabControlPanel tabControlPanel;
     private DevComponents.DotNetBar.TabControl tabControl;
-    private MergeView editor;
+    private AlignedEditorsControl editor;
     private string _title;
 
     // event handlers
@@ -46,7 +46,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
         this.tabControlPanel = new DevComponents.DotNetBar.TabControlPanel();
         this.tabItem = new DevComponents.DotNetBar.TabItem();
-        this.editor = new MergeView();
+        this.editor = new AlignedEditorsControl();
         this.editor.Dock = System.Windows.Forms.DockStyle.Fill;
         // A click on the merge view raises the EditorGotFocus handlers, which are the ones
         // registered through AddClosedHandler.
@@ -287,12 +287,12 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public bool GetShowSpaces()
         {
-        return this.editor != null && this.editor.GetShowEOLMarkers();
+        return this.editor != null && this.editor.GetShowEndOfLineMarkers();
         }
 
     public void SetShowSpaces(bool value)
         {
-        if (this.editor != null) this.editor.SetShowEOLMarkers(value);
+        if (this.editor != null) this.editor.SetShowEndOfLineMarkers(value);
         }
 
     public bool GetShowTabs()
@@ -315,7 +315,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public void SetShowEol(bool value)
         {
-        this.editor.SetSavedState(value);
+        this.editor.ResetBaseline(value);
         }
 
     public bool GetFoldingEnabled()
@@ -347,7 +347,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// </summary>
     public TextEditorControl GetEditor()
         {
-        return this.editor.GetActiveEditorControl();
+        return this.editor.GetFocusedEditor();
         }
 
     public void SetEditor(TextEditorControl value)
@@ -584,7 +584,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// </summary>
     public TextEditorControl GetActiveEditor()
         {
-        return this.editor.GetPane1Editor();
+        return this.editor.GetFirstEditor();
         }
 
     public void SetActiveEditor(TextEditorControl value)
@@ -593,7 +593,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public TextEditorControl GetSplitEditor()
         {
-        return this.editor.GetPane2Editor();
+        return this.editor.GetSecondEditor();
         }
 
     public void SetSplitEditor(TextEditorControl value)
@@ -602,7 +602,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public TextEditorControl GetPreviewEditor()
         {
-        return this.editor.GetPane3Editor();
+        return this.editor.GetThirdEditor();
         }
 
     public void SetPreviewEditor(TextEditorControl value)
@@ -611,7 +611,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public TextEditorControl GetDiffEditor()
         {
-        return this.editor.GetPane4Editor();
+        return this.editor.GetFourthEditor();
         }
 
     public void SetDiffEditor(TextEditorControl value)
@@ -624,26 +624,79 @@ internal sealed class EditorTab4 : IDocumentTab
     /// </summary>
     public void Dispose2()
         {
-        if (this.editor.GetPane1Editor() != null && !this.editor.GetPane1Editor().IsDisposed)
-            this.editor.GetPane1Editor().Dispose();
-        if (this.editor.GetPane2Editor() != null && !this.editor.GetPane2Editor().IsDisposed)
-            this.editor.GetPane2Editor().Dispose();
-        if (this.editor.GetPane3Editor() != null && !this.editor.GetPane3Editor().IsDisposed)
-            this.editor.GetPane3Editor().Dispose();
-        if (this.editor.GetPane4Editor() != null && !this.editor.GetPane4Editor().IsDisposed)
-            this.editor.GetPane4Editor().Dispose();
+        if (this.editor.GetFirstEditor() != null && !this.editor.GetFirstEditor().IsDisposed)
+            this.editor.GetFirstEditor().Dispose();
+        if (this.editor.GetSecondEditor() != null && !this.editor.GetSecondEditor().IsDisposed)
+            this.editor.GetSecondEditor().Dispose();
+        if (this.editor.GetThirdEditor() != null && !this.editor.GetThirdEditor().IsDisposed)
+            this.editor.GetThirdEditor().Dispose();
+        if (this.editor.GetFourthEditor() != null && !this.editor.GetFourthEditor().IsDisposed)
+            this.editor.GetFourthEditor().Dispose();
         if (this.tabItem != null)
             this.tabItem.Dispose();
         if (this.tabControlPanel != null && !this.tabControlPanel.IsDisposed)
             this.tabControlPanel.Dispose();
         }
 
+    public void Print()
+    {
+    }
+
+    public void ShowPrintPreview()
+    {
+    }
+
+    public System.Drawing.Printing.PrintDocument GetPrintDocument()
+    {
+        return null;
+    }
+
+    public void SetPrintDocument(System.Drawing.Printing.PrintDocument value)
+    {
+    }
+
+    /// <summary>
+    /// Takes over the text, the options and the unsaved-changes flag of another tab.
+    /// </summary>
+    public void SetLinkedTab(IDocumentTab other)
+    {
+        this.SetFileName(other.GetFileName());
+        this.SetShowTabs(other.GetShowTabs());
+        this.SetShowSpaces(other.GetShowSpaces());
+        this.SetAutoIndent(other.GetAutoIndent());
+        this.SetShowLineNumbers(other.GetShowLineNumbers());
+        this.SetWordWrap(other.GetWordWrap());
+        this.SetShowEol(other.GetShowEol());
+    }
+
+    public void CopyStateFrom(IDocumentTab other)
+    {
+        this.SetLinkedTab(other);
+    }
+
+    public bool NeedsDataView()
+    {
+        return false;
+    }
+
+    /// <summary>
+    /// The panes have no indent option; the pane control sets the options of all panes.
+    /// </summary>
+    public void SetSmartIndent(bool value)
+    {
+    }
+
+    public void SetIndentOption(bool value)
+    {
+        this.SetSmartIndent(value);
+    }
+
     /// <summary>
     /// Inserts a shared line into the merge view.
     /// </summary>
     public void Validate()
         {
-        this.editor.InsertSharedLine();
+        this.editor.InsertMarkers();
         }
 
     public bool IsValid()

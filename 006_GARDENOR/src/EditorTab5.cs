@@ -712,6 +712,37 @@ internal sealed class EditorTab5 : IDocumentTab
         ((Control)this.editor).Cursor = ((Control)aOrgWindow.GetEditor()).Cursor;
         ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.GetShowEol();
     }
+    public void SetLinkedTab(IDocumentTab aOrgWindow)
+    {
+        this.CopySettingsFrom(aOrgWindow);
+    }
+    public void CopyStateFrom(IDocumentTab aOrgWindow)
+    {
+        this.CopySettingsFrom(aOrgWindow);
+    }
+    public bool NeedsDataView()
+    {
+        return false;
+    }
+    public void SetSmartIndent(bool value)
+    {
+        if (this.editor != null)
+        {
+            ((TextEditorControlBase)this.editor).IndentStyle = value ? IndentStyle.Smart : IndentStyle.Auto;
+        }
+    }
+    public void SetIndentOption(bool value)
+    {
+        this.SetSmartIndent(value);
+    }
+    /// <summary>
+    /// MainForm stores this setting with WrapLinesCheck, whose state it reads back through
+    /// GetShowTabs, so it sets the same property.
+    /// </summary>
+    public void SetAutoSave(bool value)
+    {
+        this.SetShowTabs(value);
+    }
     public void Validate()
     {
     }

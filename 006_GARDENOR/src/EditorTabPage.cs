@@ -5,7 +5,7 @@ using System.Drawing;
 using System.Text;
 using DevComponents.DotNetBar;
 using ICSharpCode.TextEditor;
-using ICSharpCode.TextEditor.TextView;
+using static ICSharpCode.TextEditor.TextView;
 
 using TabControl = DevComponents.DotNetBar.TabControl;
 
@@ -644,6 +644,59 @@ internal sealed class EditorTabPage : IDocumentTab
 		{
 			tabPanel.Dispose();
 		}
+	}
+
+	public void Print()
+	{
+	}
+
+	public void ShowPrintPreview()
+	{
+	}
+
+	public System.Drawing.Printing.PrintDocument GetPrintDocument()
+	{
+		return null;
+	}
+
+	public void SetPrintDocument(System.Drawing.Printing.PrintDocument value)
+	{
+	}
+
+	/// <summary>
+	/// Takes over the text, the options and the unsaved-changes flag of another tab.
+	/// </summary>
+	public void SetLinkedTab(IDocumentTab other)
+	{
+		this.SetFileName(other.GetFileName());
+		this.SetShowTabs(other.GetShowTabs());
+		this.SetShowSpaces(other.GetShowSpaces());
+		this.SetAutoIndent(other.GetAutoIndent());
+		this.SetShowLineNumbers(other.GetShowLineNumbers());
+		this.SetWordWrap(other.GetWordWrap());
+		this.SetShowEol(other.GetShowEol());
+	}
+
+	public void CopyStateFrom(IDocumentTab other)
+	{
+		this.SetLinkedTab(other);
+	}
+
+	public bool NeedsDataView()
+	{
+		return false;
+	}
+
+	/// <summary>
+	/// The panes have no indent option; the pane control sets the options of all panes.
+	/// </summary>
+	public void SetSmartIndent(bool value)
+	{
+	}
+
+	public void SetIndentOption(bool value)
+	{
+		this.SetSmartIndent(value);
 	}
 
 	public void Validate()

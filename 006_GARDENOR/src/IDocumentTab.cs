@@ -5,7 +5,7 @@ using System.Drawing.Printing;
 using GARDENOR;
 using ICSharpCode.TextEditor;
 using ICSharpCode.TextEditor.Document;
-using ICSharpCode.TextEditor.TextView;
+using static ICSharpCode.TextEditor.TextView;
 using DevComponents.DotNetBar;
 
 
@@ -159,6 +159,18 @@ public interface IDocumentTab
 	void Dispose2();
 
 	 void SetLinkedTab(IDocumentTab p0);
+
+	/// <summary>
+	/// Takes over the text and options of another tab (moving a tab between panes).
+	/// </summary>
+	void CopyStateFrom(IDocumentTab p0);
+
+	/// <summary>
+	/// True when the document is not saved without an attached data view.
+	/// </summary>
+	bool NeedsDataView();
+
+	void SetIndentOption(bool p0);
 
 	 void Validate();
 

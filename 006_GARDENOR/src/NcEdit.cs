@@ -449,6 +449,81 @@ internal sealed partial class MazFileTab : IDocumentTab {
         return true;
     }
 
+    #region Read-only view
+    // The view holds no editable text, so the edit commands (select all, cut, copy, paste,
+    // delete), printing, saving and taking over another tab do nothing here.
+
+    public void Hide() {
+    }
+
+    public void Save() {
+    }
+
+    public void Reload() {
+    }
+
+    public void Close() {
+    }
+
+    public void Undo2() {
+    }
+
+    public void Print() {
+    }
+
+    public void ShowPrintPreview() {
+    }
+
+    public void SaveFile2(string filename) {
+    }
+
+    public string GetFileName() {
+        return string.Empty;
+    }
+
+    public void SetFileName(string value) {
+    }
+
+    public System.Drawing.Printing.PrintDocument GetPrintDocument() {
+        return null;
+    }
+
+    public void SetPrintDocument(System.Drawing.Printing.PrintDocument value) {
+    }
+
+    public void SetEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    }
+
+    public void SetLinkedTab(IDocumentTab other) {
+    }
+
+    public void CopyStateFrom(IDocumentTab other) {
+    }
+
+    public bool NeedsDataView() {
+        return false;
+    }
+
+    public void SetSmartIndent(bool value) {
+    }
+
+    public void SetIndentOption(bool value) {
+    }
+    #endregion
+
+    public void Redo() {
+        mzDraw.Refresh();
+    }
+
+    public void Dispose2() {
+        if (mzDraw != null && !mzDraw.IsDisposed)
+            mzDraw.Dispose();
+        if (tbEditor != null)
+            tbEditor.Dispose();
+        if (tcpcEditor != null && !tcpcEditor.IsDisposed)
+            tcpcEditor.Dispose();
+    }
+
     public void Validate() {
     }
 

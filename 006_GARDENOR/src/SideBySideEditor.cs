@@ -140,9 +140,6 @@ public sealed class SideBySideEditor : UserControl {
 		} else {
 			generateTextEditor.Visible = false;
 		}
-		
-		parseTextEditor.TextChanged += new EventHandler(OnLeftTextChanged);
-		generateTextEditor.TextChanged += new EventHandler(OnRightTextChanged);
 
 		isUpdating = false;
 		

@@ -570,6 +570,34 @@ sealed class TextEditorTab : IDocumentTab {
         editor.Dispose();
     }
 
+    /// <summary>
+    /// Takes over the text, the options and the unsaved-changes flag of another tab.
+    /// </summary>
+    public void SetLinkedTab(IDocumentTab other) {
+        this.SetFileName(other.GetFileName());
+        this.SetShowTabs(other.GetShowTabs());
+        this.SetShowSpaces(other.GetShowSpaces());
+        this.SetAutoIndent(other.GetAutoIndent());
+        this.SetShowLineNumbers(other.GetShowLineNumbers());
+        this.SetWordWrap(other.GetWordWrap());
+        this.SetShowEol(other.GetShowEol());
+    }
+
+    public void CopyStateFrom(IDocumentTab other) {
+        this.SetLinkedTab(other);
+    }
+
+    public bool NeedsDataView() {
+        return false;
+    }
+
+    // The two-section editor has no indent option.
+    public void SetSmartIndent(bool value) { }
+
+    public void SetIndentOption(bool value) {
+        this.SetSmartIndent(value);
+    }
+
     public void Validate() { }
 
     public bool IsValid() {
