@@ -159,7 +159,15 @@ namespace ICSharpCode.TextEditor
             IDocument doc = Document;
             if (line.Words == null && doc.HighlightingStrategy != null)
             {
-                doc.HighlightingStrategy.MarkTokens(doc, new List<LineSegment> { line });
+                try
+                {
+                    doc.HighlightingStrategy.MarkTokens(doc, new List<LineSegment> { line });
+                }
+                catch (Exception)
+                {
+                    // A strategy that fails on a line leaves it in the plain colours.
+                    line.Words = null;
+                }
             }
             if (line.Words == null)
             {
