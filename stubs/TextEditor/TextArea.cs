@@ -1073,7 +1073,7 @@ namespace ICSharpCode.TextEditor
             {
                 lines = e.Delta > 0 ? -1 : (e.Delta < 0 ? 1 : 0);
             }
-            motherTextAreaControl.SetFirstLine(firstVisibleLine + lines, false);
+            motherTextAreaControl.SetFirstLine(firstVisibleLine + lines, true);
             motherTextEditorControl.RaiseMouseWheel(e);
         }
     }
