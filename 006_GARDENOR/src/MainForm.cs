@@ -10,6 +10,7 @@ using System.Threading;
 using DevComponents.DotNetBar.Controls;
 using ICSharpCode.TextEditor.Document;
 using System.Collections.Generic;
+using License;
 
 public sealed partial class MainForm : Office2007RibbonForm
 {
