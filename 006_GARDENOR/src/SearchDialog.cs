@@ -13,7 +13,9 @@ public sealed class SearchDialog : Office2007Form
     public enum DialogMode
     {
         Measurement,
-        Condition
+        Condition,
+        // MainForm opens the dialog under this name; it shows both boxes, as Condition does.
+        Find = Condition
     }
 
     private DialogMode sDialogType;
