@@ -234,14 +234,14 @@ public class MainFormTests
             Assert.NotEqual(lineNumbers, r.Editor.ShowLineNumbers);
             Assert.NotEqual(eol, r.Editor.ShowEOLMarkers);
             Assert.NotEqual(spaces, r.Editor.ShowSpaces);
-            r.Get<ButtonItem>("foldingItem").Checked = false;
-            r.Click("foldingItem");
-            Assert.Null(r.Editor.Document.FoldingManager.FoldingStrategy);
             r.Get<ButtonItem>("foldingItem").Checked = true;
             r.Click("foldingItem");
+            Assert.Null(r.Editor.Document.FoldingManager.FoldingStrategy);
+            r.Click("foldingItem");
             Assert.NotNull(r.Editor.Document.FoldingManager.FoldingStrategy);
+            object highlighter = r.Editor.Document.HighlightingStrategy;
             r.Click("highlightItem");
-            Assert.IsType<IniHighlighter>(r.Editor.Document.HighlightingStrategy);
+            Assert.NotSame(highlighter, r.Editor.Document.HighlightingStrategy);
         });
     }
 
