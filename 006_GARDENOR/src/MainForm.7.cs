@@ -499,20 +499,20 @@ public sealed partial class MainForm : Office2007RibbonForm {
             cIniFile.clsIniFile clsIniFile = new cIniFile.clsIniFile(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)) + StringResources.GetResourceString(-753132034));
             ProgressForm progressForm = new ProgressForm();
             // The job id is taken from fileSettings and defaults to -1.
-            progressForm.JobId2(this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077671), -1));
-            progressForm.Message(Path.GetFileNameWithoutExtension(machineSettings.Path));
-            progressForm.OutputDirectory(clsIniFile.GetString(StringResources.GetResourceString(-753135104), StringResources.GetResourceString(-753117892), string.Empty));
-            progressForm.ConfigDirectory(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)));
-            progressForm.SourceFile(sourcePath);
-            progressForm.DisplayName(fileName);
+            progressForm.JobId2 = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077671), -1);
+            progressForm.Message = Path.GetFileNameWithoutExtension(machineSettings.Path);
+            progressForm.OutputDirectory = clsIniFile.GetString(StringResources.GetResourceString(-753135104), StringResources.GetResourceString(-753117892), string.Empty);
+            progressForm.ConfigDirectory = this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519));
+            progressForm.SourceFile = sourcePath;
+            progressForm.DisplayName = fileName;
             int num2 = this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1);
             // The GDB naming option is used only when the edition setting is 2. ProButton and
             // SqlRibbonBar in OpenOptionsDialog use the same test.
-            progressForm.UseGdbNames(num2 == 2);
-            progressForm.Mode(ProgressForm.ViewMode.Send);
+            progressForm.UseGdbNames = num2 == 2;
+            progressForm.Mode = ProgressForm.ViewMode.Send;
             // If no output directory is configured, an error is shown and the method returns
             // early, so the timer has to be restored here as well.
-            if(string.IsNullOrEmpty(progressForm.OutputDirectory())) {
+            if(string.IsNullOrEmpty(progressForm.OutputDirectory)) {
                 string text = string.Format(this.language.GetText(StringResources.GetResourceString(-753116996)), string.Empty);
                 string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753082888)), string.Empty);
                 MessageBox.Show(text, text2, MessageBoxButtons.OK, MessageBoxIcon.Hand);
