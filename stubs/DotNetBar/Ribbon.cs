@@ -22,6 +22,7 @@ namespace DevComponents.DotNetBar
         /// <summary>Runs the item under any item host on the form whose shortcut is keyData.</summary>
         internal static bool RunShortcut(Control root, Keys keyData)
         {
+            if (!Enum.IsDefined(typeof(eShortcut), (int)keyData)) return false;
             foreach (Control c in root.Controls)
             {
                 IItemHost host = c as IItemHost;
