@@ -7,6 +7,7 @@ using System.Windows.Forms;
 using DevComponents.DotNetBar;
 using GARDENOR;
 using GARDENOR.cLanguage;
+using License;
 
 /// <summary>
 /// About dialog: fills in the licensed user, licence number and file version at construction, and

@@ -18,10 +18,12 @@ using NC9200;
 
 public sealed partial class SettingsForm : Office2007Form {
 	private void SaveSettings(String as1) {
-		settings.Path = AppPaths.biy() + as1+StringResources.GetResourceString(-753093303 );
+		settings.Path = AppPaths.biy() + as1+StringResources.GetResourceString(-753103138 );
 		settings.SaveSetting(StringResources.GetResourceString(-753074418 )	, ConnectionTypeCombo 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753083336 )	, AuthModeCombo	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753074351)	, LayoutCombo 	, StringResources.GetResourceString(-753074351));
+		// The transfer mode (0 to 6) that MainForm and the adapter check below read.
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753077684), LayoutCombo.SelectedIndex);
 		settings.SaveSetting(StringResources.GetResourceString(-753083164 )	, FontCombo 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753083176)	, ThemeCombo 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753086456)	, ColorModeCombo 	, StringResources.GetResourceString(-753095009 ));
@@ -260,6 +262,140 @@ public sealed partial class SettingsForm : Office2007Form {
 		return null;
 	}
 	
+	/// <summary>
+	/// Shows the chosen profile: an unsaved earlier profile is offered for saving first, then every
+	/// control SaveSettings writes is loaded from the chosen profile's file, and the name becomes
+	/// what GetSelectedName returns.
+	/// </summary>
+	private void OnProfileChanged(Object obj, EventArgs ebj) {
+		if (ProfileCombo.SelectedIndex == -1) {
+			return;
+		}
+		if (isDirty && lastSelectedIndex != -1 && lastSelectedIndex != ProfileCombo.SelectedIndex && lastSelectedIndex < ProfileCombo.Items.Count) {
+			String str = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
+			String str2 = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
+			if (MessageBox.Show(str, str2, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
+				SaveSettings(ProfileCombo.Items[lastSelectedIndex].ToString());
+			}
+		}
+		lastSelectedIndex = ProfileCombo.SelectedIndex;
+		String name = ProfileCombo.Items[lastSelectedIndex].ToString();
+		settings.Path = AppPaths.biy() + name + StringResources.GetResourceString(-753103138);
+		settings.LoadSetting(StringResources.GetResourceString(-753074418 ), ConnectionTypeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083336 ), AuthModeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074351), LayoutCombo, StringResources.GetResourceString(-753074351), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083164 ), FontCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083176), ThemeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086456), ColorModeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753088280 ), ServerText, StringResources.GetResourceString(-753104426 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753104392), PortText, StringResources.GetResourceString(-753104426), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074290), ProxyPortText, StringResources.GetResourceString(-753104426 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074274 ), ProxyUserText, StringResources.GetResourceString(-753104426 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074258), ProxyText, StringResources.GetResourceString(-753104426 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074308 ), UserText, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086429 ), LogPathText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074370), ServiceText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074367), ServiceNameText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086445 ), LogFormatText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086402 ), LogFileText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086386 ), LogTimeText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753086370 ), LogLevelText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074251 ), AutoStartCheck, StringResources.GetResourceString(-753088822 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753077615 ), checkMinimizeToTray, StringResources.GetResourceString(-753088822 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753103125 ), TitleText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753093211), DefaultTitleText, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074235 ), aliasText, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074217 ), separatorText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074201 ), suffixText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074185), prefixText, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075193 ), headerText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075177), footerText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075161 ), labelText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075145 ), CommentText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075129 ), NoteText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075113 ), SubtitleText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753075097 ), CaptionText, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753092959 ), DisplayCombo, StringResources.GetResourceString(-753104491 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083097 ), HostText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083133), DatabaseText, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753094745 ), PasswordText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083147 ), OpacityCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753077671), FileListCombo, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074886), ServiceEnabledCheck, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074864 ), CompressCheck, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074841 ), ShowHintsCheck, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074826 ), remarkText, StringResources.GetResourceString(-753104491), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074770 ), EnableLoggingCheck, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074789), AutoSaveCheck, StringResources.GetResourceString(-753104426), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753077749 ), comboEncoding, StringResources.GetResourceString(-753076176), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753076146 ), replaceText, StringResources.GetResourceString(-753076176 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753076065), searchText, StringResources.GetResourceString(-753076176), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753076022 ), filterText, StringResources.GetResourceString(-753076176 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074767 ), tagText, StringResources.GetResourceString(-753076176 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096786 ), scopeText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096772 ), clientIdText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096763), redirectText, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096726 ), clientSecretText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753097716 ), clientText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096963), checkUseSeparator, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753096956 ), checkUseSuffix, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753097702 ), checkFlushOnWrite, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753084394), marginText, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753084377 ), paddingText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753084352 ), spacingText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753094965 ), heightText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753094933 ), depthText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753095005 ), textFileBase, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074728 ), checkFileReadOnly, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753094871), SourceCombo, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753094901 ), TargetCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753074714 ), MirrorCombo, StringResources.GetResourceString(-753095009), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083303), actionText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083349), QuaternaryText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083250), TertiaryText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083226), SecondaryText, StringResources.GetResourceString(-753095009 ), String.Empty);
+		settings.LoadSetting(StringResources.GetResourceString(-753083116), ShowPreviewCheck, StringResources.GetResourceString(-753095009 ), String.Empty);
+		SelectIndex(SortCombo, settings.ReadInteger(StringResources.GetResourceString(-753095009 ), StringResources.GetResourceString(-753083319), -1));
+		SelectIndex(ZoomCombo, settings.ReadInteger(StringResources.GetResourceString(-753095009 ), StringResources.GetResourceString(-753083159 ), -1));
+		SelectIndex(AlignCombo, settings.ReadInteger(StringResources.GetResourceString(-753095009 ), StringResources.GetResourceString(-753085441), -1));
+		SelectIndex(LayoutCombo, settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753077684), LayoutCombo.SelectedIndex));
+		bindingOne.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075082), 16777215));
+		bindingFive.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075047), 16777215));
+		bindingFour.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075032), 16777215));
+		bindingThree.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075013), 16777215));
+		bindingTwo.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074998), 16777215));
+		bindingSix.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074979), 16777215));
+		bindingSeven.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074964), 16777215));
+		bindingEight.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074945), 16777215));
+		bindingNine.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074930), 16777215));
+		bindingTen.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074927), 16777215));
+		bindingEleven.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753092915), 16777215));
+		comboDelimiter.Text = settings.ReadString(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753077618), String.Empty);
+		switch (settings.ReadInteger(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077697), 1)) {
+			case 2:
+				OptionTwoRadio.Checked = true; break;
+			case 3:
+				OptionThreeRadio.Checked = true; break;
+			case 4:
+				OptionFourRadio.Checked = true; break;
+			default:
+				OptionOneRadio.Checked = true; break;
+		}
+		// Rebuilt now that settings points at this profile, so its saved template is reselected.
+		LoadProfileList(obj, ebj);
+		SetSelectedName(name);
+		LayoutCombo.Enabled = true;
+		TabControl.Enabled = true;
+		isDirty = false;
+		SaveButton.Enabled = false;
+	}
+
+	private static void SelectIndex(ComboBox box, int index) {
+		if (index >= -1 && index < box.Items.Count) {
+			box.SelectedIndex = index;
+		}
+	}
+
 	private void OnSaveClick(Object obj, EventArgs ebj) {
 		SaveSettings(ProfileCombo.Text);
 		isDirty = false;
@@ -475,7 +611,7 @@ public sealed partial class SettingsForm : Office2007Form {
 					}
 				}
 				// WriteAllText overwrites an existing profile of the same name without asking.
-				File.WriteAllText(AppPaths.biy() + s+ StringResources.GetResourceString(-753093303 ), s2);
+				File.WriteAllText(AppPaths.biy() + s+ StringResources.GetResourceString(-753103138 ), s2);
 				LoadFileList(s);
 				SelectComboItem(ref ProfileCombo, s);
 				// Marked dirty so the user is prompted or can save immediately; the new file so
@@ -637,7 +773,8 @@ public sealed partial class SettingsForm : Office2007Form {
 				break;
 		}
 
-		String[] slsts = System.IO.Directory.GetFiles(Application.StartupPath + StringResources.GetResourceString(-753086996 ), StringResources.GetResourceString(-753086977  ));
+		// A missing template folder lists nothing.
+		String[] slsts = System.IO.Directory.Exists(Application.StartupPath + StringResources.GetResourceString(-753086996 )) ? System.IO.Directory.GetFiles(Application.StartupPath + StringResources.GetResourceString(-753086996 ), StringResources.GetResourceString(-753086977  )) : new String[0];
 		foreach (string str in slsts) {
 			cSettings fileSettings = new cSettings(str);
 			if (fileSettings.ReadString(StringResources.GetResourceString(-753090037  ), StringResources.GetResourceString(-753090041  ), String.Empty).ToLower() == sType.ToLower()) {
