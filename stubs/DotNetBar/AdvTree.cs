@@ -350,6 +350,12 @@ namespace DevComponents.AdvTree
 
         internal TreeView View { get { return view; } }
 
+        protected override void OnContextMenuStripChanged(EventArgs e)
+        {
+            view.ContextMenuStrip = ContextMenuStrip;
+            base.OnContextMenuStripChanged(e);
+        }
+
         public NodeCollection Nodes { get; }
         public ColumnHeaderCollection Columns { get; }
         public SelectedNodeCollection SelectedNodes { get; }
