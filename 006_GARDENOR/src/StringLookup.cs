@@ -8,7 +8,9 @@ internal static class StringLookup
 {
     public static string Get(int id)
     {
-        return id.ToString(CultureInfo.InvariantCulture);
+        // The id as text, marked with a lower-case letter: frmKey upper-cases what is typed, so no
+        // typed key can equal a stand-in value (LicenseChecker compares the key with one).
+        return id.ToString(CultureInfo.InvariantCulture) + "z";
     }
 
     public static string ag(int id)

@@ -457,7 +457,7 @@ namespace SQLDir
     /// </summary>
     private void frmDBDIR_Load(object sender, EventArgs e)
     {
-      License.Lic lic = new License.Lic();
+      License.LicenseChecker lic = new License.LicenseChecker();
       int hash = lic.GetHash();
       int fnv32a = lic.CheckLicIsOk(20);
 

@@ -43,7 +43,10 @@ namespace SQLDir
         {
             None = 0,
             Open = 1,
-            Save = 2
+            Save = 2,
+            // DbDir.frmDBDIR's names for the same modes: the plain catalogue, and picking a target.
+            Normal = None,
+            ModeDbdir = Save
         }
         /// <summary>
         /// NotSet marks that no copy or move choice has been made yet, distinct from Cancel.

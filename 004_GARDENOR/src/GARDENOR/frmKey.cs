@@ -64,6 +64,11 @@ namespace GARDENOR
 
 		private Button button1;
 
+		public frmKey()
+		{
+			InitializeComponent();
+		}
+
 		/// <summary>
 		/// Each setter keeps its backing field and the read-only text box in step.
 		/// </summary>

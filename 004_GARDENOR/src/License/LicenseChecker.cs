@@ -68,9 +68,9 @@ namespace License
             if (s == null) return 0;
             int r;
             uint cr = GARDENOR.Crc32.Compute(Encoding.Default.GetBytes(s));
-            r = Convert.ToInt32(cr.ToString(StringLookup.Get(1234104975)), 16);
             try
             {
+                r = Convert.ToInt32(cr.ToString(StringLookup.Get(1234104975)), 16);
                 return r;
             }
             catch (Exception)
