@@ -590,6 +590,13 @@ namespace DevComponents.DotNetBar
         public Size MinimumSize { get; set; }
         public bool MultiLine { get; set; }
 
+        /// <summary>A container has no view of its own: showing or hiding it rebuilds its host.</summary>
+        public override bool Visible
+        {
+            get { return base.Visible; }
+            set { base.Visible = value; OnStructureChanged(); }
+        }
+
         internal override IEnumerable<ToolStripItem> CreateViews(bool inMenu)
         {
             List<ToolStripItem> list = new List<ToolStripItem>();
