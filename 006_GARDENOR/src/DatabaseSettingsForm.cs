@@ -231,8 +231,9 @@ public sealed class DatabaseSettingsForm : Office2007Form
 		{
 			this.settings = new cSettings(AppPaths.ProgramFolder() + "\\ncEdit.ini");
 		}
-		// The database folder defaults to the data folder when no value is stored.
-		this.settings.LoadSetting("Database", this.txtDBPath, "Database", AppPaths.DataFolder());
+		// The database folder is the one frmSQLDIR.DBPath() reads: [Database] DBPath of the
+		// catalogue's ini, defaulting to the NcEdit folder.
+		new cSettings(frmSQLDIR.SettingsFile()).LoadSetting("DBPath", this.txtDBPath, "Database", frmSQLDIR.NcEditPath());
 		this.settings.LoadSetting("Expression", this.txtOpen, "Database", "");
 		string openText = this.settings.ReadString("Database", "OpenText", string.Empty);
 		// Type codes per section are 0 = the Build choice with its text box, 1 = the Exp choice, 2
@@ -355,7 +356,7 @@ public sealed class DatabaseSettingsForm : Office2007Form
 			// culture. For example, 1536 bytes shows "1" and 2,097,152 bytes shows "2,048".
 			FileInfo fileInfo = new FileInfo(frmSQLDIR.DBPath());
 			this.txtDBSize.Text = (fileInfo.Length / 1024L).ToString("N0");
-			this.txtDBLines.Text = frmSQLDIR.DBGetRowCount("Main").ToString();
+			this.txtDBLines.Text = frmSQLDIR.DBGetRowCount("NcData").ToString();
 		}
 		catch (Exception)
 		{
@@ -416,7 +417,7 @@ public sealed class DatabaseSettingsForm : Office2007Form
 		{
 			this.settings = new cSettings(AppPaths.ProgramFolder() + "\\ncEdit.ini");
 		}
-		this.settings.SaveSetting("Database", this.txtDBPath, "Database");
+		new cSettings(frmSQLDIR.SettingsFile()).SaveSetting("DBPath", this.txtDBPath, "Database");
 		this.settings.SaveSetting("Expression", this.txtOpen, "Database");
 		// The radio buttons in a panel are exclusive, so at most one WriteInteger per section
 		// takes effect. If none is checked, the stored type is left unchanged.

@@ -685,36 +685,9 @@ namespace SQLDir
         string path = "";
         string pathnorm = "";
         string filename = ((ExtraInfo) lvFileView.SelectedNode.Tag).RealFilename;
-        string filenameshort = "";
-
-        // The stored key swaps the known folder prefix for a $doc$, $pic$, $drawing$ or $root$
-        // token; the whole key is lower-cased when a prefix matches, so database lookups depend on
-        // that casing.
-        if (filename.ToLower().StartsWith(_docs.ToLower()))
-        {
-          path = "";
-          filenameshort = filename.ToLower().Replace(_docs.ToLower(), "$doc$");
-        }
-        else if (filename.ToLower().StartsWith(_pics.ToLower()))
-        {
-          path = "";
-          filenameshort = filename.ToLower().Replace(_pics.ToLower(), "$pic$");
-        }
-        else if (filename.ToLower().StartsWith(_drawings.ToLower()))
-        {
-          path = "";
-          filenameshort = filename.ToLower().Replace(_drawings.ToLower(), "$drawing$");
-        }
-        else if (filename.ToLower().StartsWith(_root.ToLower()))
-        {
-          path = "";
-          filenameshort = filename.ToLower().Replace(_root.ToLower(), "$root$");
-        }
-        else
-        {
-          path = "";
-          filenameshort = filename;
-        }
+        // The DB calls below turn the name into its stored key themselves (FilenameToConst), so
+        // the key keeps the path's case and $root$ is the common root, as everywhere else.
+        path = "";
 
         string filenamenorm = TruncPath(filename, pathnorm);
 
@@ -727,7 +700,7 @@ namespace SQLDir
           }
         }
         FileInfo f = new FileInfo(filename);
-        string[] fd = DBGetFieldDataWithAdd(filenameshort, cmbMachines.Text.ToString(), SameRoot, path, f.Length,
+        string[] fd = DBGetFieldDataWithAdd(filename, cmbMachines.Text.ToString(), SameRoot, path, f.Length,
           TimeZone.CurrentTimeZone.ToLocalTime(f.LastWriteTime));
         // The first element of the field data is dropped so the remaining entries line up with
         // field 1 onward in the edit form.
@@ -746,7 +719,7 @@ namespace SQLDir
         if (dr == DialogResult.OK)
         {
           string[] data = ed.GetFields();
-          DBUpdateFieldData(filenameshort, cmbMachines.Text.ToString(), SameRoot, data);
+          DBUpdateFieldData(filename, cmbMachines.Text.ToString(), SameRoot, data);
           UpdateFileList();
         }
       }

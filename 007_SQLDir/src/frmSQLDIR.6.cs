@@ -103,20 +103,20 @@ namespace SQLDir
 
 			// The folder tests run in order docs, pics, drawings, root, and the first prefix that
 			// matches wins, so a document folder under the common root gets $doc$ rather than
-			// $root$. An empty folder setting matches every path, because StartsWith("") is true.
-			if (((string)docs) != null ? file.ToLower().StartsWith(docs.ToLower()) : false) {
+			// $root$. An empty folder setting matches nothing.
+			if (!string.IsNullOrEmpty(docs) ? file.ToLower().StartsWith(docs.ToLower()) : false) {
 				// The folder is escaped so that its backslashes and dots match literally. The
 				// matching is case-insensitive, so the stored form does not depend on the letter
 				// case of the path.
 				file = Regex.Replace(file, Regex.Escape(docs), "$doc$", RegexOptions.IgnoreCase);
 			} else {
-				if (((string)pics) != null ? file.ToLower().StartsWith(pics.ToLower()) : false) {
+				if (!string.IsNullOrEmpty(pics) ? file.ToLower().StartsWith(pics.ToLower()) : false) {
 					file = Regex.Replace(file, Regex.Escape(pics), "$pic$", RegexOptions.IgnoreCase);
 				} else {
-					if (((string)drawings) != null ? file.ToLower().StartsWith(drawings.ToLower()) : false) {
+					if (!string.IsNullOrEmpty(drawings) ? file.ToLower().StartsWith(drawings.ToLower()) : false) {
 						file = Regex.Replace(file, Regex.Escape(drawings), "$drawing$", RegexOptions.IgnoreCase);
 					} else {
-						if (((string)CommonRoot) != null ? file.ToLower().StartsWith(CommonRoot.ToLower()) : false) {
+						if (!string.IsNullOrEmpty(CommonRoot) ? file.ToLower().StartsWith(CommonRoot.ToLower()) : false) {
 							file = Regex.Replace(file, Regex.Escape(CommonRoot), "$root$", RegexOptions.IgnoreCase);
 						}
 					}
@@ -233,16 +233,16 @@ namespace SQLDir
 			// Unlike FilenameToConst, this lowercases the whole stored link and replaces every
 			// occurrence of the folder, not only the leading one. When the user accepts a file
 			// outside the folders, it is stored as a full path without a prefix.
-			if (file.ToLower().StartsWith(docs.ToLower())) {
+			if (docs != "" && file.ToLower().StartsWith(docs.ToLower())) {
 				prefix = "";
 				file = file.ToLower().Replace(docs.ToLower(), "$doc$");
-			} else if (file.ToLower().StartsWith(pics.ToLower())) {
+			} else if (pics != "" && file.ToLower().StartsWith(pics.ToLower())) {
 				prefix = "";
 				file = file.ToLower().Replace(pics.ToLower(), "$pic$");
-			} else if (file.ToLower().StartsWith(drawings.ToLower())) {
+			} else if (drawings != "" && file.ToLower().StartsWith(drawings.ToLower())) {
 				prefix = "";
 				file = file.ToLower().Replace(drawings.ToLower(), "$drawing$");
-			} else if (file.ToLower().StartsWith(root.ToLower())) {
+			} else if (root != "" && file.ToLower().StartsWith(root.ToLower())) {
 				prefix = "";
 				file = file.ToLower().Replace(root.ToLower(), "$root$");
 			} else {
@@ -347,11 +347,11 @@ namespace SQLDir
 							prefix = "";
 							linkfn = file.Replace("$drawing$", _drawings);
 							filenametruncated = TruncPath(linkfn, _drawings);
-						} else if (_root != null && file.StartsWith("$root$")) {
+						} else if (file.StartsWith("$root$")) {
 							typ = 0;
 							prefix = "";
-							linkfn = file.Replace("$root$", _root);
-							filenametruncated = TruncPath(linkfn, _root);
+							linkfn = file.Replace("$root$", CommonRootPath());
+							filenametruncated = TruncPath(linkfn, CommonRootPath());
 						} else {
 							typ = FileToTyp(file);
 							prefix = "";

@@ -391,6 +391,19 @@ namespace SQLDir
         }
 
         /// <summary>
+        /// The INI that DBPath and CommonRootPath read: the common one, or the per-user one when
+        /// the common one sets UserSettings.
+        /// </summary>
+        public static string SettingsFile()
+        {
+            if (new cSettings(NcEditPath() + "ncedit32.ini").ReadBool("Settings", "UserSettings", false))
+            {
+                return NcEditUserPath() + "ncedit32.ini";
+            }
+            return NcEditPath() + "ncedit32.ini";
+        }
+
+        /// <summary>
         /// Each call re-reads the INI files, so a changed DBPath takes effect on the next database
         /// access.
         /// </summary>
@@ -448,6 +461,9 @@ namespace SQLDir
                 {
                     MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     {
+                        // Dropped, so a later call does not take the unopened connection for a
+                        // working one.
+                        this.sqlite_conn = null;
                         flag = false;
                         return flag;
                     }

@@ -361,28 +361,28 @@ namespace SQLDir
             int key = 0;
             string tag = "";
             string parameter = "";
-            // A folder missing from the cfg is skipped through the null check. The key, tag and
+            // A folder missing from the cfg (empty) is skipped. The key, tag and
             // rewritten path set in each branch do not leave the method; only the bool is
             // returned.
-            if (docfolder != null && file.ToLower().StartsWith(docfolder.ToLower()))
+            if (!string.IsNullOrEmpty(docfolder) && file.ToLower().StartsWith(docfolder.ToLower()))
             {
                 key = 1;
                 tag = "";
                 file = file.ToLower().Replace(docfolder.ToLower(), "$doc$");
             }
-            else if (picfolder != null && file.ToLower().StartsWith(picfolder.ToLower()))
+            else if (!string.IsNullOrEmpty(picfolder) && file.ToLower().StartsWith(picfolder.ToLower()))
             {
                 key = 2;
                 tag = "";
                 file = file.ToLower().Replace(picfolder.ToLower(), "$pic$");
             }
-            else if (drawfolder != null && file.ToLower().StartsWith(drawfolder.ToLower()))
+            else if (!string.IsNullOrEmpty(drawfolder) && file.ToLower().StartsWith(drawfolder.ToLower()))
             {
                 key = 2;
                 tag = "";
                 file = file.ToLower().Replace(drawfolder.ToLower(), "$drawing$");
             }
-            else if (toolfolder != null && file.ToLower().StartsWith(toolfolder.ToLower()))
+            else if (!string.IsNullOrEmpty(toolfolder) && file.ToLower().StartsWith(toolfolder.ToLower()))
             {
                 key = 0;
                 tag = "";
