@@ -410,7 +410,7 @@ public sealed class ProfileDialog : Form
                 lastBrowsedName = browser.GetPendingSelection();
                 var item = new MainForm.NamedValue();
                 item.SetName(browser.GetPendingSelection());
-                item.SetValue(browser.GetTreePath() + @"\Language\" + browser.GetPendingSelection());
+                item.SetValue(Path.Combine(browser.GetTreePath(), browser.GetPendingSelection()));
                 target.Items.Add(item);
                 target.Text = browser.GetPendingSelection();
             }
