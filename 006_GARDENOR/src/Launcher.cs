@@ -42,6 +42,8 @@ internal static class Launcher
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
+            // An exception on the UI thread is offered as Abort, Retry or Ignore instead of ending the program.
+            Application.ThreadException += new System.Threading.ThreadExceptionEventHandler(new ThreadExceptionHandler().OnThreadException);
             LicenseChecker lic = new LicenseChecker();
             int hash = lic.GetHash();
             // Only the first check's result decides validity; the call that follows has its result

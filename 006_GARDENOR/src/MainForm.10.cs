@@ -473,7 +473,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
   private void SplitTextIntoFiles(object sender, EventArgs e)
   {
     ProfileEditorForm dlg = new ProfileEditorForm();
-    dlg.SettingsPath = AppPaths.GetProfileDirectory() + ProfileCombo.Text + StringResources.GetResourceString(-753093303);
+    dlg.SettingsPath = AppPaths.GetProfileDirectory() + ProfileCombo.Text + StringResources.GetResourceString(-753103138);
     if (dlg.ShowDialog() == DialogResult.OK)
     {
       SplashForm progress = new SplashForm();
@@ -723,7 +723,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       DocumentTag t = (DocumentTag)activeTab.Tag;
       if (t.Description == string.Empty)
       {
-        NamedItemDialog dlg = new NamedItemDialog(DocumentKind.Profile, string.Empty, false);
+        NamedItemDialog dlg = new NamedItemDialog(NamedItemDialog.DocumentKind.Profile, string.Empty, false);
         if (dlg.ShowDialog() == DialogResult.OK)
         {
           t.Description = dlg.GetEnteredText();
@@ -744,7 +744,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         string sNewPath = new frmDBDIR().EditFields(t.FilePath, false);
         if (sNewPath != null)
         {
-          string sProfileFile = t.Description + StringResources.GetResourceString(-753093303);
+          string sProfileFile = t.Description + StringResources.GetResourceString(-753103138);
           // Associated files are collected under the old path before t.FilePath is overwritten
           // with the new one.
           string[] assocFiles = frmDBDIR.FindAssocFiles(t.FilePath, sProfileFile);
@@ -803,7 +803,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       DocumentTag t = (DocumentTag)activeTab.Tag;
       if (t.Description == string.Empty)
       {
-        NamedItemDialog dlg = new NamedItemDialog(DocumentKind.Profile, string.Empty, false);
+        NamedItemDialog dlg = new NamedItemDialog(NamedItemDialog.DocumentKind.Profile, string.Empty, false);
         if (dlg.ShowDialog() == DialogResult.OK)
         {
           t.Description = dlg.GetEnteredText();
