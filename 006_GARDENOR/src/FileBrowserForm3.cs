@@ -23,7 +23,7 @@ public sealed class FileBrowserForm3 : Form
 	/// </summary>
 	public static bool HasEntries(string backupName)
 	{
-		string[] array = AppPaths.blb(new cSettings(AppPaths.biy() + backupName + StringResources.GetResourceString(-753093303)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
+		string[] array = AppPaths.blb(new cSettings(AppPaths.biy() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
 		if (array == null)
 		{
 			return false;
@@ -45,7 +45,7 @@ public sealed class FileBrowserForm3 : Form
 		}
 		// Each matching settings file becomes one group; an empty category falls back to a
 		// resource pattern, so the list shows every machine rather than none.
-		string[] files = Directory.GetFiles(AppPaths.biy(), category + StringResources.GetResourceString(-753093303));
+		string[] files = Directory.GetFiles(AppPaths.biy(), category + StringResources.GetResourceString(-753103138));
 		foreach (string path in files)
 		{
 			cSettings cSettings = new cSettings(path);
@@ -106,7 +106,7 @@ public sealed class FileBrowserForm3 : Form
 
 	private string SelectSaveFile(string outputFile, string currentMachine)
 	{
-		cSettings cSettings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753093303));
+		cSettings cSettings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
 		SaveFileDialog saveFileDialog = new SaveFileDialog();
 		string text = cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234)) + StringResources.GetResourceString(-753093221) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093230));
 		text = text + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093176)) + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
