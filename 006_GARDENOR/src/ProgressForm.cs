@@ -287,10 +287,10 @@ public sealed class IniFoldingStrategy : ICSharpCode.TextEditor.Document.IFoldin
 							startFold = -1;
 						} else {
 							folds.Add(new ICSharpCode.TextEditor.Document.FoldMarker(document, startFold, document.GetLineSegment(startFold).Length, i - 1, PatternFoldType));
-							// The end line becomes the next start, so when start and end markers
-							// are the same text, regions chain: markers on lines 2, 6 and 9 give
-							// folds 2–5 and 6–8.
-							startFold = i;
+							// When start and end markers are the same text, the end line becomes
+							// the next start, so regions chain: markers on lines 2, 6 and 9 give
+							// folds 2–5 and 6–8. Otherwise the region is closed.
+							startFold = x.StartMarker == x.EndMarker ? i : -1;
 						}
 					}
 				}
