@@ -1,0 +1,408 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DevComponents.DotNetBar;
+using ICSharpCode.TextEditor;
+using ICSharpCode.TextEditor.Document;
+using Xunit;
+
+/// <summary>
+/// The document tab kinds, opened by the program's own paths: profile file modes, the template
+/// dispatcher, the compare dialog, the pane commands and the measurement/condition dialog.
+/// </summary>
+[Collection("MainForm")]
+public class TabsTests
+{
+    private static string S(int id)
+    {
+        return StringResources.GetResourceString(id);
+    }
+
+    /// <summary>Copies the named test files into a fresh folder and returns that folder.</summary>
+    private static string Files(params string[] names)
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "tabs-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(dir);
+        foreach (string name in names)
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tabs", name), Path.Combine(dir, name));
+        return dir;
+    }
+
+    /// <summary>A template settings file (the dispatcher's open mode and its keys).</summary>
+    private static string Template(string dir, Action<GARDENOR.cSettings> write)
+    {
+        string path = Path.Combine(dir, "template.ini");
+        write(new GARDENOR.cSettings(path));
+        return path;
+    }
+
+    /// <summary>A profile's settings file, where OpenDocument reads the file mode.</summary>
+    private static string Profile(Action<GARDENOR.cSettings> write)
+    {
+        string name = "tabs" + Guid.NewGuid().ToString("N");
+        string path = AppPaths.biy() + name + S(-753103138);
+        File.Delete(path);
+        write(new GARDENOR.cSettings(path));
+        return name;
+    }
+
+    private static object Call(object target, string method, params object[] args)
+    {
+        return target.GetType().GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance)
+            .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(target, args);
+    }
+
+    private static T Field<T>(object target, string name)
+    {
+        return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
+    }
+
+    private static string[] Lines(string text)
+    {
+        return text.Replace("\r\n", "\n").Split('\n');
+    }
+
+    /// <summary>Profile in file mode 2: the companion shares the name, with the second extension.</summary>
+    private static string TwoFileProfile(string template)
+    {
+        return Profile(s =>
+        {
+            s.WriteInteger(S(-753076176), S(-753077697), 2);
+            s.WriteString(S(-753076176), S(-753077713), template);
+            s.WriteString(S(-753076176), S(-753076146), ".nc");
+            s.WriteString(S(-753076176), S(-753076065), ".sub");
+        });
+    }
+
+    [Fact]
+    public void TwoFileProgramOpensWithItsCompanionFile()
+    {
+        string dir = Files("prog.nc", "prog.sub");
+        string template = Template(dir, s =>
+        {
+            s.WriteInteger(S(-753090037), S(-753119051), 1);   // companion by extension
+            s.WriteInteger(S(-753090037), S(-753118459), 1);   // open mode 1: text compare
+            s.WriteString(S(-753122946), S(-753092737), "^%");
+            s.WriteString(S(-753122946), S(-753089972), "^%");
+        });
+        string profile = TwoFileProfile(template);
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
+            Assert.Equal("EditorTab3", r.Document.GetType().Name);
+            Assert.Equal(DiffControl.DiffMode.G1, Call(r.Document, "GetOption"));
+            Assert.Contains("N20 M30", (string)Call(r.Document, "GetDocumentText"));
+            Assert.Contains("T3 D3", (string)Call(r.Document, "GetStatusText"));
+            MainForm.DocumentTag tag = (MainForm.DocumentTag)r.Tabs.SelectedTab.Tag;
+            Assert.Equal(Path.Combine(dir, "prog.sub"), tag.Title);
+        });
+    }
+
+    [Fact]
+    public void CompareMergeTabAlignsItsBlocksAndSavesBothFiles()
+    {
+        string dir = Files("prog.nc", "prog.sub");
+        string template = Template(dir, s =>
+        {
+            s.WriteInteger(S(-753090037), S(-753119051), 1);
+            s.WriteInteger(S(-753090037), S(-753118459), 2);   // open mode 2: block list
+            s.WriteInteger(S(-753123097), S(-753104555), 1);
+            s.WriteInteger(S(-753123097), S(-753104543), 2);
+            s.WriteString(S(-753123097), S(-753123059), "BLK" + S(-753122943));
+        });
+        string profile = TwoFileProfile(template);
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
+            IDocumentTab tab = r.Document;
+            Assert.Equal(new List<string> { "BLK1", "BLK2" }, Call(tab, "GetRecentFiles"));
+            string[] left = Lines((string)Call(tab, "GetDocumentText"));
+            string[] right = Lines((string)Call(tab, "GetStatusText"));
+            // The left side is padded so that each block starts on the same row on both sides.
+            Assert.Equal(Array.IndexOf(right, "BLK2"), Array.IndexOf(left, "BLK2"));
+            Assert.Equal(Array.IndexOf(right, "BLK1"), Array.IndexOf(left, "BLK1"));
+            tab.SaveFile2(string.Empty);
+            Assert.Equal((string)Call(tab, "GetDocumentText"), File.ReadAllText(Path.Combine(dir, "prog.nc")));
+            Assert.Equal((string)Call(tab, "GetStatusText"), File.ReadAllText(Path.Combine(dir, "prog.sub")));
+        });
+    }
+
+    private static string ThreeFileProfile(string template)
+    {
+        return Profile(s =>
+        {
+            s.WriteInteger(S(-753076176), S(-753077697), 3);
+            s.WriteString(S(-753076176), S(-753077749), S(-753092943));
+            s.WriteString(S(-753076176), S(-753077713), template);
+            s.WriteString(S(-753076176), S(-753076146), ".nc");
+            s.WriteString(S(-753076176), S(-753076065), ".sub");
+            s.WriteString(S(-753076176), S(-753076022), ".dat");
+        });
+    }
+
+    private static void OpenThreeFileSet(ProgramRun r, string dir)
+    {
+        string template = Template(dir, s =>
+        {
+            s.WriteInteger(S(-753090037), S(-753119051), 1);
+            s.WriteInteger(S(-753090037), S(-753118459), 6);   // open mode 6: session of three
+        });
+        r.Form.OpenDocument(Path.Combine(dir, "set.nc"), null, null, null, string.Empty, ThreeFileProfile(template), null, null);
+    }
+
+    [Fact]
+    public void ThreeFileSetOpensAsOneTab()
+    {
+        string dir = Files("set.nc", "set.sub", "set.dat");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            OpenThreeFileSet(r, dir);
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            Assert.Equal("EditorTab2", r.Document.GetType().Name);
+            Assert.Equal("N10 G0 X1\nN20 M30\n", ((string)Call(r.Document, "GetHeader")).Replace("\r\n", "\n"));
+            Assert.Equal("T1 D1\n", ((string)Call(r.Document, "GetFooter")).Replace("\r\n", "\n"));
+            Assert.Equal("P1 = 5\nP2 = 7\n", ((string)Call(r.Document, "GetStatus")).Replace("\r\n", "\n"));
+            Assert.Equal(Path.Combine(dir, "set.dat"), Call(r.Document, "GetThirdFilePath"));
+        });
+    }
+
+    [Fact]
+    public void SessionTabSavesEachPaneAndSplitsIntoPlainTabs()
+    {
+        string dir = Files("set.nc", "set.sub", "set.dat");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            OpenThreeFileSet(r, dir);
+            IDocumentTab session = r.Document;
+            session.GetPreviewEditor().Document.Insert(0, "P0 = 1\n");
+            session.SaveFile2(string.Empty);
+            Assert.StartsWith("P0 = 1\nP1 = 5", File.ReadAllText(Path.Combine(dir, "set.dat")).Replace("\r\n", "\n"));
+            Assert.Contains("N20 M30", File.ReadAllText(Path.Combine(dir, "set.nc")));
+            // Convert: one plain editor tab per file replaces the session.
+            r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
+            Assert.Equal(3, r.Tabs.Tabs.Count);
+            Assert.All(r.Tabs.Tabs.Cast<TabItem>(), t => Assert.Equal("EditorTab5", ((MainForm.DocumentTag)t.Tag).Document.GetType().Name));
+            Assert.StartsWith("P0 = 1", r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void FourPaneTabReloadsADocumentWithAHashSection()
+    {
+        string dir = Files("fourpane.txt");
+        string profile = Profile(s =>
+        {
+            s.WriteInteger(S(-753076176), S(-753077697), 4);
+            s.WriteString(S(-753076176), S(-753077749), S(-753118284));
+        });
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Form.OpenDocument(Path.Combine(dir, "fourpane.txt"), null, null, null, string.Empty, profile, null, null);
+            IDocumentTab tab = r.Document;
+            Assert.Equal("EditorTab4", tab.GetType().Name);
+            Assert.Equal(3, Call(tab, "GetRevision"));
+            Assert.Contains("B1", tab.GetSplitEditor().Text);
+            tab.GetSplitEditor().Document.Insert(0, "B0\r\n");
+            string saved = tab.GetFileName();
+            Assert.Contains("#ACTIVETEXTHASHH1", saved);
+            // Loading what was saved, hash line included, keeps the panes and the hash.
+            tab.SetFileName(saved);
+            tab.SetFileName(tab.GetFileName());
+            Assert.Contains("B0", tab.GetSplitEditor().Text);
+            Assert.Contains("C1", tab.GetPreviewEditor().Text);
+            Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetFileName());
+            Assert.Equal(3, Call(tab, "GetRevision"));
+        });
+    }
+
+    [Fact]
+    public void SplitDivideAndNoSplitOfOneEditor()
+    {
+        string dir = Files("highlight.nc");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(Path.Combine(dir, "highlight.nc"));
+            TextEditorControl editor = r.Editor;
+            r.Click("ExportHtmlButton");
+            Assert.Equal(Orientation.Horizontal, editor.Controls.OfType<SplitContainer>().Single().Orientation);
+            r.Click("ExportPdfButton");
+            Assert.Equal(Orientation.Vertical, editor.Controls.OfType<SplitContainer>().Single().Orientation);
+            r.Click("ExportTextButton");
+            Assert.Empty(editor.Controls.OfType<SplitContainer>());
+        });
+    }
+
+    [Fact]
+    public void MoveTabBetweenPanes()
+    {
+        string dir = Files("set.nc", "set.sub");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(Path.Combine(dir, "set.nc"));
+            r.Drop(Path.Combine(dir, "set.sub"));
+            r.Editor.ShowSpaces = true;
+            r.Click("SplitHorizontalButton");
+            DevComponents.DotNetBar.TabControl second = r.Get<DevComponents.DotNetBar.TabControl>("secondaryTabs");
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            Assert.Equal(1, second.Tabs.Count);
+            Assert.Same(second, r.Document.GetTabControl());
+            Assert.Equal("T1 D1\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.True(r.Editor.ShowSpaces);
+            Assert.Equal(Path.Combine(dir, "set.sub"), ((MainForm.DocumentTag)second.SelectedTab.Tag).FilePath);
+            r.Click("SplitVerticalButton");
+            Assert.Equal(2, r.Tabs.Tabs.Count);
+            Assert.Equal(0, second.Tabs.Count);
+            Assert.Equal("T1 D1\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+    }
+
+    [Fact]
+    public void MeasurementConditionDialogInsertsItsText()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Click("NewButton");
+            r.Click("BulletButton");
+            SearchDialog dialog = Application.OpenForms.OfType<SearchDialog>().Single();
+            Assert.Equal(SearchDialog.DialogMode.Find, dialog.GetMode());
+            Field<TextBox>(dialog, "txt1").Text = "R1 > 5";
+            Field<TextBox>(dialog, "txt2").Text = "GOTO 10";
+            Field<Button>(dialog, "btnReplace").PerformClick();       // condition
+            Assert.Equal("R1 > 5" + Environment.NewLine + "GOTO 10" + Environment.NewLine, r.Document.GetFileName());
+            Field<RadioButton>(dialog, "rBtn1").Checked = true;
+            Field<TextBox>(dialog, "txt1").Text = "M1";
+            Field<Button>(dialog, "btnSearch").PerformClick();        // measurement
+            Assert.EndsWith("GOTO 10" + Environment.NewLine + "M1" + Environment.NewLine, r.Document.GetFileName());
+            dialog.Close();
+            Assert.False(dialog.IsDisposed);
+        });
+    }
+
+    [Fact]
+    public void ProfileHighlighterAndFoldingOnAnEditorTab()
+    {
+        string dir = Files("highlight.nc", "profile.ini");
+        string profileFile = Path.Combine(dir, "profile.ini");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(Path.Combine(dir, "highlight.nc"));
+            IDocument document = r.Editor.Document;
+            // As OpenDocument sets them up from the profile file.
+            document.HighlightingStrategy = new IniHighlighter(profileFile);
+            IniFoldingStrategy folding = new IniFoldingStrategy();
+            folding.LoadPatterns(profileFile);
+            document.FoldingManager.FoldingStrategy = folding;
+            document.FoldingManager.UpdateFoldings(null, null);
+
+            document.HighlightingStrategy.MarkTokens(document);
+            List<TextWord> words = document.GetLineSegment(0).Words;
+            Assert.Contains(words, w => w.Word == "X1.5" && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
+            Assert.Contains(words, w => w.Word == "(COMMENT)" && w.Color.ToArgb() == System.Drawing.Color.Blue.ToArgb());
+            Assert.DoesNotContain(words, w => w.Word.StartsWith("N10") && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
+            // One region, from the start marker line to the line before the end marker.
+            FoldMarker fold = document.FoldingManager.FoldMarker.Single();
+            Assert.Equal(1, fold.StartLine);
+            Assert.Equal(3, fold.EndLine);
+        });
+    }
+
+    [Fact]
+    public void CompareTabsMarksTheDifferingLines()
+    {
+        string dir = Files("prog.nc", "prog.sub");
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        List<int> bookmarks = null;
+        string left = null;
+        run.Answer = f =>
+        {
+            if (!(f is CompareForm))
+                return null;
+            Field<Button>(f, "btnStartVergleich").PerformClick();
+            TextEditorControl original = Field<TextEditorControl>(f, "rchtbxTNCOriginal");
+            bookmarks = original.Document.BookmarkManager.Marks.Select(b => b.LineNumber).ToList();
+            left = original.Text;
+            return DialogResult.Cancel;
+        };
+        run.Run(r =>
+        {
+            r.Drop(Path.Combine(dir, "prog.nc"));
+            r.Drop(Path.Combine(dir, "prog.sub"));
+            r.Click("RecentFilesClearButton");
+        });
+        // The right file (the tab before the newest) is shown on the left: prog.nc.
+        Assert.StartsWith("%\nO1000\nBLK1\nN10", left.Replace("\r\n", "\n"));
+        Assert.Equal(new List<int> { 3, 4, 6 }, bookmarks);
+    }
+
+    /// <summary>Runs the compare dialog on two texts and returns both sides and the marked lines.</summary>
+    private static Tuple<string, string, List<int>> Compare(string leftText, string rightText, string option)
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "tabs-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(dir);
+        File.WriteAllText(Path.Combine(dir, "l.nc"), leftText);
+        File.WriteAllText(Path.Combine(dir, "r.nc"), rightText);
+        Tuple<string, string, List<int>> result = null;
+        Exception failure = null;
+        Thread thread = new Thread(() =>
+        {
+            try
+            {
+                using (CompareForm form = new CompareForm())
+                {
+                    form.SetRightFile(Path.Combine(dir, "l.nc"));
+                    form.SetLeftFile(Path.Combine(dir, "r.nc"));
+                    if (option != null)
+                        Field<CheckBox>(form, option).Checked = true;
+                    Field<Button>(form, "btnStartVergleich").PerformClick();
+                    TextEditorControl original = Field<TextEditorControl>(form, "rchtbxTNCOriginal");
+                    TextEditorControl compare = Field<TextEditorControl>(form, "tbxTNCCompare");
+                    result = Tuple.Create(original.Text.Replace("\r\n", "\n"), compare.Text.Replace("\r\n", "\n"),
+                        original.Document.BookmarkManager.Marks.Select(b => b.LineNumber).ToList());
+                }
+            }
+            catch (Exception ex) { failure = ex; }
+        });
+        thread.SetApartmentState(ApartmentState.STA);
+        thread.Start();
+        thread.Join();
+        if (failure != null)
+            throw new Exception("compare failed", failure);
+        return result;
+    }
+
+    [Fact]
+    public void CompareRuleMarksChangedInsertedAndMissingLines()
+    {
+        // A changed line is marked in place.
+        Tuple<string, string, List<int>> changed = Compare("A\nB\nC\n", "A\nX\nC\n", null);
+        Assert.Equal("A\nB\nC\n", changed.Item1);
+        Assert.Equal(new List<int> { 1 }, changed.Item3);
+        // A line only on the right gets a placeholder on the left, and the rest stays aligned.
+        Tuple<string, string, List<int>> inserted = Compare("A\nC\n", "A\nB\nC\n", null);
+        Assert.Equal("A\n//---\nC\n", inserted.Item1);
+        Assert.Equal(new List<int> { 1 }, inserted.Item3);
+        // A line only on the left gets a placeholder on the right.
+        Tuple<string, string, List<int>> missing = Compare("A\nB\nC\n", "A\nC\n", null);
+        Assert.Equal("A\n//---\nC\n", missing.Item2);
+        // With expandChar, the $M127/$M128 markers do not count as a change.
+        Tuple<string, string, List<int>> expanded = Compare("A$M127\nB\n", "A\nX\n", "expandChar");
+        Assert.Equal(new List<int> { 1 }, expanded.Item3);
+        // %QL% is dropped from the left side only.
+        Tuple<string, string, List<int>> comment = Compare("A%QL%\nB\n", "A\nX\n", "cbxleerkommentar");
+        Assert.Equal(new List<int> { 1 }, comment.Item3);
+    }
+}
