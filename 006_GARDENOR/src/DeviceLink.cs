@@ -9,6 +9,14 @@ using System.Threading;
 
 internal sealed partial class DeviceLink
 {
+	/// <summary>Network is the TCP link; callers outside name it Tcp.</summary>
+	public enum ConnectionKind
+	{
+		Network,
+		Serial,
+		Tcp = Network
+	}
+
 	private TCPClient tcpClient;
 
 	private string response;
@@ -16,6 +24,8 @@ internal sealed partial class DeviceLink
 	private string receivedData;
 
 	private string serialBuffer;
+
+	private string tcpBuffer = string.Empty;
 
 	private bool responseComplete;
 
@@ -154,10 +164,9 @@ internal sealed partial class DeviceLink
 						this.response = frame;
 					}
 					// Any handled frame is also checked as comma-separated fields. When the first
-					// two match, the third becomes resultValue, and that needs at least three
-					// fields.
+					// two match, the third becomes resultValue, if there is a third.
 					fields = frame.Split(new char[] { ',' });
-					if (fields.Length != 0 && fields[0] == StringResources.GetResourceString(-753092721) && fields.Length > 1 && fields[1] == StringResources.GetResourceString(-753092729))
+					if (fields.Length > 2 && fields[0] == StringResources.GetResourceString(-753092721) && fields[1] == StringResources.GetResourceString(-753092729))
 					{
 						this.resultValue = fields[2];
 					}
@@ -371,12 +380,13 @@ internal sealed partial class DeviceLink
 
 	/// <summary>
 	/// Each chunk is split into length-prefixed frames. A frame longer than the bytes left stops
-	/// the loop, and because data is local, those bytes are not carried into the next call.
+	/// the loop; those bytes are kept and completed by the next chunk.
 	/// </summary>
 	private void OnTcpReceive(string data)
 	{
 		int length = 0;
 		string frame = string.Empty;
+		data = this.tcpBuffer + data;
 		while (data.Length > 2)
 		{
 			byte[] lengthBytes = Encoding.Default.GetBytes(data.ToCharArray(), 0, 2);
@@ -453,6 +463,7 @@ internal sealed partial class DeviceLink
 				this.response = frame;
 			}
 		}
+		this.tcpBuffer = data;
 	}
 
 	public bool ConnectTcp(string host, int port)
@@ -460,7 +471,11 @@ internal sealed partial class DeviceLink
 		bool connected;
 		try
 		{
-			this.tcpClient.Connect(host, port);
+			if (!this.tcpClient.Connect(host, port))
+			{
+				this.lastError = StringResources.GetResourceString(-753092719);
+				return false;
+			}
 		}
 		catch (Exception exception)
 		{

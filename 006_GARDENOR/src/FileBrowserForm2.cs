@@ -29,6 +29,12 @@ public sealed partial class FileBrowserForm2 : Form
     private ListViewItemComparer lvwFTPListSorter;
     private bool desc;
     private BrowseMode actionType;
+
+    public enum BrowseMode
+    {
+        DownloadFtpFile,
+        UploadToFtp
+    }
     private bool isLoading = true;
     private string lastAddress = StringResources.GetResourceString(-753094989);
 

@@ -7,6 +7,14 @@ using DevComponents.AdvTree;
 
 public sealed partial class ListingBrowserForm : System.Windows.Forms.Form
 {
+	/// <summary>SelectFolder picks the target of a send (MainForm names it Send); OpenFile picks files.</summary>
+	public enum BrowseMode
+	{
+		SelectFolder,
+		OpenFile,
+		Send = SelectFolder
+	}
+
 	private string currentPath;
 	private DevComponents.AdvTree.Node currentNode;
 	private string[] results;

@@ -7,8 +7,16 @@ using System.Drawing.Imaging;
 using System.IO;
 using System.Windows.Forms;
 using DevComponents.AdvTree;
+using ColumnHeader = System.Windows.Forms.ColumnHeader;
 
 public sealed partial class PageSelectorForm : Form {
+    /// <summary>SelectFolder picks the target of a send (MainForm names it Send); SelectFile picks files.</summary>
+    public enum SelectorMode {
+        SelectFolder,
+        SelectFile,
+        Send = SelectFolder
+    }
+
     private string currentPath;
 
     private Node currentNode;
@@ -27,11 +35,11 @@ public sealed partial class PageSelectorForm : Form {
 
     private Icon otherIcon;
 
-    public Config.cSettings documentSettings;
+    public GARDENOR.cSettings documentSettings;
 
-    private Config.cSettings appSettings;
+    private GARDENOR.cSettings appSettings;
 
-    private Config.cLanguage.CLanguage language;
+    private GARDENOR.cLanguage.CLanguage language;
 
     private ListViewItemComparer sorter;
 
@@ -109,8 +117,8 @@ public sealed partial class PageSelectorForm : Form {
 
     public PageSelectorForm() {
         InitializeComponent();
-        appSettings = new Config.cSettings(AppPaths.biy() + "\\ALDERIA_NET\\ALDERIA_NET.cfg");
-        language = new Config.cLanguage.CLanguage();
+        appSettings = new GARDENOR.cSettings(AppPaths.biy() + "\\ALDERIA_NET\\ALDERIA_NET.cfg");
+        language = new GARDENOR.cLanguage.CLanguage();
         language.LanguageFile = Application.StartupPath + "\\Language\\" + appSettings.ReadString("MAIN", "Language", "english") + ".sslx";
         language.Translate(this);
         sorter = new ListViewItemComparer();

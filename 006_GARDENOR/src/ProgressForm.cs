@@ -231,6 +231,13 @@ public sealed partial class ProgressForm : Form
 		get { return mintAction; }
 		set { mintAction = value; }
 	}
+
+	/// <summary>Send drops a program for the DNC server; ControlNc also opens the programs it names.</summary>
+	public enum ViewMode
+	{
+		Send,
+		ControlNc
+	}
 	protected override void Dispose(bool disposing)
 	{
 		if (disposing && components != null) {

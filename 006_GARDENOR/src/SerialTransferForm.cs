@@ -11,7 +11,7 @@ using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 
-public sealed class SerialTransferForm : Form
+public class SerialTransferForm : Form
 {
 	public enum TransferMode
 	{
@@ -205,7 +205,15 @@ public sealed class SerialTransferForm : Form
 		try
 		{
 			Port.Open();
-			SetCommMask((Microsoft.Win32.SafeHandles.SafeFileHandle)Port.BaseStream.GetType().GetField(StringResources.GetResourceString(-753135284), System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(Port.BaseStream), 505);
+			// The event mask is set through kernel32 on the port's handle; where that DLL or the
+			// handle field is missing, the port works with the events it has.
+			try
+			{
+				SetCommMask((Microsoft.Win32.SafeHandles.SafeFileHandle)Port.BaseStream.GetType().GetField(StringResources.GetResourceString(-753135284), System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(Port.BaseStream), 505);
+			}
+			catch (Exception)
+			{
+			}
 			UpdateLineStatus();
 		}
 		catch (Exception ex2)
@@ -429,7 +437,7 @@ public sealed class SerialTransferForm : Form
 		switch (mode)
 		{
 		case TransferMode.Send:
-			if (!handshakeReceived && handshakeMode == 2)
+			if (!handshakeReceived && (handshakeMode == 2 || handshakeMode == 3 || handshakeMode == 5))
 			{
 				byte[] buffer = new byte[4096];
 				Port.Read(buffer, 0, 4096);
@@ -476,7 +484,7 @@ public sealed class SerialTransferForm : Form
 			int count = Port.Read(chunk, 0, 4096);
 			Array.Resize(ref receivedData, receivedData.Length + count);
 			Buffer.BlockCopy(chunk, 0, receivedData, offset, count);
-			SetProgressValue(chunk.Length);
+			SetProgressValue(count);
 			SetStatusText(string.Format(language.GetText(StringResources.GetResourceString(-753135138)), receivedData.Length.ToString()));
 			if (receivedData.Length < 300)
 			{
@@ -838,10 +846,10 @@ public sealed class SerialTransferForm : Form
 						}
 						else
 						{
-							SetTailText(content.Substring(content.Length - position + 20));
+							SetTailText(content.Substring(Math.Max(0, content.Length - 20)));
 							if (logListBox.Visible)
 							{
-								AppendLog(content.Substring(content.Length - position + 20));
+								AppendLog(content.Substring(Math.Max(0, content.Length - 20)));
 							}
 						}
 						SetProgressValue(position);

@@ -8,6 +8,15 @@ using System.IO;
 
 public sealed partial class TransferDialog : Form
 {
+    /// <summary>NcCopy uploads to the device, NcDirCopy downloads; MainForm asks for Send, the upload.</summary>
+    public enum TransferMode
+    {
+        None,
+        NcCopy,
+        NcDirCopy,
+        Send = NcCopy
+    }
+
     //'---------------------------------- variable ----------------------------------
 
     DeviceLink deviceLink;

@@ -788,6 +788,7 @@ public sealed class TransferDialog2 : Form
     {
         None = 0,
         TargetFolder = 1,
-        TempFiles = 2
+        TempFiles = 2,
+        Send = TargetFolder
     }
 }
