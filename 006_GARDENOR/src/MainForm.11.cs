@@ -494,7 +494,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 		InputDialog tmpInput = new InputDialog();
 		tmpInput.SetPasswordMasked(true);
 		// The dialog opens only when the lowercased input matches the resource string.
-		if ((tmpInput.Prompt(StringResources.GetResourceString(-753122834), StringResources.GetResourceString(-753122830), StringResources.GetResourceString(-753121789), StringResources.GetResourceString(-753121706)).ToLower() == StringResources.GetResourceString(-753121694))) {
+		// A cancelled prompt gives null, which is refused like a wrong password.
+		if (((tmpInput.Prompt(StringResources.GetResourceString(-753122834), StringResources.GetResourceString(-753122830), StringResources.GetResourceString(-753121789), StringResources.GetResourceString(-753121706)) ?? string.Empty).ToLower() == StringResources.GetResourceString(-753121694))) {
 			DatabaseSettingsForm frmSettings = new DatabaseSettingsForm();
 			frmSettings.ShowDialog(this);
 		}
