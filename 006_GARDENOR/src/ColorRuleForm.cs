@@ -242,6 +242,8 @@ public sealed class ColorRuleForm : Form {
 		this.SaveRules(this.tempRuleFile);
 		IniHighlighter highlighter = new IniHighlighter();
 		highlighter.SetConfigFile(this.tempRuleFile);
+		// The new highlighter goes in first, so the colours below are set on the one the preview uses.
+		editor.Document.HighlightingStrategy = highlighter;
 		// The settings store colours as OLE integers. The defaults apply when a key is missing;
 		// for example, 16777215 is 0xFFFFFF, which FromOle reads as white.
 		this.defaultForeColor = ColorTranslator.FromOle(this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103637), 0));
@@ -265,7 +267,6 @@ public sealed class ColorRuleForm : Form {
 		editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104714), variableColor);
 		// The font name and size come from settings, with a size of 12 when the key is missing.
 		editor.Font = new Font(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)), (float)this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103442), 12));
-		editor.Document.HighlightingStrategy = highlighter;
 		editor.Refresh();
 	}
 

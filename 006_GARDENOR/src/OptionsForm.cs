@@ -19,6 +19,7 @@ public sealed class OptionsForm : Form
 	GARDENOR.cLanguage.CLanguage fLang;
 	//set dirty flag if something changed that the caller has to reload
 	bool DirtyFlag;
+	bool settingsSaved;
 	private System.ComponentModel.IContainer components;
 	private DevComponents.DotNetBar.ExpandablePanel expandablePanelStyle;
 	private DevComponents.DotNetBar.SuperTabControlPanel superTabControlPanel6;
@@ -520,6 +521,7 @@ public sealed class OptionsForm : Form
 		startupSettings.WriteString(StringResources.GetResourceString(-753137239), StringResources.GetResourceString(-753137191), selectedNameBox.Text);
 
 		fSettings.SaveSetting(StringResources.GetResourceString(-753137229), chbAsyncUpload, StringResources.GetResourceString(-753104491));
+		settingsSaved = true;
 	}
 
 	/// <summary>
@@ -841,9 +843,13 @@ public sealed class OptionsForm : Form
 		}
 	}
 
+	/// <summary>
+	/// Closes the form: OK once Apply has saved the options, so the caller applies them; Cancel when
+	/// nothing was saved, which leaves the options as they were.
+	/// </summary>
 	private void cancelButton_Click(object sender, System.EventArgs e)
 	{
-		DialogResult = DialogResult.OK;
+		DialogResult = settingsSaved ? DialogResult.OK : DialogResult.Cancel;
 		Close();
 	}
 

@@ -50,15 +50,17 @@ public sealed partial class ScriptInputForm : Form
 		foreach (string text2 in scriptLines)
 		{
 			num++;
-			if (text2.StartsWith("#"))
+			// The picture line starts with # too, so it is read before the first other # line ends
+			// the field list.
+			Match match = Regex.Match(text2.ToUpper(), "#PICTURE=(.*)");
+			if (text2.StartsWith("#") && !match.Success)
 			{
 				scriptLines.RemoveRange(0, num);
 				break;
 			}
-			Match match = Regex.Match(text2.ToUpper(), "#PICTURE=(.*)");
-			if (match.Success && !string.IsNullOrEmpty(match.Groups[2].Value))
+			if (match.Success && !string.IsNullOrEmpty(match.Groups[1].Value))
 			{
-				text = Path.GetDirectoryName(cad) + "\\" + match.Groups[2].Value;
+				text = Path.GetDirectoryName(cad) + "\\" + match.Groups[1].Value;
 				if (File.Exists(text))
 				{
 					try
@@ -349,24 +351,25 @@ public sealed partial class ScriptInputForm : Form
 					if (match.Success)
 					{
 						int num5 = 0;
-						if (match.Groups[5].Value == "=")
+						if (match.Groups[4].Value == "=")
 						{
 							num5 = 1;
 						}
-						if (match.Groups[5].Value == ">")
-						{
-							num5 = 3;
-						}
-						if (match.Groups[5].Value == "<")
+						// Case 2 keeps the line when the field is greater, case 3 when it is smaller.
+						if (match.Groups[4].Value == ">")
 						{
 							num5 = 2;
 						}
-						if (match.Groups[5].Value == "#")
+						if (match.Groups[4].Value == "<")
+						{
+							num5 = 3;
+						}
+						if (match.Groups[4].Value == "#")
 						{
 							num5 = 4;
 						}
-						name = match.Groups[4].Value;
-						value = match.Groups[6].Value;
+						name = match.Groups[3].Value;
+						value = match.Groups[5].Value;
 						if (IsCellReference(name))
 						{
 							name = fieldTextBoxes[Convert.ToInt32(name)].Text;
@@ -400,7 +403,7 @@ public sealed partial class ScriptInputForm : Form
 							}
 							break;
 						}
-						if (match.Groups[3].Value == "IFNOT")
+						if (match.Groups[1].Value.ToUpper() == "IFNOT")
 						{
 							flag3 = !flag3;
 						}
@@ -422,7 +425,7 @@ public sealed partial class ScriptInputForm : Form
 					{
 						continue;
 					}
-					string input2 = match.Groups[2].Value;
+					string input2 = match.Groups[1].Value;
 					bool flag4 = false;
 					if (input2.StartsWith("#"))
 					{
