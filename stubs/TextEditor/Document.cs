@@ -119,12 +119,17 @@ namespace ICSharpCode.TextEditor.Document
             }
         }
 
-        /// <summary>The whole text. Setting it replaces the text without an undo step and clears the undo history.</summary>
+        /// <summary>
+        /// The whole text. Setting it makes a new content: the text is replaced without an undo
+        /// step, and the undo history, text markers and bookmarks of the old content are dropped.
+        /// </summary>
         public string TextContent
         {
             get { return text; }
             set
             {
+                MarkerStrategy.RemoveAll(m => true);
+                BookmarkManager.Clear();
                 ApplyChange(0, text.Length, value ?? string.Empty);
                 UndoStack.ClearAll();
             }
