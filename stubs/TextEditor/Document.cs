@@ -98,7 +98,7 @@ namespace ICSharpCode.TextEditor.Document
             MarkerStrategy = new MarkerStrategy(this);
             BookmarkManager = new BookmarkManager(this);
             UndoStack = new UndoStack(this);
-            SplitLines();
+            lines = SplitLines(0, 0, true);
         }
 
         public event EventHandler DocumentChanged;
@@ -224,16 +224,60 @@ namespace ICSharpCode.TextEditor.Document
             ApplyChange(offset, length, newText);
         }
 
-        /// <summary>Changes the text without touching the undo history (used by undo and redo themselves).</summary>
+        /// <summary>
+        /// Changes the text without touching the undo history (used by undo and redo themselves).
+        /// The lines stay live objects, as callers keep them across changes: the line where the
+        /// change starts keeps its object (now holding the text up to its first line break), the
+        /// lines after the change move, and new lines get new objects.
+        /// </summary>
         internal void ApplyChange(int offset, int length, string newText)
         {
+            int startLine = GetLineNumberForOffset(offset);
+            if (startLine > 0 && lines[startLine - 1].DelimiterLength == 1 && text[lines[startLine].Offset - 1] == '\r')
+            {
+                // A lone \r before the change may join a \n that the change brings.
+                startLine--;
+            }
+            int endLine = GetLineNumberForOffset(offset + length);
             int oldLineCount = lines.Count;
-            int firstLine = GetLineNumberForOffset(offset);
+            LineSegment last = lines[endLine];
+            int regionStart = lines[startLine].Offset;
+            int delta = newText.Length - length;
+            int regionEnd = last.Offset + last.TotalLength + delta;
+            bool atEnd = endLine == lines.Count - 1;
             text = text.Substring(0, offset) + newText + text.Substring(offset + length);
-            SplitLines();
-            int lineDelta = lines.Count - oldLineCount;
+
+            List<LineSegment> parts = SplitLines(regionStart, regionEnd, atEnd);
+            if (parts == null)
+            {
+                // The change joined a line break with the next line's: the lines are read afresh.
+                lines = SplitLines(0, text.Length, true);
+            }
+            else
+            {
+                for (int i = 0; i < parts.Count && startLine + i <= endLine; i++)
+                {
+                    LineSegment reused = lines[startLine + i];
+                    reused.Offset = parts[i].Offset;
+                    reused.Length = parts[i].Length;
+                    reused.DelimiterLength = parts[i].DelimiterLength;
+                    reused.Words = null;
+                    parts[i] = reused;
+                }
+                lines.RemoveRange(startLine, endLine - startLine + 1);
+                lines.InsertRange(startLine, parts);
+                for (int i = startLine + parts.Count; i < lines.Count; i++)
+                {
+                    lines[i].Offset += delta;
+                }
+            }
+            for (int i = startLine; i < lines.Count; i++)
+            {
+                lines[i].LineNumber = i;
+            }
+
             MarkerStrategy.Shift(offset, length, newText.Length);
-            BookmarkManager.Shift(firstLine, lineDelta);
+            BookmarkManager.Shift(startLine, lines.Count - oldLineCount);
             EventHandler handler = DocumentChanged;
             if (handler != null)
             {
@@ -274,29 +318,44 @@ namespace ICSharpCode.TextEditor.Document
             }
         }
 
-        /// <summary>Rebuilds the line list; \r\n, \n and \r each end a line. The last line has no break.</summary>
-        private void SplitLines()
+        /// <summary>
+        /// Reads the lines of text[start, end); \r\n, \n and \r each end a line. At the end of the
+        /// document the rest is a last line without a break; elsewhere the range must end with a
+        /// break that the next line can't extend, else null.
+        /// </summary>
+        private List<LineSegment> SplitLines(int start, int end, bool toDocumentEnd)
         {
             List<LineSegment> result = new List<LineSegment>();
-            int start = 0;
-            int i = 0;
-            while (i < text.Length)
+            int lineStart = start;
+            int i = start;
+            while (i < end)
             {
                 char c = text[i];
                 if (c == '\r' || c == '\n')
                 {
                     int delimiter = (c == '\r' && i + 1 < text.Length && text[i + 1] == '\n') ? 2 : 1;
-                    result.Add(new LineSegment(result.Count, start, i - start, delimiter));
+                    if (i + delimiter > end)
+                    {
+                        return null;
+                    }
+                    result.Add(new LineSegment(result.Count, lineStart, i - lineStart, delimiter));
                     i += delimiter;
-                    start = i;
+                    lineStart = i;
                 }
                 else
                 {
                     i++;
                 }
             }
-            result.Add(new LineSegment(result.Count, start, text.Length - start, 0));
-            lines = result;
+            if (toDocumentEnd)
+            {
+                result.Add(new LineSegment(result.Count, lineStart, text.Length - lineStart, 0));
+            }
+            else if (lineStart != end)
+            {
+                return null;
+            }
+            return result;
         }
     }
 
