@@ -230,9 +230,10 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         ShowAboutBox(sender, e);
     }
 
+    /// <summary>The macro script has its own button; this one opens the curve preview.</summary>
     private void OnMacroClicked(object sender, EventArgs e)
     {
-        RunMacroScript(sender, e);
+        ShowCurvePreview(sender, e);
     }
 
     /// <summary>
