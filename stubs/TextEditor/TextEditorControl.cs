@@ -277,6 +277,16 @@ namespace ICSharpCode.TextEditor
             OptionsChanged();
         }
 
+        /// <summary>The control's context menu opens on its text areas as well.</summary>
+        protected override void OnContextMenuStripChanged(EventArgs e)
+        {
+            base.OnContextMenuStripChanged(e);
+            foreach (TextAreaControl area in TextAreaControls)
+            {
+                area.TextArea.ContextMenuStrip = ContextMenuStrip;
+            }
+        }
+
         // Events raised on the control on behalf of its text areas.
         internal void RaiseScroll(ScrollEventArgs e)
         {
@@ -428,6 +438,7 @@ namespace ICSharpCode.TextEditor
             splitContainer.SplitterDistance = Math.Max(1, (orientation == Orientation.Horizontal ? ClientSize.Height : ClientSize.Width) / 2);
             secondaryTextArea = new TextAreaControl(this);
             secondaryTextArea.Dock = DockStyle.Fill;
+            secondaryTextArea.TextArea.ContextMenuStrip = ContextMenuStrip;
             splitContainer.Panel1.Controls.Add(primaryTextArea);
             splitContainer.Panel2.Controls.Add(secondaryTextArea);
             Controls.Add(splitContainer);
