@@ -304,7 +304,7 @@ namespace DevComponents.AdvTree
     }
 
     /// <summary>A tree (or multi-column list) of nodes.</summary>
-    public class AdvTree : Control
+    public class AdvTree : Control, ISupportInitialize
     {
         private readonly TreeView view = new TreeView();
         private readonly HeaderBar header;
@@ -381,6 +381,8 @@ namespace DevComponents.AdvTree
             set { view.SelectedNode = value?.View; if (value == null) UpdateSelection(eTreeAction.Code); }
         }
 
+        public void BeginInit() { }
+        public void EndInit() { }
         public void BeginUpdate() { view.BeginUpdate(); }
         public void EndUpdate() { view.EndUpdate(); }
         public void ExpandAll() { view.ExpandAll(); }
