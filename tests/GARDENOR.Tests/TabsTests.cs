@@ -61,6 +61,18 @@ public class TabsTests
         return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
     }
 
+    /// <summary>Runs the program with the script, and checks that the script ran to its end.</summary>
+    private static void Run(ProgramRun run, Action<ProgramRun> script)
+    {
+        bool done = false;
+        run.Run(r =>
+        {
+            script(r);
+            done = true;
+        });
+        Assert.True(done, "the script did not run");
+    }
+
     private static string[] Lines(string text)
     {
         return text.Replace("\r\n", "\n").Split('\n');
@@ -91,7 +103,7 @@ public class TabsTests
         });
         string profile = TwoFileProfile(template);
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
             Assert.Equal("EditorTab3", r.Document.GetType().Name);
@@ -117,14 +129,15 @@ public class TabsTests
         });
         string profile = TwoFileProfile(template);
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
             IDocumentTab tab = r.Document;
             Assert.Equal(new List<string> { "BLK1", "BLK2" }, Call(tab, "GetRecentFiles"));
-            string[] left = Lines((string)Call(tab, "GetDocumentText"));
-            string[] right = Lines((string)Call(tab, "GetStatusText"));
-            // The left side is padded so that each block starts on the same row on both sides.
+            // The left side is padded so that each block starts on the same row on both sides. The
+            // padding is the hidden line separator, whose stand-in text is read as a line break.
+            string[] left = Lines(((string)Call(tab, "GetDocumentText")).Replace(S(-753094808), "\n"));
+            string[] right = Lines(((string)Call(tab, "GetStatusText")).Replace(S(-753094808), "\n"));
             Assert.Equal(Array.IndexOf(right, "BLK2"), Array.IndexOf(left, "BLK2"));
             Assert.Equal(Array.IndexOf(right, "BLK1"), Array.IndexOf(left, "BLK1"));
             tab.SaveFile2(string.Empty);
@@ -161,7 +174,7 @@ public class TabsTests
     {
         string dir = Files("set.nc", "set.sub", "set.dat");
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             OpenThreeFileSet(r, dir);
             Assert.Equal(1, r.Tabs.Tabs.Count);
@@ -178,7 +191,7 @@ public class TabsTests
     {
         string dir = Files("set.nc", "set.sub", "set.dat");
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             OpenThreeFileSet(r, dir);
             IDocumentTab session = r.Document;
@@ -204,7 +217,7 @@ public class TabsTests
             s.WriteString(S(-753076176), S(-753077749), S(-753118284));
         });
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "fourpane.txt"), null, null, null, string.Empty, profile, null, null);
             IDocumentTab tab = r.Document;
@@ -229,7 +242,7 @@ public class TabsTests
     {
         string dir = Files("highlight.nc");
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Drop(Path.Combine(dir, "highlight.nc"));
             TextEditorControl editor = r.Editor;
@@ -247,7 +260,7 @@ public class TabsTests
     {
         string dir = Files("set.nc", "set.sub");
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Drop(Path.Combine(dir, "set.nc"));
             r.Drop(Path.Combine(dir, "set.sub"));
@@ -271,7 +284,7 @@ public class TabsTests
     public void MeasurementConditionDialogInsertsItsText()
     {
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Click("NewButton");
             r.Click("BulletButton");
@@ -286,7 +299,8 @@ public class TabsTests
             Field<Button>(dialog, "btnSearch").PerformClick();        // measurement
             Assert.EndsWith("GOTO 10" + Environment.NewLine + "M1" + Environment.NewLine, r.Document.GetFileName());
             dialog.Close();
-            Assert.False(dialog.IsDisposed);
+            Assert.False(dialog.IsDisposed);   // closing only hides it
+            dialog.Dispose();
         });
     }
 
@@ -296,7 +310,7 @@ public class TabsTests
         string dir = Files("highlight.nc", "profile.ini");
         string profileFile = Path.Combine(dir, "profile.ini");
         ProgramRun.FreshSettings();
-        new ProgramRun().Run(r =>
+        Run(new ProgramRun(), r =>
         {
             r.Drop(Path.Combine(dir, "highlight.nc"));
             IDocument document = r.Editor.Document;
@@ -331,13 +345,13 @@ public class TabsTests
         {
             if (!(f is CompareForm))
                 return null;
-            Field<Button>(f, "btnStartVergleich").PerformClick();
+            Call(f, "MarkDiffPairwise", Field<Button>(f, "btnStartVergleich"), EventArgs.Empty);   // the start button
             TextEditorControl original = Field<TextEditorControl>(f, "rchtbxTNCOriginal");
             bookmarks = original.Document.BookmarkManager.Marks.Select(b => b.LineNumber).ToList();
             left = original.Text;
             return DialogResult.Cancel;
         };
-        run.Run(r =>
+        Run(run, r =>
         {
             r.Drop(Path.Combine(dir, "prog.nc"));
             r.Drop(Path.Combine(dir, "prog.sub"));
@@ -367,7 +381,7 @@ public class TabsTests
                     form.SetLeftFile(Path.Combine(dir, "r.nc"));
                     if (option != null)
                         Field<CheckBox>(form, option).Checked = true;
-                    Field<Button>(form, "btnStartVergleich").PerformClick();
+                    Call(form, "MarkDiffPairwise", Field<Button>(form, "btnStartVergleich"), EventArgs.Empty);
                     TextEditorControl original = Field<TextEditorControl>(form, "rchtbxTNCOriginal");
                     TextEditorControl compare = Field<TextEditorControl>(form, "tbxTNCCompare");
                     result = Tuple.Create(original.Text.Replace("\r\n", "\n"), compare.Text.Replace("\r\n", "\n"),
