@@ -328,6 +328,13 @@ namespace GARDENOR
 			// 
 			this.imageListFiles.ImageStream = ((global::System.Windows.Forms.ImageListStreamer)(resources.GetObject("gxl.ImageStream")));
 			this.imageListFiles.TransparentColor = global::System.Drawing.Color.Transparent;
+			// The image stream is a serialized resource that is not shipped: two blank images stand
+			// in for its two icons, so that their keys can be set.
+			if (this.imageListFiles.Images.Count == 0)
+			{
+				this.imageListFiles.Images.Add(new global::System.Drawing.Bitmap(16, 16));
+				this.imageListFiles.Images.Add(new global::System.Drawing.Bitmap(16, 16));
+			}
 			this.imageListFiles.Images.SetKeyName(0, "EDITOR\\BilddateienImportieren.ico");
 			this.imageListFiles.Images.SetKeyName(1, "EDITOR\\ShellExec.ico");
 			// 

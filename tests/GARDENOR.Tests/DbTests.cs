@@ -1,0 +1,472 @@
+using System;
+using System.Collections.Generic;
+using System.Data.SQLite;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DbDir;
+using SQLDir;
+using Xunit;
+using clsFunctions = DbDir.clsFunctions;
+
+/// <summary>
+/// A catalogue in a temporary folder: ncedit32.ini (in the fixed NcEdit folder) points the
+/// database and the common root there, a machine .cfg names its document, picture and drawing
+/// folders, and the database is made from the shipped template. Dispose puts things back.
+/// </summary>
+internal sealed class Catalogue : IDisposable
+{
+    public const string Machine = "DbTestMachine";
+    public readonly string Root, Nc, Doc, Pic, Drw;
+    private readonly string ini = frmSQLDIR.NcEditPath() + "ncedit32.ini";
+    private readonly string cfg = frmSQLDIR.NcEditPath() + Machine + ".cfg";
+    private readonly string savedIni;
+
+    public Catalogue(bool createDb = true)
+    {
+        Root = Path.Combine(Path.GetTempPath(), "db-" + Guid.NewGuid().ToString("N"));
+        Nc = Path.Combine(Root, "nc");
+        Doc = Path.Combine(Root, "doc");
+        Pic = Path.Combine(Root, "pic");
+        Drw = Path.Combine(Root, "drw");
+        foreach (string d in new[] { Nc, Doc, Pic, Drw })
+            Directory.CreateDirectory(d);
+        if (File.Exists(ini))
+            savedIni = File.ReadAllText(ini);
+        File.WriteAllText(ini, "[Database]\nDBPath=" + Root + "\nCommonRootPath=" + Nc + "\n");
+        File.WriteAllText(cfg, "[CNCProgPath]\nDocFolder=" + Doc + "\nPicFolder=" + Pic + "\nDrawingsFolder=" + Drw +
+            "\nDefaultCncPath=" + Nc + "\n[Settings]\nDefaultPath=" + Nc + "\n");
+        if (createDb)
+            File.WriteAllBytes(frmSQLDIR.DBPath(), Template());
+    }
+
+    public static byte[] Template()
+    {
+        return (byte[])typeof(MainForm).Assembly.GetType("ImageResources").GetMethod("LoadBytes01", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null);
+    }
+
+    public string NewFile(string folder, string name, string text = "N10 G0 X1\n")
+    {
+        string path = Path.Combine(folder, name);
+        File.WriteAllText(path, text);
+        return path;
+    }
+
+    public List<object[]> Rows(string sql)
+    {
+        List<object[]> rows = new List<object[]>();
+        using (SQLiteConnection c = new SQLiteConnection("Data Source=" + frmSQLDIR.DBPath() + ";Version=3;"))
+        {
+            c.Open();
+            SQLiteCommand cmd = c.CreateCommand();
+            cmd.CommandText = sql;
+            using (SQLiteDataReader r = cmd.ExecuteReader())
+                while (r.Read())
+                {
+                    object[] row = new object[r.FieldCount];
+                    r.GetValues(row);
+                    rows.Add(row);
+                }
+        }
+        return rows;
+    }
+
+    public void Dispose()
+    {
+        SQLiteConnection.ClearAllPools();
+        if (savedIni != null)
+            File.WriteAllText(ini, savedIni);
+        else
+            File.Delete(ini);
+        File.Delete(cfg);
+        try { Directory.Delete(Root, true); } catch (IOException) { }
+    }
+}
+
+/// <summary>Runs code that opens modal forms on an STA thread; a timer answers each modal form.</summary>
+internal static class Ui
+{
+    public static T Run<T>(Func<T> action, Func<Form, DialogResult?> answer, List<string> seen = null)
+    {
+        T result = default(T);
+        Exception failure = null;
+        Thread thread = new Thread(() =>
+        {
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 100 };
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
+                {
+                    if (!f.Visible || !f.Modal)
+                        continue;
+                    FieldInfo text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
+                    if (seen != null)
+                        seen.Add(f.GetType().Name + "|" + f.Text + "|" + (text != null ? text.GetValue(f) : string.Empty));
+                    DialogResult? a = null;
+                    try { a = answer(f); }
+                    catch (Exception ex) { failure = failure ?? ex; }
+                    if (!f.IsDisposed && f.Visible)
+                        f.DialogResult = a ?? (f.GetType().Name == "MessageBoxForm" ? DialogResult.No : DialogResult.Cancel);
+                }
+            };
+            timer.Start();
+            try { result = action(); }
+            catch (Exception ex) { failure = failure ?? ex; }
+            timer.Stop();
+            timer.Dispose();
+        });
+        thread.SetApartmentState(ApartmentState.STA);
+        thread.Start();
+        Assert.True(thread.Join(60000), "a form did not close");
+        if (failure != null)
+            throw new Exception("failed on the UI thread", failure);
+        return result;
+    }
+
+    public static T Field<T>(object owner, string name)
+    {
+        Type t = owner.GetType();
+        while (t.GetField(name, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Public) == null)
+            t = t.BaseType;
+        return (T)t.GetField(name, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Public).GetValue(owner);
+    }
+}
+
+[Collection("MainForm")]
+public class DbTests
+{
+    private const string NoLicence = "Det finns ingen licens för NcDoc";
+
+    [Fact]
+    public void EditionThreeMakesTheDatabaseFromTheShippedSchema()
+    {
+        using (Catalogue cat = new Catalogue(false))
+        {
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 3));
+            new ProgramRun().Run(r => { });
+            Assert.True(File.Exists(frmSQLDIR.DBPath()));
+            Assert.Equal(new[] { "Fält 1", "Fält 2", "Fält 3", "Fält 4", "Fält 5", "Fält 6", "Fält 7", "Fält 8", "Fält 9" }, frmSQLDIR.DBGetFieldNames());
+            Assert.Empty(cat.Rows("SELECT id, path, Machine, Field1, Field10, size, date, Memo FROM NcData"));
+            Assert.Empty(cat.Rows("SELECT id, file FROM Links"));
+        }
+    }
+
+    [Theory]
+    [InlineData(2)]
+    [InlineData(3)]
+    public void OpeningFromTheCatalogueStopsAtTheNcDocLicence(int edition)
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), edition));
+            ProgramRun run = new ProgramRun();
+            run.Run(r =>
+            {
+                r.Click("OpenButton");
+                Assert.Equal(0, r.Tabs.Tabs.Count);
+            });
+            Assert.Contains(run.Dialogs, d => d.Contains(NoLicence));
+        }
+    }
+
+    [Fact]
+    public void NewProgramEntryStopsAtTheNcDocLicence()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            List<string> seen = new List<string>();
+            string entered = Ui.Run(() => new frmDBDIR().AddnewDoc(Catalogue.Machine + ".ini"), f => null, seen);
+            Assert.Null(entered);
+            Assert.Contains(seen, d => d.Contains(NoLicence));
+            Assert.Empty(cat.Rows("SELECT id FROM NcData"));
+        }
+    }
+
+    [Fact]
+    public void EditingAnEntryStoresItsFieldsAndRenamesItsAssociatedFiles()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string program = cat.NewFile(cat.Nc, "Part#Op10.nc");
+            string assoc = cat.NewFile(cat.Nc, "Part#setup.txt", "setup");
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 2));
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                frmEdit edit = f as frmEdit;
+                if (edit != null)
+                {
+                    Assert.True(Ui.Field<TextBox>(edit, "txtFilename").ReadOnly);
+                    edit.Data(2, "Bracket");
+                    return DialogResult.OK;
+                }
+                if (f is NamedItemDialog)
+                {
+                    Ui.Field<ComboBox>(f, "nameBox").Text = Catalogue.Machine;
+                    return DialogResult.OK;
+                }
+                // The question whether to rename the associated files.
+                if (f.GetType().Name == "MessageBoxForm" && f.Text.Contains("-753122601"))
+                    return DialogResult.Yes;
+                return null;
+            };
+            run.Run(r =>
+            {
+                r.Drop(program);
+                r.Call("EditEntry", null, EventArgs.Empty);
+            });
+
+            // Stored under the program's key in its own case ($root$ is the common root).
+            object[] row = cat.Rows("SELECT path, Field2 FROM NcData").Single();
+            Assert.Equal("$root$" + Path.DirectorySeparatorChar + "Part#Op10.nc", row[0]);
+            Assert.Equal("Bracket", row[1]);
+            Assert.False(File.Exists(assoc));
+            Assert.Single(Directory.GetFiles(cat.Root, "*Part*Op10*txt"));
+            Assert.True(File.Exists(program));
+        }
+    }
+
+    [Fact]
+    public void ALinkedFileShowsInTheRecordPanelAndOpensFromIt()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string program = cat.NewFile(cat.Nc, "P100.nc");
+            string manual = cat.NewFile(cat.Doc, "manual.txt", "manual");
+            frmSQLDIR.DBUpdateFieldDataEx(program, Catalogue.Machine, new[] { "P100" });
+            bool linked = Ui.Run(() => new frmDBDIR().LinkFile(program, Catalogue.Machine), f =>
+            {
+                ((frmLink)f).LinkFile = manual;
+                return DialogResult.OK;
+            });
+            Assert.True(linked);
+            Assert.Equal("$doc$" + Path.DirectorySeparatorChar + "manual.txt", cat.Rows("SELECT file FROM Links").Single()[0]);
+
+            // The viewer for documents is a script that notes what it was given.
+            string opened = Path.Combine(cat.Root, "opened.txt");
+            string viewer = cat.NewFile(cat.Root, "viewer.sh", "#!/bin/sh\necho \"$1\" > " + opened + "\n");
+            Microsoft.VisualBasic.Interaction.Shell("chmod +x " + viewer, Microsoft.VisualBasic.AppWinStyle.Hide, true);
+            string sitodb = Application.StartupPath + GARDENOR.SQLFunctions.SITODBFILE;
+            File.WriteAllText(sitodb, "[GARDENOR]\nDATEI_Programm=" + viewer + "\nDATEI_OpenTyp=0\nSITELINES_Programm=" + viewer +
+                "\nSITELINES_OpenTyp=0\nGEB_Programm=" + viewer + "\nGEB_OpenTyp=0\nS_Programm=" + viewer + "\nS_OpenTyp=0\n");
+            try
+            {
+                Ui.Run(() =>
+                {
+                    GARDENOR.SqlDataView view = new GARDENOR.SqlDataView(program, Catalogue.Machine);
+                    Form host = new Form();
+                    view.Parent = host;
+                    view.Dock = DockStyle.Fill;
+                    host.Show();
+                    ListView all = Ui.Field<ListView>(view, "lvAll");
+                    Assert.Single(all.Items);
+                    all.Items[0].Selected = true;
+                    typeof(GARDENOR.SqlDataView).GetMethod("OnListDoubleClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { all, EventArgs.Empty });
+                    host.Close();
+                    return 0;
+                }, f => null);
+                for (int i = 0; i < 50 && !File.Exists(opened); i++)
+                    Thread.Sleep(100);
+                Assert.Equal(manual, File.ReadAllText(opened).Trim());
+            }
+            finally
+            {
+                File.Delete(sitodb);
+            }
+        }
+    }
+
+    [Fact]
+    public void TheRecordPanelIsShownEditedSavedAndPrinted()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string program = cat.NewFile(cat.Nc, "P200.nc");
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 3));
+            int pages = 0;
+            string owner = null;
+            new ProgramRun().Run(r =>
+            {
+                // A program in the catalogue's folders opens with its record panel.
+                r.Drop(program);
+                GARDENOR.SqlDataView view = r.Document.GetTabPanel().Controls.OfType<GARDENOR.SqlDataView>().Single();
+                Ui.Field<TextBox>(view, "txtField1").Text = "Flange";
+                Ui.Field<RichTextBox>(view, "rtbMemo").Text = "Clamp twice";
+                // Leaving an edited field marks the record changed.
+                typeof(GARDENOR.SqlDataView).GetMethod("OnFieldLeave", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { view, EventArgs.Empty });
+                Assert.True(view.HasChanges());
+                owner = view.OwnerKey;
+
+                // Print preview without a printer: the program's page handler draws each page on
+                // a bitmap until it reports no more pages.
+                System.Drawing.Printing.PrintDocument doc = r.Get<System.Drawing.Printing.PrintDocument>("PrintDocument");
+                bool more = true;
+                while (more && pages < 20)
+                {
+                    using (System.Drawing.Bitmap sheet = new System.Drawing.Bitmap(850, 1100))
+                    using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(sheet))
+                    {
+                        System.Drawing.Printing.PrintPageEventArgs e = new System.Drawing.Printing.PrintPageEventArgs(g,
+                            new System.Drawing.Rectangle(50, 50, 750, 1000), new System.Drawing.Rectangle(0, 0, 850, 1100), null);
+                        r.Call("PrintDocumentPage", doc, e);
+                        pages++;
+                        more = e.HasMorePages;
+                    }
+                }
+
+                // Toggling the panel off saves it.
+                r.Click("SqlExecuteButton");
+                Assert.Empty(r.Document.GetTabPanel().Controls.OfType<GARDENOR.SqlDataView>());
+            });
+            // The record sheet is a page of its own before the text.
+            Assert.True(pages >= 2);
+            Assert.Equal("Flange", frmSQLDIR.DBGetFieldData(program, owner, string.Empty)[1]);
+            Assert.Contains("Clamp twice", frmSQLDIR.DBGetMemoData(program, owner));
+        }
+    }
+
+    [Theory]
+    [InlineData(null)]
+    [InlineData("wrong")]
+    public void TheDatabaseSettingsRefuseAWrongOrCancelledPassword(string password)
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 3));
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                if (!(f is InputDialog) || password == null)
+                    return null;
+                Ui.Field<TextBox>(f, "Filter").Text = password;
+                return DialogResult.OK;
+            };
+            run.Run(r => r.Click("SqlTabButton"));
+            Assert.Contains(run.Dialogs, d => d.StartsWith("InputDialog"));
+            Assert.DoesNotContain(run.Dialogs, d => d.StartsWith("DatabaseSettingsForm"));
+        }
+    }
+
+    [Fact]
+    public void TheDatabaseSettingsShowAndStoreTheCatalogueThatIsUsed()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(cat.Nc, "A.nc"), Catalogue.Machine, new[] { "A" });
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(cat.Nc, "B.nc"), Catalogue.Machine, new[] { "B" });
+            string other = Path.Combine(cat.Root, "other");
+            Directory.CreateDirectory(other);
+            File.WriteAllBytes(Path.Combine(other, "ncprogram.sqlite"), Catalogue.Template());
+            string shownPath = null, shownRows = null;
+            ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), 3));
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                if (f is InputDialog)
+                {
+                    Ui.Field<TextBox>(f, "Filter").Text = StringResources.GetResourceString(-753121694);
+                    return DialogResult.OK;
+                }
+                if (f is DatabaseSettingsForm)
+                {
+                    TextBox path = Ui.Field<TextBox>(f, "txtDBPath");
+                    shownPath = path.Text;
+                    shownRows = Ui.Field<Control>(f, "txtDBLines").Text;
+                    path.Text = other;
+                    Ui.Field<Control>(f, "saveButton").GetType().GetMethod("PerformClick").Invoke(Ui.Field<Control>(f, "saveButton"), null);
+                    return DialogResult.OK;
+                }
+                return null;
+            };
+            run.Run(r => r.Click("SqlTabButton"));
+            Assert.Equal(cat.Root, shownPath);
+            Assert.Equal("3", shownRows);
+            Assert.Equal(Path.Combine(other, "ncprogram.sqlite"), Path.GetFullPath(frmSQLDIR.DBPath()));
+        }
+    }
+
+    [Fact]
+    public void TheFolderEditorStoresAMachinesFolders()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string gdbdir = Application.StartupPath + "\\gdbdir.ini";
+            File.WriteAllText(gdbdir, "[Program]\nStyle=1\nGrupp=DbTest*\n");
+            Microsoft.Win32.RegistryKey key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Stella Data AB\NcEdit-32");
+            key.SetValue("INSTALLPATH", frmSQLDIR.NcEditPath());
+            string moved = Path.Combine(cat.Root, "docs2");
+            try
+            {
+                Ui.Run(() => new frmNcEditFolders().ShowDialog(), f =>
+                {
+                    ToolStripDropDownButton machines = Ui.Field<ToolStripDropDownButton>(f, "tsddbMachines");
+                    ToolStripItem item = machines.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == Catalogue.Machine);
+                    item.PerformClick();
+                    TextBox doc = Ui.Field<TextBox>(f, "txtDocFolder");
+                    Assert.Equal(cat.Doc, doc.Text);
+                    doc.Text = moved;
+                    Ui.Field<Button>(f, "btnOK").PerformClick();
+                    return DialogResult.OK;
+                });
+                Assert.True(frmSQLDIR.InFolders(Path.Combine(moved, "x.pdf"), Catalogue.Machine));
+                Assert.False(frmSQLDIR.InFolders(Path.Combine(cat.Doc, "x.pdf"), Catalogue.Machine));
+            }
+            finally
+            {
+                File.Delete(gdbdir);
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(@"SOFTWARE\Stella Data AB");
+            }
+        }
+    }
+
+    [Fact]
+    public void PathsBecomeKeysAgainstTheMachineFoldersAndEmptyFoldersMatchNothing()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string sep = Path.DirectorySeparatorChar.ToString();
+            Assert.Equal("$doc$" + sep + "A.pdf", frmSQLDIR.FilenameToConst(Path.Combine(cat.Doc, "A.pdf"), Catalogue.Machine));
+            Assert.Equal("$root$" + sep + "Sub" + sep + "P1.NC", frmSQLDIR.FilenameToConst(Path.Combine(cat.Nc, "Sub", "P1.NC"), Catalogue.Machine));
+            Assert.Equal(Path.Combine(cat.Pic, "b.png"), frmSQLDIR.ConstToFilename("$pic$" + sep + "b.png", Catalogue.Machine));
+            // A machine without a .cfg has no folders: only the common root counts, and nothing throws.
+            Assert.Equal("/elsewhere/x.nc", frmSQLDIR.FilenameToConst("/elsewhere/x.nc", "NoSuchMachine"));
+            Assert.False(frmSQLDIR.InFolders("/elsewhere/x.nc", "NoSuchMachine"));
+            Assert.True(frmSQLDIR.InFolders(Path.Combine(cat.Nc, "x.nc"), "NoSuchMachine"));
+        }
+    }
+
+    [Fact]
+    public void CatalogueNamesSplitIntoNameDataDateAndExtension()
+    {
+        string folder = Path.Combine(Path.GetTempPath(), "gdb-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(folder);
+        try
+        {
+            string name = Path.Combine(folder, "Shaft#Op20#2021-04-09.mpf");
+            File.WriteAllText(name, "");
+            Assert.Equal(Path.Combine(folder, "Shaft"), clsFunctions.GDBDIRNametoName(name));
+            Assert.Equal(Path.Combine(folder, "Shaft.mpf"), clsFunctions.GDBDIRNametoNameExt(name));
+            Assert.Equal("Op20#2021-04-09", clsFunctions.GDBDIRExtractDataString(name));
+            Assert.Equal("mpf", clsFunctions.GDBDIRGetExtension(name));
+            Assert.Equal(new DateTime(2021, 4, 9), clsFunctions.ExtractDBDIRDate(name));
+            Assert.Equal(Path.Combine(folder, "Shaft#Op20#2022-01-31.mpf"), clsFunctions.UpdateDBDIRDate(name, new DateTime(2022, 1, 31)));
+            // A name without data or date: no date (0), and the date is added as data.
+            Assert.Equal(new DateTime(0), clsFunctions.ExtractDBDIRDate("Plain.nc"));
+            Assert.Equal("Plain#2022-01-31.nc", clsFunctions.UpdateDBDIRDate("Plain.nc", new DateTime(2022, 1, 31)));
+            // The plain name finds the file in its folder, whatever the case; an unknown one does not.
+            Assert.Equal("Shaft#Op20#2021-04-09.mpf", clsFunctions.FindGDBDir(folder, "SHAFT", string.Empty));
+            Assert.Equal(string.Empty, clsFunctions.FindGDBDir(folder, "Shaft", "nc"));
+            Assert.Equal(name, clsFunctions.FindGDBDirPath(Path.Combine(folder, "Shaft")));
+            Assert.Equal(Path.Combine(folder, "Gear"), clsFunctions.FindGDBDirPath(Path.Combine(folder, "Gear")));
+            using (File.Open(name, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
+                Assert.True(clsFunctions.FileInUse(name));
+            Assert.False(clsFunctions.FileInUse(name));
+        }
+        finally
+        {
+            Directory.Delete(folder, true);
+        }
+    }
+}
