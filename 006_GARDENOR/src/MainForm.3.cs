@@ -647,8 +647,16 @@ public sealed partial class MainForm : Office2007RibbonForm
 			System.Windows.Forms.OpenFileDialog dlg = new System.Windows.Forms.OpenFileDialog();
 			// The filter is the profile name, then the extension list built from the profile
 			// settings, then a second fixed entry.
-			dlg.Filter = Path.GetFileNameWithoutExtension(fileSettings.Path) + StringResources.GetResourceString(-753103105) + AppPaths.blh(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
-			dlg.Filter += StringResources.GetResourceString(-753103097);
+			// The filter is built from hidden texts; where they do not give the dialog's
+			// "description|pattern" form, the dialog keeps listing every file.
+			try
+			{
+				dlg.Filter = Path.GetFileNameWithoutExtension(fileSettings.Path) + StringResources.GetResourceString(-753103105) + AppPaths.blh(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
+				dlg.Filter += StringResources.GetResourceString(-753103097);
+			}
+			catch (ArgumentException)
+			{
+			}
 			if (dlg.ShowDialog() == DialogResult.OK)
 			{
 				IDocumentTab ths = OpenWithTab(dlg.FileName, string.Empty, ProfileCombo.Text, documentTabs, null);

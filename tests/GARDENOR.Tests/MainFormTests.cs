@@ -22,8 +22,18 @@ internal sealed class ProgramRun
     public Func<Form, DialogResult?> Answer = f => null;
     public MainForm Form;
 
-    public static readonly string SettingsFile = AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504);
+    public static readonly string SettingsFile = IsolatedDataPath() + StringResources.GetResourceString(-753104504);
     public static readonly string Section = StringResources.GetResourceString(-753104491);
+
+    /// <summary>The program's data folder lives in the user's configuration folder: point that at a folder of this run's own.</summary>
+    private static string IsolatedDataPath()
+    {
+        string config = Path.Combine(Path.GetTempPath(), "mainform-tests-" + System.Diagnostics.Process.GetCurrentProcess().Id);
+        Directory.CreateDirectory(config);
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config);
+        Environment.SetEnvironmentVariable("APPDATA", config);
+        return AppPaths.GetDataPath();
+    }
 
     /// <summary>Starts from no settings file, as on a first start; the settings given are written first.</summary>
     public static void FreshSettings(Action<GARDENOR.cSettings> write = null)
@@ -36,6 +46,7 @@ internal sealed class ProgramRun
     public void Run(Action<ProgramRun> script)
     {
         Exception failure = null;
+        bool ran = false;
         Thread thread = new Thread(() =>
         {
             System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
@@ -45,10 +56,11 @@ internal sealed class ProgramRun
             starter.Tick += (s, e) =>
             {
                 MainForm main = Application.OpenForms.OfType<MainForm>().FirstOrDefault();
-                if (main == null || !main.Visible || Application.OpenForms.Cast<Form>().Any(f => f.Modal))
+                if (main == null || !main.Visible || !Shown(main) || Application.OpenForms.Cast<Form>().Any(f => f.Modal))
                     return;
                 starter.Stop();
                 Form = main;
+                ran = true;
                 try { script(this); }
                 catch (Exception ex) { failure = ex; }
                 Answer = f => null;
@@ -73,6 +85,14 @@ internal sealed class ProgramRun
         Assert.True(thread.Join(120000), "the program did not end");
         if (failure != null)
             throw new Exception("script failed", failure);
+        Assert.True(ran, "the main window did not open");
+    }
+
+    /// <summary>Whether the window's Shown event has run (it opens the about box); Mono keeps this in a field.</summary>
+    private static bool Shown(Form form)
+    {
+        FieldInfo shown = typeof(Form).GetField("shown_raised", BindingFlags.NonPublic | BindingFlags.Instance);
+        return shown == null || (bool)shown.GetValue(form);
     }
 
     private void AnswerDialogs()
@@ -265,6 +285,7 @@ public class MainFormTests
                     : tool == "ProfileExportButton" ? AppPaths.RemoveEmptyLines(before, worker, ref errors)
                     : AppPaths.SetDecimalPoint(before, ".", worker, ref errors);
                 Assert.Equal(expected, r.Document.GetFileName());
+                r.Call("OnEditorClick", r.Editor, EventArgs.Empty);
                 r.Click("SelectAllButton");
                 Assert.Equal(before, r.Document.GetFileName());
                 r.Click(tool);
