@@ -153,6 +153,13 @@ namespace DevComponents.DotNetBar
         }
 
         internal void Refresh() { UpdateViews(); }
+
+        /// <summary>A disposed tab leaves its tab control.</summary>
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing && Owner != null) Owner.Tabs.Remove(this);
+            base.Dispose(disposing);
+        }
     }
 
     /// <summary>The tab control: a strip of tabs and the selected tab's attached panel.</summary>
