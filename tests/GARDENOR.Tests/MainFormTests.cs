@@ -397,17 +397,26 @@ public class MainFormTests
     }
 
     [Fact]
-    public void PrintPreviewLaysOutThePages()
+    public void PrintingLaysTheTabTextOutOnPages()
     {
         ProgramRun.FreshSettings();
         new ProgramRun().Run(r =>
         {
             r.Drop(NcFile(string.Concat(Enumerable.Repeat(Program, 40))));
-            System.Drawing.Printing.PrintDocument document = r.Get<System.Drawing.Printing.PrintDocument>("PrintDocument");
-            System.Drawing.Printing.PreviewPrintController preview = new System.Drawing.Printing.PreviewPrintController();
-            document.PrintController = preview;
-            document.Print();
-            Assert.True(preview.GetPreviewPageInfo().Length > 1);
+            // No printer here: the pages are drawn as a preview does, on a bitmap.
+            using (System.Drawing.Bitmap sheet = new System.Drawing.Bitmap(850, 1100))
+            using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(sheet))
+            {
+                int pages = 0;
+                System.Drawing.Printing.PrintPageEventArgs page;
+                do
+                {
+                    page = new System.Drawing.Printing.PrintPageEventArgs(g, new System.Drawing.Rectangle(50, 50, 750, 1000), new System.Drawing.Rectangle(0, 0, 850, 1100), null);
+                    r.Call("PrintDocumentPage", r.Form, page);
+                    pages++;
+                } while (page.HasMorePages && pages < 100);
+                Assert.InRange(pages, 2, 99);
+            }
         });
     }
 
