@@ -112,6 +112,8 @@ public class TabsTests
             Assert.Contains("T3 D3", (string)Call(r.Document, "GetStatusText"));
             MainForm.DocumentTag tag = (MainForm.DocumentTag)r.Tabs.SelectedTab.Tag;
             Assert.Equal(Path.Combine(dir, "prog.sub"), tag.Title);
+            // With no pane focused, the tab's text is the left pane's.
+            Assert.Equal((string)Call(r.Document, "GetDocumentText"), r.Document.GetFileName());
         });
     }
 
@@ -143,6 +145,11 @@ public class TabsTests
             tab.SaveFile2(string.Empty);
             Assert.Equal((string)Call(tab, "GetDocumentText"), File.ReadAllText(Path.Combine(dir, "prog.nc")));
             Assert.Equal((string)Call(tab, "GetStatusText"), File.ReadAllText(Path.Combine(dir, "prog.sub")));
+            // Converting gives one plain tab per side.
+            r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
+            Assert.Equal(2, r.Tabs.Tabs.Count);
+            Assert.Equal(Path.Combine(dir, "prog.sub"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
+            Assert.Contains("T3 D3", ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).Document.GetFileName());
         });
     }
 
@@ -234,6 +241,24 @@ public class TabsTests
             Assert.Contains("C1", tab.GetPreviewEditor().Text);
             Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetFileName());
             Assert.Equal(3, Call(tab, "GetRevision"));
+        });
+    }
+
+    [Fact]
+    public void ConvertMovesTheTextBetweenTabKinds()
+    {
+        string dir = Files("fourpane.txt");
+        ProgramRun.FreshSettings();
+        Run(new ProgramRun(), r =>
+        {
+            r.Drop(Path.Combine(dir, "fourpane.txt"));
+            r.Call("ConvertActiveDocument", r.Form, EventArgs.Empty);
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            Assert.Equal("EditorTabPage", r.Document.GetType().Name);
+            Assert.Contains("B1", r.Document.GetSplitEditor().Text);
+            r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
+            Assert.Equal("EditorTab5", r.Document.GetType().Name);
+            Assert.Contains("#ACTIVETEXTHASHH1", r.Document.GetFileName());
         });
     }
 
