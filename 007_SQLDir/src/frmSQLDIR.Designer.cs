@@ -175,6 +175,8 @@ namespace SQLDir
             this.txtSearch.Name = "txtSearch";
             this.txtSearch.TextBoxWidth = 160;
             this.txtSearch.TextChanged += new System.EventHandler(this.txtSearch_TextChanged);
+            this.txtSearch.KeyDown += new System.Windows.Forms.KeyEventHandler(this.txtSearch_KeyDown_1);
+            this.txtSearch.KeyUp += new System.Windows.Forms.KeyEventHandler(this.txtSearch_KeyUp);
             this.biSearch.Name = "biSearch";
             this.biSearch.Text = "Sök";
             this.biSearch.Click += new System.EventHandler(this.biSearch_Click);

@@ -544,11 +544,15 @@ namespace DevComponents.DotNetBar
         public TextBoxItem()
         {
             box.TextChanged += (s, e) => TextChanged?.Invoke(this, e);
+            box.KeyDown += (s, e) => KeyDown?.Invoke(this, e);
+            box.KeyUp += (s, e) => KeyUp?.Invoke(this, e);
         }
 
         public TextBoxItem(string name) : this() { Name = name; }
 
         public event EventHandler TextChanged;
+        public event KeyEventHandler KeyDown;
+        public event KeyEventHandler KeyUp;
 
         public int TextBoxWidth { get { return box.Width; } set { box.Width = value; } }
 
