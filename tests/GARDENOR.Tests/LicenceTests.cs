@@ -123,6 +123,23 @@ public class LicenceTests
     }
 
     [Fact]
+    public void WithoutWmiThereIsNoStableHardwareId()
+    {
+        // With the system drive named, the drive serial is asked from WMI, which fails here: the
+        // id is then random on every call, so no hardware-bound licence can match.
+        string name = LicenceFile.Hidden(1234102834);
+        Environment.SetEnvironmentVariable(name, "C:");
+        try
+        {
+            Assert.NotEqual(LicenseChecker.GetSystemDriveId(), LicenseChecker.GetSystemDriveId());
+        }
+        finally
+        {
+            Environment.SetEnvironmentVariable(name, null);
+        }
+    }
+
+    [Fact]
     public void TheActivationOnTheLicenceServerIsRefused()
     {
         // The program's LicenseServer setting (this test project's App.config) points at this machine.
