@@ -14,7 +14,6 @@ namespace DevComponents.AdvTree
 {
     public delegate void TreeNodeMouseEventHandler(object sender, TreeNodeMouseEventArgs e);
     public delegate void AdvTreeCellEventHandler(object sender, AdvTreeCellEventArgs e);
-    public delegate void AdvTreeNodeEventHandler(object sender, AdvTreeNodeEventArgs e);
 
     /// <summary>Data of a mouse action on a node.</summary>
     public class TreeNodeMouseEventArgs : EventArgs
@@ -39,15 +38,7 @@ namespace DevComponents.AdvTree
         public Cell Cell { get; }
     }
 
-    /// <summary>Data of a node event.</summary>
-    public class AdvTreeNodeEventArgs : EventArgs
-    {
-        public AdvTreeNodeEventArgs(eTreeAction action, Node node) { Action = action; Node = node; }
-        public eTreeAction Action { get; }
-        public Node Node { get; }
-    }
-
-    public enum eTreeAction { Code, Mouse, Keyboard, Expand, Collapse }
+    public enum eTreeAction { Code, Mouse, Keyboard }
 
     /// <summary>Draws the lines between nodes: stored only.</summary>
     public class NodeConnector : Component
@@ -68,7 +59,6 @@ namespace DevComponents.AdvTree
             get { return absolute; }
             set { absolute = value; owner.Changed(); }
         }
-        public int Relative { get; set; }
     }
 
     /// <summary>A column of the tree: its header and width.</summary>
@@ -80,9 +70,6 @@ namespace DevComponents.AdvTree
         internal AdvTree Tree { get; set; }
         public ColumnWidth Width { get; }
         public string Name { get; set; }
-        public object Tag { get; set; }
-        public bool Visible { get; set; } = true;
-        public eStyleTextAlignment TextAlign { get; set; }
         public string Text
         {
             get { return text; }
@@ -91,8 +78,6 @@ namespace DevComponents.AdvTree
         internal void Changed() { Tree?.OnColumnsChanged(); }
     }
 
-    public enum eStyleTextAlignment { Near, Center, Far }
-
     /// <summary>The columns of a tree.</summary>
     public class ColumnHeaderCollection : CollectionBase
     {
@@ -100,10 +85,7 @@ namespace DevComponents.AdvTree
         internal ColumnHeaderCollection(AdvTree tree) { this.tree = tree; }
         public ColumnHeader this[int index] { get { return (ColumnHeader)List[index]; } }
         public int Add(ColumnHeader column) { return List.Add(column); }
-        public void AddRange(ColumnHeader[] columns) { foreach (ColumnHeader c in columns) Add(c); }
         public void Insert(int index, ColumnHeader column) { List.Insert(index, column); }
-        public void Remove(ColumnHeader column) { List.Remove(column); }
-        public int IndexOf(ColumnHeader column) { return List.IndexOf(column); }
         protected override void OnInsertComplete(int index, object value) { ((ColumnHeader)value).Tree = tree; tree.OnColumnsChanged(); }
         protected override void OnRemoveComplete(int index, object value) { ((ColumnHeader)value).Tree = null; tree.OnColumnsChanged(); }
         protected override void OnClearComplete() { tree.OnColumnsChanged(); }
@@ -116,11 +98,6 @@ namespace DevComponents.AdvTree
         public Cell() { }
         public Cell(string text) { this.text = text ?? ""; }
         internal Node Owner { get; set; }
-        public Node Parent { get { return Owner; } }
-        public object Tag { get; set; }
-        public string Name { get; set; }
-        public Image Image { get; set; }
-        public ElementStyle StyleNormal { get; set; }
         public string Text
         {
             get { return text; }
@@ -136,10 +113,6 @@ namespace DevComponents.AdvTree
         internal CellCollection(Node owner) { this.owner = owner; }
         public Cell this[int index] { get { return (Cell)List[index]; } }
         public int Add(Cell cell) { return List.Add(cell); }
-        public void AddRange(Cell[] cells) { foreach (Cell c in cells) Add(c); }
-        public void Insert(int index, Cell cell) { List.Insert(index, cell); }
-        public void Remove(Cell cell) { List.Remove(cell); }
-        public int IndexOf(Cell cell) { return List.IndexOf(cell); }
         protected override void OnInsertComplete(int index, object value) { ((Cell)value).Owner = owner; owner.OnCellChanged((Cell)value); }
         protected override void OnRemoveComplete(int index, object value) { owner.OnCellChanged(null); }
     }
@@ -157,10 +130,6 @@ namespace DevComponents.AdvTree
         public Node this[int index] { get { return (Node)List[index]; } }
         public int Add(Node node) { return List.Add(node); }
         public void AddRange(Node[] nodes) { foreach (Node n in nodes) Add(n); }
-        public void Insert(int index, Node node) { List.Insert(index, node); }
-        public void Remove(Node node) { List.Remove(node); }
-        public bool Contains(Node node) { return List.Contains(node); }
-        public int IndexOf(Node node) { return List.IndexOf(node); }
         public Node[] ToArray() { return InnerList.Cast<Node>().ToArray(); }
 
         private TreeNodeCollection ViewNodes
@@ -212,8 +181,6 @@ namespace DevComponents.AdvTree
 
         public Node(string text) : this() { Cells[0].Text = text; }
 
-        public Node(string text, ElementStyle style) : this(text) { Style = style; }
-
         internal TreeNode View { get; private set; }
         internal Node ParentNode { get; set; }
         internal AdvTree OwnerTree { get; set; }
@@ -224,11 +191,9 @@ namespace DevComponents.AdvTree
         public CellCollection Cells { get; }
         public NodeCollection Nodes { get; }
         public Node Parent { get { return ParentNode; } }
-        public AdvTree TreeControlOwner { get { return TreeControl; } }
         public object Tag { get; set; }
         public string Name { get; set; } = "";
         public ElementStyle Style { get; set; }
-        public bool Selected { get { return TreeControl != null && TreeControl.SelectedNode == this; } }
 
         public string Text
         {
@@ -264,9 +229,6 @@ namespace DevComponents.AdvTree
         /// <summary>Records an expand or collapse done in the view, without touching the view again.</summary>
         internal void SetExpandedFromView(bool value) { expanded = value; }
 
-        public void Expand() { Expanded = true; }
-        public void Collapse() { Expanded = false; }
-
         public void ExpandAll()
         {
             Expanded = true;
@@ -274,8 +236,6 @@ namespace DevComponents.AdvTree
         }
 
         public void EnsureVisible() { View?.EnsureVisible(); }
-
-        public void Remove() { if (ParentNode != null) ParentNode.Nodes.Remove(this); else OwnerTree?.Nodes.Remove(this); }
 
         internal void OnCellChanged(Cell cell)
         {
@@ -312,6 +272,7 @@ namespace DevComponents.AdvTree
         private readonly Dictionary<Image, string> imageKeys = new Dictionary<Image, string>();
         private ImageList imageList;
         private Node lastSelected;
+        private readonly List<Node> extraSelected = new List<Node>();
 
         public AdvTree()
         {
@@ -325,8 +286,7 @@ namespace DevComponents.AdvTree
             view.DrawMode = TreeViewDrawMode.OwnerDrawText;
             view.DrawNode += OnDrawNode;
             view.AfterSelect += OnAfterSelect;
-            view.NodeMouseClick += (s, e) => OnNodeMouse(e, false);
-            view.NodeMouseDoubleClick += (s, e) => OnNodeMouse(e, true);
+            view.NodeMouseClick += (s, e) => OnNodeMouse(e);
             view.AfterExpand += (s, e) => SetExpandedFlag(e.Node, true);
             view.AfterCollapse += (s, e) => SetExpandedFlag(e.Node, false);
             view.MouseDoubleClick += (s, e) => OnMouseDoubleClick(e);
@@ -343,9 +303,7 @@ namespace DevComponents.AdvTree
         }
 
         public event TreeNodeMouseEventHandler NodeClick;
-        public event TreeNodeMouseEventHandler NodeDoubleClick;
         public event AdvTreeCellEventHandler CellSelected;
-        public event AdvTreeNodeEventHandler AfterNodeSelect;
         public event EventHandler SelectionChanged;
 
         internal TreeView View { get { return view; } }
@@ -365,8 +323,9 @@ namespace DevComponents.AdvTree
         public NodeConnector NodesConnector { get; set; }
         public string PathSeparator { get { return view.PathSeparator; } set { view.PathSeparator = value; } }
         public string LicenseKey { get; set; }
+
+        /// <summary>With MultiSelect, a Ctrl+click adds a node to (or takes it from) the selected nodes.</summary>
         public bool MultiSelect { get; set; }
-        public bool ExpandButtonVisible { get; set; } = true;
 
         /// <summary>Images addressed by the nodes' ImageIndex.</summary>
         public ImageList ImageList
@@ -378,19 +337,27 @@ namespace DevComponents.AdvTree
         public Node SelectedNode
         {
             get { return view.SelectedNode?.Tag as Node; }
-            set { view.SelectedNode = value?.View; if (value == null) UpdateSelection(eTreeAction.Code); }
+            set
+            {
+                extraSelected.Clear();
+                view.SelectedNode = value?.View;
+                if (value == null) UpdateSelection(eTreeAction.Code);
+                view.Invalidate();
+            }
+        }
+
+        /// <summary>The selected node followed by the other nodes selected with Ctrl+click.</summary>
+        internal IEnumerable<Node> SelectedList()
+        {
+            Node main = SelectedNode;
+            if (main != null) yield return main;
+            foreach (Node n in extraSelected) if (n != main && n.View != null) yield return n;
         }
 
         public void BeginInit() { }
         public void EndInit() { }
         public void BeginUpdate() { view.BeginUpdate(); }
         public void EndUpdate() { view.EndUpdate(); }
-        public void ExpandAll() { view.ExpandAll(); }
-        public void CollapseAll() { view.CollapseAll(); }
-
-        /// <summary>The node under a point of the tree, or null.</summary>
-        public Node GetNodeAt(int x, int y) { return view.GetNodeAt(x, y)?.Tag as Node; }
-        public Node GetNodeAt(Point p) { return GetNodeAt(p.X, p.Y); }
 
         /// <summary>Every node, depth first.</summary>
         internal IEnumerable<Node> AllNodes()
@@ -451,19 +418,28 @@ namespace DevComponents.AdvTree
             Node node = SelectedNode;
             if (node == lastSelected) return;
             lastSelected = node;
-            AfterNodeSelect?.Invoke(this, new AdvTreeNodeEventArgs(action, node));
             if (node != null) CellSelected?.Invoke(this, new AdvTreeCellEventArgs(action, node.Cells[0]));
             SelectionChanged?.Invoke(this, EventArgs.Empty);
         }
 
-        private void OnNodeMouse(TreeNodeMouseClickEventArgs e, bool doubleClick)
+        private void OnNodeMouse(TreeNodeMouseClickEventArgs e)
         {
             Node node = e.Node?.Tag as Node;
             if (node == null) return;
-            if (e.Button == MouseButtons.Left || e.Button == MouseButtons.Right) view.SelectedNode = e.Node;
-            TreeNodeMouseEventArgs args = new TreeNodeMouseEventArgs(node, e.Button, e.Clicks, 0, e.X, e.Y);
-            if (doubleClick) NodeDoubleClick?.Invoke(this, args);
-            else NodeClick?.Invoke(this, args);
+            if (MultiSelect && e.Button == MouseButtons.Left && (ModifierKeys & Keys.Control) != 0 && SelectedNode != null && SelectedNode != node)
+            {
+                // Ctrl+click keeps the selection and adds or removes the clicked node.
+                if (!extraSelected.Remove(node)) extraSelected.Add(node);
+                view.Invalidate();
+                SelectionChanged?.Invoke(this, EventArgs.Empty);
+            }
+            else if (e.Button == MouseButtons.Left || (e.Button == MouseButtons.Right && !SelectedList().Contains(node)))
+            {
+                extraSelected.Clear();
+                view.SelectedNode = e.Node;
+                view.Invalidate();
+            }
+            NodeClick?.Invoke(this, new TreeNodeMouseEventArgs(node, e.Button, e.Clicks, 0, e.X, e.Y));
         }
 
         /// <summary>Draws the node's cells: the first at the node, the others under their columns.</summary>
@@ -471,7 +447,7 @@ namespace DevComponents.AdvTree
         {
             Node node = e.Node.Tag as Node;
             if (node == null || e.Bounds.IsEmpty) { e.DrawDefault = true; return; }
-            bool selected = (e.State & TreeNodeStates.Selected) != 0;
+            bool selected = (e.State & TreeNodeStates.Selected) != 0 || extraSelected.Contains(node);
             Color fore = selected ? SystemColors.HighlightText : view.ForeColor;
             if (selected)
             {
@@ -523,27 +499,13 @@ namespace DevComponents.AdvTree
         }
     }
 
-    /// <summary>The selected nodes of a tree (the selected node, if any); Clear deselects.</summary>
+    /// <summary>The selected nodes of a tree; Clear deselects them.</summary>
     public class SelectedNodeCollection : IEnumerable
     {
         private readonly AdvTree tree;
         internal SelectedNodeCollection(AdvTree tree) { this.tree = tree; }
-        public int Count { get { return tree.SelectedNode == null ? 0 : 1; } }
-        public Node this[int index]
-        {
-            get
-            {
-                if (index != 0 || tree.SelectedNode == null) throw new ArgumentOutOfRangeException(nameof(index));
-                return tree.SelectedNode;
-            }
-        }
+        public int Count { get { return tree.SelectedList().Count(); } }
         public void Clear() { tree.SelectedNode = null; }
-        public void Add(Node node) { tree.SelectedNode = node; }
-        public bool Contains(Node node) { return node != null && tree.SelectedNode == node; }
-        public IEnumerator GetEnumerator()
-        {
-            Node n = tree.SelectedNode;
-            return (n == null ? new Node[0] : new[] { n }).GetEnumerator();
-        }
+        public IEnumerator GetEnumerator() { return tree.SelectedList().ToList().GetEnumerator(); }
     }
 }

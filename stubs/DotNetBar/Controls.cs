@@ -96,7 +96,6 @@ namespace DevComponents.DotNetBar
             Controls.Add(titleBar);
         }
 
-        public event ExpandChangeEventHandler ExpandedChanging;
         public event ExpandChangeEventHandler ExpandedChanged;
 
         public ItemStyle TitleStyle { get; } = new ItemStyle();
@@ -106,12 +105,6 @@ namespace DevComponents.DotNetBar
         {
             get { return titleLabel.Text; }
             set { titleLabel.Text = value; }
-        }
-
-        public int TitleHeight
-        {
-            get { return titleBar.Height; }
-            set { titleBar.Height = value; }
         }
 
         public bool Expanded
@@ -138,7 +131,6 @@ namespace DevComponents.DotNetBar
         {
             if (expanded == value) return;
             ExpandedChangeEventArgs e = new ExpandedChangeEventArgs(source, value);
-            ExpandedChanging?.Invoke(this, e);
             if (value)
             {
                 expanded = true;
@@ -170,11 +162,9 @@ namespace DevComponents.DotNetBar.Controls
         public ElementStyle Border { get; } = new ElementStyle();
         public Color DisabledBackColor { get; set; }
         public bool PreventEnterBeep { get; set; }
-        public string WatermarkText { get; set; }
     }
 
-    /// <summary>A check box. CheckValue is CheckValueChecked when checked, else CheckValueUnchecked;
-    /// setting it checks the box when it equals CheckValueChecked.</summary>
+    /// <summary>A check box. CheckValue is "Y" when checked, else "N"; setting it to "Y" checks the box.</summary>
     public class CheckBoxX : CheckBox, BaseItemControl
     {
         public CheckBoxX()
@@ -186,13 +176,13 @@ namespace DevComponents.DotNetBar.Controls
 
         public ElementStyle BackgroundStyle { get; } = new ElementStyle();
         public eDotNetBarStyle Style { get; set; }
-        public object CheckValueChecked { get; set; } = "Y";
-        public object CheckValueUnchecked { get; set; } = "N";
+        private const string CheckValueChecked = "Y";
+        private const string CheckValueUnchecked = "N";
 
         public object CheckValue
         {
             get { return Checked ? CheckValueChecked : CheckValueUnchecked; }
-            set { Checked = Equals(value, CheckValueChecked) || (value != null && CheckValueChecked != null && value.ToString() == CheckValueChecked.ToString()); }
+            set { Checked = value != null && value.ToString() == CheckValueChecked; }
         }
     }
 
@@ -200,7 +190,6 @@ namespace DevComponents.DotNetBar.Controls
     public class ComboBoxEx : ComboBox
     {
         public eDotNetBarStyle Style { get; set; }
-        public string WatermarkText { get; set; }
 
         protected override void OnDrawItem(DrawItemEventArgs e)
         {
@@ -222,15 +211,8 @@ namespace DevComponents.Editors
     /// <summary>An entry of a combo box: shown by its Text, carrying a Value.</summary>
     public class ComboItem : System.ComponentModel.Component
     {
-        public ComboItem() { }
-        public ComboItem(string text) { Text = text; }
-        public ComboItem(string text, object value) { Text = text; Value = value; }
-
         public string Text { get; set; } = "";
         public object Value { get; set; }
-        public object Tag { get; set; }
-        public string Name { get; set; }
-
         public override string ToString() { return Text; }
     }
 }

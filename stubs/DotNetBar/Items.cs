@@ -30,12 +30,6 @@ namespace DevComponents.DotNetBar
 
         public void AddRange(BaseItem[] items) { foreach (BaseItem item in items) Add(item); }
 
-        public void Insert(int index, BaseItem item, bool unused) { Insert(index, item); }
-
-        public BaseItem this[string name] { get { return this.FirstOrDefault(i => i.Name == name); } }
-
-        public bool Contains(string name) { return this[name] != null; }
-
         protected override void InsertItem(int index, BaseItem item)
         {
             base.InsertItem(index, item);
@@ -103,10 +97,6 @@ namespace DevComponents.DotNetBar
         {
             SubItems = new SubItemsCollection(this);
         }
-
-        public BaseItem(string name) : this() { Name = name; }
-
-        public BaseItem(string name, string text) : this(name) { Text = text; }
 
         public event EventHandler Click;
 
@@ -219,10 +209,6 @@ namespace DevComponents.DotNetBar
     /// <summary>An item that can show its sub-items in a pop-up.</summary>
     public class PopupItem : BaseItem
     {
-        public PopupItem() { }
-        public PopupItem(string name) : base(name) { }
-        public PopupItem(string name, string text) : base(name, text) { }
-
         public ePopupAnimation PopupAnimation { get; set; }
         public int PopupWidth { get; set; }
         public bool AutoExpandOnClick { get; set; }
@@ -236,8 +222,12 @@ namespace DevComponents.DotNetBar
         private bool showSubItems = true;
 
         public ButtonItem() { }
-        public ButtonItem(string name) : base(name) { }
-        public ButtonItem(string name, string text) : base(name, text) { }
+
+        public ButtonItem(string name, string text)
+        {
+            Name = name;
+            Text = text;
+        }
 
         public event EventHandler CheckedChanged;
 
@@ -376,18 +366,12 @@ namespace DevComponents.DotNetBar
     /// <summary>A text label.</summary>
     public class LabelItem : BaseItem
     {
-        public LabelItem() { }
-        public LabelItem(string name) : base(name) { }
-        public LabelItem(string name, string text) : base(name, text) { }
-
         private Color foreColor = Color.Empty;
 
         public eBorderSide BorderSide { get; set; }
         public eBorderType BorderType { get; set; }
         public int PaddingBottom { get; set; }
         public int PaddingTop { get; set; }
-        public int PaddingLeft { get; set; }
-        public int PaddingRight { get; set; }
         public int Width { get; set; }
 
         public Color ForeColor
@@ -415,10 +399,6 @@ namespace DevComponents.DotNetBar
     public class CheckBoxItem : BaseItem
     {
         private bool isChecked;
-
-        public CheckBoxItem() { }
-        public CheckBoxItem(string name) : base(name) { }
-        public CheckBoxItem(string name, string text) : base(name, text) { }
 
         public event EventHandler CheckedChanged;
 
@@ -466,18 +446,12 @@ namespace DevComponents.DotNetBar
         {
             combo.SelectedIndexChanged += (s, e) => SelectedIndexChanged?.Invoke(this, e);
             combo.SelectionChangeCommitted += (s, e) => RaiseClick();
-            combo.TextChanged += (s, e) => TextChanged?.Invoke(this, e);
         }
 
-        public ComboBoxItem(string name) : this() { Name = name; }
-        public ComboBoxItem(string name, string text) : this(name) { Caption = text; }
-
         public event EventHandler SelectedIndexChanged;
-        public event EventHandler TextChanged;
 
         public ComboBox.ObjectCollection Items { get { return combo.Items; } }
         public bool AlwaysShowCaption { get; set; }
-        public string Caption { get; set; }
         public bool FormattingEnabled { get { return combo.FormattingEnabled; } set { combo.FormattingEnabled = value; } }
         public int DropDownHeight { get { return combo.DropDownHeight; } set { combo.DropDownHeight = value; } }
         public int ItemHeight { get { return combo.ItemHeight; } set { combo.ItemHeight = value; } }
@@ -493,12 +467,6 @@ namespace DevComponents.DotNetBar
         {
             get { return combo.SelectedIndex; }
             set { combo.SelectedIndex = value; }
-        }
-
-        public object SelectedItem
-        {
-            get { return combo.SelectedItem; }
-            set { combo.SelectedItem = value; }
         }
 
         /// <summary>The text of the combo box (the selected entry's text).</summary>
@@ -547,8 +515,6 @@ namespace DevComponents.DotNetBar
             box.KeyDown += (s, e) => KeyDown?.Invoke(this, e);
             box.KeyUp += (s, e) => KeyUp?.Invoke(this, e);
         }
-
-        public TextBoxItem(string name) : this() { Name = name; }
 
         public event EventHandler TextChanged;
         public event KeyEventHandler KeyDown;

@@ -55,8 +55,6 @@ namespace DevComponents.DotNetBar
             Controls.Add(strip);
         }
 
-        public event EventHandler SelectedRibbonTabChanged;
-
         public SubItemsCollection Items { get; }
         public SubItemsCollection QuickToolbarItems { get; }
         public ElementStyle BackgroundStyle { get; } = new ElementStyle();
@@ -120,7 +118,6 @@ namespace DevComponents.DotNetBar
                 if (other != tab) other.Checked = false;
             }
             UpdatePanels();
-            SelectedRibbonTabChanged?.Invoke(this, EventArgs.Empty);
         }
 
         /// <summary>Shows the selected tab's panel and hides the other tabs' panels.</summary>
@@ -144,9 +141,6 @@ namespace DevComponents.DotNetBar
     public class RibbonTabItem : ButtonItem
     {
         private RibbonPanel panel;
-
-        public RibbonTabItem() { }
-        public RibbonTabItem(string name) : base(name) { }
 
         public RibbonPanel Panel
         {

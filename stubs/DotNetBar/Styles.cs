@@ -60,8 +60,6 @@ namespace DevComponents.DotNetBar
         public Font Font { get; set; }
         public string Name { get; set; } = "";
         public Color TextColor { get; set; }
-        public Color BackColor { get; set; }
-        public Color BackColor2 { get; set; }
     }
 
     /// <summary>A colour given directly or by a colour scheme part.</summary>
@@ -145,12 +143,11 @@ namespace DevComponents.DotNetBar
         public eTooltipColor Color { get; set; }
     }
 
-    /// <summary>Holds the tooltip of each component; a control's tooltip is shown with a WinForms ToolTip,
+    /// <summary>Shows tooltips: a control's tooltip is shown with a WinForms ToolTip,
     /// an item's becomes its Tooltip text.</summary>
     public class SuperTooltip : Component
     {
         private readonly ToolTip tip = new ToolTip();
-        private readonly Dictionary<IComponent, SuperTooltipInfo> infos = new Dictionary<IComponent, SuperTooltipInfo>();
         public SuperTooltip() { }
         public SuperTooltip(IContainer container) { container?.Add(this); }
         public SuperTooltipInfo DefaultTooltipSettings { get; set; }
@@ -160,16 +157,9 @@ namespace DevComponents.DotNetBar
         public void SetSuperTooltip(IComponent component, SuperTooltipInfo info)
         {
             if (component == null) return;
-            if (info == null) infos.Remove(component); else infos[component] = info;
             string text = info == null ? null : string.Join(Environment.NewLine, new[] { info.HeaderText, info.BodyText, info.FooterText }).Trim();
             if (component is Control c) tip.SetToolTip(c, text);
             else if (component is BaseItem item) item.Tooltip = text;
-        }
-
-        public SuperTooltipInfo GetSuperTooltip(IComponent component)
-        {
-            SuperTooltipInfo info;
-            return component != null && infos.TryGetValue(component, out info) ? info : null;
         }
 
         protected override void Dispose(bool disposing)

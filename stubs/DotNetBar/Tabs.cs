@@ -57,13 +57,9 @@ namespace DevComponents.DotNetBar
 
         public TabItem this[int index] { get { return (TabItem)List[index]; } }
 
-        public TabItem this[string name] { get { return this.FirstOrDefault(t => t.Name == name); } }
-
         public int Add(TabItem item) { return List.Add(item); }
 
         public void AddRange(BaseItem[] items) { foreach (BaseItem item in items) Add((TabItem)item); }
-
-        public void Insert(int index, TabItem item) { List.Insert(index, item); }
 
         public void Remove(TabItem item) { List.Remove(item); }
 
