@@ -118,6 +118,41 @@ public class TabsTests
     }
 
     [Fact]
+    public void CombiningOpenFilesBuildsOneTwoFileTab()
+    {
+        string dir = Files("prog.nc", "prog.sub");
+        string template = Template(dir, s => s.WriteInteger(S(-753090037), S(-753118459), 1));
+        // The dialog lists the profiles of the program folder's Ext folder.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Ext"));
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Answer = f =>
+        {
+            if (!(f is ProfileDialog))
+                return null;
+            Call(f, "SelectSettingsByName", template);
+            foreach (string box in new[] { "cmb_G", "cmb_SC" })
+            {
+                ComboBox combo = Field<ComboBox>(f, box);
+                string wanted = Path.Combine(dir, box == "cmb_G" ? "prog.nc" : "prog.sub");
+                combo.SelectedItem = combo.Items.Cast<MainForm.NamedValue>().First(v => (string)v.GetValue() == wanted);
+            }
+            return DialogResult.OK;
+        };
+        Run(run, r =>
+        {
+            r.Drop(Path.Combine(dir, "prog.nc"));
+            r.Drop(Path.Combine(dir, "prog.sub"));
+            r.Click("StopMacroButton");
+            // The two plain tabs are replaced by one compare tab holding both files.
+            Assert.Equal("EditorTab3", r.Document.GetType().Name);
+            Assert.Equal(1, r.Tabs.Tabs.Count);
+            Assert.Contains("N20 M30", (string)Call(r.Document, "GetDocumentText"));
+            Assert.Contains("T3 D3", (string)Call(r.Document, "GetStatusText"));
+        });
+    }
+
+    [Fact]
     public void CompareMergeTabAlignsItsBlocksAndSavesBothFiles()
     {
         string dir = Files("prog.nc", "prog.sub");
