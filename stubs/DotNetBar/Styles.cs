@@ -8,33 +8,35 @@ using System.Windows.Forms;
 
 namespace DevComponents.DotNetBar
 {
-    public enum eCornerType { Inherit, Square, Rounded, Diagonal }
-    public enum eDotNetBarStyle { OfficeXP, Office2003, VS2005, Office2007, Office2010, Windows7, Metro, Office2013, OfficeMobile2014, StyleManagerControlled = 9 }
-    public enum eButtonColor { Default, Blue, Orange, OrangeWithBackground = 3, BlueWithBackground, BlueOrb, Office2007WithBackground }
-    public enum eBorderType { None, SingleLine = 1, DoubleLine, Sunken, Raised, Etched, Bump, RaisedInner = 7 }
+    // Where the program's files cast a number to one of these enums, the named value it stands
+    // for elsewhere in the files has that number.
+    public enum eCornerType { Inherit, Square }
+    public enum eDotNetBarStyle { Office2007, Office2010, StyleManagerControlled = 9 }
+    public enum eButtonColor { Default, OrangeWithBackground = 3, BlueWithBackground, BlueOrb }
+    public enum eBorderType { None, SingleLine, Etched, RaisedInner = 7 }
     [Flags]
-    public enum eBorderSide { None = 0, Left = 1, Right = 2, Top = 4, Bottom = 8, All = 15 }
+    public enum eBorderSide { None = 0, Left = 1, Right = 2, Top = 4, Bottom = 8 }
     public enum eColorSchemePart
     {
         None, BarBackground, BarBackground2, BarDockedBorder, MenuBackground, MenuBackground2,
         PanelBorder, PanelText, PanelBackground2, ItemText = 40, PanelBackground = 51
     }
-    public enum eTooltipColor { Default, Yellow, Lemon, Office2007 }
+    public enum eTooltipColor { Yellow, Lemon, Office2007 }
     public enum eTabItemColor { Default, Blue }
-    public enum eTabStripStyle { Flat, Office2007Document, Office2010BackstageTab = 11 }
+    public enum eTabStripStyle { Office2010BackstageTab = 11 }
     public enum eTabStripAlignment { Top, Bottom, Left, Right }
-    public enum eTabLayoutType { FitContainer, FixedWithNavigationBox, MultilineWithNavigationBox, MultilineNoNavigationBox }
-    public enum eSuperTabStyle { Office2007, Office2010BackstageBlue }
+    public enum eTabLayoutType { FixedWithNavigationBox = 1, MultilineWithNavigationBox }
+    public enum eSuperTabStyle { Office2010BackstageBlue }
     public enum eTabCloseButtonPosition { Left, Right }
-    public enum eImagePosition { Left, Right, Top, Bottom }
-    public enum eButtonStyle { Default, TextOnlyAlways, ImageAndText }
+    public enum eImagePosition { Left, Top }
+    public enum eButtonStyle { Default, ImageAndText }
     public enum eHorizontalItemsAlignment { Left, Center, Right }
-    public enum eVerticalItemsAlignment { Top, Middle, Bottom }
+    public enum eVerticalItemsAlignment { Top, Middle }
     public enum eOrientation { Horizontal, Vertical }
-    public enum eHotTrackingStyle { Default, Color, Image, None }
-    public enum ePopupAnimation { ManagerControlled, None, Slide, Fade, Random, SystemDefault }
-    public enum eStyle { Office2007Blue, Office2010Blue, OfficeMobile2014 }
-    public enum eBackgroundImagePosition { Stretch, Center, Tile, Top }
+    public enum eHotTrackingStyle { Default, Image }
+    public enum ePopupAnimation { ManagerControlled, Slide }
+    public enum eStyle { Office2010Blue, OfficeMobile2014 }
+    public enum eBackgroundImagePosition { Stretch, Top }
 
     /// <summary>Keyboard shortcuts: each value is the WinForms key combination it stands for.</summary>
     public enum eShortcut
