@@ -10,8 +10,8 @@ using ColorLineHandler = ICSharpCode.TextEditor.TextView.ColorLineHandler;
 using DrawWordHandler = ICSharpCode.TextEditor.TextView.DrawWordHandler;
 
 /// <summary>
-/// One tab of the tabbed editor. It wraps an AlignedEditorsControl, and most IDocumentTab members forward to it
-/// or to its active pane under names that differ from what the member does.
+/// One tab of the tabbed editor. It wraps an AlignedEditorsControl, and most IDocumentTab members
+/// forward to it or to its active pane under names that differ from what the member does.
 /// </summary>
 internal sealed class EditorTab4 : IDocumentTab
     {
