@@ -294,6 +294,10 @@ public class TabsTests
             r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab5", r.Document.GetType().Name);
             Assert.Contains("#ACTIVETEXTHASHH1", r.Document.GetFileName());
+            r.Call("ConvertToAlternateDocument", r.Form, EventArgs.Empty);
+            Assert.Equal("EditorTab4", r.Document.GetType().Name);
+            Assert.Equal(3, Call(r.Document, "GetRevision"));
+            Assert.Contains("C1", r.Document.GetPreviewEditor().Text);
         });
     }
 
