@@ -117,6 +117,26 @@ public class TabsTests
         });
     }
 
+    [Theory]
+    [InlineData(5, "EditorTab5")]
+    [InlineData(10, "EditorTabPage")]
+    [InlineData(20, "EditorTab4")]
+    public void TemplateOpenModeChoosesTheTabKind(int openMode, string kind)
+    {
+        string dir = Files("fourpane.txt");
+        string template = Template(dir, s => s.WriteInteger(S(-753090037), S(-753118459), openMode));
+        ProgramRun.FreshSettings();
+        Run(new ProgramRun(), r =>
+        {
+            MethodInfo dispatcher = typeof(MainForm).GetMethod("OpenDocument", BindingFlags.NonPublic | BindingFlags.Instance, null,
+                new[] { typeof(string), typeof(string), typeof(string), typeof(string), typeof(object), typeof(object), typeof(object), typeof(object) }, null);
+            IDocumentTab tab = (IDocumentTab)dispatcher.Invoke(r.Form, new object[] { template, Path.Combine(dir, "fourpane.txt"), null, null, null, null, null, null });
+            Assert.Equal(kind, tab.GetType().Name);
+            Assert.Same(tab, r.Document);
+            Assert.Contains("B1", tab.GetFileName());
+        });
+    }
+
     [Fact]
     public void CombiningOpenFilesBuildsOneTwoFileTab()
     {
