@@ -108,6 +108,10 @@ public class SerialTransferForm : Form
 
 	private byte[] receivedData = new byte[0];
 
+	// Mono's SerialPort raises no DataReceived: there the loops that wait for the machine read
+	// the port themselves.
+	private static readonly bool pollPort = Type.GetType("Mono.Runtime") != null;
+
 	[DllImport("Kernel32.dll", SetLastError = true, CharSet = CharSet.Auto)]
 	private static extern bool SetCommMask(Microsoft.Win32.SafeHandles.SafeFileHandle hFile, int dwEvtMask);
 
@@ -173,13 +177,20 @@ public class SerialTransferForm : Form
 			Port.StopBits = (StopBits)Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083176), 1);
 			Port.Parity = (Parity)Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), 2);
 			Port.DataBits = Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083164), 7);
-			if (Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), 2) == 2)
+			// Mono's SerialPort has no DiscardNull: there NUL bytes are always kept.
+			try
 			{
-				Port.DiscardNull = false;
+				if (Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), 2) == 2)
+				{
+					Port.DiscardNull = false;
+				}
+				else
+				{
+					Port.DiscardNull = true;
+				}
 			}
-			else
+			catch (NotImplementedException)
 			{
-				Port.DiscardNull = true;
 			}
 			Port.RtsEnable = true;
 			Port.DtrEnable = true;
@@ -263,6 +274,7 @@ public class SerialTransferForm : Form
 			}
 			while (!aborted)
 			{
+				PollPort();
 				Application.DoEvents();
 			}
 		}
@@ -504,6 +516,14 @@ public class SerialTransferForm : Form
 		default:
 			Port.DiscardInBuffer();
 			break;
+		}
+	}
+
+	private void PollPort()
+	{
+		if (pollPort && Port.IsOpen && Port.BytesToRead > 0)
+		{
+			OnDataReceived(Port, null);
 		}
 	}
 
@@ -777,6 +797,7 @@ public class SerialTransferForm : Form
 					{
 						break;
 					}
+					PollPort();
 					Application.DoEvents();
 				}
 			}

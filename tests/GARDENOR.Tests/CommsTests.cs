@@ -1,0 +1,459 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Text;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+
+/// <summary>
+/// Sends and receives programs the way the user does (open the file, press send or receive in the
+/// main window), in each transfer mode, against the stand-in machines of stubs/ and a real FTP
+/// server (python3-pyftpdlib). The serial modes need the modem-line stand-in preloaded
+/// (LD_PRELOAD=stubs/SerialMachine/modemlines.so), because a pseudo-terminal has no RTS/CTS.
+/// </summary>
+[Collection("MainForm")]
+public class CommsTests
+{
+    private static readonly string Section = ProgramRun.Section;
+    private static readonly string Port = StringResources.GetResourceString(-753095009);
+    private static readonly string Stubs = FindStubs();
+
+    private static string S(int id)
+    {
+        return StringResources.GetResourceString(id);
+    }
+
+    /// <summary>stubs/ beside tests/, found from this file's place in the tree.</summary>
+    private static string FindStubs([System.Runtime.CompilerServices.CallerFilePath] string source = "")
+    {
+        return Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Path.GetDirectoryName(source))), "stubs");
+    }
+
+    private static string TempDir()
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "comms-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(dir);
+        return dir;
+    }
+
+    /// <summary>NC lines, 32 characters each with CR LF, numbered so a lost or doubled block shows.</summary>
+    private static string NcProgram(int lines, string first = "%")
+    {
+        StringBuilder sb = new StringBuilder(first + "\r\n");
+        for (int i = 1; i <= lines; i++)
+            sb.Append(string.Format("N{0:D5} G01 X{1,6}.5 Y-12.25 F800\r\n", i * 10, i));
+        return sb.ToString();
+    }
+
+    private static int FreePort()
+    {
+        TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+        listener.Start();
+        int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+        listener.Stop();
+        return port;
+    }
+
+    private static Process Start(string file, string arguments)
+    {
+        return Process.Start(new ProcessStartInfo(file, arguments) { UseShellExecute = false, RedirectStandardError = true, RedirectStandardOutput = true });
+    }
+
+    private static void Stop(Process process)
+    {
+        if (process != null && !process.HasExited)
+            process.Kill();
+    }
+
+    private static void WaitForPort(int port)
+    {
+        for (int i = 0; i < 100; i++)
+        {
+            try
+            {
+                using (TcpClient client = new TcpClient("127.0.0.1", port))
+                    return;
+            }
+            catch (SocketException)
+            {
+                Thread.Sleep(100);
+            }
+        }
+    }
+
+    /// <summary>
+    /// The machine profile, written where the program looks for it: the profile list's file and
+    /// the file a document opened under that profile reads.
+    /// </summary>
+    private static void Profile(Action<GARDENOR.cSettings> write, Action<GARDENOR.cSettings> main = null)
+    {
+        string name = S(-753104422);
+        ProgramRun.FreshSettings(s =>
+        {
+            s.WriteString(Section, S(-753130194), name);
+            if (main != null)
+                main(s);
+        });
+        foreach (string path in new[] { AppPaths.GetDataPath() + name, AppPaths.biy() + name + S(-753103138) })
+        {
+            File.Delete(path);
+            write(new GARDENOR.cSettings(path));
+        }
+    }
+
+    private static void Mode(GARDENOR.cSettings s, int mode)
+    {
+        s.WriteInteger(Section, S(-753077684), mode);
+    }
+
+    /// <summary>Opens the program file and presses send; modify first types into it.</summary>
+    private static ProgramRun Send(string file, Func<Form, DialogResult?> answer, string modify = null, Action<ProgramRun> after = null)
+    {
+        ProgramRun run = new ProgramRun();
+        run.Answer = answer;
+        run.Run(r =>
+        {
+            r.Drop(file);
+            if (modify != null)
+            {
+                r.Editor.Document.Insert(0, modify);
+                r.Editor.IsDirty = true;
+            }
+            r.Click("NewWindowButton");
+            if (after != null)
+                after(r);
+        });
+        return run;
+    }
+
+    private static T Field<T>(object target, string name)
+    {
+        return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
+    }
+
+    private static void SerialLine(GARDENOR.cSettings s, string pcEnd, int handshake)
+    {
+        s.WriteString(Port, S(-753074418), pcEnd);
+        s.WriteInteger(Port, S(-753083336), 9600);
+        s.WriteInteger(Port, S(-753083319), handshake);
+        s.WriteInteger(Port, S(-753083176), 1);
+        s.WriteInteger(Port, S(-753083159), 0);
+        s.WriteInteger(Port, S(-753083164), 8);
+        s.WriteInteger(Port, S(-753085441), 0);
+        s.WriteInteger(Port, S(-753083147), 256);
+        s.WriteInteger(Port, S(-753094745), 0);
+        s.WriteString(Port, S(-753086456), "\\r\\n");
+    }
+
+    /// <summary>A null-modem pair: the program opens pc, the machine stand-in machine.</summary>
+    private static Process NullModem(string dir)
+    {
+        Assert.True(File.ReadAllText("/proc/self/maps").Contains("modemlines.so"), "the serial tests need LD_PRELOAD=stubs/SerialMachine/modemlines.so");
+        Process socat = Start("socat", "pty,raw,echo=0,link=" + dir + "/pc pty,raw,echo=0,link=" + dir + "/machine");
+        for (int i = 0; i < 50 && !File.Exists(dir + "/machine"); i++)
+            Thread.Sleep(100);
+        return socat;
+    }
+
+    private static Process Machine(string dir, string arguments)
+    {
+        return Start("python3", Path.Combine(Stubs, "SerialMachine", "serial_machine.py") + " " + dir + "/machine " + dir + "/store " + arguments);
+    }
+
+    private static DialogResult? KeepTransferOpen(Form f)
+    {
+        return f is SerialTransferForm || f is TransferDialog || f is TransferDialog2 || f is FileTransferForm ? DialogResult.None : (DialogResult?)null;
+    }
+
+    [Fact]
+    public void Mode0SendsAnUnmodifiedLongProgramWholeOverTheSerialLine()
+    {
+        string dir = TempDir();
+        string program = NcProgram(120);
+        File.WriteAllText(dir + "/O1000.nc", program);
+        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 0); });
+        Process socat = NullModem(dir), machine = null;
+        try
+        {
+            machine = Machine(dir, "");
+            Send(dir + "/O1000.nc", KeepTransferOpen);
+            Thread.Sleep(500);
+            Assert.Equal(program, File.ReadAllText(dir + "/store"));
+        }
+        finally
+        {
+            Stop(machine);
+            Stop(socat);
+        }
+    }
+
+    [Fact]
+    public void Mode6SendsAModifiedProgramCutTo2048CharactersAfterTheMachinesXon()
+    {
+        string dir = TempDir();
+        File.WriteAllText(dir + "/O2000.nc", NcProgram(120));
+        Profile(s => { Mode(s, 6); SerialLine(s, dir + "/pc", 2); });
+        Process socat = NullModem(dir), machine = null;
+        string text = null;
+        try
+        {
+            machine = Machine(dir, "--xon");
+            Send(dir + "/O2000.nc", f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null, "(CHANGED)\r\n",
+                r => text = r.Document.GetFileName());
+            Thread.Sleep(500);
+            Assert.StartsWith("(CHANGED)", text);
+            Assert.True(text.Length > 2048);
+            Assert.Equal(AppPaths.bju(text.Substring(0, 2048), "\r\n"), File.ReadAllText(dir + "/store"));
+        }
+        finally
+        {
+            Stop(machine);
+            Stop(socat);
+        }
+    }
+
+    [Fact]
+    public void ReceiveTakesAProgramFromTheSerialMachineAfterItsDc2Request()
+    {
+        string dir = TempDir();
+        string program = NcProgram(40);
+        File.WriteAllText(dir + "/punch.nc", program);
+        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 5); s.WriteInteger(Port, S(-753083097), 1); });
+        Process socat = NullModem(dir), machine = null;
+        try
+        {
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                if (!(f is SerialTransferForm))
+                    return null;
+                // The machine is started once the dialog has opened the line, as an operator
+                // starts the punch.
+                if (machine == null)
+                    machine = Machine(dir, "--send " + dir + "/punch.nc --reply=" + S(-753083649));
+                return DialogResult.None;
+            };
+            run.Run(r =>
+            {
+                r.Click("CloseWindowButton");
+                Assert.Equal(program, r.Document.GetFileName());
+            });
+        }
+        finally
+        {
+            Stop(machine);
+            Stop(socat);
+        }
+    }
+
+    [Fact]
+    public void Mode1DropsTheProgramForTheDncServerWhileItRuns()
+    {
+        string dir = TempDir(), config = dir + "/config", output = dir + "/out", work = dir + "/work";
+        Directory.CreateDirectory(config + "/Configuration");
+        Directory.CreateDirectory(output);
+        Directory.CreateDirectory(work);
+        File.WriteAllText(config + "/Configuration/system.ini", "[General]\r\nStartup Directory=" + work + "\r\n");
+        File.WriteAllText(config + S(-753132034), "[" + S(-753135104) + "]\r\n" + S(-753117892) + "=" + output + "\r\n");
+        File.WriteAllText(work + "/gabdata-7.txt", "RUNNING");
+        string program = NcProgram(10);
+        File.WriteAllText(dir + "/O3000.nc", program);
+        Profile(s => { Mode(s, 1); s.WriteInteger(Section, S(-753077671), 7); }, m => m.WriteString(Section, S(-753137625), config));
+        Send(dir + "/O3000.nc", f =>
+        {
+            if (!(f is ProgressForm))
+                return null;
+            Button save = Field<Button>(f, "saveButton");
+            if (!save.Enabled)
+                return DialogResult.None;
+            save.PerformClick();
+            return DialogResult.OK;
+        });
+        Assert.Equal(program, File.ReadAllText(output + "/file-7.O3000.nc"));
+    }
+
+    private static Process FtpServer(string root, int port)
+    {
+        Process server = Start("python3", "-m pyftpdlib -i 127.0.0.1 -p " + port + " -w -d " + root);
+        WaitForPort(port);
+        return server;
+    }
+
+    [Fact]
+    public void Mode2SendsToTheFtpFolderChosenInTheBrowserAfterMakingIt()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root);
+        string program = NcProgram(30);
+        File.WriteAllText(dir + "/O4000.nc", program);
+        int port = FreePort();
+        Profile(s =>
+        {
+            Mode(s, 2);
+            foreach (string section in new[] { Port, "net" })
+            {
+                s.WriteString(section, S(-753096786), "127.0.0.1");
+                s.WriteString(section, S(-753096772), port.ToString());
+                s.WriteString(section, S(-753096763), "anonymous");
+                s.WriteString(section, S(-753096726), "nc@");
+            }
+            s.WriteString(Port, S(-753097716), "/");
+            s.WriteString("net", "autodetectfolder", "0");
+            s.WriteString("net", "remotecollectionfolder", "/NEW");
+            s.WriteInteger("net", "autoclose", 0);
+        });
+        Process server = FtpServer(root, port);
+        bool made = false;
+        try
+        {
+            Send(dir + "/O4000.nc", f =>
+            {
+                if (f is InputDialog)
+                {
+                    Field<TextBox>(f, "Filter").Text = "NEW";
+                    return DialogResult.OK;
+                }
+                if (f is ListingBrowserForm)
+                {
+                    if (Field<string>(f, "currentPath") == null)
+                        return DialogResult.None;
+                    // The folder is made through the browser's own button and prompt, then chosen.
+                    if (!made)
+                    {
+                        made = true;
+                        f.GetType().GetMethod("buttonNewFolder_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
+                    }
+                    return DialogResult.OK;
+                }
+                return KeepTransferOpen(f);
+            });
+            Assert.True(Directory.Exists(root + "/NEW"));
+            Assert.Equal(program, File.ReadAllText(root + "/NEW/O4000.nc"));
+        }
+        finally
+        {
+            Stop(server);
+        }
+    }
+
+    [Fact]
+    public void Mode3SendsToTheFolderChosenInThePageSelector()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root + "/data");
+        string program = NcProgram(30);
+        File.WriteAllText(dir + "/O5000.nc", program);
+        int port = FreePort();
+        Profile(s =>
+        {
+            Mode(s, 3);
+            s.WriteString("Settings", "IP_Address", "127.0.0.1");
+            s.WriteString("Settings", "Port_Number", port.ToString());
+            s.WriteString("Settings", "Default_Path", "/data");
+        });
+        Process server = FtpServer(root, port);
+        try
+        {
+            Send(dir + "/O5000.nc", f =>
+            {
+                if (f is PageSelectorForm)
+                    return Field<string>(f, "currentPath") == null ? DialogResult.None : DialogResult.OK;
+                return KeepTransferOpen(f);
+            });
+            Assert.Equal(program, File.ReadAllText(root + "/data/O5000.nc"));
+        }
+        finally
+        {
+            Stop(server);
+        }
+    }
+
+    private static Process Device(string folder, int port)
+    {
+        string words = folder + "/../words";
+        File.WriteAllLines(words, new[]
+        {
+            "header=" + S(-753092769), "text=" + S(-753092777), "last=" + S(-753092753), "block=" + S(-753092761),
+            "open=" + S(-753093427), "overwrite=" + S(-753093412), "new=" + S(-753093418), "sep=" + S(-753093612),
+            "lineend=" + S(-753093384), "list=" + S(-753092619), "page=" + S(-753093629), "lastpage=" + S(-753093588),
+            "download=" + S(-753093354), "downloadok=" + S(-753093319), "ok=" + S(-753092737)
+        });
+        Process device = Start("python3", Path.Combine(Stubs, "DeviceMachine", "device_machine.py") + " " + port + " " + folder + " " + words);
+        WaitForPort(port);
+        return device;
+    }
+
+    private static void DeviceProfile(int port)
+    {
+        Profile(s =>
+        {
+            Mode(s, 4);
+            s.WriteString(Port, S(-753094965), "127.0.0.1");
+            s.WriteInteger(Port, S(-753094933), port);
+            s.WriteInteger(Port, S(-753094917), 0);
+            s.WriteInteger(Port, S(-753094745), 0);
+        });
+    }
+
+    [Fact]
+    public void Mode4UploadsTheProgramLineByLineInFramesToTheDevice()
+    {
+        string dir = TempDir(), store = dir + "/device";
+        Directory.CreateDirectory(store);
+        string program = NcProgram(25, "PART7,REV2");
+        File.WriteAllText(dir + "/P7.nc", program);
+        int port = FreePort();
+        DeviceProfile(port);
+        Process device = Device(store, port);
+        try
+        {
+            ProgramRun run = Send(dir + "/P7.nc", KeepTransferOpen);
+            Assert.DoesNotContain(run.Dialogs, d => d.StartsWith("MessageBoxForm") && !d.Contains(S(-753117873)));
+            Assert.Equal(program.Replace("\r\n", "\n"), File.ReadAllText(store + "/P7"));
+        }
+        finally
+        {
+            Stop(device);
+        }
+    }
+
+    [Fact]
+    public void ASendToADeviceThatIsNotRunningReportsTheFailure()
+    {
+        string dir = TempDir();
+        File.WriteAllText(dir + "/P8.nc", NcProgram(3, "PART8,REV1"));
+        DeviceProfile(FreePort());
+        ProgramRun run = Send(dir + "/P8.nc", KeepTransferOpen);
+        Assert.Contains(run.Dialogs, d => d.StartsWith("MessageBoxForm") && d.Contains(S(-753092719)));
+    }
+
+    [Fact]
+    public void DeviceLinkJoinsAFrameSplitAcrossTwoReads()
+    {
+        Type type = typeof(MainForm).Assembly.GetType("DeviceLink");
+        object link = Activator.CreateInstance(type, Enum.Parse(type.GetNestedType("ConnectionKind"), "Tcp"));
+        MethodInfo receive = type.GetMethod("OnTcpReceive", BindingFlags.NonPublic | BindingFlags.Instance);
+        string ack = S(-753092737);
+        string frame = new string(new[] { (char)0, (char)ack.Length }) + ack;
+        receive.Invoke(link, new object[] { frame.Substring(0, 5) });
+        Assert.Equal(string.Empty, Field<string>(link, "response"));
+        receive.Invoke(link, new object[] { frame.Substring(5) });
+        Assert.Equal(ack, Field<string>(link, "response"));
+        Assert.True(Field<bool>(link, "responseComplete"));
+    }
+
+    [Fact]
+    public void CrcCalculatorIsCrc16WithPolynomial8005Reflected()
+    {
+        // The standard check value of CRC-16/ARC for "123456789", and a run continued from it.
+        Assert.Equal(0xBB3DUL, CrcCalculator.ComputeCrc(0, Encoding.ASCII.GetBytes("123456789")));
+        Assert.Equal(CrcCalculator.ComputeCrc(0, Encoding.ASCII.GetBytes("123456789")),
+            CrcCalculator.ComputeCrc(CrcCalculator.ComputeCrc(0, Encoding.ASCII.GetBytes("1234")), Encoding.ASCII.GetBytes("56789")));
+    }
+}
