@@ -49,6 +49,14 @@ internal sealed class ProgramRun
         bool ran = false;
         Thread thread = new Thread(() =>
         {
+            // Mono delivers every BackgroundWorker result through one static control, made on the
+            // first thread that used Windows Forms; each run has its own UI thread, so that control
+            // is made anew on it (the program itself has one UI thread).
+            Control marshal = new Control();
+            marshal.CreateControl();
+            FieldInfo invokeControl = typeof(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.NonPublic | BindingFlags.Static);
+            if (invokeControl != null)
+                invokeControl.SetValue(null, marshal);
             System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
             answerer.Tick += (s, e) => AnswerDialogs();
             answerer.Start();
