@@ -417,7 +417,8 @@ public sealed partial class ScriptInputForm : Form
 							StrNorm = string.Empty;
 							break;
 						}
-						StrNorm = StrNorm.Replace(match.Groups[0].Value, string.Empty);
+						// A condition that holds drops only its marker; the text after it stays.
+						StrNorm = StrNorm.Replace(match.Groups[0].Value, match.Groups[6].Value);
 						flag2 = true;
 					}
 					match = Regex.Match(StrNorm, "¤(.*?)¤", RegexOptions.IgnoreCase);

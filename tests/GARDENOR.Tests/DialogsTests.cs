@@ -1,0 +1,612 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DevComponents.DotNetBar;
+using DevComponents.DotNetBar.Controls;
+using ICSharpCode.TextEditor;
+using Xunit;
+
+/// <summary>
+/// The settings, profile and tool dialogs, opened the way the program opens them: from MainForm's
+/// ribbon where it has a command, else as the form that opens them does.
+/// </summary>
+[Collection("MainForm")]
+public class DialogsTests
+{
+    private static string SR(int id)
+    {
+        return StringResources.GetResourceString(id);
+    }
+
+    private static T Field<T>(object owner, string name)
+    {
+        return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(owner);
+    }
+
+    /// <summary>Clicks a button as its Click event does, also when it sits on a page not shown.</summary>
+    private static void Press(object owner, string button)
+    {
+        Control control = Field<Control>(owner, button);
+        typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
+    }
+
+    /// <summary>
+    /// Runs a form on its own UI thread, as the program's forms run; message boxes it raises are
+    /// answered No and their texts returned.
+    /// </summary>
+    private static List<string> OnUiThread(Action action)
+    {
+        Exception failure = null;
+        List<string> boxes = new List<string>();
+        Thread thread = new Thread(() =>
+        {
+            System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
+            answerer.Tick += (s, e) =>
+            {
+                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToArray())
+                {
+                    boxes.Add(f.GetType().Name);
+                    f.DialogResult = DialogResult.No;
+                }
+            };
+            answerer.Start();
+            try
+            {
+                Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+                action();
+            }
+            catch (Exception ex) { failure = ex; }
+            answerer.Stop();
+        });
+        thread.SetApartmentState(ApartmentState.STA);
+        thread.Start();
+        Assert.True(thread.Join(60000));
+        if (failure != null)
+            throw new Exception("UI thread failed", failure);
+        return boxes;
+    }
+
+    /// <summary>
+    /// Answers one kind of dialog through the given function; a failure inside it closes the
+    /// dialog and is thrown by Check once the program has ended.
+    /// </summary>
+    private sealed class Answers
+    {
+        private Exception failure;
+
+        public Func<Form, DialogResult?> Wrap(Func<Form, DialogResult?> answer)
+        {
+            return f =>
+            {
+                try { return answer(f); }
+                catch (Exception ex)
+                {
+                    failure = failure ?? ex;
+                    return DialogResult.Cancel;
+                }
+            };
+        }
+
+        public void Check()
+        {
+            if (failure != null)
+                throw new Exception("answering the dialog failed", failure);
+        }
+    }
+
+    private static string TempFolder()
+    {
+        string folder = Path.Combine(Path.GetTempPath(), "dlg-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(folder);
+        return folder;
+    }
+
+    /// <summary>
+    /// A machine profile as the program lists it: the file the profile pattern finds (the stand-in
+    /// pattern is the hidden id itself) and the profile's settings file.
+    /// </summary>
+    private static readonly string Profile = SR(-753104422);
+
+    /// <summary>In the data folder ProgramRun gives the program (read after it has set it).</summary>
+    private static string ProfileFile
+    {
+        get { return Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile + SR(-753103138); }
+    }
+
+    /// <summary>A profile stamped as already migrated, so the program keeps the values written.</summary>
+    private static GARDENOR.cSettings FreshProfile()
+    {
+        File.WriteAllText(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile, string.Empty);
+        File.Delete(ProfileFile);
+        GARDENOR.cSettings profile = new GARDENOR.cSettings(ProfileFile);
+        profile.WriteInteger(SR(-753104491), SR(-753118035), 8);
+        return profile;
+    }
+
+    /// <summary>Picks the profile in the ribbon's profile list, as the user does.</summary>
+    private static void ChooseProfile(ProgramRun r)
+    {
+        ComboBoxItem combo = r.Get<ComboBoxItem>("ProfileCombo");
+        combo.Text = Profile;
+        r.Call("OnProfileChanged", combo, EventArgs.Empty);
+    }
+
+    private static string NcFile(string text)
+    {
+        string path = Path.Combine(TempFolder(), "prog.nc");
+        File.WriteAllText(path, text);
+        return path;
+    }
+
+    // ---- options (OptionsForm from the ribbon) ----
+
+    [Fact]
+    public void OptionsAppliedAndClosedTakeEffectInTheMainWindow()
+    {
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is OptionsForm))
+                return null;
+            Field<CheckBoxX>(f, "cbObfuscateVariables").Checked = true;
+            Press(f, "applyButton");
+            Press(f, "cancelButton");
+            return f.DialogResult;
+        });
+        run.Run(r =>
+        {
+            Assert.False(r.Get<ButtonItem>("ProButton").Visible);
+            r.Click("UndoButton");
+            Assert.True(r.Get<ButtonItem>("ProButton").Visible);
+        });
+        answers.Check();
+        Assert.Equal(2, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, SR(-753093144), 1));
+    }
+
+    [Fact]
+    public void OptionsChangedButNotAppliedAreLeftAsTheyWere()
+    {
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        DialogResult closed = DialogResult.None;
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is OptionsForm))
+                return null;
+            Field<CheckBoxX>(f, "cbObfuscateVariables").Checked = true;
+            Press(f, "cancelButton");
+            closed = f.DialogResult;
+            return f.DialogResult;
+        });
+        run.Run(r =>
+        {
+            r.Click("UndoButton");
+            Assert.False(r.Get<ButtonItem>("ProButton").Visible);
+        });
+        answers.Check();
+        Assert.Equal(DialogResult.Cancel, closed);
+        Assert.Equal(-1, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, SR(-753093144), -1));
+    }
+
+    // ---- machine profile settings (SettingsForm from the ribbon) ----
+
+    [Fact]
+    public void SettingsFormShowsTheProfileSavesItsTransferModeAndReturnsIt()
+    {
+        ProgramRun.FreshSettings();
+        GARDENOR.cSettings profile = FreshProfile();
+        profile.WriteString(SR(-753104426), SR(-753104392), "/nc/programs");
+        profile.WriteInteger(SR(-753104491), SR(-753077684), 3);
+        string shown = null;
+        int shownMode = -1;
+        List<string> characters = new List<string>();
+        bool inTable = false;
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (f is CharacterTableForm)
+            {
+                foreach (ListViewItem item in Field<ListView>(f, "codeList").Items)
+                    characters.Add(item.SubItems[2].Text);
+                return DialogResult.Cancel;
+            }
+            if (!(f is SettingsForm))
+                return null;
+            // Once its values are read, the form is worked from its own message loop, so the
+            // character table it opens is answered like any dialog; meanwhile it stays open.
+            if (inTable)
+                return DialogResult.None;
+            inTable = true;
+            shown = Field<Control>(f, "PortText").Text;
+            shownMode = Field<ComboBox>(f, "LayoutCombo").SelectedIndex;
+            f.BeginInvoke((Action)(() =>
+            {
+                Press(f, "buttonCancel");
+                Field<ComboBox>(f, "LayoutCombo").SelectedIndex = 4;
+                Press(f, "SaveButton");
+                Press(f, "buttonRemoveItem");
+            }));
+            return DialogResult.None;
+        });
+        run.Run(r =>
+        {
+            ChooseProfile(r);
+            r.Click("RedoButton");
+            Assert.Equal(Profile, r.Get<ComboBoxItem>("ProfileCombo").Text);
+        });
+        answers.Check();
+        Assert.Equal("/nc/programs", shown);
+        Assert.Equal(3, shownMode);
+        Assert.Equal(4, new GARDENOR.cSettings(ProfileFile).ReadInteger(SR(-753104491), SR(-753077684), 0));
+        Assert.Equal("/nc/programs", new GARDENOR.cSettings(ProfileFile).ReadString(SR(-753104426), SR(-753104392), string.Empty));
+        // The character table the settings' code fields refer to.
+        Assert.Equal(256, characters.Count);
+        Assert.Equal("STX", characters[2]);
+        Assert.Equal("A", characters[65]);
+    }
+
+    // ---- the profile's program browser (FileBrowserForm, MainForm's open in edition mode 1) ----
+
+    [Fact]
+    public void OpenBrowsesTheProfileFolderForItsExtensionsAndOpensThePick()
+    {
+        string folder = TempFolder();
+        File.WriteAllText(Path.Combine(folder, "part.nc"), "G0 X1\n");
+        File.WriteAllText(Path.Combine(folder, "notes.txt"), "x\n");
+        ProgramRun.FreshSettings();
+        GARDENOR.cSettings profile = FreshProfile();
+        profile.WriteString(SR(-753104426), SR(-753104392), folder);
+        profile.WriteString(SR(-753104491), SR(-753093211), ".nc");
+        List<string> listed = new List<string>();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is FileBrowserForm))
+                return null;
+            ListView files = Field<ListView>(f, "fileList");
+            foreach (ListViewItem item in files.Items)
+                listed.Add(item.Text);
+            files.Items[0].Selected = true;
+            Press(f, "okButton");
+            return f.DialogResult;
+        });
+        run.Run(r =>
+        {
+            ChooseProfile(r);
+            r.Click("OpenButton");
+            Assert.Equal(Path.Combine(folder, "part.nc"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
+        });
+        answers.Check();
+        Assert.Equal(new[] { "part.nc" }, listed);
+    }
+
+    // ---- colour rules (ColorRuleForm, as OptionsForm opens it) ----
+
+    [Fact]
+    public void ColorRulePreviewUsesTheConfiguredColours()
+    {
+        ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, SR(-753103530), 0x0000FF));
+        OnUiThread(() =>
+        {
+            using (ColorRuleForm form = new ColorRuleForm())
+            {
+                form.Show();
+                TextEditorControl sample = Field<TextEditorControl>(form, "sampleEditor");
+                Assert.IsType<IniHighlighter>(sample.Document.HighlightingStrategy);
+                Assert.Equal(Color.Red.ToArgb(), sample.Document.HighlightingStrategy.GetColorFor(SR(-753104857)).Color.ToArgb());
+                form.Close();
+            }
+        });
+    }
+
+    // ---- export names of a multi-file set (ExportForm, as MainForm's new-program path fills it) ----
+
+    [Fact]
+    public void ExportFormSeedsTheSiblingFoldersAndRefusesTheSameNameTwice()
+    {
+        OnUiThread(() =>
+        {
+            using (ExportForm form = new ExportForm(4))
+            {
+                form.SourcePath = Profile;
+                form.SetBaseExtension(".nc");
+                form.SetTextExtension(".nc");
+                form.SetDataExtension(".dat");
+                // The image row's extension goes in through SetSourceName, as MainForm passes it.
+                typeof(ExportForm).GetMethod("SetSourceName", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { ".png" });
+                form.Show();
+                form.SetBasePath(Path.Combine("/nc", "set", "part.nc"));
+                Assert.Equal(form.GetBaseFolder(), form.GetTextFolder());
+                Assert.Equal(form.GetBaseFolder(), form.GetImageFolder());
+                Assert.Equal(".png", Field<Control>(form, "imageExtensionTextBox").Text);
+
+                form.SetTextPath(Path.Combine("/nc", "set", "part.nc"));
+                Press(form, "okButton");
+                Assert.Equal(DialogResult.None, form.DialogResult);
+                form.SetTextPath(Path.Combine("/nc", "set", "part-text.nc"));
+                Press(form, "okButton");
+                Assert.Equal(DialogResult.OK, form.DialogResult);
+                Assert.Equal("part", form.GetBaseName());
+                Assert.Equal("part-text", form.GetTextName());
+            }
+        });
+    }
+
+    // ---- calculator (CalculatorForm from the ribbon) ----
+
+    [Fact]
+    public void CalculatorComputesAsYouTypeAndGivesNothingForMalformedInput()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+            r.Click("HelpContentsButton");
+            CalculatorForm calculator = Application.OpenForms.OfType<CalculatorForm>().Single();
+            Field<TextBox>(calculator, "ratioInput1TextBox").Text = "200";
+            Field<TextBox>(calculator, "ratioInput2TextBox").Text = "50";
+            Assert.Equal("1273.24", Field<TextBox>(calculator, "ratioResultTextBox").Text);
+            Press(calculator, "ratioTransferButton");
+            Field<TextBox>(calculator, "lengthInput2TextBox").Text = "50";
+            Assert.Equal("200", Field<TextBox>(calculator, "lengthResultTextBox").Text);
+            Field<TextBox>(calculator, "ratioInput2TextBox").Text = "5o";
+            Assert.Equal(string.Empty, Field<TextBox>(calculator, "ratioResultTextBox").Text);
+            calculator.Close();
+        });
+    }
+
+    [Fact]
+    public void CalculatorRulesGuardTheirDivisorsAndRoundToThreePlaces()
+    {
+        Type calc = typeof(CalculatorForm).Assembly.GetType("NcEdit.NumericCalculator");
+        Func<string, string[], string> run = (name, args) => (string)calc.GetMethod(name).Invoke(null, args);
+        CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+        Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+        try
+        {
+            Assert.Equal(string.Empty, run("CalculateCircularRatio", new[] { "200", "0" }));
+            Assert.Equal("400", run("MultiplyThreeValues", new[] { "1000", "0.1", "4" }));
+            Assert.Equal("20", run("CalculateScaledSquareRoot", new[] { "10", "400", "100" }));
+            Assert.Equal(string.Empty, run("CalculateScaledSquareRoot", new[] { "10", "400", "0" }));
+            Assert.Equal(string.Empty, run("CalculateInverseScaledSquareRoot", new[] { "10", "100", "0" }));
+            Assert.Equal("20", run("CalculateSquareScaledLoad", new[] { "-2", "10" }));
+            Assert.Equal("0.333", run("MultiplyTwoValues", new[] { "1", "0.3333333" }));
+            Assert.Equal(string.Empty, run("MultiplyTwoValues", new[] { "1", string.Empty }));
+        }
+        finally
+        {
+            Thread.CurrentThread.CurrentCulture = culture;
+        }
+    }
+
+    // ---- template gallery (ScriptInputForm from MainForm's gallery item) ----
+
+    [Fact]
+    public void GalleryTemplateAsksItsFieldsAndInsertsTheBuiltText()
+    {
+        string gallery = TempFolder();
+        Directory.CreateDirectory(Path.Combine(gallery, "Forms"));
+        File.WriteAllText(Path.Combine(gallery, "Forms", SR(-753118700)),
+            "E(1,Length,)\nED(2,Depth,5,D)\n#\nG1 X[1] Z[2]\n*IF(E[1]>5*)M8\n*IFNOT(E[1]>5*)M9\n*IF(E[1]<5*)M7\nR¤[1]*2¤\n");
+        ProgramRun.FreshSettings(s => s.WriteString("APPLICATION", SR(-753077664), gallery));
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is ScriptInputForm))
+                return null;
+            TextBox[] fields = Field<TextBox[]>(f, "fieldTextBoxes");
+            Assert.Equal("5", fields[2].Text);
+            fields[1].Text = "10";
+            Press(f, "printButton");
+            return f.DialogResult;
+        });
+        FreshProfile();
+        run.Run(r =>
+        {
+            // Choosing a profile rebuilds the gallery from the template folder.
+            ChooseProfile(r);
+            ButtonItem folder = (ButtonItem)r.Get<ItemContainer>("BookmarkContainer").SubItems[0];
+            folder.SubItems[0].GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(folder.SubItems[0], null);
+            Assert.Equal("G1 X10 Z5\nM8\nR20.00\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+        answers.Check();
+    }
+
+    // ---- extremes and curve preview on an NC program (from the ribbon) ----
+
+    private const string Program = "N10 G0 X1.5 Y2\nN20 G1 X-2.5 F100\nN30 Z-3 F250\n";
+
+    [Fact]
+    public void ExtremesShowTheLowestAndHighestValuesOfTheProgram()
+    {
+        string path = NcFile(Program);
+        ProgramRun.FreshSettings();
+        Dictionary<string, string> shown = new Dictionary<string, string>();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is ExtremesForm))
+                return null;
+            foreach (string box in new[] { "minXTextBox", "maxXTextBox", "minZTextBox", "minFeedTextBox", "maxFeedTextBox", "maxSpeedTextBox" })
+                shown[box] = Field<Control>(f, box).Text;
+            return DialogResult.Cancel;
+        });
+        run.Run(r =>
+        {
+            r.Drop(path);
+            r.Click("ProfileLoadButton");
+        });
+        answers.Check();
+        string format = SR(-753038430);
+        Assert.Equal((-2.5).ToString(format), shown["minXTextBox"]);
+        Assert.Equal((1.5).ToString(format), shown["maxXTextBox"]);
+        Assert.Equal((-3.0).ToString(format), shown["minZTextBox"]);
+        Assert.Equal((100.0).ToString(format), shown["minFeedTextBox"]);
+        Assert.Equal((250.0).ToString(format), shown["maxFeedTextBox"]);
+        Assert.Equal(SR(-753038402), shown["maxSpeedTextBox"]);
+    }
+
+    [Fact]
+    public void ExtremesOfOneValueAreThatValueAndMissingLettersShowThePlaceholder()
+    {
+        OnUiThread(() =>
+        {
+            using (ExtremesForm form = new ExtremesForm())
+            {
+                form.SetMeasurementText("G0 Y7\n(no words)\n");
+                form.Show();
+                Application.DoEvents();
+                string format = SR(-753038430);
+                Assert.Equal((7.0).ToString(format), Field<Control>(form, "minYTextBox").Text);
+                Assert.Equal((7.0).ToString(format), Field<Control>(form, "maxYTextBox").Text);
+                Assert.Equal(SR(-753038402), Field<Control>(form, "minXTextBox").Text);
+                Assert.Equal(SR(-753038402), Field<Control>(form, "maxRTextBox").Text);
+            }
+        });
+    }
+
+    [Fact]
+    public void CurvePreviewKeepsTheValuesGivenAfterOk()
+    {
+        string path = NcFile(Program);
+        ProgramRun.FreshSettings();
+        List<string> amplitudes = new List<string>();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is CurvePreviewForm))
+                return null;
+            TextBox amplitude = Field<TextBox>(f, "txtPt1");
+            amplitudes.Add(amplitude.Text);
+            amplitude.Text = "2,5";
+            Press(f, "btnOk");
+            return DialogResult.OK;
+        });
+        run.Run(r =>
+        {
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+            r.Drop(path);
+            r.Click("MacroButton");
+            r.Click("MacroButton");
+        });
+        answers.Check();
+        Assert.Equal(new[] { "1", "2.5" }, amplitudes);
+    }
+
+    [Fact]
+    public void CurveStepIsACircleOfZoomTimesScaleAroundTheCentre()
+    {
+        Assert.Empty(EditorScroller.CalcPoints(EditorScroller.CalcSDescriptorFromZoomValue(0, 64, 64, 2.5)));
+        List<PointF> points = EditorScroller.CalcPoints(EditorScroller.CalcSDescriptorFromZoomValue(4, 64, 64, 2.5));
+        Assert.True(points.Count > 8);
+        Assert.All(points, p => Assert.Equal(10.0, Math.Sqrt((p.X - 64) * (p.X - 64) + (p.Y - 64) * (p.Y - 64)), 3));
+        Assert.Equal(new PointF(74, 64), points[0]);
+    }
+
+    // ---- notice on start (NoticeDialog) ----
+
+    [Fact]
+    public void NoticeIsShownOnStartOnlyWhenTheNoticeFileChanged()
+    {
+        string notice = Path.GetDirectoryName(Application.ExecutablePath) + SR(-753130099);
+        ProgramRun.FreshSettings();
+        try
+        {
+            File.WriteAllText(notice, @"{\rtf1 New in this version}");
+            List<string> seen = new List<string>();
+            Action<ProgramRun> look = r => seen.Add(string.Join("|", Application.OpenForms.OfType<NoticeDialog>().Where(n => n.Owner == r.Form).Select(n => Field<RichTextBox>(n, "NoticeText").Text.Trim())));
+            new ProgramRun().Run(look);
+            new ProgramRun().Run(look);
+            File.WriteAllText(notice, @"{\rtf1 Newer in this version}");
+            new ProgramRun().Run(look);
+            Assert.Equal(new[] { "New in this version", string.Empty, "Newer in this version" }, seen);
+        }
+        finally
+        {
+            File.Delete(notice);
+        }
+    }
+
+    // ---- NC-Edit analysis options page (OptionsDialog from the ribbon) ----
+
+    [Fact]
+    public void AnalysisOptionsSetTheDecimalSeparatorTheDecimalToolWrites()
+    {
+        string path = NcFile("G1 X1.5 Y2\n");
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is OptionsDialog))
+                return null;
+            Field<ComboBox>(f, "decimalCombo").Text = ",";
+            Press(f, "okButton");
+            return f.DialogResult;
+        });
+        run.Run(r =>
+        {
+            r.Drop(path);
+            r.Call("ShowOptions2", r.Form, EventArgs.Empty);
+            r.Click("CheckUpdatesButton");
+            Assert.Equal("G1 X1,5 Y2,\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+        answers.Check();
+        Assert.Equal(",", new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadString("Editor", "DecimalDot", "."));
+    }
+
+    // ---- machine log viewer (LogViewerForm from the machine list) ----
+
+    [Fact]
+    public void MachineListOpensTheMachinesLogFromTheSharedFolder()
+    {
+        string share = TempFolder();
+        string logs = Path.Combine(share, "logs") + Path.DirectorySeparatorChar;
+        Directory.CreateDirectory(logs);
+        string index = Path.Combine(share, "index");
+        File.WriteAllText(index + SR(-753132034),
+            "[" + SR(-753074570) + "]\n1=Mill\n[Mill]\n" + SR(-753074553) + "=7\n" + SR(-753090029) + "=Mill 7\n[" + SR(-753135104) + "]\n" + SR(-753135073) + "=" + logs + "\n");
+        File.WriteAllText(logs + SR(-753134927) + "7" + SR(-753135040), "2026-01-02 10:00" + SR(-753134658) + "part.nc\n");
+        File.WriteAllText(logs + SR(-753135031) + "7" + SR(-753135040), "Running\n");
+        ProgramRun.FreshSettings(s =>
+        {
+            s.WriteString(ProgramRun.Section, SR(-753137625), index);
+            s.WriteString("APPLICATION", "ROOT", index);
+        });
+        string title = null, status = null, text = null;
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is LogViewerForm))
+                return null;
+            title = f.Text;
+            status = ((LogViewerForm)f).GetStatusText();
+            text = ((LogViewerForm)f).GetLogText();
+            return DialogResult.Cancel;
+        });
+        run.Run(r =>
+        {
+            BaseItem machine = r.Get<ButtonItem>("RecentFilesMenu").SubItems[0];
+            machine.GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(machine, null);
+        });
+        answers.Check();
+        Assert.Equal("Mill 7", title);
+        Assert.Equal("Running", status);
+        Assert.StartsWith("2026-01-02 10:00" + SR(-753134658) + "part.nc", text);
+    }
+}
