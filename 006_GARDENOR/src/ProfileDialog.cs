@@ -54,6 +54,9 @@ public sealed class ProfileDialog : Form
     public void PopulateSettings(string ext)
     {
         cmb_Con_Setting.Items.Clear();
+        // Without the configuration folder there is nothing to list.
+        if (!Directory.Exists(Application.StartupPath + @"\Ext"))
+            return;
 
         foreach (string file in Directory.GetFiles(Application.StartupPath + @"\Ext", "*.ncext"))
         {

@@ -291,6 +291,45 @@ public class DialogsTests
         Assert.Equal(new[] { "part.nc" }, listed);
     }
 
+    // ---- split into programs (ProfileEditorForm from the ribbon) ----
+
+    [Fact]
+    public void SplitSettingsCutTheProgramIntoOneTabPerBlock()
+    {
+        string path = NcFile("O1000 (A)\nG0 X1\nM30\nO2000 (B)\nG1 Y2\nM30\n");
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (!(f is ProfileEditorForm))
+                return null;
+            Field<Control>(f, "txtSplitterField").Text = string.Empty;
+            Field<Control>(f, "txtZField").Text = string.Empty;
+            Field<Control>(f, "txtYField").Text = string.Empty;
+            Field<Control>(f, "txtTempField").Text = string.Empty;
+            Field<Control>(f, "txtVecField").Text = "O";
+            Field<Control>(f, "txtUnitField").Text = "M30";
+            Field<Control>(f, "txtDiaField").Text = " ";
+            Field<RadioButton>(f, "rdManualCoords").Checked = true;
+            Press(f, "btnOk");
+            return f.DialogResult;
+        });
+        run.Run(r =>
+        {
+            r.Drop(path);
+            r.Click("BookmarkButton");
+            List<string> names = r.Tabs.Tabs.Cast<TabItem>().Select(t => t.Text).ToList();
+            // A tab's caption is the block name and the status marks the tab adds.
+            Assert.Contains(names, n => n.StartsWith("1000"));
+            TabItem second = r.Tabs.Tabs.Cast<TabItem>().Single(t => t.Text.StartsWith("2000"));
+            r.Tabs.SelectedTab = second;
+            Assert.Contains("G1 Y2", r.Document.GetFileName());
+            Assert.DoesNotContain("G0 X1", r.Document.GetFileName());
+        });
+        answers.Check();
+    }
+
     // ---- colour rules (ColorRuleForm, as OptionsForm opens it) ----
 
     [Fact]
