@@ -10,6 +10,10 @@ using DevComponents.DotNetBar;
 using ICSharpCode.TextEditor;
 using Xunit;
 
+// Runs of the program share its settings folder and Mono's one Windows Forms marshaling control,
+// so the test classes that start it must not run side by side.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 /// <summary>
 /// Runs the program as Launcher starts it (licence checks, then MainForm) on its own UI thread.
 /// A timer answers the modal dialogs the code raises, and records each one; once the main window
@@ -47,6 +51,8 @@ internal sealed class ProgramRun
     {
         Exception failure = null;
         bool ran = false;
+        // A run that did not end still holds the single-instance lock; let this one start.
+        CloseLock();
         Thread thread = new Thread(() =>
         {
             // Mono delivers every BackgroundWorker result through one static control, made on the
@@ -84,9 +90,7 @@ internal sealed class ProgramRun
             }
             catch (Exception ex) { failure = failure ?? ex; }
             answerer.Stop();
-            FileStream lockStream = (FileStream)typeof(MainForm).Assembly.GetType("Launcher").GetField("logStream").GetValue(null);
-            if (lockStream != null)
-                lockStream.Close();
+            CloseLock();
         });
         thread.SetApartmentState(ApartmentState.STA);
         thread.Start();
@@ -94,6 +98,13 @@ internal sealed class ProgramRun
         if (failure != null)
             throw new Exception("script failed", failure);
         Assert.True(ran, "the main window did not open");
+    }
+
+    private static void CloseLock()
+    {
+        FileStream lockStream = (FileStream)typeof(MainForm).Assembly.GetType("Launcher").GetField("logStream").GetValue(null);
+        if (lockStream != null)
+            lockStream.Close();
     }
 
     /// <summary>Whether the window's Shown event has run (it opens the about box); Mono keeps this in a field.</summary>
