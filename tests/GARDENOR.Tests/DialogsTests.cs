@@ -212,6 +212,7 @@ public class DialogsTests
         bool inTable = false;
         ProgramRun run = new ProgramRun();
         Answers answers = new Answers();
+        string entered = null;
         run.Answer = answers.Wrap(f =>
         {
             if (f is CharacterTableForm)
@@ -219,6 +220,24 @@ public class DialogsTests
                 foreach (ListViewItem item in Field<ListView>(f, "codeList").Items)
                     characters.Add(item.SubItems[2].Text);
                 return DialogResult.Cancel;
+            }
+            if (f is EntryEditDialog)
+            {
+                Field<TextBox>(f, "macBox").Text = "00.08";
+                Field<TextBox>(f, "ipBox").Text = "10.0.0.5";
+                Field<TextBox>(f, "maskBox").Text = "255.255.0";
+                Press(f, "okButton");
+                Assert.Equal(DialogResult.None, f.DialogResult);
+                Field<TextBox>(f, "maskBox").Text = "255.255.255.0";
+                Press(f, "okButton");
+                return f.DialogResult;
+            }
+            if (f is ProfileDialog2)
+            {
+                Field<ComboBox>(f, "nameBox").Text = "Lathe";
+                Field<ComboBox>(f, "templateCombo").SelectedIndex = 2;
+                Press(f, "okButton");
+                return f.DialogResult;
             }
             if (!(f is SettingsForm))
                 return null;
@@ -232,8 +251,11 @@ public class DialogsTests
             f.BeginInvoke((Action)(() =>
             {
                 Press(f, "buttonCancel");
+                Press(f, "BrowseButton");
+                entered = Field<Control>(f, "actionText").Text + " " + Field<Control>(f, "QuaternaryText").Text + " " + Field<Control>(f, "TertiaryText").Text;
                 Field<ComboBox>(f, "LayoutCombo").SelectedIndex = 4;
                 Press(f, "SaveButton");
+                Press(f, "buttonRefreshFiles");
                 Press(f, "buttonRemoveItem");
             }));
             return DialogResult.None;
@@ -249,6 +271,11 @@ public class DialogsTests
         Assert.Equal(3, shownMode);
         Assert.Equal(4, new GARDENOR.cSettings(ProfileFile).ReadInteger(SR(-753104491), SR(-753077684), 0));
         Assert.Equal("/nc/programs", new GARDENOR.cSettings(ProfileFile).ReadString(SR(-753104426), SR(-753104392), string.Empty));
+        // The adapter's network entry, and a new profile made from the third template.
+        Assert.Equal("00.08 10.0.0.5 255.255.255.0", entered);
+        string lathe = Path.GetDirectoryName(ProfileFile) + Path.DirectorySeparatorChar + "Lathe" + SR(-753103138);
+        Assert.Equal(SR(-753077438), File.ReadAllText(lathe));
+        File.Delete(lathe);
         // The character table the settings' code fields refer to.
         Assert.Equal(256, characters.Count);
         Assert.Equal("STX", characters[2]);
