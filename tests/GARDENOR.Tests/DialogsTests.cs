@@ -40,7 +40,7 @@ public class DialogsTests
     /// Runs a form on its own UI thread, as the program's forms run; message boxes it raises are
     /// answered No and their texts returned.
     /// </summary>
-    private static List<string> OnUiThread(Action action)
+    private static List<string> OnUiThread(Action action, Func<Form, DialogResult?> answer = null)
     {
         Exception failure = null;
         List<string> boxes = new List<string>();
@@ -52,7 +52,7 @@ public class DialogsTests
                 foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToArray())
                 {
                     boxes.Add(f.GetType().Name);
-                    f.DialogResult = DialogResult.No;
+                    f.DialogResult = (answer != null ? answer(f) : null) ?? DialogResult.No;
                 }
             };
             answerer.Start();
@@ -373,6 +373,37 @@ public class DialogsTests
                 Assert.Equal(Color.Red.ToArgb(), sample.Document.HighlightingStrategy.GetColorFor(SR(-753104857)).Color.ToArgb());
                 form.Close();
             }
+        });
+    }
+
+    [Fact]
+    public void ColorRuleAddedInTheRuleDialogGoesToTheRulesThePreviewReads()
+    {
+        ProgramRun.FreshSettings();
+        OnUiThread(() =>
+        {
+            using (ColorRuleForm form = new ColorRuleForm())
+            {
+                form.Show();
+                typeof(ColorRuleForm).GetMethod("OnCommandAdd", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { form, EventArgs.Empty });
+                GARDENOR.cSettings rules = new GARDENOR.cSettings(Field<string>(form, "tempRuleFile"));
+                Assert.Equal("G01", rules.ReadString(SR(-753104644), "1", string.Empty));
+                Assert.Equal(ColorTranslator.ToHtml(Color.Lime), rules.ReadString(SR(-753104628), "1", string.Empty));
+                Assert.True(rules.ReadBool(SR(-753104598), "1", false));
+                Assert.Equal("INT", rules.ReadString(SR(-753103710), "1", string.Empty));
+                form.Close();
+            }
+        }, f =>
+        {
+            if (!(f is RuleDialog))
+                return null;
+            RuleDialog rule = (RuleDialog)f;
+            rule.SetName("G01");
+            rule.SetBackColor(Color.Lime);
+            rule.SetMatchWholeWord(true);
+            rule.SetDataType("INT");
+            Press(f, "okButton");
+            return f.DialogResult;
         });
     }
 
