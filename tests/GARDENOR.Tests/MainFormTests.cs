@@ -294,12 +294,13 @@ public class MainFormTests
             r.Drop(path);
             BackgroundWorker worker = new BackgroundWorker { WorkerReportsProgress = true };
             int errors = 0;
-            foreach (string tool in new[] { "ProfileDeleteButton", "ProfileRenameButton", "ProfileImportButton", "ProfileExportButton", "CheckUpdatesButton" })
+            foreach (string tool in new[] { "ProfileDeleteButton", "ProfileRenameButton", "ProfileCopyButton", "ProfileImportButton", "ProfileExportButton", "CheckUpdatesButton" })
             {
                 string before = r.Document.GetFileName();
                 r.Click(tool);
                 string expected = tool == "ProfileDeleteButton" ? AppPaths.ExpandNc(before, worker)
                     : tool == "ProfileRenameButton" ? AppPaths.CompressNc(before, worker)
+                    : tool == "ProfileCopyButton" ? AppPaths.ClearText(before, worker, ref errors)
                     : tool == "ProfileImportButton" ? AppPaths.Capitalize(before, worker)
                     : tool == "ProfileExportButton" ? AppPaths.RemoveEmptyLines(before, worker, ref errors)
                     : AppPaths.SetDecimalPoint(before, ".", worker, ref errors);
@@ -311,6 +312,36 @@ public class MainFormTests
             }
             Assert.DoesNotContain("n20", r.Document.GetFileName());
             Assert.DoesNotContain("\n\n", r.Document.GetFileName());
+        });
+    }
+
+    [Fact]
+    public void RenumberTakesItsValuesFromTheRenumberDialog()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Answer = f =>
+        {
+            if (!(f is OptionsForm2))
+                return null;
+            foreach (string[] field in new[] { new[] { "editRadiusStart", "100" }, new[] { "editRadius", "5" }, new[] { "editScale", "0" }, new[] { "textBoxX4", "N" }, new[] { "textBoxX3", "%" } })
+                ((Control)typeof(OptionsForm2).GetField(field[0], BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).Text = field[1];
+            foreach (string box in new[] { "checkBoxX1", "checkVarDim", "checkShowTool", "checkClearBefore", "checkAutObj" })
+            {
+                object check = typeof(OptionsForm2).GetField(box, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f);
+                check.GetType().GetProperty("Checked").SetValue(check, false);
+            }
+            ((RadioButton)typeof(OptionsForm2).GetField("RadioFile", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).Checked = false;
+            return DialogResult.OK;
+        };
+        run.Run(r =>
+        {
+            r.Drop(path);
+            string before = r.Document.GetFileName();
+            r.Click("ProfileNewButton");
+            Assert.Equal(AppPaths.Renumber(before, 100, 5, 0, "N", "%", false, false, false, false, false, new BackgroundWorker { WorkerReportsProgress = true }), r.Document.GetFileName());
+            Assert.StartsWith("N100", r.Document.GetFileName());
         });
     }
 
