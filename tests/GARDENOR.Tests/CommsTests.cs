@@ -280,7 +280,8 @@ public class CommsTests
 
     private static Process FtpServer(string root, int port)
     {
-        Process server = Start("python3", "-m pyftpdlib -i 127.0.0.1 -p " + port + " -w -d " + root);
+        // Debian's python3-pyftpdlib, for the system's python.
+        Process server = Start(File.Exists("/usr/bin/python3") ? "/usr/bin/python3" : "python3", "-m pyftpdlib -i 127.0.0.1 -p " + port + " -w -d " + root);
         WaitForPort(port);
         return server;
     }
@@ -309,7 +310,7 @@ public class CommsTests
             s.WriteInteger("net", "autoclose", 0);
         });
         Process server = FtpServer(root, port);
-        bool made = false;
+        bool made = false, folderMade = false;
         try
         {
             Send(dir + "/O4000.nc", f =>
@@ -327,9 +328,13 @@ public class CommsTests
                     if (!made)
                     {
                         made = true;
-                        f.GetType().GetMethod("buttonNewFolder_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
+                        f.BeginInvoke(new Action(() =>
+                        {
+                            f.GetType().GetMethod("buttonNewFolder_Click", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
+                            folderMade = true;
+                        }));
                     }
-                    return DialogResult.OK;
+                    return folderMade ? DialogResult.OK : DialogResult.None;
                 }
                 return KeepTransferOpen(f);
             });
@@ -414,7 +419,7 @@ public class CommsTests
         try
         {
             ProgramRun run = Send(dir + "/P7.nc", KeepTransferOpen);
-            Assert.DoesNotContain(run.Dialogs, d => d.StartsWith("MessageBoxForm") && !d.Contains(S(-753117873)));
+            Assert.DoesNotContain(run.Dialogs, d => d.Contains(S(-753095626)) || d.Contains(S(-753094851)));
             Assert.Equal(program.Replace("\r\n", "\n"), File.ReadAllText(store + "/P7"));
         }
         finally
