@@ -401,10 +401,17 @@ public sealed partial class MainForm : Office2007RibbonForm
 
             // Print margins are in hundredths of an inch, as PageSettings.Margins uses. The
             // defaults give 0.6 in top and bottom, 1.0 in left and 0.4 in right.
-            PageSetup.PageSettings.Margins.Top = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130345), 60);
-            PageSetup.PageSettings.Margins.Left = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130329), 100);
-            PageSetup.PageSettings.Margins.Right = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130314), 40);
-            PageSetup.PageSettings.Margins.Bottom = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130280), 60);
+            // With no printer installed there are no page settings to set; the rest still loads.
+            try
+            {
+                PageSetup.PageSettings.Margins.Top = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130345), 60);
+                PageSetup.PageSettings.Margins.Left = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130329), 100);
+                PageSetup.PageSettings.Margins.Right = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130314), 40);
+                PageSetup.PageSettings.Margins.Bottom = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753130280), 60);
+            }
+            catch (System.Drawing.Printing.InvalidPrinterException)
+            {
+            }
 
 
 

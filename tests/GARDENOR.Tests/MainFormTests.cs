@@ -25,6 +25,8 @@ internal sealed class ProgramRun
     /// <summary>Answers a modal dialog; null leaves it to the default (No for message boxes, Cancel otherwise).</summary>
     public Func<Form, DialogResult?> Answer = f => null;
     public MainForm Form;
+    /// <summary>Tabs open when the window came up.</summary>
+    public int StartTabs;
 
     public static readonly string SettingsFile = IsolatedDataPath() + StringResources.GetResourceString(-753104504);
     public static readonly string Section = StringResources.GetResourceString(-753104491);
@@ -75,7 +77,15 @@ internal sealed class ProgramRun
                 starter.Stop();
                 Form = main;
                 ran = true;
-                try { script(this); }
+                try
+                {
+                    // The program opens its command-line arguments as files; in a test host those
+                    // are the host's own, so the script starts with them closed again.
+                    StartTabs = Tabs.Tabs.Count;
+                    if (StartTabs > 0)
+                        Call("CloseAllTabs", main, EventArgs.Empty);
+                    script(this);
+                }
                 catch (Exception ex) { failure = ex; }
                 Answer = f => null;
                 if (!main.IsDisposed)
@@ -195,13 +205,13 @@ public class MainFormTests
     {
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
-        run.Run(r =>
-        {
-            Assert.True(r.Get<RibbonControl>("ribbon").Visible);
-            Assert.Equal(0, r.Tabs.Tabs.Count);
-        });
-        // Licence fallback notice and the about box, no start-up error.
-        Assert.DoesNotContain(run.Dialogs, d => d.Contains("Exception"));
+        run.Run(r => Assert.True(r.Get<RibbonControl>("ribbon").Visible));
+        // The licence fallback notice, then the about box; any other message is about an argument
+        // of the command line (in a test host, the host's own), which the program opens as a file.
+        string[] arguments = Environment.GetCommandLineArgs().Skip(1).ToArray();
+        List<string> atStart = run.Dialogs.TakeWhile(d => !d.StartsWith("AboutForm")).ToList();
+        Assert.Contains(atStart, d => d.EndsWith("|" + StringResources.GetResourceString(-753130079)));
+        Assert.All(atStart.Where(d => !d.EndsWith("|" + StringResources.GetResourceString(-753130079))), d => Assert.Contains(arguments, a => d.Contains(a)));
         Assert.Contains(run.Dialogs, d => d.StartsWith("AboutForm"));
         Assert.True(File.Exists(ProgramRun.SettingsFile));
     }
@@ -480,7 +490,11 @@ public class MainFormTests
             int before = r.Dialogs.Count(d => d.StartsWith("AboutForm"));
             r.Click("LowercaseButton");
             Assert.Equal(before + 1, r.Dialogs.Count(d => d.StartsWith("AboutForm")));
+            // Help opens the help folder beside the program; with nothing here to open it, its
+            // path is shown.
+            before = r.Dialogs.Count;
             r.Click("UppercaseButton");
+            Assert.True(r.Dialogs.Count == before || r.Dialogs.Last().EndsWith(Path.Combine(Application.StartupPath, "Help")));
         });
     }
 }
