@@ -356,6 +356,39 @@ public class MainFormTests
     }
 
     [Fact]
+    public void ScriptsMenuRunsTheScriptAndReportsItsErrorLine()
+    {
+        string good = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".bas");
+        string bad = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".bas");
+        File.WriteAllText(good, "N = 0\r\nFOR I = 1 TO 4\r\nN = N + I\r\nNEXT\r\nMSGBOX(N)\r\n");
+        File.WriteAllText(bad, "X = 1\r\nX = NOSUCH(1)\r\n");
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            foreach (string script in new[] { good, bad })
+                r.Call("OnRunScriptClicked", new ButtonItem { Tag = script }, EventArgs.Empty);
+            Assert.Equal(10, double.Parse(r.Dialogs[r.Dialogs.Count - 2].Split('|').Last(), System.Globalization.CultureInfo.InvariantCulture));
+            Assert.EndsWith(BraroNia.ScriptInterpreter.ERRORS.MISSING_FUNCTION + " (2)", r.Dialogs.Last());
+        });
+    }
+
+    [Fact]
+    public void AMazakProgramOpensThroughTheViewersPath()
+    {
+        // A Mazak format the viewer knows by its extension; without a licence the viewer's path
+        // shows it in a plain editor, and unlike other files it is not added to the recent list.
+        string path = Path.ChangeExtension(NcFile(), ".t6m");
+        File.WriteAllText(path, Program);
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Drop(path);
+            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.DoesNotContain(r.Get<ButtonItem>("PasteButton").SubItems.OfType<ButtonItem>(), i => i.Name == path);
+        });
+    }
+
+    [Fact]
     public void HexDumpOpensANewTab()
     {
         string path = NcFile("AB");
