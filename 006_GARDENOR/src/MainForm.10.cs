@@ -378,7 +378,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       AppPaths.CopyFile(sTmpFile, String.Empty, cl.GetSelectedPath());
       if (File.Exists(sTmpFile))
       {
-        OpenSingleFile(fileSettings, sTmpFile, Path.GetFileName(cl.GetSelectedPath()) + StringResources.GetResourceString(-753119935));
+        OpenSingleFile(fileSettings, Path.GetFileName(cl.GetSelectedPath()) + StringResources.GetResourceString(-753119935), sTmpFile);
       }
     }
   }

@@ -252,30 +252,70 @@ public class CommsTests
         }
     }
 
-    [Fact]
-    public void Mode1DropsTheProgramForTheDncServerWhileItRuns()
+    /// <summary>The DNC server's folders for mode 1, its job 7 running; returns the drop folder.</summary>
+    private static string DncServer(string dir, Action<GARDENOR.cSettings> profile = null)
     {
-        string dir = TempDir(), config = dir + "/config", output = dir + "/out", work = dir + "/work";
+        string config = dir + "/config", output = dir + "/out", work = dir + "/work";
         Directory.CreateDirectory(config + "/Configuration");
         Directory.CreateDirectory(output);
         Directory.CreateDirectory(work);
         File.WriteAllText(config + "/Configuration/system.ini", "[General]\r\nStartup Directory=" + work + "\r\n");
         File.WriteAllText(config + S(-753132034), "[" + S(-753135104) + "]\r\n" + S(-753117892) + "=" + output + "\r\n");
         File.WriteAllText(work + "/gabdata-7.txt", "RUNNING");
+        Profile(s =>
+        {
+            Mode(s, 1);
+            s.WriteInteger(Section, S(-753077671), 7);
+            if (profile != null)
+                profile(s);
+        }, m => m.WriteString(Section, S(-753137625), config));
+        return output;
+    }
+
+    private static DialogResult? DropWhenServerRuns(Form f)
+    {
+        if (!(f is ProgressForm))
+            return null;
+        Button save = Field<Button>(f, "saveButton");
+        if (!save.Enabled)
+            return DialogResult.None;
+        save.PerformClick();
+        return DialogResult.OK;
+    }
+
+    [Fact]
+    public void Mode1DropsTheProgramForTheDncServerWhileItRuns()
+    {
+        string dir = TempDir();
+        string output = DncServer(dir);
         string program = NcProgram(10);
         File.WriteAllText(dir + "/O3000.nc", program);
-        Profile(s => { Mode(s, 1); s.WriteInteger(Section, S(-753077671), 7); }, m => m.WriteString(Section, S(-753137625), config));
-        Send(dir + "/O3000.nc", f =>
-        {
-            if (!(f is ProgressForm))
-                return null;
-            Button save = Field<Button>(f, "saveButton");
-            if (!save.Enabled)
-                return DialogResult.None;
-            save.PerformClick();
-            return DialogResult.OK;
-        });
+        Send(dir + "/O3000.nc", DropWhenServerRuns);
         Assert.Equal(program, File.ReadAllText(output + "/file-7.O3000.nc"));
+    }
+
+    [Fact]
+    public void AFolderChosenInThePickerIsSentAsOneFile()
+    {
+        string dir = TempDir(), root = dir + "/programs";
+        Directory.CreateDirectory(root + "/PART9");
+        File.WriteAllText(root + "/PART9/A.nc", NcProgram(3));
+        File.WriteAllText(root + "/PART9/B.nc", NcProgram(4));
+        string output = DncServer(dir, s => s.WriteString(S(-753104426), S(-753088280), root));
+        ProgramRun run = new ProgramRun();
+        run.Answer = f =>
+        {
+            if (f is FolderPickerDialog)
+            {
+                object tree = Field<object>(f, "expTree");
+                tree.GetType().GetProperty("SelectPath").SetValue(tree, root + "/PART9");
+                f.GetType().GetMethod("BtnSelClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
+                return DialogResult.OK;
+            }
+            return DropWhenServerRuns(f);
+        };
+        run.Run(r => r.Click("UnsplitButton"));
+        Assert.Equal(NcProgram(3) + NcProgram(4), File.ReadAllText(output + "/file-7.PART9" + S(-753119935)));
     }
 
     private static Process FtpServer(string root, int port)
