@@ -18,7 +18,7 @@ using Xunit;
 /// (LD_PRELOAD=stubs/SerialMachine/modemlines.so), because a pseudo-terminal has no RTS/CTS.
 /// </summary>
 [Collection("MainForm")]
-public class CommsTests
+public class CommsTests : IDisposable
 {
     private static readonly string Section = ProgramRun.Section;
     private static readonly string Port = StringResources.GetResourceString(-753095009);
@@ -100,11 +100,23 @@ public class CommsTests
             if (main != null)
                 main(s);
         });
-        foreach (string path in new[] { AppPaths.GetDataPath() + name, AppPaths.biy() + name + S(-753103138) })
+        foreach (string path in ProfileFiles())
         {
             File.Delete(path);
             write(new GARDENOR.cSettings(path));
         }
+    }
+
+    private static string[] ProfileFiles()
+    {
+        return new[] { AppPaths.GetDataPath() + S(-753104422), AppPaths.biy() + S(-753104422) + S(-753103138) };
+    }
+
+    /// <summary>The machine profile goes again, so later tests start without it.</summary>
+    public void Dispose()
+    {
+        foreach (string path in ProfileFiles())
+            File.Delete(path);
     }
 
     private static void Mode(GARDENOR.cSettings s, int mode)
