@@ -491,10 +491,12 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
-    public void DeviceLinkJoinsAFrameSplitAcrossTwoReads()
+    public void DeviceLinkFramesHaveABigEndianLengthAndJoinAcrossReads()
     {
         Type type = typeof(MainForm).Assembly.GetType("DeviceLink");
         object link = Activator.CreateInstance(type, Enum.Parse(type.GetNestedType("ConnectionKind"), "Tcp"));
+        MethodInfo encode = type.GetMethod("EncodeLength", BindingFlags.NonPublic | BindingFlags.Instance);
+        Assert.Equal("\u0001,", encode.Invoke(link, new object[] { (short)300 }));
         MethodInfo receive = type.GetMethod("OnTcpReceive", BindingFlags.NonPublic | BindingFlags.Instance);
         string ack = S(-753092737);
         string frame = new string(new[] { (char)0, (char)ack.Length }) + ack;
