@@ -36,7 +36,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     /// <summary>
     /// Makes a newly opened tab the current one: it becomes the active document and the selected
-    /// tab of its (shown) strip, and the refresh timer that closing the last tab stopped runs again.
+    /// tab of its (shown) strip, the commands follow it as on a tab change, and the refresh timer
+    /// that closing the last tab stopped runs again.
     /// </summary>
     private void RegisterDocument(IDocumentTab document)
     {
@@ -51,6 +52,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137561), true))
             refreshTimer.Enabled = true;
         RefreshCommandStates();
+        UpdateMenuState();
+        UpdateTabSpecificItems();
     }
 
     private void AttachDocument(IDocumentTab document)
