@@ -17,8 +17,15 @@ using Xunit;
 /// ribbon where it has a command, else as the form that opens them does.
 /// </summary>
 [Collection("MainForm")]
-public class DialogsTests
+public class DialogsTests : IDisposable
 {
+    /// <summary>The profile a test made is taken away again, so the next start finds none.</summary>
+    public void Dispose()
+    {
+        File.Delete(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile);
+        File.Delete(ProfileFile);
+    }
+
     private static string SR(int id)
     {
         return StringResources.GetResourceString(id);
