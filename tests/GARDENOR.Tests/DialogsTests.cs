@@ -364,6 +364,55 @@ public class DialogsTests : IDisposable
         answers.Check();
     }
 
+    // ---- compound document (ProfileDialog from the ribbon) ----
+
+    [Fact]
+    public void ProfileDialogOpensTheChosenFileInTheConfigurationsTabKind()
+    {
+        string path = NcFile("G0 X1\n");
+        string ext = Path.Combine(Application.StartupPath, "Ext");
+        bool made = !Directory.Exists(ext);
+        Directory.CreateDirectory(ext);
+        string config = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
+        File.WriteAllText(config, "[NcEdit]\ncaption=Mill\nshorttyp=1\n[" + SR(-753090037) + "]\n" + SR(-753118459) + "=10\n");
+        try
+        {
+            ProgramRun.FreshSettings();
+            List<string> configs = new List<string>();
+            ProgramRun run = new ProgramRun();
+            Answers answers = new Answers();
+            run.Answer = answers.Wrap(f =>
+            {
+                if (!(f is ProfileDialog))
+                    return null;
+                ComboBox settings = Field<ComboBox>(f, "cmb_Con_Setting");
+                foreach (MainForm.NamedValue item in settings.Items)
+                    configs.Add(item.GetName());
+                settings.SelectedIndex = configs.IndexOf("Mill ()");
+                Assert.False(Field<ComboBox>(f, "cmb_SC").Visible);
+                Field<ComboBox>(f, "cmb_G").SelectedIndex = 0;
+                Press(f, "btn_GR_Save_as");
+                return f.DialogResult;
+            });
+            run.Run(r =>
+            {
+                r.Drop(path);
+                r.Click("ProjectCloseButton");
+                Assert.Equal(2, r.Tabs.Tabs.Count);
+                Assert.Equal("EditorTabPage", r.Document.GetType().Name);
+                Assert.Equal(path, ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
+            });
+            answers.Check();
+            Assert.Contains("Mill ()", configs);
+        }
+        finally
+        {
+            File.Delete(config);
+            if (made)
+                Directory.Delete(ext, true);
+        }
+    }
+
     // ---- colour rules (ColorRuleForm, as OptionsForm opens it) ----
 
     [Fact]
