@@ -204,6 +204,50 @@ public class DialogsTests : IDisposable
         Assert.Equal(-1, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, SR(-753093144), -1));
     }
 
+    [Fact]
+    public void SchemeDeletedFromOptionsIsPickedFromTheProfileFilesListed()
+    {
+        ProgramRun.FreshSettings();
+        string folder = Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar;
+        string scheme = "dlg" + Guid.NewGuid().ToString("N");
+        File.WriteAllText(folder + scheme + SR(-753103138), "[x]\n");
+        List<string> listed = new List<string>();
+        bool started = false;
+        ProgramRun run = new ProgramRun();
+        Answers answers = new Answers();
+        run.Answer = answers.Wrap(f =>
+        {
+            if (f is NamedItemDialog)
+            {
+                ComboBox names = Field<ComboBox>(f, "nameBox");
+                foreach (object item in names.Items)
+                    listed.Add((string)item);
+                names.SelectedItem = scheme;
+                Press(f, "okButton");
+                return f.DialogResult;
+            }
+            // The question whether to delete the scheme is answered Yes.
+            if (f.GetType().Name == "MessageBoxForm" && started)
+                return DialogResult.Yes;
+            if (!(f is OptionsForm))
+                return null;
+            if (!started)
+            {
+                started = true;
+                f.BeginInvoke((Action)(() =>
+                {
+                    Press(f, "btnDelete");
+                    Press(f, "cancelButton");
+                }));
+            }
+            return DialogResult.None;
+        });
+        run.Run(r => r.Click("UndoButton"));
+        answers.Check();
+        Assert.Contains(scheme, listed);
+        Assert.False(File.Exists(folder + scheme + SR(-753103138)));
+    }
+
     // ---- machine profile settings (SettingsForm from the ribbon) ----
 
     [Fact]
