@@ -857,18 +857,9 @@ internal sealed class EditorTab2 : IDocumentTab
     {
     }
 
-    /// <summary>
-    /// Takes over the text, the options and the unsaved-changes flag of another tab.
-    /// </summary>
     public void SetLinkedTab(IDocumentTab other)
     {
-        this.SetFileName(other.GetFileName());
-        this.SetShowTabs(other.GetShowTabs());
-        this.SetShowSpaces(other.GetShowSpaces());
-        this.SetAutoIndent(other.GetAutoIndent());
-        this.SetShowLineNumbers(other.GetShowLineNumbers());
-        this.SetWordWrap(other.GetWordWrap());
-        this.SetShowEol(other.GetShowEol());
+        DocumentTabs.CopyOptions(this, other);
     }
 
     public void CopyStateFrom(IDocumentTab other)

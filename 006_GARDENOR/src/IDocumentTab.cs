@@ -176,3 +176,23 @@ public interface IDocumentTab
 
 	bool IsValid();
 }
+
+/// <summary>
+/// The IDocumentTab work that several tab kinds do alike.
+/// </summary>
+internal static class DocumentTabs
+{
+	/// <summary>
+	/// Takes over the text, the options and the unsaved-changes flag of another tab.
+	/// </summary>
+	public static void CopyOptions(IDocumentTab tab, IDocumentTab other)
+	{
+		tab.SetFileName(other.GetFileName());
+		tab.SetShowTabs(other.GetShowTabs());
+		tab.SetShowSpaces(other.GetShowSpaces());
+		tab.SetAutoIndent(other.GetAutoIndent());
+		tab.SetShowLineNumbers(other.GetShowLineNumbers());
+		tab.SetWordWrap(other.GetWordWrap());
+		tab.SetShowEol(other.GetShowEol());
+	}
+}
