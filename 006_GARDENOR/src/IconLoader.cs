@@ -8,15 +8,15 @@ public sealed partial class IconLoader {
     {
         // The structure is passed by ref and filled in by the call; its marshalled size is passed
         // so the callee knows how much it may write.
-        al.ShellFileInfo SHFI = default(al.ShellFileInfo);
+        NativeFileInfo SHFI = default(NativeFileInfo);
         UInt32 flags = 272;
         if (open) flags += 32768;
         if (id == IconSize.Small) flags += 1;
         al.azj(pth, 128, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
         // The icon is cloned before the handle is released, so the returned Icon keeps its own
         // copy after the native handle is freed.
-        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.azm).Clone();
-        dn.ddh(SHFI.azm);
+        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.Handle).Clone();
+        dn.ddh(SHFI.Handle);
         return icon;
     }
 
@@ -25,13 +25,13 @@ public sealed partial class IconLoader {
         uint flags = 272;
         if (size == IconVariant.Open) flags += 2;
         if (id == IconSize.Small) flags += 1;
-        al.ShellFileInfo SHFI = new al.ShellFileInfo();
+        NativeFileInfo SHFI = new NativeFileInfo();
         // Only the system directory path is queried here, so the icon returned is that of a folder
         // and never that of a particular file.
         al.azj(Environment.SystemDirectory, 16, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
-        System.Drawing.Icon.FromHandle(SHFI.azm);
-        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.azm).Clone();
-        dn.ddh(SHFI.azm);
+        System.Drawing.Icon.FromHandle(SHFI.Handle);
+        System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.Handle).Clone();
+        dn.ddh(SHFI.Handle);
         return icon;
     }
 }

@@ -4,20 +4,8 @@ using System.Runtime.InteropServices;
 /// <summary>The shell's file information call that IconLoader uses (SHGetFileInfo).</summary>
 public static class al
 {
-    [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Auto)]
-    public struct ShellFileInfo
-    {
-        public IntPtr azm;
-        public int iIcon;
-        public uint dwAttributes;
-        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
-        public string szDisplayName;
-        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 80)]
-        public string szTypeName;
-    }
-
     [DllImport("shell32.dll", EntryPoint = "SHGetFileInfo", CharSet = CharSet.Auto)]
-    public static extern IntPtr azj(string path, uint attributes, ref ShellFileInfo info, uint size, uint flags);
+    public static extern IntPtr azj(string path, uint attributes, ref NativeFileInfo info, uint size, uint flags);
 }
 
 /// <summary>Releases an icon handle that a shell call handed out (DestroyIcon).</summary>
