@@ -87,73 +87,28 @@ public sealed class EntrySource
 
 	public bool MakeDirectory(string name)
 	{
-		try
-		{
-			Run(WebRequestMethods.Ftp.MakeDirectory, Resolve(name), null);
-			return true;
-		}
-		catch (Exception ex)
-		{
-			lastError = ex.Message;
-			return false;
-		}
+		return Attempt(() => Run(WebRequestMethods.Ftp.MakeDirectory, Resolve(name), null));
 	}
 
 	public bool DeleteFile(string name)
 	{
-		try
-		{
-			Run(WebRequestMethods.Ftp.DeleteFile, Resolve(name), null);
-			return true;
-		}
-		catch (Exception ex)
-		{
-			lastError = ex.Message;
-			return false;
-		}
+		return Attempt(() => Run(WebRequestMethods.Ftp.DeleteFile, Resolve(name), null));
 	}
 
 	public bool UploadFile(string remoteName, string localPath, bool append)
 	{
-		try
-		{
-			Run(append ? WebRequestMethods.Ftp.AppendFile : WebRequestMethods.Ftp.UploadFile, Resolve(remoteName), File.ReadAllBytes(localPath));
-			return true;
-		}
-		catch (Exception ex)
-		{
-			lastError = ex.Message;
-			return false;
-		}
+		return Attempt(() => Run(append ? WebRequestMethods.Ftp.AppendFile : WebRequestMethods.Ftp.UploadFile, Resolve(remoteName), File.ReadAllBytes(localPath)));
 	}
 
 	public bool DownloadFile(string remoteName, string localPath)
 	{
-		try
-		{
-			File.WriteAllBytes(localPath, Run(WebRequestMethods.Ftp.DownloadFile, Resolve(remoteName), null));
-			return true;
-		}
-		catch (Exception ex)
-		{
-			lastError = ex.Message;
-			return false;
-		}
+		return Attempt(() => File.WriteAllBytes(localPath, Run(WebRequestMethods.Ftp.DownloadFile, Resolve(remoteName), null)));
 	}
 
 	/// <summary>Runs one FTP command on a path below the current folder; renameTo is for Rename.</summary>
 	internal bool Execute(string method, string path, string renameTo)
 	{
-		try
-		{
-			Run(method, Resolve(path), null, renameTo);
-			return true;
-		}
-		catch (Exception ex)
-		{
-			lastError = ex.Message;
-			return false;
-		}
+		return Attempt(() => Run(method, Resolve(path), null, renameTo));
 	}
 
 	public bool fju()
@@ -215,6 +170,21 @@ public sealed class EntrySource
 			}
 		}
 		return records;
+	}
+
+	/// <summary>Runs an FTP job; a failure answers false and keeps the reason for GetLastError.</summary>
+	private bool Attempt(Action job)
+	{
+		try
+		{
+			job();
+			return true;
+		}
+		catch (Exception ex)
+		{
+			lastError = ex.Message;
+			return false;
+		}
 	}
 
 	private string Resolve(string path)
