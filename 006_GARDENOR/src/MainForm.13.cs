@@ -250,7 +250,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     /// <summary>
     /// Receives a program from the machine, the counterpart of RunOnTempCopy's send. The serial
-    /// transfer (mode 0) receives; the received text opens in a new tab.
+    /// transfer (mode 0) receives; the program lands in the profile's folder, the inbox that
+    /// FileBrowserForm3 lists and moves from, named by the time it came. A profile without that
+    /// folder opens it in a new tab.
     /// </summary>
     private void OnActionClicked(object sender, EventArgs e)
     {
@@ -264,9 +266,16 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         };
         serialTransferForm.SetFilePath(string.Empty);
         serialTransferForm.PortValueLabel.Text = Path.GetFileNameWithoutExtension(fileSettings.Path);
+        string inbox = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
         if (serialTransferForm.ShowTransferDialog(this, SerialTransferForm.TransferMode.Receive) == DialogResult.OK && serialTransferForm.GetDataBytes() != null)
         {
-            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(serialTransferForm.GetDataText());
+            if (inbox.Length == 0)
+                CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(serialTransferForm.GetDataText());
+            else
+            {
+                Directory.CreateDirectory(inbox);
+                File.WriteAllBytes(Path.Combine(inbox, DateTime.Now.ToString("yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture)), serialTransferForm.GetDataBytes());
+            }
         }
         if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137561), true))
             refreshTimer.Enabled = true;

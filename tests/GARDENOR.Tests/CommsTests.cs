@@ -231,12 +231,12 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
-    public void ReceiveTakesAProgramFromTheSerialMachineAfterItsDc2Request()
+    public void ReceiveTakesAProgramFromTheSerialMachineAfterItsDc2RequestIntoTheInbox()
     {
         string dir = TempDir();
         string program = NcProgram(40);
         File.WriteAllText(dir + "/punch.nc", program);
-        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 5); s.WriteInteger(Port, S(-753083097), 1); });
+        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 5); s.WriteInteger(Port, S(-753083097), 1); s.WriteString(S(-753104426), S(-753104392), dir + "/inbox"); });
         Process socat = NullModem(dir), machine = null;
         try
         {
@@ -254,7 +254,8 @@ public class CommsTests : IDisposable
             run.Run(r =>
             {
                 r.Click("CloseWindowButton");
-                Assert.Equal(program, r.Document.GetFileName());
+                Assert.Equal(new[] { program }, Directory.GetFiles(dir + "/inbox").Select(File.ReadAllText));
+                Assert.True(FileBrowserForm3.HasEntries(S(-753104422)));
             });
         }
         finally
