@@ -224,7 +224,8 @@ public sealed partial class SettingsForm : Office2007Form {
 				cnc.WaitXON = 0;
 			}
 			
-			if (!cnc.SendSettings(StringResources.GetResourceString(-753085930))) {
+			// The unit's address is the profile's UnitAddress setting; without one, the code's own.
+			if (!cnc.SendSettings(settings.ReadString(StringResources.GetResourceString(-753095009), "UnitAddress", StringResources.GetResourceString(-753085930)))) {
 				MessageBox.Show(StringResources.GetResourceString(-753077564 ),StringResources.GetResourceString(-753082888  ), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			}
 			// Close runs whether or not SendSettings succeeded, so a failed send still releases
