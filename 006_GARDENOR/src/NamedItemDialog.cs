@@ -18,7 +18,6 @@ public sealed class NamedItemDialog : DevComponents.DotNetBar.Office2007Form
 		RevisionDiff
 	}
 
-	private DocumentKind kind;
 	private CLanguage language;
 	private cSettings settings;
 	private Label promptLabel;
@@ -32,7 +31,6 @@ public sealed class NamedItemDialog : DevComponents.DotNetBar.Office2007Form
 	public NamedItemDialog(DocumentKind kind, string text, bool listOnly)
 	{
 		this.InitializeComponent();
-		this.kind = kind;
 		this.settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
 		this.language = new CLanguage();
 		this.language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
@@ -55,11 +53,6 @@ public sealed class NamedItemDialog : DevComponents.DotNetBar.Office2007Form
 		else if (kind == DocumentKind.ColorScheme && this.nameBox.Items.Count > 0)
 			this.nameBox.SelectedIndex = 0;
 		this.OnNameChanged(this, EventArgs.Empty);
-	}
-
-	public DocumentKind GetKind()
-	{
-		return this.kind;
 	}
 
 	/// <summary>The chosen name.</summary>
