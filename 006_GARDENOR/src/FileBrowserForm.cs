@@ -21,7 +21,6 @@ public sealed class FileBrowserForm : DevComponents.DotNetBar.Office2007Form
 
 	private CLanguage language;
 	private cSettings settings;
-	private BrowseMode mode = BrowseMode.SingleFile;
 	private string extensionList = string.Empty;
 	private string chosenPath = string.Empty;
 	private string pendingSelection = string.Empty;
@@ -60,7 +59,6 @@ public sealed class FileBrowserForm : DevComponents.DotNetBar.Office2007Form
 
 	public void SetBrowseMode(BrowseMode value)
 	{
-		this.mode = value;
 		this.fileList.MultiSelect = value == BrowseMode.GENPROG;
 	}
 
