@@ -19,7 +19,6 @@ public enum RuleDialogMode
 /// </summary>
 public sealed class RuleDialog : DevComponents.DotNetBar.Office2007Form
 {
-	private RuleDialogMode mode;
 	private CLanguage language;
 	private cSettings settings;
 	private Label nameLabel;
@@ -40,7 +39,6 @@ public sealed class RuleDialog : DevComponents.DotNetBar.Office2007Form
 	public RuleDialog(RuleDialogMode mode)
 	{
 		this.InitializeComponent();
-		this.mode = mode;
 		this.settings = new cSettings(AppPaths.GetConfigDirectory() + StringResources.GetResourceString(-753104504));
 		this.language = new CLanguage();
 		this.language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
@@ -48,8 +46,6 @@ public sealed class RuleDialog : DevComponents.DotNetBar.Office2007Form
 		this.SetBackColor(Color.Transparent);
 		this.SetForeColor(Color.Black);
 	}
-
-	public RuleDialogMode GetMode() { return this.mode; }
 
 	public string GetName() { return this.nameBox.Text; }
 	public void SetName(string value) { this.nameBox.Text = value; }
