@@ -29,11 +29,7 @@ namespace SQLDir
 
         public frmSettings()
         {
-            settings = new cSettings(frmSQLDIR.NcEditPath() + "ncedit32.ini");
-            if (settings.ReadBool("Settings", "UserSettings", false))
-            {
-                settings = new cSettings(frmSQLDIR.NcEditUserPath() + "ncedit32.ini");
-            }
+            settings = new cSettings(frmSQLDIR.SettingsFile());
             Text = "Inställningar";
             FormBorderStyle = FormBorderStyle.FixedDialog;
             StartPosition = FormStartPosition.CenterParent;
