@@ -687,7 +687,6 @@ namespace SQLDir
         string filename = ((ExtraInfo) lvFileView.SelectedNode.Tag).RealFilename;
         // The DB calls below turn the name into its stored key themselves (FilenameToConst), so
         // the key keeps the path's case and $root$ is the common root, as everywhere else.
-        path = "";
 
         string filenamenorm = TruncPath(filename, pathnorm);
 
