@@ -18,33 +18,18 @@ namespace DevComponents.AdvTree
     /// <summary>Data of a mouse action on a node.</summary>
     public class TreeNodeMouseEventArgs : EventArgs
     {
-        public TreeNodeMouseEventArgs(Node node, MouseButtons button, int clicks, int delta, int x, int y)
-        {
-            Node = node; Button = button; Clicks = clicks; Delta = delta; X = x; Y = y;
-        }
+        public TreeNodeMouseEventArgs(Node node, MouseButtons button, int clicks, int delta, int x, int y) { Node = node; }
         public Node Node { get; }
-        public MouseButtons Button { get; }
-        public int Clicks { get; }
-        public int Delta { get; }
-        public int X { get; }
-        public int Y { get; }
     }
 
     /// <summary>Data of a cell event.</summary>
     public class AdvTreeCellEventArgs : EventArgs
     {
-        public AdvTreeCellEventArgs(eTreeAction action, Cell cell) { Action = action; Cell = cell; }
-        public eTreeAction Action { get; }
-        public Cell Cell { get; }
     }
-
-    public enum eTreeAction { Code, Mouse, Keyboard }
 
     /// <summary>Draws the lines between nodes: stored only.</summary>
     public class NodeConnector : Component
     {
-        public NodeConnector() { }
-        public NodeConnector(IContainer container) { container?.Add(this); }
         public Color LineColor { get; set; }
     }
 
@@ -123,7 +108,6 @@ namespace DevComponents.AdvTree
         private readonly AdvTree tree;
         private readonly Node parent;
 
-        public NodeCollection() { }
         internal NodeCollection(AdvTree tree) { this.tree = tree; }
         internal NodeCollection(Node parent) { this.parent = parent; }
 
@@ -222,9 +206,6 @@ namespace DevComponents.AdvTree
                 if (View != null) { if (value) View.Expand(); else View.Collapse(); }
             }
         }
-
-        /// <summary>The area of the node's row in the tree, in tree coordinates.</summary>
-        public Rectangle Bounds { get { return View != null && View.TreeView != null ? View.Bounds : Rectangle.Empty; } }
 
         /// <summary>Records an expand or collapse done in the view, without touching the view again.</summary>
         internal void SetExpandedFromView(bool value) { expanded = value; }
@@ -341,7 +322,7 @@ namespace DevComponents.AdvTree
             {
                 extraSelected.Clear();
                 view.SelectedNode = value?.View;
-                if (value == null) UpdateSelection(eTreeAction.Code);
+                if (value == null) UpdateSelection();
                 view.Invalidate();
             }
         }
@@ -408,17 +389,15 @@ namespace DevComponents.AdvTree
 
         private void OnAfterSelect(object sender, TreeViewEventArgs e)
         {
-            eTreeAction action = e.Action == TreeViewAction.ByMouse ? eTreeAction.Mouse
-                : e.Action == TreeViewAction.ByKeyboard ? eTreeAction.Keyboard : eTreeAction.Code;
-            UpdateSelection(action);
+            UpdateSelection();
         }
 
-        private void UpdateSelection(eTreeAction action)
+        private void UpdateSelection()
         {
             Node node = SelectedNode;
             if (node == lastSelected) return;
             lastSelected = node;
-            if (node != null) CellSelected?.Invoke(this, new AdvTreeCellEventArgs(action, node.Cells[0]));
+            if (node != null) CellSelected?.Invoke(this, new AdvTreeCellEventArgs());
             SelectionChanged?.Invoke(this, EventArgs.Empty);
         }
 

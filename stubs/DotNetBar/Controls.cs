@@ -62,12 +62,6 @@ namespace DevComponents.DotNetBar
     /// <summary>Data of an expand or collapse of an expandable panel.</summary>
     public class ExpandedChangeEventArgs : EventArgs
     {
-        public ExpandedChangeEventArgs(eEventSource source, bool newExpandedValue)
-        {
-            EventSource = source; NewExpandedValue = newExpandedValue;
-        }
-        public eEventSource EventSource { get; }
-        public bool NewExpandedValue { get; }
     }
 
     public delegate void ExpandChangeEventHandler(object sender, ExpandedChangeEventArgs e);
@@ -90,7 +84,7 @@ namespace DevComponents.DotNetBar
             expandButton.Dock = DockStyle.Right;
             expandButton.Width = 26;
             expandButton.Text = "\u25b2";
-            expandButton.Click += (s, e) => SetExpanded(!expanded, eEventSource.Mouse);
+            expandButton.Click += (s, e) => SetExpanded(!expanded);
             titleBar.Controls.Add(titleLabel);
             titleBar.Controls.Add(expandButton);
             Controls.Add(titleBar);
@@ -110,7 +104,7 @@ namespace DevComponents.DotNetBar
         public bool Expanded
         {
             get { return expanded; }
-            set { SetExpanded(value, eEventSource.Code); }
+            set { SetExpanded(value); }
         }
 
         /// <summary>The bounds the panel has when expanded.</summary>
@@ -127,10 +121,9 @@ namespace DevComponents.DotNetBar
             if (e.Control != titleBar) Controls.SetChildIndex(titleBar, Controls.Count - 1);
         }
 
-        private void SetExpanded(bool value, eEventSource source)
+        private void SetExpanded(bool value)
         {
             if (expanded == value) return;
-            ExpandedChangeEventArgs e = new ExpandedChangeEventArgs(source, value);
             if (value)
             {
                 expanded = true;
@@ -147,7 +140,7 @@ namespace DevComponents.DotNetBar
             {
                 if (c != titleBar && HideControlsWhenCollapsed) c.Visible = expanded;
             }
-            ExpandedChanged?.Invoke(this, e);
+            ExpandedChanged?.Invoke(this, new ExpandedChangeEventArgs());
         }
     }
 }

@@ -400,8 +400,6 @@ namespace DevComponents.DotNetBar
     {
         private bool isChecked;
 
-        public event EventHandler CheckedChanged;
-
         public bool Checked
         {
             get { return isChecked; }
@@ -410,7 +408,6 @@ namespace DevComponents.DotNetBar
                 if (isChecked == value) return;
                 isChecked = value;
                 UpdateViews();
-                CheckedChanged?.Invoke(this, EventArgs.Empty);
             }
         }
 
@@ -452,7 +449,6 @@ namespace DevComponents.DotNetBar
 
         public ComboBox.ObjectCollection Items { get { return combo.Items; } }
         public bool AlwaysShowCaption { get; set; }
-        public bool FormattingEnabled { get { return combo.FormattingEnabled; } set { combo.FormattingEnabled = value; } }
         public int DropDownHeight { get { return combo.DropDownHeight; } set { combo.DropDownHeight = value; } }
         public int ItemHeight { get { return combo.ItemHeight; } set { combo.ItemHeight = value; } }
         public ComboBoxStyle DropDownStyle { get { return combo.DropDownStyle; } set { combo.DropDownStyle = value; } }
@@ -554,7 +550,6 @@ namespace DevComponents.DotNetBar
         public ElementStyle BackgroundStyle { get; } = new ElementStyle();
         public ElementStyle TitleStyle { get; } = new ElementStyle();
         public eHorizontalItemsAlignment HorizontalItemAlignment { get; set; }
-        public eVerticalItemsAlignment VerticalItemAlignment { get; set; }
         public int ItemSpacing { get; set; }
         public eOrientation LayoutOrientation { get; set; }
         public Size MinimumSize { get; set; }

@@ -275,6 +275,5 @@ namespace DevComponents.DotNetBar.Ribbon
     /// <summary>The client area below a ribbon.</summary>
     public class RibbonClientPanel : Panel
     {
-        public DevComponents.DotNetBar.ElementStyle Style { get; } = new DevComponents.DotNetBar.ElementStyle();
     }
 }

@@ -90,7 +90,6 @@ namespace DevComponents.DotNetBar
 
     public class BackgroundColorBlend
     {
-        public BackgroundColorBlend() { }
         public BackgroundColorBlend(Color color, float position) { Color = color; Position = position; }
         public Color Color { get; set; }
         public float Position { get; set; }
@@ -122,7 +121,6 @@ namespace DevComponents.DotNetBar
     /// <summary>Application-wide visual style: stored only.</summary>
     public class StyleManager : Component
     {
-        public StyleManager() { }
         public StyleManager(IContainer container) { container?.Add(this); }
         public eStyle ManagerStyle { get; set; }
         public Metro.ColorTables.MetroColorGeneratorParameters MetroColorParameters { get; set; }
@@ -131,7 +129,6 @@ namespace DevComponents.DotNetBar
     /// <summary>Tooltip text of a rich tooltip.</summary>
     public class SuperTooltipInfo
     {
-        public SuperTooltipInfo() { }
         public SuperTooltipInfo(string headerText, string footerText, string bodyText, Image bodyImage, Image footerImage, eTooltipColor color)
         {
             HeaderText = headerText; FooterText = footerText; BodyText = bodyText;
@@ -150,8 +147,6 @@ namespace DevComponents.DotNetBar
     public class SuperTooltip : Component
     {
         private readonly ToolTip tip = new ToolTip();
-        public SuperTooltip() { }
-        public SuperTooltip(IContainer container) { container?.Add(this); }
         public SuperTooltipInfo DefaultTooltipSettings { get; set; }
         public string LicenseKey { get; set; }
         public Size MinimumTooltipSize { get; set; }

@@ -11,27 +11,14 @@ using System.Windows.Forms;
 
 namespace DevComponents.DotNetBar
 {
-    public enum eEventSource { Code, Mouse, Keyboard }
-
     /// <summary>Data of a change of the selected tab.</summary>
     public class TabStripTabChangedEventArgs : EventArgs
     {
-        public TabStripTabChangedEventArgs(TabItem oldTab, TabItem newTab, eEventSource source)
-        {
-            OldTab = oldTab; NewTab = newTab; EventSource = source;
-        }
-        public TabItem OldTab { get; }
-        public TabItem NewTab { get; }
-        public eEventSource EventSource { get; }
     }
 
-    /// <summary>Data of a user action on a tab (closing it); Cancel keeps the tab.</summary>
+    /// <summary>Data of a user action on a tab (closing it).</summary>
     public class TabStripActionEventArgs : EventArgs
     {
-        public TabStripActionEventArgs(TabItem tab, eEventSource source) { Tab = tab; EventSource = source; }
-        public TabItem Tab { get; }
-        public eEventSource EventSource { get; }
-        public bool Cancel { get; set; }
     }
 
     /// <summary>The strip of tab buttons of a tab control.</summary>
@@ -135,7 +122,7 @@ namespace DevComponents.DotNetBar
             button.Click += (s, e) =>
             {
                 if (!Enabled || Owner == null) return;
-                Owner.SelectTab(this, eEventSource.Mouse);
+                Owner.SelectTab(this);
                 RaiseClick();
             };
             return button;
@@ -225,13 +212,13 @@ namespace DevComponents.DotNetBar
         public TabItem SelectedTab
         {
             get { return selectedTab; }
-            set { SelectTab(value, eEventSource.Code); }
+            set { SelectTab(value); }
         }
 
         public int SelectedTabIndex
         {
             get { return selectedTab == null ? -1 : Tabs.IndexOf(selectedTab); }
-            set { SelectTab(value >= 0 && value < Tabs.Count ? Tabs[value] : null, eEventSource.Code); }
+            set { SelectTab(value >= 0 && value < Tabs.Count ? Tabs[value] : null); }
         }
 
         public void BeginInit() { }
@@ -252,15 +239,14 @@ namespace DevComponents.DotNetBar
             UpdatePanels();
         }
 
-        internal void SelectTab(TabItem tab, eEventSource source)
+        internal void SelectTab(TabItem tab)
         {
             if (tab != null && !Tabs.Contains(tab)) return;
             if (tab == selectedTab) return;
-            TabItem old = selectedTab;
             selectedTab = tab;
             UpdatePanels();
             foreach (TabItem t in Tabs) t.Refresh();
-            OnSelectedTabChanged(new TabStripTabChangedEventArgs(old, tab, source));
+            OnSelectedTabChanged(new TabStripTabChangedEventArgs());
         }
 
         protected virtual void OnSelectedTabChanged(TabStripTabChangedEventArgs e)
@@ -268,13 +254,12 @@ namespace DevComponents.DotNetBar
             SelectedTabChanged?.Invoke(this, e);
         }
 
-        /// <summary>Asks the handlers to close the tab; one that is neither cancelled nor removed by them is removed.</summary>
+        /// <summary>Asks the handlers to close the tab; one that they have not removed is removed.</summary>
         internal void CloseTab(TabItem tab)
         {
             if (tab == null) return;
-            TabStripActionEventArgs e = new TabStripActionEventArgs(tab, eEventSource.Mouse);
-            TabItemClose?.Invoke(this, e);
-            if (!e.Cancel && Tabs.Contains(tab)) Tabs.Remove(tab);
+            TabItemClose?.Invoke(this, new TabStripActionEventArgs());
+            if (Tabs.Contains(tab)) Tabs.Remove(tab);
         }
 
         internal void OnTabAdded(TabItem tab)
@@ -282,7 +267,7 @@ namespace DevComponents.DotNetBar
             tab.Owner = this;
             AttachPanel(tab);
             RebuildStrip();
-            if (selectedTab == null && tab.Visible) SelectTab(tab, eEventSource.Code);
+            if (selectedTab == null && tab.Visible) SelectTab(tab);
             else UpdatePanels();
         }
 
@@ -298,8 +283,8 @@ namespace DevComponents.DotNetBar
             {
                 selectedTab = null;
                 TabItem next = Tabs.FirstOrDefault(t => t.Visible);
-                if (next != null) SelectTab(next, eEventSource.Code);
-                else OnSelectedTabChanged(new TabStripTabChangedEventArgs(tab, null, eEventSource.Code));
+                if (next != null) SelectTab(next);
+                else OnSelectedTabChanged(new TabStripTabChangedEventArgs());
             }
         }
 
@@ -308,7 +293,7 @@ namespace DevComponents.DotNetBar
             if (!tab.Visible && tab == selectedTab)
             {
                 TabItem next = Tabs.FirstOrDefault(t => t.Visible && t != tab);
-                SelectTab(next, eEventSource.Code);
+                SelectTab(next);
             }
             UpdatePanels();
         }
@@ -325,7 +310,7 @@ namespace DevComponents.DotNetBar
         private void SelectFirstVisible()
         {
             TabItem first = Tabs.FirstOrDefault(t => t.Visible);
-            if (first != null) SelectTab(first, eEventSource.Code);
+            if (first != null) SelectTab(first);
         }
 
         private void RebuildStrip()
@@ -381,8 +366,6 @@ namespace DevComponents.DotNetBar
     /// <summary>A tab of a super tab control.</summary>
     public class SuperTabItem : TabItem
     {
-        public SuperTabItem() { }
-        public SuperTabItem(IContainer container) : base(container) { }
     }
 
     /// <summary>The panel shown by a super tab.</summary>
