@@ -88,7 +88,7 @@ namespace SQLDir
             }
             settings.WriteString("Database", "DBPath", txtDBPath.Text);
             settings.WriteString("Database", "CommonRootPath", txtRoot.Text);
-            settings.WriteString("Settings", "RememberSearch", chkRemember.Checked ? "1" : "0");
+            settings.WriteBool("Settings", "RememberSearch", chkRemember.Checked);
         }
     }
 }
