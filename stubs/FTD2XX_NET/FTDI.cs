@@ -8,14 +8,12 @@ namespace FTD2XX_NET
         public enum FT_STATUS
         {
             FT_OK,
-            FT_INVALID_HANDLE,
-            FT_DEVICE_NOT_FOUND,
+            FT_DEVICE_NOT_FOUND = 2,
             FT_DEVICE_NOT_OPENED
         }
 
         public class FT_DEVICE_INFO_NODE
         {
-            public uint Flags;
             public uint Type;
             public uint ID;
             public uint LocId;

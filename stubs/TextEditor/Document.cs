@@ -10,8 +10,7 @@ namespace ICSharpCode.TextEditor.Document
 {
     public enum LineViewerStyle
     {
-        None,
-        FullRow
+        FullRow = 1
     }
 
     /// <summary>How Enter indents the new line: not at all, or like the line before (Smart does the same here).</summary>
@@ -72,8 +71,6 @@ namespace ICSharpCode.TextEditor.Document
         UndoStack UndoStack { get; }
         event EventHandler DocumentChanged;
         LineSegment GetLineSegment(int lineNumber);
-        LineSegment GetLineSegmentForOffset(int offset);
-        int GetLineNumberForOffset(int offset);
         string GetText(int offset, int length);
         string GetText(ISegment segment);
         char GetCharAt(int offset);
@@ -95,8 +92,8 @@ namespace ICSharpCode.TextEditor.Document
         public DefaultDocument()
         {
             FoldingManager = new FoldingManager(this);
-            MarkerStrategy = new MarkerStrategy(this);
-            BookmarkManager = new BookmarkManager(this);
+            MarkerStrategy = new MarkerStrategy();
+            BookmarkManager = new BookmarkManager();
             UndoStack = new UndoStack(this);
             lines = SplitLines(0, 0, true);
         }
@@ -180,11 +177,6 @@ namespace ICSharpCode.TextEditor.Document
                 }
             }
             return lo;
-        }
-
-        public LineSegment GetLineSegmentForOffset(int offset)
-        {
-            return lines[GetLineNumberForOffset(offset)];
         }
 
         public string GetText(int offset, int length)
@@ -385,11 +377,6 @@ namespace ICSharpCode.TextEditor.Document
             get { return undo.Count > 0; }
         }
 
-        public bool CanRedo
-        {
-            get { return redo.Count > 0; }
-        }
-
         public void StartUndoGroup()
         {
             if (groupDepth == 0)
@@ -478,8 +465,7 @@ namespace ICSharpCode.TextEditor.Document
 
     public enum TextMarkerType
     {
-        Invisible,
-        SolidBlock,
+        SolidBlock = 1,
         Underlined,
         WaveLine
     }
@@ -487,11 +473,6 @@ namespace ICSharpCode.TextEditor.Document
     /// <summary>A coloured range of text: a block behind it or a line under it.</summary>
     public class TextMarker : ISegment
     {
-        public TextMarker(int offset, int length, TextMarkerType textMarkerType)
-            : this(offset, length, textMarkerType, Color.Red)
-        {
-        }
-
         public TextMarker(int offset, int length, TextMarkerType textMarkerType, Color color)
         {
             Offset = offset;
@@ -513,33 +494,15 @@ namespace ICSharpCode.TextEditor.Document
         public Color Color { get; private set; }
         public Color ForeColor { get; private set; }
         public bool OverrideForeColor { get; private set; }
-        public string ToolTip { get; set; }
     }
 
     public sealed class MarkerStrategy
     {
         private readonly List<TextMarker> markers = new List<TextMarker>();
 
-        internal MarkerStrategy(IDocument document)
-        {
-            Document = document;
-        }
-
-        public IDocument Document { get; private set; }
-
-        public IEnumerable<TextMarker> TextMarker
-        {
-            get { return markers; }
-        }
-
         public void AddMarker(TextMarker item)
         {
             markers.Add(item);
-        }
-
-        public void RemoveMarker(TextMarker item)
-        {
-            markers.Remove(item);
         }
 
         public void RemoveAll(Predicate<TextMarker> match)
@@ -593,12 +556,10 @@ namespace ICSharpCode.TextEditor.Document
 
         public Bookmark(IDocument document, TextLocation location, bool isEnabled)
         {
-            Document = document;
             Location = location;
             IsEnabled = isEnabled;
         }
 
-        public IDocument Document { get; set; }
         public TextLocation Location { get; set; }
         public bool IsEnabled { get; set; }
 
@@ -606,23 +567,11 @@ namespace ICSharpCode.TextEditor.Document
         {
             get { return Location.Line; }
         }
-
-        public int ColumnNumber
-        {
-            get { return Location.Column; }
-        }
     }
 
     public sealed class BookmarkManager
     {
         private readonly List<Bookmark> marks = new List<Bookmark>();
-
-        internal BookmarkManager(IDocument document)
-        {
-            Document = document;
-        }
-
-        public IDocument Document { get; private set; }
 
         public IList<Bookmark> Marks
         {
@@ -632,11 +581,6 @@ namespace ICSharpCode.TextEditor.Document
         public void AddMark(Bookmark mark)
         {
             marks.Add(mark);
-        }
-
-        public void RemoveMark(Bookmark mark)
-        {
-            marks.Remove(mark);
         }
 
         public void Clear()
@@ -675,29 +619,6 @@ namespace ICSharpCode.TextEditor.Document
             return next ?? first;
         }
 
-        /// <summary>The last enabled bookmark before the given line, wrapping round to the last one.</summary>
-        public Bookmark GetPrevMark(int curLineNr)
-        {
-            Bookmark prev = null;
-            Bookmark last = null;
-            foreach (Bookmark m in marks)
-            {
-                if (!m.IsEnabled)
-                {
-                    continue;
-                }
-                if (m.LineNumber < curLineNr && (prev == null || m.LineNumber > prev.LineNumber))
-                {
-                    prev = m;
-                }
-                if (last == null || m.LineNumber > last.LineNumber)
-                {
-                    last = m;
-                }
-            }
-            return prev ?? last;
-        }
-
         internal void Shift(int afterLine, int lineDelta)
         {
             if (lineDelta == 0)
@@ -714,13 +635,9 @@ namespace ICSharpCode.TextEditor.Document
         }
     }
 
-    /// <summary>The kind of a fold. Values beyond the named ones are allowed and kept as given.</summary>
+    /// <summary>The kind of a fold: the program names none, it casts its own value.</summary>
     public enum FoldType
     {
-        Unspecified,
-        MemberBody,
-        Region,
-        TypeBody
     }
 
     /// <summary>A foldable range from (StartLine, StartColumn) to the end of EndLine.</summary>
@@ -739,8 +656,6 @@ namespace ICSharpCode.TextEditor.Document
             StartColumn = startColumn;
             EndLine = Math.Min(endLine, document.TotalNumberOfLines - 1);
             EndColumn = endColumn;
-            FoldType = foldType;
-            FoldText = "...";
         }
 
         private static int EndColumnOf(IDocument document, int endLine)
@@ -754,9 +669,7 @@ namespace ICSharpCode.TextEditor.Document
         public int StartColumn { get; private set; }
         public int EndLine { get; private set; }
         public int EndColumn { get; private set; }
-        public FoldType FoldType { get; private set; }
         public bool IsFolded { get; set; }
-        public string FoldText { get; set; }
 
         public int Offset
         {
@@ -792,8 +705,6 @@ namespace ICSharpCode.TextEditor.Document
             get { return foldMarker; }
         }
 
-        public event EventHandler FoldingsChanged;
-
         /// <summary>Asks the folding strategy for the folds again; without a strategy there are none.</summary>
         public void UpdateFoldings(string fileName, object parseInfo)
         {
@@ -814,29 +725,6 @@ namespace ICSharpCode.TextEditor.Document
                 }
             }
             foldMarker = result;
-            EventHandler handler = FoldingsChanged;
-            if (handler != null)
-            {
-                handler(this, EventArgs.Empty);
-            }
-        }
-
-        public List<FoldMarker> GetFoldingsContainsLineNumber(int lineNumber)
-        {
-            return foldMarker.FindAll(m => m.StartLine < lineNumber && lineNumber <= m.EndLine);
-        }
-
-        /// <summary>True when the line is hidden inside a folded fold.</summary>
-        public bool IsLineVisible(int lineNumber)
-        {
-            foreach (FoldMarker m in foldMarker)
-            {
-                if (m.IsFolded && m.StartLine < lineNumber && lineNumber <= m.EndLine)
-                {
-                    return false;
-                }
-            }
-            return true;
         }
     }
 
@@ -992,18 +880,6 @@ namespace ICSharpCode.TextEditor.Document
             }
             int last = document.TotalNumberOfLines - 1;
             return new TextLocation(document.GetLineSegment(last).Length, last);
-        }
-
-        public bool IsSelected(int offset)
-        {
-            foreach (ISelection s in selectionCollection)
-            {
-                if (offset >= s.Offset && offset < s.EndOffset)
-                {
-                    return true;
-                }
-            }
-            return false;
         }
 
         /// <summary>Deletes the selected text and returns its start offset, or -1 when nothing is selected.</summary>

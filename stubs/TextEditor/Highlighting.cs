@@ -77,11 +77,6 @@ namespace ICSharpCode.TextEditor.Document
             : base(systemColor, systemBackgroundColor, bold, italic)
         {
         }
-
-        public HighlightBackground(Color color, Color backgroundColor, bool bold, bool italic)
-            : base(color, backgroundColor, bold, italic)
-        {
-        }
     }
 
     /// <summary>One coloured piece of a line: a run of text, a space or a tab.</summary>
@@ -151,13 +146,10 @@ namespace ICSharpCode.TextEditor.Document
     /// <summary>A span of a rule set (open to its end marker).</summary>
     public class Span
     {
-        public string Name { get; set; }
-        public HighlightColor Color { get; set; }
     }
 
     public class HighlightRuleSet
     {
-        public string Name { get; set; }
     }
 
     public interface IHighlightingStrategy

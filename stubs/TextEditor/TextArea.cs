@@ -355,26 +355,6 @@ namespace ICSharpCode.TextEditor
             get { return !textArea.Document.ReadOnly && textArea.SelectionManager.HasSomethingSelected; }
         }
 
-        public bool EnableCopy
-        {
-            get { return textArea.SelectionManager.HasSomethingSelected; }
-        }
-
-        public bool EnablePaste
-        {
-            get
-            {
-                try
-                {
-                    return !textArea.Document.ReadOnly && Clipboard.ContainsText();
-                }
-                catch (Exception)
-                {
-                    return false;
-                }
-            }
-        }
-
         public void Cut(object sender, EventArgs e)
         {
             if (EnableCut && CopyToClipboard())
@@ -424,11 +404,6 @@ namespace ICSharpCode.TextEditor
             {
                 textArea.DeleteForward();
             }
-        }
-
-        public void SelectAll(object sender, EventArgs e)
-        {
-            textArea.SelectAll();
         }
 
         private bool CopyToClipboard()
@@ -483,11 +458,6 @@ namespace ICSharpCode.TextEditor
         public TextEditorControl MotherTextEditorControl
         {
             get { return motherTextEditorControl; }
-        }
-
-        public TextAreaControl MotherTextAreaControl
-        {
-            get { return motherTextAreaControl; }
         }
 
         public IDocument Document

@@ -68,11 +68,6 @@ namespace ICSharpCode.TextEditor
             get { return document.UndoStack.CanUndo; }
         }
 
-        public bool EnableRedo
-        {
-            get { return document.UndoStack.CanRedo; }
-        }
-
         public bool ShowLineNumbers
         {
             get { return showLineNumbers; }
@@ -521,11 +516,6 @@ namespace ICSharpCode.TextEditor
             textArea.Caret.PositionChanged += (s, e) => motherTextEditorControl.RaiseCaretPositionChanged(this);
         }
 
-        public TextEditorControl MotherTextEditorControl
-        {
-            get { return motherTextEditorControl; }
-        }
-
         public TextArea TextArea
         {
             get { return textArea; }
@@ -549,11 +539,6 @@ namespace ICSharpCode.TextEditor
         public VScrollBar VScrollBar
         {
             get { return vScrollBar; }
-        }
-
-        public HScrollBar HScrollBar
-        {
-            get { return hScrollBar; }
         }
 
         /// <summary>Scrolls so that the caret line is visible.</summary>
@@ -591,12 +576,6 @@ namespace ICSharpCode.TextEditor
             {
                 SetFirstLine(line, true);
             }
-        }
-
-        public void ScrollTo(int line, int column)
-        {
-            ScrollTo(line);
-            SetHorizontal(textArea.TextView.GetColumnX(Math.Max(0, Math.Min(line, Document.TotalNumberOfLines - 1)), column) - 8);
         }
 
         private void SetHorizontal(int x)

@@ -31,11 +31,6 @@ namespace ICSharpCode.TextEditor
             set { Y = value; }
         }
 
-        public bool IsEmpty
-        {
-            get { return X <= 0 && Y <= 0; }
-        }
-
         public int CompareTo(TextLocation other)
         {
             return Y != other.Y ? Y.CompareTo(other.Y) : X.CompareTo(other.X);
@@ -80,16 +75,6 @@ namespace ICSharpCode.TextEditor
         {
             return a.CompareTo(b) > 0;
         }
-
-        public static bool operator <=(TextLocation a, TextLocation b)
-        {
-            return a.CompareTo(b) <= 0;
-        }
-
-        public static bool operator >=(TextLocation a, TextLocation b)
-        {
-            return a.CompareTo(b) >= 0;
-        }
     }
 
     public enum CaretMode
@@ -100,29 +85,14 @@ namespace ICSharpCode.TextEditor
 
     public enum TextAreaUpdateType
     {
-        WholeTextArea,
-        SingleLine,
-        SinglePosition,
-        PositionToLineEnd,
-        PositionToEnd,
-        LinesBetween
+        SingleLine = 1
     }
 
     public class TextAreaUpdate
     {
-        public TextAreaUpdate(TextAreaUpdateType type)
-            : this(type, 0)
-        {
-        }
-
         public TextAreaUpdate(TextAreaUpdateType type, int singleLine)
         {
-            TextAreaUpdateType = type;
-            Position = new TextLocation(0, singleLine);
         }
-
-        public TextAreaUpdateType TextAreaUpdateType { get; private set; }
-        public TextLocation Position { get; private set; }
     }
 
     /// <summary>The caret of one view. Its position is kept inside the document.</summary>
@@ -138,7 +108,6 @@ namespace ICSharpCode.TextEditor
         }
 
         public event EventHandler PositionChanged;
-        public event EventHandler CaretModeChanged;
 
         private CaretMode caretMode;
 
@@ -148,10 +117,6 @@ namespace ICSharpCode.TextEditor
             set
             {
                 caretMode = value;
-                if (CaretModeChanged != null)
-                {
-                    CaretModeChanged(this, EventArgs.Empty);
-                }
             }
         }
 
