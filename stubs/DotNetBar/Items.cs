@@ -188,16 +188,6 @@ namespace DevComponents.DotNetBar
             foreach (ToolStripItem view in views.ToArray()) UpdateView(view);
         }
 
-        /// <summary>Every item below this one, depth first.</summary>
-        internal IEnumerable<BaseItem> AllSubItems()
-        {
-            foreach (BaseItem item in SubItems)
-            {
-                yield return item;
-                foreach (BaseItem sub in item.AllSubItems()) yield return sub;
-            }
-        }
-
         internal static ToolStripItem[] ViewsOf(IEnumerable<BaseItem> items, bool inMenu)
         {
             return items.SelectMany(i => i.CreateViews(inMenu)).ToArray();
