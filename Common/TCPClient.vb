@@ -1,5 +1,3 @@
-Imports System.Net.Sockets
-
 Namespace cTCPSock
 
     ''' <summary>

@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 ''' <summary>
 ''' Evaluates arithmetic: + - * / ^, parentheses, unary minus, numbers with "." as the decimal
 ''' point whatever the culture, and named constants (letters, digits, "." and "_", matched
