@@ -90,9 +90,7 @@ namespace DevComponents.DotNetBar
 
     public class BackgroundColorBlend
     {
-        public BackgroundColorBlend(Color color, float position) { Color = color; Position = position; }
-        public Color Color { get; set; }
-        public float Position { get; set; }
+        public BackgroundColorBlend(Color color, float position) { }
     }
 
     public class BackgroundColorBlendCollection : List<BackgroundColorBlend> { }
@@ -132,14 +130,10 @@ namespace DevComponents.DotNetBar
         public SuperTooltipInfo(string headerText, string footerText, string bodyText, Image bodyImage, Image footerImage, eTooltipColor color)
         {
             HeaderText = headerText; FooterText = footerText; BodyText = bodyText;
-            BodyImage = bodyImage; FooterImage = footerImage; Color = color;
         }
         public string HeaderText { get; set; }
         public string FooterText { get; set; }
         public string BodyText { get; set; }
-        public Image BodyImage { get; set; }
-        public Image FooterImage { get; set; }
-        public eTooltipColor Color { get; set; }
     }
 
     /// <summary>Shows tooltips: a control's tooltip is shown with a WinForms ToolTip,
@@ -189,11 +183,9 @@ namespace DevComponents.DotNetBar
 
 namespace DevComponents.DotNetBar.Metro.ColorTables
 {
-    /// <summary>Base colours of the Metro style: stored only.</summary>
+    /// <summary>Base colours of the Metro style: nothing here draws with them.</summary>
     public struct MetroColorGeneratorParameters
     {
-        public MetroColorGeneratorParameters(Color canvasColor, Color baseColor) { CanvasColor = canvasColor; BaseColor = baseColor; }
-        public Color CanvasColor { get; set; }
-        public Color BaseColor { get; set; }
+        public MetroColorGeneratorParameters(Color canvasColor, Color baseColor) { }
     }
 }

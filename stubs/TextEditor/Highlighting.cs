@@ -110,14 +110,12 @@ namespace ICSharpCode.TextEditor.Document
             Offset = offset;
             Length = length;
             SyntaxColor = color;
-            HasDefaultColor = hasDefaultColor;
         }
 
         /// <summary>The offset within the line.</summary>
         public int Offset { get; private set; }
         public int Length { get; private set; }
         public HighlightColor SyntaxColor { get; set; }
-        public bool HasDefaultColor { get; private set; }
 
         public bool IsWhiteSpace
         {
