@@ -10,6 +10,7 @@ using System.Text;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
+using static TestKit;
 
 /// <summary>
 /// Sends and receives programs the way the user does (open the file, press send or receive in the
@@ -24,22 +25,10 @@ public class CommsTests : IDisposable
     private static readonly string Port = StringResources.GetResourceString(-753095009);
     private static readonly string Stubs = FindStubs();
 
-    private static string S(int id)
-    {
-        return StringResources.GetResourceString(id);
-    }
-
     /// <summary>stubs/ beside tests/, found from this file's place in the tree.</summary>
     private static string FindStubs([System.Runtime.CompilerServices.CallerFilePath] string source = "")
     {
         return Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Path.GetDirectoryName(source))), "stubs");
-    }
-
-    private static string TempDir()
-    {
-        string dir = Path.Combine(Path.GetTempPath(), "comms-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(dir);
-        return dir;
     }
 
     /// <summary>NC lines, 32 characters each with CR LF, numbered so a lost or doubled block shows.</summary>
@@ -142,11 +131,6 @@ public class CommsTests : IDisposable
                 after(r);
         });
         return run;
-    }
-
-    private static T Field<T>(object target, string name)
-    {
-        return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
     }
 
     private static void SerialLine(GARDENOR.cSettings s, string pcEnd, int handshake)

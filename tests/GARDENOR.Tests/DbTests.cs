@@ -9,6 +9,7 @@ using System.Windows.Forms;
 using DbDir;
 using SQLDir;
 using Xunit;
+using static TestKit;
 using clsFunctions = DbDir.clsFunctions;
 
 /// <summary>
@@ -26,7 +27,7 @@ internal sealed class Catalogue : IDisposable
 
     public Catalogue(bool createDb = true)
     {
-        Root = Path.Combine(Path.GetTempPath(), "db-" + Guid.NewGuid().ToString("N"));
+        Root = TempDir();
         Nc = Path.Combine(Root, "nc");
         Doc = Path.Combine(Root, "doc");
         Pic = Path.Combine(Root, "pic");
@@ -82,55 +83,6 @@ internal sealed class Catalogue : IDisposable
             File.Delete(ini);
         File.Delete(cfg);
         try { Directory.Delete(Root, true); } catch (IOException) { }
-    }
-}
-
-/// <summary>Runs code that opens modal forms on an STA thread; a timer answers each modal form.</summary>
-internal static class Ui
-{
-    public static T Run<T>(Func<T> action, Func<Form, DialogResult?> answer, List<string> seen = null)
-    {
-        T result = default(T);
-        Exception failure = null;
-        Thread thread = new Thread(() =>
-        {
-            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 100 };
-            timer.Tick += (s, e) =>
-            {
-                foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
-                {
-                    if (!f.Visible || !f.Modal)
-                        continue;
-                    FieldInfo text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-                    if (seen != null)
-                        seen.Add(f.GetType().Name + "|" + f.Text + "|" + (text != null ? text.GetValue(f) : string.Empty));
-                    DialogResult? a = null;
-                    try { a = answer(f); }
-                    catch (Exception ex) { failure = failure ?? ex; }
-                    if (!f.IsDisposed && f.Visible)
-                        f.DialogResult = a ?? (f.GetType().Name == "MessageBoxForm" ? DialogResult.No : DialogResult.Cancel);
-                }
-            };
-            timer.Start();
-            try { result = action(); }
-            catch (Exception ex) { failure = failure ?? ex; }
-            timer.Stop();
-            timer.Dispose();
-        });
-        thread.SetApartmentState(ApartmentState.STA);
-        thread.Start();
-        Assert.True(thread.Join(60000), "a form did not close");
-        if (failure != null)
-            throw new Exception("failed on the UI thread", failure);
-        return result;
-    }
-
-    public static T Field<T>(object owner, string name)
-    {
-        Type t = owner.GetType();
-        while (t.GetField(name, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Public) == null)
-            t = t.BaseType;
-        return (T)t.GetField(name, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.Public).GetValue(owner);
     }
 }
 
@@ -198,13 +150,13 @@ public class DbTests
                 frmEdit edit = f as frmEdit;
                 if (edit != null)
                 {
-                    Assert.True(Ui.Field<TextBox>(edit, "txtFilename").ReadOnly);
+                    Assert.True(Field<TextBox>(edit, "txtFilename").ReadOnly);
                     edit.Data(2, "Bracket");
                     return DialogResult.OK;
                 }
                 if (f is NamedItemDialog)
                 {
-                    Ui.Field<ComboBox>(f, "nameBox").Text = Catalogue.Machine;
+                    Field<ComboBox>(f, "nameBox").Text = Catalogue.Machine;
                     return DialogResult.OK;
                 }
                 // The question whether to rename the associated files.
@@ -260,7 +212,7 @@ public class DbTests
                     view.Parent = host;
                     view.Dock = DockStyle.Fill;
                     host.Show();
-                    ListView all = Ui.Field<ListView>(view, "lvAll");
+                    ListView all = Field<ListView>(view, "lvAll");
                     Assert.Single(all.Items);
                     all.Items[0].Selected = true;
                     typeof(GARDENOR.SqlDataView).GetMethod("OnListDoubleClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { all, EventArgs.Empty });
@@ -292,8 +244,8 @@ public class DbTests
                 // A program in the catalogue's folders opens with its record panel.
                 r.Drop(program);
                 GARDENOR.SqlDataView view = r.Document.GetTabPanel().Controls.OfType<GARDENOR.SqlDataView>().Single();
-                Ui.Field<TextBox>(view, "txtField1").Text = "Flange";
-                Ui.Field<RichTextBox>(view, "rtbMemo").Text = "Clamp twice";
+                Field<TextBox>(view, "txtField1").Text = "Flange";
+                Field<RichTextBox>(view, "rtbMemo").Text = "Clamp twice";
                 // Leaving an edited field marks the record changed.
                 typeof(GARDENOR.SqlDataView).GetMethod("OnFieldLeave", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(view, new object[] { view, EventArgs.Empty });
                 Assert.True(view.HasChanges());
@@ -340,7 +292,7 @@ public class DbTests
             {
                 if (!(f is InputDialog) || password == null)
                     return null;
-                Ui.Field<TextBox>(f, "Filter").Text = password;
+                Field<TextBox>(f, "Filter").Text = password;
                 return DialogResult.OK;
             };
             run.Run(r => r.Click("SqlTabButton"));
@@ -366,16 +318,16 @@ public class DbTests
             {
                 if (f is InputDialog)
                 {
-                    Ui.Field<TextBox>(f, "Filter").Text = StringResources.GetResourceString(-753121694);
+                    Field<TextBox>(f, "Filter").Text = StringResources.GetResourceString(-753121694);
                     return DialogResult.OK;
                 }
                 if (f is DatabaseSettingsForm)
                 {
-                    TextBox path = Ui.Field<TextBox>(f, "txtDBPath");
+                    TextBox path = Field<TextBox>(f, "txtDBPath");
                     shownPath = path.Text;
-                    shownRows = Ui.Field<Control>(f, "txtDBLines").Text;
+                    shownRows = Field<Control>(f, "txtDBLines").Text;
                     path.Text = other;
-                    Ui.Field<Control>(f, "saveButton").GetType().GetMethod("PerformClick").Invoke(Ui.Field<Control>(f, "saveButton"), null);
+                    Field<Control>(f, "saveButton").GetType().GetMethod("PerformClick").Invoke(Field<Control>(f, "saveButton"), null);
                     return DialogResult.OK;
                 }
                 return null;
@@ -401,13 +353,13 @@ public class DbTests
             {
                 Ui.Run(() => new frmNcEditFolders().ShowDialog(), f =>
                 {
-                    ToolStripDropDownButton machines = Ui.Field<ToolStripDropDownButton>(f, "tsddbMachines");
+                    ToolStripDropDownButton machines = Field<ToolStripDropDownButton>(f, "tsddbMachines");
                     ToolStripItem item = machines.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == Catalogue.Machine);
                     item.PerformClick();
-                    TextBox doc = Ui.Field<TextBox>(f, "txtDocFolder");
+                    TextBox doc = Field<TextBox>(f, "txtDocFolder");
                     Assert.Equal(cat.Doc, doc.Text);
                     doc.Text = moved;
-                    Ui.Field<Button>(f, "btnOK").PerformClick();
+                    Field<Button>(f, "btnOK").PerformClick();
                     return DialogResult.OK;
                 });
                 Assert.True(frmSQLDIR.InFolders(Path.Combine(moved, "x.pdf"), Catalogue.Machine));
@@ -440,33 +392,25 @@ public class DbTests
     [Fact]
     public void CatalogueNamesSplitIntoNameDataDateAndExtension()
     {
-        string folder = Path.Combine(Path.GetTempPath(), "gdb-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(folder);
-        try
-        {
-            string name = Path.Combine(folder, "Shaft#Op20#2021-04-09.mpf");
-            File.WriteAllText(name, "");
-            Assert.Equal(Path.Combine(folder, "Shaft"), clsFunctions.GDBDIRNametoName(name));
-            Assert.Equal(Path.Combine(folder, "Shaft.mpf"), clsFunctions.GDBDIRNametoNameExt(name));
-            Assert.Equal("Op20#2021-04-09", clsFunctions.GDBDIRExtractDataString(name));
-            Assert.Equal("mpf", clsFunctions.GDBDIRGetExtension(name));
-            Assert.Equal(new DateTime(2021, 4, 9), clsFunctions.ExtractDBDIRDate(name));
-            Assert.Equal(Path.Combine(folder, "Shaft#Op20#2022-01-31.mpf"), clsFunctions.UpdateDBDIRDate(name, new DateTime(2022, 1, 31)));
-            // A name without data or date: no date (0), and the date is added as data.
-            Assert.Equal(new DateTime(0), clsFunctions.ExtractDBDIRDate("Plain.nc"));
-            Assert.Equal("Plain#2022-01-31.nc", clsFunctions.UpdateDBDIRDate("Plain.nc", new DateTime(2022, 1, 31)));
-            // The plain name finds the file in its folder, whatever the case; an unknown one does not.
-            Assert.Equal("Shaft#Op20#2021-04-09.mpf", clsFunctions.FindGDBDir(folder, "SHAFT", string.Empty));
-            Assert.Equal(string.Empty, clsFunctions.FindGDBDir(folder, "Shaft", "nc"));
-            Assert.Equal(name, clsFunctions.FindGDBDirPath(Path.Combine(folder, "Shaft")));
-            Assert.Equal(Path.Combine(folder, "Gear"), clsFunctions.FindGDBDirPath(Path.Combine(folder, "Gear")));
-            using (File.Open(name, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
-                Assert.True(clsFunctions.FileInUse(name));
-            Assert.False(clsFunctions.FileInUse(name));
-        }
-        finally
-        {
-            Directory.Delete(folder, true);
-        }
+        string folder = TempDir();
+        string name = Path.Combine(folder, "Shaft#Op20#2021-04-09.mpf");
+        File.WriteAllText(name, "");
+        Assert.Equal(Path.Combine(folder, "Shaft"), clsFunctions.GDBDIRNametoName(name));
+        Assert.Equal(Path.Combine(folder, "Shaft.mpf"), clsFunctions.GDBDIRNametoNameExt(name));
+        Assert.Equal("Op20#2021-04-09", clsFunctions.GDBDIRExtractDataString(name));
+        Assert.Equal("mpf", clsFunctions.GDBDIRGetExtension(name));
+        Assert.Equal(new DateTime(2021, 4, 9), clsFunctions.ExtractDBDIRDate(name));
+        Assert.Equal(Path.Combine(folder, "Shaft#Op20#2022-01-31.mpf"), clsFunctions.UpdateDBDIRDate(name, new DateTime(2022, 1, 31)));
+        // A name without data or date: no date (0), and the date is added as data.
+        Assert.Equal(new DateTime(0), clsFunctions.ExtractDBDIRDate("Plain.nc"));
+        Assert.Equal("Plain#2022-01-31.nc", clsFunctions.UpdateDBDIRDate("Plain.nc", new DateTime(2022, 1, 31)));
+        // The plain name finds the file in its folder, whatever the case; an unknown one does not.
+        Assert.Equal("Shaft#Op20#2021-04-09.mpf", clsFunctions.FindGDBDir(folder, "SHAFT", string.Empty));
+        Assert.Equal(string.Empty, clsFunctions.FindGDBDir(folder, "Shaft", "nc"));
+        Assert.Equal(name, clsFunctions.FindGDBDirPath(Path.Combine(folder, "Shaft")));
+        Assert.Equal(Path.Combine(folder, "Gear"), clsFunctions.FindGDBDirPath(Path.Combine(folder, "Gear")));
+        using (File.Open(name, FileMode.Open, FileAccess.ReadWrite, FileShare.None))
+            Assert.True(clsFunctions.FileInUse(name));
+        Assert.False(clsFunctions.FileInUse(name));
     }
 }

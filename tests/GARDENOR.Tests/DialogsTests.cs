@@ -11,6 +11,7 @@ using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.Controls;
 using ICSharpCode.TextEditor;
 using Xunit;
+using static TestKit;
 
 /// <summary>
 /// The settings, profile and tool dialogs, opened the way the program opens them: from MainForm's
@@ -26,57 +27,15 @@ public class DialogsTests : IDisposable
         File.Delete(ProfileFile);
     }
 
-    private static string SR(int id)
+    /// <summary>Runs a form on its own UI thread, as the program's forms run.</summary>
+    private static void OnUiThread(Action action, Func<Form, DialogResult?> answer = null)
     {
-        return StringResources.GetResourceString(id);
-    }
-
-    private static T Field<T>(object owner, string name)
-    {
-        return (T)owner.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(owner);
-    }
-
-    /// <summary>Clicks a button as its Click event does, also when it sits on a page not shown.</summary>
-    private static void Press(object owner, string button)
-    {
-        Control control = Field<Control>(owner, button);
-        typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
-    }
-
-    /// <summary>
-    /// Runs a form on its own UI thread, as the program's forms run; message boxes it raises are
-    /// answered No and their texts returned.
-    /// </summary>
-    private static List<string> OnUiThread(Action action, Func<Form, DialogResult?> answer = null)
-    {
-        Exception failure = null;
-        List<string> boxes = new List<string>();
-        Thread thread = new Thread(() =>
+        Ui.Run(() =>
         {
-            System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
-            answerer.Tick += (s, e) =>
-            {
-                foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToArray())
-                {
-                    boxes.Add(f.GetType().Name);
-                    f.DialogResult = (answer != null ? answer(f) : null) ?? DialogResult.No;
-                }
-            };
-            answerer.Start();
-            try
-            {
-                Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
-                action();
-            }
-            catch (Exception ex) { failure = ex; }
-            answerer.Stop();
-        });
-        thread.SetApartmentState(ApartmentState.STA);
-        thread.Start();
-        Assert.True(thread.Join(60000));
-        if (failure != null)
-            throw new Exception("UI thread failed", failure);
-        return boxes;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
+            action();
+            return 0;
+        }, answer ?? (f => null));
     }
 
     /// <summary>
@@ -107,23 +66,16 @@ public class DialogsTests : IDisposable
         }
     }
 
-    private static string TempFolder()
-    {
-        string folder = Path.Combine(Path.GetTempPath(), "dlg-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(folder);
-        return folder;
-    }
-
     /// <summary>
     /// A machine profile as the program lists it: the file the profile pattern finds (the stand-in
     /// pattern is the hidden id itself) and the profile's settings file.
     /// </summary>
-    private static readonly string Profile = SR(-753104422);
+    private static readonly string Profile = S(-753104422);
 
     /// <summary>In the data folder ProgramRun gives the program (read after it has set it).</summary>
     private static string ProfileFile
     {
-        get { return Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile + SR(-753103138); }
+        get { return Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile + S(-753103138); }
     }
 
     /// <summary>A profile stamped as already migrated, so the program keeps the values written.</summary>
@@ -132,7 +84,7 @@ public class DialogsTests : IDisposable
         File.WriteAllText(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile, string.Empty);
         File.Delete(ProfileFile);
         GARDENOR.cSettings profile = new GARDENOR.cSettings(ProfileFile);
-        profile.WriteInteger(SR(-753104491), SR(-753118035), 8);
+        profile.WriteInteger(S(-753104491), S(-753118035), 8);
         return profile;
     }
 
@@ -146,7 +98,7 @@ public class DialogsTests : IDisposable
 
     private static string NcFile(string text)
     {
-        string path = Path.Combine(TempFolder(), "prog.nc");
+        string path = Path.Combine(TempDir(), "prog.nc");
         File.WriteAllText(path, text);
         return path;
     }
@@ -175,7 +127,7 @@ public class DialogsTests : IDisposable
             Assert.True(r.Get<ButtonItem>("ProButton").Visible);
         });
         answers.Check();
-        Assert.Equal(2, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, SR(-753093144), 1));
+        Assert.Equal(2, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, S(-753093144), 1));
     }
 
     [Fact]
@@ -201,7 +153,7 @@ public class DialogsTests : IDisposable
         });
         answers.Check();
         Assert.Equal(DialogResult.Cancel, closed);
-        Assert.Equal(-1, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, SR(-753093144), -1));
+        Assert.Equal(-1, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, S(-753093144), -1));
     }
 
     [Fact]
@@ -210,7 +162,7 @@ public class DialogsTests : IDisposable
         ProgramRun.FreshSettings();
         string folder = Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar;
         string scheme = "dlg" + Guid.NewGuid().ToString("N");
-        File.WriteAllText(folder + scheme + SR(-753103138), "[x]\n");
+        File.WriteAllText(folder + scheme + S(-753103138), "[x]\n");
         List<string> listed = new List<string>();
         bool started = false;
         ProgramRun run = new ProgramRun();
@@ -245,7 +197,7 @@ public class DialogsTests : IDisposable
         run.Run(r => r.Click("UndoButton"));
         answers.Check();
         Assert.Contains(scheme, listed);
-        Assert.False(File.Exists(folder + scheme + SR(-753103138)));
+        Assert.False(File.Exists(folder + scheme + S(-753103138)));
     }
 
     // ---- machine profile settings (SettingsForm from the ribbon) ----
@@ -255,8 +207,8 @@ public class DialogsTests : IDisposable
     {
         ProgramRun.FreshSettings();
         GARDENOR.cSettings profile = FreshProfile();
-        profile.WriteString(SR(-753104426), SR(-753104392), "/nc/programs");
-        profile.WriteInteger(SR(-753104491), SR(-753077684), 3);
+        profile.WriteString(S(-753104426), S(-753104392), "/nc/programs");
+        profile.WriteInteger(S(-753104491), S(-753077684), 3);
         string shown = null;
         int shownMode = -1;
         List<string> characters = new List<string>();
@@ -320,12 +272,12 @@ public class DialogsTests : IDisposable
         answers.Check();
         Assert.Equal("/nc/programs", shown);
         Assert.Equal(3, shownMode);
-        Assert.Equal(4, new GARDENOR.cSettings(ProfileFile).ReadInteger(SR(-753104491), SR(-753077684), 0));
-        Assert.Equal("/nc/programs", new GARDENOR.cSettings(ProfileFile).ReadString(SR(-753104426), SR(-753104392), string.Empty));
+        Assert.Equal(4, new GARDENOR.cSettings(ProfileFile).ReadInteger(S(-753104491), S(-753077684), 0));
+        Assert.Equal("/nc/programs", new GARDENOR.cSettings(ProfileFile).ReadString(S(-753104426), S(-753104392), string.Empty));
         // The adapter's network entry, and a new profile made from the third template.
         Assert.Equal("00.08 10.0.0.5 255.255.255.0", entered);
-        string lathe = Path.GetDirectoryName(ProfileFile) + Path.DirectorySeparatorChar + "Lathe" + SR(-753103138);
-        Assert.Equal(SR(-753077438), File.ReadAllText(lathe));
+        string lathe = Path.GetDirectoryName(ProfileFile) + Path.DirectorySeparatorChar + "Lathe" + S(-753103138);
+        Assert.Equal(S(-753077438), File.ReadAllText(lathe));
         File.Delete(lathe);
         // The character table the settings' code fields refer to.
         Assert.Equal(256, characters.Count);
@@ -338,13 +290,13 @@ public class DialogsTests : IDisposable
     [Fact]
     public void OpenBrowsesTheProfileFolderForItsExtensionsAndOpensThePick()
     {
-        string folder = TempFolder();
+        string folder = TempDir();
         File.WriteAllText(Path.Combine(folder, "part.nc"), "G0 X1\n");
         File.WriteAllText(Path.Combine(folder, "notes.txt"), "x\n");
         ProgramRun.FreshSettings();
         GARDENOR.cSettings profile = FreshProfile();
-        profile.WriteString(SR(-753104426), SR(-753104392), folder);
-        profile.WriteString(SR(-753104491), SR(-753093211), ".nc");
+        profile.WriteString(S(-753104426), S(-753104392), folder);
+        profile.WriteString(S(-753104491), S(-753093211), ".nc");
         List<string> listed = new List<string>();
         ProgramRun run = new ProgramRun();
         Answers answers = new Answers();
@@ -418,7 +370,7 @@ public class DialogsTests : IDisposable
         bool made = !Directory.Exists(ext);
         Directory.CreateDirectory(ext);
         string config = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
-        File.WriteAllText(config, "[NcEdit]\ncaption=Mill\nshorttyp=1\n[" + SR(-753090037) + "]\n" + SR(-753118459) + "=10\n");
+        File.WriteAllText(config, "[NcEdit]\ncaption=Mill\nshorttyp=1\n[" + S(-753090037) + "]\n" + S(-753118459) + "=10\n");
         try
         {
             ProgramRun.FreshSettings();
@@ -462,7 +414,7 @@ public class DialogsTests : IDisposable
     [Fact]
     public void ColorRulePreviewUsesTheConfiguredColours()
     {
-        ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, SR(-753103530), 0x0000FF));
+        ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, S(-753103530), 0x0000FF));
         OnUiThread(() =>
         {
             using (ColorRuleForm form = new ColorRuleForm())
@@ -470,7 +422,7 @@ public class DialogsTests : IDisposable
                 form.Show();
                 TextEditorControl sample = Field<TextEditorControl>(form, "sampleEditor");
                 Assert.IsType<IniHighlighter>(sample.Document.HighlightingStrategy);
-                Assert.Equal(Color.Red.ToArgb(), sample.Document.HighlightingStrategy.GetColorFor(SR(-753104857)).Color.ToArgb());
+                Assert.Equal(Color.Red.ToArgb(), sample.Document.HighlightingStrategy.GetColorFor(S(-753104857)).Color.ToArgb());
                 form.Close();
             }
         });
@@ -487,10 +439,10 @@ public class DialogsTests : IDisposable
                 form.Show();
                 typeof(ColorRuleForm).GetMethod("OnCommandAdd", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { form, EventArgs.Empty });
                 GARDENOR.cSettings rules = new GARDENOR.cSettings(Field<string>(form, "tempRuleFile"));
-                Assert.Equal("G01", rules.ReadString(SR(-753104644), "1", string.Empty));
-                Assert.Equal(ColorTranslator.ToHtml(Color.Lime), rules.ReadString(SR(-753104628), "1", string.Empty));
-                Assert.True(rules.ReadBool(SR(-753104598), "1", false));
-                Assert.Equal("INT", rules.ReadString(SR(-753103710), "1", string.Empty));
+                Assert.Equal("G01", rules.ReadString(S(-753104644), "1", string.Empty));
+                Assert.Equal(ColorTranslator.ToHtml(Color.Lime), rules.ReadString(S(-753104628), "1", string.Empty));
+                Assert.True(rules.ReadBool(S(-753104598), "1", false));
+                Assert.Equal("INT", rules.ReadString(S(-753103710), "1", string.Empty));
                 form.Close();
             }
         }, f =>
@@ -592,11 +544,11 @@ public class DialogsTests : IDisposable
     [Fact]
     public void GalleryTemplateAsksItsFieldsAndInsertsTheBuiltText()
     {
-        string gallery = TempFolder();
+        string gallery = TempDir();
         Directory.CreateDirectory(Path.Combine(gallery, "Forms"));
-        File.WriteAllText(Path.Combine(gallery, "Forms", SR(-753118700)),
+        File.WriteAllText(Path.Combine(gallery, "Forms", S(-753118700)),
             "E(1,Length,)\nED(2,Depth,5,D)\n#\nG1 X[1] Z[2]\n*IF(E[1]>5*)M8\n*IFNOT(E[1]>5*)M9\n*IF(E[1]<5*)M7\nR¤[1]*2¤\n");
-        ProgramRun.FreshSettings(s => s.WriteString("APPLICATION", SR(-753077664), gallery));
+        ProgramRun.FreshSettings(s => s.WriteString("APPLICATION", S(-753077664), gallery));
         ProgramRun run = new ProgramRun();
         Answers answers = new Answers();
         run.Answer = answers.Wrap(f =>
@@ -647,13 +599,13 @@ public class DialogsTests : IDisposable
             r.Click("ProfileLoadButton");
         });
         answers.Check();
-        string format = SR(-753038430);
+        string format = S(-753038430);
         Assert.Equal((-2.5).ToString(format), shown["minXTextBox"]);
         Assert.Equal((1.5).ToString(format), shown["maxXTextBox"]);
         Assert.Equal((-3.0).ToString(format), shown["minZTextBox"]);
         Assert.Equal((100.0).ToString(format), shown["minFeedTextBox"]);
         Assert.Equal((250.0).ToString(format), shown["maxFeedTextBox"]);
-        Assert.Equal(SR(-753038402), shown["maxSpeedTextBox"]);
+        Assert.Equal(S(-753038402), shown["maxSpeedTextBox"]);
     }
 
     [Fact]
@@ -666,11 +618,11 @@ public class DialogsTests : IDisposable
                 form.SetMeasurementText("G0 Y7\n(no words)\n");
                 form.Show();
                 Application.DoEvents();
-                string format = SR(-753038430);
+                string format = S(-753038430);
                 Assert.Equal((7.0).ToString(format), Field<Control>(form, "minYTextBox").Text);
                 Assert.Equal((7.0).ToString(format), Field<Control>(form, "maxYTextBox").Text);
-                Assert.Equal(SR(-753038402), Field<Control>(form, "minXTextBox").Text);
-                Assert.Equal(SR(-753038402), Field<Control>(form, "maxRTextBox").Text);
+                Assert.Equal(S(-753038402), Field<Control>(form, "minXTextBox").Text);
+                Assert.Equal(S(-753038402), Field<Control>(form, "maxRTextBox").Text);
             }
         });
     }
@@ -719,7 +671,7 @@ public class DialogsTests : IDisposable
     [Fact]
     public void NoticeIsShownOnStartOnlyWhenTheNoticeFileChanged()
     {
-        string notice = Path.GetDirectoryName(Application.ExecutablePath) + SR(-753130099);
+        string notice = Path.GetDirectoryName(Application.ExecutablePath) + S(-753130099);
         ProgramRun.FreshSettings();
         try
         {
@@ -771,17 +723,17 @@ public class DialogsTests : IDisposable
     [Fact]
     public void MachineListOpensTheMachinesLogFromTheSharedFolder()
     {
-        string share = TempFolder();
+        string share = TempDir();
         string logs = Path.Combine(share, "logs") + Path.DirectorySeparatorChar;
         Directory.CreateDirectory(logs);
         string index = Path.Combine(share, "index");
-        File.WriteAllText(index + SR(-753132034),
-            "[" + SR(-753074570) + "]\n1=Mill\n[Mill]\n" + SR(-753074553) + "=7\n" + SR(-753090029) + "=Mill 7\n[" + SR(-753135104) + "]\n" + SR(-753135073) + "=" + logs + "\n");
-        File.WriteAllText(logs + SR(-753134927) + "7" + SR(-753135040), "2026-01-02 10:00" + SR(-753134658) + "part.nc\n");
-        File.WriteAllText(logs + SR(-753135031) + "7" + SR(-753135040), "Running\n");
+        File.WriteAllText(index + S(-753132034),
+            "[" + S(-753074570) + "]\n1=Mill\n[Mill]\n" + S(-753074553) + "=7\n" + S(-753090029) + "=Mill 7\n[" + S(-753135104) + "]\n" + S(-753135073) + "=" + logs + "\n");
+        File.WriteAllText(logs + S(-753134927) + "7" + S(-753135040), "2026-01-02 10:00" + S(-753134658) + "part.nc\n");
+        File.WriteAllText(logs + S(-753135031) + "7" + S(-753135040), "Running\n");
         ProgramRun.FreshSettings(s =>
         {
-            s.WriteString(ProgramRun.Section, SR(-753137625), index);
+            s.WriteString(ProgramRun.Section, S(-753137625), index);
             s.WriteString("APPLICATION", "ROOT", index);
         });
         string title = null, status = null, text = null;
@@ -804,6 +756,6 @@ public class DialogsTests : IDisposable
         answers.Check();
         Assert.Equal("Mill 7", title);
         Assert.Equal("Running", status);
-        Assert.StartsWith("2026-01-02 10:00" + SR(-753134658) + "part.nc", text);
+        Assert.StartsWith("2026-01-02 10:00" + S(-753134658) + "part.nc", text);
     }
 }

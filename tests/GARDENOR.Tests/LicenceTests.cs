@@ -89,7 +89,7 @@ public class LicenceTests
                 keyForms++;
                 if (keyForms > 1)
                     return DialogResult.Cancel;
-                Ui.Field<TextBox>(f, "txtKey").Text = "0123ABCD";
+                TestKit.Field<TextBox>(f, "txtKey").Text = "0123ABCD";
                 return DialogResult.OK;
             };
             run.Run(r => { });
@@ -179,7 +179,7 @@ public class LicenceTests
             run.Answer = f =>
             {
                 if (f is AboutForm)
-                    holder = Ui.Field<Label>(f, "userNameValueLabel").Text;
+                    holder = TestKit.Field<Label>(f, "userNameValueLabel").Text;
                 return null;
             };
             run.Run(r => r.Call("ShowAboutBox", null, EventArgs.Empty));

@@ -28,16 +28,13 @@ internal sealed class ProgramRun
     /// <summary>Tabs open when the window came up.</summary>
     public int StartTabs;
 
-    public static readonly string SettingsFile = IsolatedDataPath() + StringResources.GetResourceString(-753104504);
+    public static readonly string SettingsFile = DataPath() + StringResources.GetResourceString(-753104504);
     public static readonly string Section = StringResources.GetResourceString(-753104491);
 
-    /// <summary>The program's data folder lives in the user's configuration folder: point that at a folder of this run's own.</summary>
-    private static string IsolatedDataPath()
+    /// <summary>The program's data folder, which lives in this run's folder.</summary>
+    private static string DataPath()
     {
-        string config = Path.Combine(Path.GetTempPath(), "mainform-tests-" + System.Diagnostics.Process.GetCurrentProcess().Id);
-        Directory.CreateDirectory(config);
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config);
-        Environment.SetEnvironmentVariable("APPDATA", config);
+        Directory.CreateDirectory(TestKit.Root);
         return AppPaths.GetDataPath();
     }
 
@@ -66,7 +63,7 @@ internal sealed class ProgramRun
             if (invokeControl != null)
                 invokeControl.SetValue(null, marshal);
             System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
-            answerer.Tick += (s, e) => AnswerDialogs();
+            answerer.Tick += (s, e) => Ui.AnswerModals(Answer, Dialogs);
             answerer.Start();
             System.Windows.Forms.Timer starter = new System.Windows.Forms.Timer { Interval = 200 };
             starter.Tick += (s, e) =>
@@ -104,7 +101,7 @@ internal sealed class ProgramRun
         });
         thread.SetApartmentState(ApartmentState.STA);
         thread.Start();
-        Assert.True(thread.Join(120000), "the program did not end");
+        Assert.True(thread.Join(60000), "the program did not end");
         if (failure != null)
             throw new Exception("script failed", failure);
         Assert.True(ran, "the main window did not open");
@@ -122,22 +119,6 @@ internal sealed class ProgramRun
     {
         FieldInfo shown = typeof(Form).GetField("shown_raised", BindingFlags.NonPublic | BindingFlags.Instance);
         return shown == null || (bool)shown.GetValue(form);
-    }
-
-    private void AnswerDialogs()
-    {
-        foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
-        {
-            if (f is MainForm || !f.Visible || !f.Modal)
-                continue;
-            bool messageBox = f.GetType().Name == "MessageBoxForm";
-            FieldInfo textField = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
-            Dialogs.Add(f.GetType().Name + "|" + f.Text + "|" + (textField != null ? textField.GetValue(f) : string.Empty));
-            DialogResult? answer = Answer(f);
-            if (answer == null && f.GetType().Name == "DialogForm")
-                answer = DialogResult.Cancel;
-            f.DialogResult = answer ?? (messageBox ? DialogResult.No : DialogResult.Cancel);
-        }
     }
 
     // Reaching into the form as its own handlers do.
@@ -193,9 +174,9 @@ public class MainFormTests
 {
     private const string Program = "N10 G0 X1.5 Y2\nn20 g1 x2,5 f100\n\nN30 T1 M6\nN40 T2 M6\nN50 M30\n";
 
-    private static string NcFile(string text = Program)
+    private static string NcFile(string text = Program, string extension = ".nc")
     {
-        string path = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".nc");
+        string path = Path.Combine(TestKit.TempDir(), "prog" + extension);
         File.WriteAllText(path, text);
         return path;
     }
@@ -358,10 +339,8 @@ public class MainFormTests
     [Fact]
     public void ScriptsMenuRunsTheScriptAndReportsItsErrorLine()
     {
-        string good = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".bas");
-        string bad = Path.Combine(Path.GetTempPath(), "mf-" + Guid.NewGuid().ToString("N") + ".bas");
-        File.WriteAllText(good, "N = 0\r\nFOR I = 1 TO 4\r\nN = N + I\r\nNEXT\r\nMSGBOX(N)\r\n");
-        File.WriteAllText(bad, "X = 1\r\nX = NOSUCH(1)\r\n");
+        string good = NcFile("N = 0\r\nFOR I = 1 TO 4\r\nN = N + I\r\nNEXT\r\nMSGBOX(N)\r\n", ".bas");
+        string bad = NcFile("X = 1\r\nX = NOSUCH(1)\r\n", ".bas");
         ProgramRun.FreshSettings();
         new ProgramRun().Run(r =>
         {
@@ -377,8 +356,7 @@ public class MainFormTests
     {
         // A Mazak format the viewer knows by its extension; without a licence the viewer's path
         // shows it in a plain editor, and unlike other files it is not added to the recent list.
-        string path = Path.ChangeExtension(NcFile(), ".t6m");
-        File.WriteAllText(path, Program);
+        string path = NcFile(Program, ".t6m");
         ProgramRun.FreshSettings();
         new ProgramRun().Run(r =>
         {

@@ -13,6 +13,7 @@ namespace GARDENOR.Tests
     /// MainForm.ProcessWork on its BackgroundWorker (WorkerReportsProgress on, as the designer sets
     /// it), result and error count read back afterwards.
     /// </summary>
+    [Collection("MainForm")]
     public class NcToolsTests
     {
         private const string Program = "N10 G0 X1\nN20 G1 X2";

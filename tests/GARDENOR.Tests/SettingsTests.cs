@@ -6,6 +6,7 @@ using Xunit;
 namespace GARDENOR.Tests
 {
     /// <summary>The INI-backed settings file that every form reads and writes (GARDENOR.cSettings).</summary>
+    [Collection("MainForm")]
     public class SettingsTests : IDisposable
     {
         private readonly string folder = Path.Combine(Path.GetTempPath(), "cSettings-" + Guid.NewGuid().ToString("N"));

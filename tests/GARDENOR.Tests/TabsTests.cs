@@ -9,6 +9,7 @@ using DevComponents.DotNetBar;
 using ICSharpCode.TextEditor;
 using ICSharpCode.TextEditor.Document;
 using Xunit;
+using static TestKit;
 
 /// <summary>
 /// The document tab kinds, opened by the program's own paths: profile file modes, the template
@@ -17,16 +18,10 @@ using Xunit;
 [Collection("MainForm")]
 public class TabsTests
 {
-    private static string S(int id)
-    {
-        return StringResources.GetResourceString(id);
-    }
-
     /// <summary>Copies the named test files into a fresh folder and returns that folder.</summary>
     private static string Files(params string[] names)
     {
-        string dir = Path.Combine(Path.GetTempPath(), "tabs-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(dir);
+        string dir = TempDir();
         foreach (string name in names)
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tabs", name), Path.Combine(dir, name));
         return dir;
@@ -54,11 +49,6 @@ public class TabsTests
     {
         return target.GetType().GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance)
             .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(target, args);
-    }
-
-    private static T Field<T>(object target, string name)
-    {
-        return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
     }
 
     /// <summary>Runs the program with the script, and checks that the script ran to its end.</summary>
@@ -449,37 +439,24 @@ public class TabsTests
     /// <summary>Runs the compare dialog on two texts and returns both sides and the marked lines.</summary>
     private static Tuple<string, string, List<int>> Compare(string leftText, string rightText, string option)
     {
-        string dir = Path.Combine(Path.GetTempPath(), "tabs-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(dir);
+        string dir = TempDir();
         File.WriteAllText(Path.Combine(dir, "l.nc"), leftText);
         File.WriteAllText(Path.Combine(dir, "r.nc"), rightText);
-        Tuple<string, string, List<int>> result = null;
-        Exception failure = null;
-        Thread thread = new Thread(() =>
+        return Ui.Run(() =>
         {
-            try
+            using (CompareForm form = new CompareForm())
             {
-                using (CompareForm form = new CompareForm())
-                {
-                    form.SetRightFile(Path.Combine(dir, "l.nc"));
-                    form.SetLeftFile(Path.Combine(dir, "r.nc"));
-                    if (option != null)
-                        Field<CheckBox>(form, option).Checked = true;
-                    Call(form, "MarkDiffPairwise", Field<Button>(form, "btnStartVergleich"), EventArgs.Empty);
-                    TextEditorControl original = Field<TextEditorControl>(form, "rchtbxTNCOriginal");
-                    TextEditorControl compare = Field<TextEditorControl>(form, "tbxTNCCompare");
-                    result = Tuple.Create(original.Text.Replace("\r\n", "\n"), compare.Text.Replace("\r\n", "\n"),
-                        original.Document.BookmarkManager.Marks.Select(b => b.LineNumber).ToList());
-                }
+                form.SetRightFile(Path.Combine(dir, "l.nc"));
+                form.SetLeftFile(Path.Combine(dir, "r.nc"));
+                if (option != null)
+                    Field<CheckBox>(form, option).Checked = true;
+                Call(form, "MarkDiffPairwise", Field<Button>(form, "btnStartVergleich"), EventArgs.Empty);
+                TextEditorControl original = Field<TextEditorControl>(form, "rchtbxTNCOriginal");
+                TextEditorControl compare = Field<TextEditorControl>(form, "tbxTNCCompare");
+                return Tuple.Create(original.Text.Replace("\r\n", "\n"), compare.Text.Replace("\r\n", "\n"),
+                    original.Document.BookmarkManager.Marks.Select(b => b.LineNumber).ToList());
             }
-            catch (Exception ex) { failure = ex; }
-        });
-        thread.SetApartmentState(ApartmentState.STA);
-        thread.Start();
-        thread.Join();
-        if (failure != null)
-            throw new Exception("compare failed", failure);
-        return result;
+        }, f => null);
     }
 
     [Fact]

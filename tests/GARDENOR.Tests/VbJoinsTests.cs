@@ -6,6 +6,7 @@ using System.Reflection;
 using System.Windows.Forms;
 using DevComponents.DotNetBar;
 using Xunit;
+using static TestKit;
 
 /// <summary>
 /// The program's joins to the Visual Basic parts: the NC9200 unit's settings sent from the
@@ -14,41 +15,30 @@ using Xunit;
 [Collection("MainForm")]
 public class VbJoinsTests
 {
-    private static string SR(int id)
-    {
-        return StringResources.GetResourceString(id);
-    }
-
-    private static void Press(Form form, string button)
-    {
-        Control control = (Control)form.GetType().GetField(button, BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance).GetValue(form);
-        typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
-    }
-
     [Fact]
     public void SavingAnAdapterProfileSendsItsSettingsToTheUnitAtItsAddress()
     {
         const string mac = "00.50.C2.7A.1.5";
-        string profile = SR(-753104422);
+        string profile = S(-753104422);
         string folder = Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar;
         ProgramRun.FreshSettings();
         File.WriteAllText(folder + profile, string.Empty);
-        File.Delete(folder + profile + SR(-753103138));
-        GARDENOR.cSettings file = new GARDENOR.cSettings(folder + profile + SR(-753103138));
-        string section = SR(-753095009);
-        file.WriteInteger(SR(-753104491), SR(-753118035), 8);
-        file.WriteInteger(SR(-753104491), SR(-753077684), 6);     // transfer mode 6: the adapter
+        File.Delete(folder + profile + S(-753103138));
+        GARDENOR.cSettings file = new GARDENOR.cSettings(folder + profile + S(-753103138));
+        string section = S(-753095009);
+        file.WriteInteger(S(-753104491), S(-753118035), 8);
+        file.WriteInteger(S(-753104491), S(-753077684), 6);     // transfer mode 6: the adapter
         file.WriteString(section, "UnitAddress", "127.0.0.1");
-        file.WriteString(section, SR(-753083303), mac);
-        file.WriteString(section, SR(-753083349), "127.0.0.1");
-        file.WriteString(section, SR(-753083250), "255.0.0.0");
-        file.WriteString(section, SR(-753083226), "127.0.0.254");
-        file.WriteString(section, SR(-753083097), "30");
-        file.WriteString(section, SR(-753083133), "0");
-        file.WriteString(section, SR(-753083147), SR(-753092737));  // list picks: buffer, baud, data bits
-        file.WriteString(section, SR(-753083336), SR(-753080390));
-        file.WriteString(section, SR(-753083164), SR(-753074391));
-        file.WriteInteger(section, SR(-753083319), 2);            // protocol code 13
+        file.WriteString(section, S(-753083303), mac);
+        file.WriteString(section, S(-753083349), "127.0.0.1");
+        file.WriteString(section, S(-753083250), "255.0.0.0");
+        file.WriteString(section, S(-753083226), "127.0.0.254");
+        file.WriteString(section, S(-753083097), "30");
+        file.WriteString(section, S(-753083133), "0");
+        file.WriteString(section, S(-753083147), S(-753092737));  // list picks: buffer, baud, data bits
+        file.WriteString(section, S(-753083336), S(-753080390));
+        file.WriteString(section, S(-753083164), S(-753074391));
+        file.WriteInteger(section, S(-753083319), 2);            // protocol code 13
         Exception failure = null;
         bool saving = false, saved = false;
         ProgramRun run = new ProgramRun();
@@ -83,10 +73,10 @@ public class VbJoinsTests
                 });
                 Assert.Null(failure);
                 Assert.True(saved);
-                Assert.DoesNotContain(run.Dialogs, d => d.EndsWith("|" + SR(-753077564)));
+                Assert.DoesNotContain(run.Dialogs, d => d.EndsWith("|" + S(-753077564)));
                 Assert.Equal(profile, unit.Settings["NA"]);
                 Assert.Equal("127.0.0.1", unit.Settings["IP"]);
-                Assert.Equal(SR(-753080390), unit.Settings["BR"]);
+                Assert.Equal(S(-753080390), unit.Settings["BR"]);
                 Assert.Equal("13", unit.Settings["PR"]);
                 Assert.Equal("1", unit.Settings["WX"]);
             }
@@ -94,7 +84,7 @@ public class VbJoinsTests
         finally
         {
             File.Delete(folder + profile);
-            File.Delete(folder + profile + SR(-753103138));
+            File.Delete(folder + profile + S(-753103138));
         }
     }
 
@@ -106,9 +96,9 @@ public class VbJoinsTests
     [Fact]
     public void ScriptButtonsRunTheirScriptsAndReportAnErrorAtItsLine()
     {
-        string startup = Application.StartupPath + SR(-753120824);
-        string macro = Application.StartupPath + SR(-753120790);
-        string init = Application.StartupPath + SR(-753120252);
+        string startup = Application.StartupPath + S(-753120824);
+        string macro = Application.StartupPath + S(-753120790);
+        string init = Application.StartupPath + S(-753120252);
         File.WriteAllText(startup, "N = 0\r\nDO\r\nN = N + 2\r\nIF N > 5 THEN EXIT DO\r\nLOOP\r\nMSGBOX(ABS(0 - N))\r\n");
         File.WriteAllText(macro, "S = 0\r\nFOR I = 1 TO 9 STEP 2\r\nS = S + I\r\nNEXT\r\nMSGBOX(ROUND(S / 2))\r\n");
         File.WriteAllText(init, "T = 1\r\nFOR I = 1 TO 5\r\nT = T * I\r\nNEXT\r\nMSGBOX(COS(0) + T)\r\n");
