@@ -58,40 +58,27 @@ namespace GARDENOR.Tests
         }
 
         [Fact]
-        public void RenumberNumbersTheBlocksFromStartByStepAndReportsProgress()
+        public void RenumberNumbersFromStartByStepAddsMissingNumbersAndStartsAgainAboveTheHighest()
         {
             WorkResult r = Run("Renumber", Program, 100, 5, 0, "N", "%", false, false, false, false, false);
             Assert.Equal("N100 G0 X1\nN105 G1 X2", r.Text);
             SpinWait.SpinUntil(() => r.Progress.ToArray().Length > 0 && Array.IndexOf(r.Progress.ToArray(), 100) >= 0, 5000);
             Assert.Contains(100, r.Progress.ToArray());
-        }
-
-        [Fact]
-        public void RenumberAddsMissingNumbersButSkipsTapeStartProgramAndCommentLines()
-        {
+            // Tape start, program and comment lines are skipped.
             string text = "%\r\nO1000\r\n(PART)\r\nG0 X1\r\n/N7 G1 X2\r\nM30\r\n";
-            WorkResult r = Run("Renumber", text, 10, 10, 9999, "N", "%", true, true, true, true, false);
+            r = Run("Renumber", text, 10, 10, 9999, "N", "%", true, true, true, true, false);
             Assert.Equal("%\r\nO1000\r\n(PART)\r\nN0010 G0 X1\r\n/N0020 G1 X2\r\nN0030 M30\r\n", r.Text);
-        }
-
-        [Fact]
-        public void RenumberStartsAgainAboveTheHighestNumber()
-        {
-            WorkResult r = Run("Renumber", "N1 A\nN2 B\nN3 C", 8, 1, 9, "N", "", false, false, false, false, false);
+            r = Run("Renumber", "N1 A\nN2 B\nN3 C", 8, 1, 9, "N", "", false, false, false, false, false);
             Assert.Equal("N8 A\nN9 B\nN8 C", r.Text);
         }
 
         [Fact]
-        public void ShiftValuesAddsTheOffsetToTheChosenAddressesOnly()
+        public void ShiftValuesAddsTheOffsetToTheChosenAddressesAndCountsWhatIsNoNumber()
         {
             WorkResult r = Run("ShiftValues", "N10 G0 X1 Y-2.5 (X1)\nN20 G1 X2. Z3", 0, "1.5", "X");
             Assert.Equal("N10 G0 X2.5 Y-2.5 (X1)\nN20 G1 X3.5 Z3", r.Text);
             Assert.Equal(0, r.Errors);
-        }
 
-        [Fact]
-        public void ShiftValuesCountsValuesThatAreNoNumbersAndAnInvalidOffset()
-        {
             WorkResult words = Run("ShiftValues", "G1 X#101 Y1,5", 0, "-1", string.Empty);
             Assert.Equal("G1 X#101 Y0,5", words.Text);
             Assert.Equal(1, words.Errors);
