@@ -381,30 +381,36 @@ public class TabsTests
     [Fact]
     public void ProfileHighlighterAndFoldingOnAnEditorTab()
     {
-        string dir = Files("highlight.nc", "profile.ini");
-        string profileFile = Path.Combine(dir, "profile.ini");
+        string dir = Files("highlight.nc");
+        // The default profile's rules file and folding file, where the program looks for them.
+        string rules = Application.StartupPath + S(-753116580) + S(-753092943) + S(-753103392);
+        string folds = Path.Combine(Application.StartupPath, S(-753092943) + ".ftd");
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "tabs", "profile.ini"), rules, true);
+        File.Copy(rules, folds, true);
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        try
         {
-            r.Drop(Path.Combine(dir, "highlight.nc"));
-            IDocument document = r.Editor.Document;
-            // As OpenDocument sets them up from the profile file.
-            document.HighlightingStrategy = new IniHighlighter(profileFile);
-            IniFoldingStrategy folding = new IniFoldingStrategy();
-            folding.LoadPatterns(profileFile);
-            document.FoldingManager.FoldingStrategy = folding;
-            document.FoldingManager.UpdateFoldings(null, null);
-
-            document.HighlightingStrategy.MarkTokens(document);
-            List<TextWord> words = document.GetLineSegment(0).Words;
-            Assert.Contains(words, w => w.Word == "X1.5" && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
-            Assert.Contains(words, w => w.Word == "(COMMENT)" && w.Color.ToArgb() == System.Drawing.Color.Blue.ToArgb());
-            Assert.DoesNotContain(words, w => w.Word.StartsWith("N10") && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
-            // One region, from the start marker line to the line before the end marker.
-            FoldMarker fold = document.FoldingManager.FoldMarker.Single();
-            Assert.Equal(1, fold.StartLine);
-            Assert.Equal(3, fold.EndLine);
-        });
+            Run(new ProgramRun(), r =>
+            {
+                r.Drop(Path.Combine(dir, "highlight.nc"));
+                r.Click("foldingItem");
+                IDocument document = r.Editor.Document;
+                document.HighlightingStrategy.MarkTokens(document);
+                List<TextWord> words = document.GetLineSegment(0).Words;
+                Assert.Contains(words, w => w.Word == "X1.5" && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
+                Assert.Contains(words, w => w.Word == "(COMMENT)" && w.Color.ToArgb() == System.Drawing.Color.Blue.ToArgb());
+                Assert.DoesNotContain(words, w => w.Word.StartsWith("N10") && w.Color.ToArgb() == System.Drawing.Color.Red.ToArgb());
+                // One region, from the start marker line to the line before the end marker.
+                FoldMarker fold = document.FoldingManager.FoldMarker.Single();
+                Assert.Equal(1, fold.StartLine);
+                Assert.Equal(3, fold.EndLine);
+            });
+        }
+        finally
+        {
+            File.Delete(rules);
+            File.Delete(folds);
+        }
     }
 
     [Fact]
