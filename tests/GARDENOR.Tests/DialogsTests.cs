@@ -20,11 +20,16 @@ using static TestKit;
 [Collection("MainForm")]
 public class DialogsTests : IDisposable
 {
-    /// <summary>The profile a test made is taken away again, so the next start finds none.</summary>
+    /// <summary>
+    /// The profile a test made is taken away again, so the next start finds none; so are the files
+    /// the forms write beside the program (the options' start-up file, the language template).
+    /// </summary>
     public void Dispose()
     {
         File.Delete(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile);
         File.Delete(ProfileFile);
+        File.Delete(Application.StartupPath + S(-753137273));
+        File.Delete(Application.StartupPath + S(-753104483) + S(-753104461) + S(-753104447) + ".template");
     }
 
     /// <summary>Runs a form on its own UI thread, as the program's forms run.</summary>

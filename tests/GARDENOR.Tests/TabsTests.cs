@@ -133,7 +133,9 @@ public class TabsTests
         string dir = Files("prog.nc", "prog.sub");
         string template = Template(dir, s => s.WriteInteger(S(-753090037), S(-753118459), 1));
         // The dialog lists the profiles of the program folder's Ext folder.
-        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Ext"));
+        string ext = Path.Combine(Application.StartupPath, "Ext");
+        bool made = !Directory.Exists(ext);
+        Directory.CreateDirectory(ext);
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
         run.Answer = f =>
@@ -149,17 +151,25 @@ public class TabsTests
             }
             return DialogResult.OK;
         };
-        Run(run, r =>
+        try
         {
-            r.Drop(Path.Combine(dir, "prog.nc"));
-            r.Drop(Path.Combine(dir, "prog.sub"));
-            r.Click("StopMacroButton");
-            // The two plain tabs are replaced by one compare tab holding both files.
-            Assert.Equal("EditorTab3", r.Document.GetType().Name);
-            Assert.Equal(1, r.Tabs.Tabs.Count);
-            Assert.Contains("N20 M30", (string)Call(r.Document, "GetDocumentText"));
-            Assert.Contains("T3 D3", (string)Call(r.Document, "GetStatusText"));
-        });
+            Run(run, r =>
+            {
+                r.Drop(Path.Combine(dir, "prog.nc"));
+                r.Drop(Path.Combine(dir, "prog.sub"));
+                r.Click("StopMacroButton");
+                // The two plain tabs are replaced by one compare tab holding both files.
+                Assert.Equal("EditorTab3", r.Document.GetType().Name);
+                Assert.Equal(1, r.Tabs.Tabs.Count);
+                Assert.Contains("N20 M30", (string)Call(r.Document, "GetDocumentText"));
+                Assert.Contains("T3 D3", (string)Call(r.Document, "GetStatusText"));
+            });
+        }
+        finally
+        {
+            if (made)
+                Directory.Delete(ext, true);
+        }
     }
 
     [Fact]
