@@ -162,6 +162,13 @@ public class CommsTests : IDisposable
         return Start("python3", Path.Combine(Stubs, "SerialMachine", "serial_machine.py") + " " + dir + "/machine " + dir + "/store " + arguments);
     }
 
+    /// <summary>What the machine stored, once it has the length expected (the last bytes may still be on the line).</summary>
+    private static string Stored(string store, int length)
+    {
+        SpinWait.SpinUntil(() => File.Exists(store) && new FileInfo(store).Length >= length, 10000);
+        return File.ReadAllText(store);
+    }
+
     private static DialogResult? KeepTransferOpen(Form f)
     {
         return f is SerialTransferForm || f is TransferDialog || f is TransferDialog2 || f is FileTransferForm ? DialogResult.None : (DialogResult?)null;
@@ -179,8 +186,7 @@ public class CommsTests : IDisposable
         {
             machine = Machine(dir, "");
             Send(dir + "/O1000.nc", KeepTransferOpen);
-            Thread.Sleep(500);
-            Assert.Equal(program, File.ReadAllText(dir + "/store"));
+            Assert.Equal(program, Stored(dir + "/store", program.Length));
         }
         finally
         {
@@ -202,10 +208,10 @@ public class CommsTests : IDisposable
             machine = Machine(dir, "--xon");
             Send(dir + "/O2000.nc", f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null, "(CHANGED)\r\n",
                 r => text = r.Document.GetFileName());
-            Thread.Sleep(500);
             Assert.StartsWith("(CHANGED)", text);
             Assert.True(text.Length > 2048);
-            Assert.Equal(AppPaths.bju(text.Substring(0, 2048), "\r\n"), File.ReadAllText(dir + "/store"));
+            string sent = AppPaths.bju(text.Substring(0, 2048), "\r\n");
+            Assert.Equal(sent, Stored(dir + "/store", sent.Length));
         }
         finally
         {

@@ -26,7 +26,7 @@ Public Class AlderiaTests
             upd.SearchForUnit(DeviceIp)
             Threading.Thread.Sleep(300)
             upd.RequesteXteded(DeviceIp)
-            Threading.Thread.Sleep(300)
+            Threading.SpinWait.SpinUntil(Function() info IsNot Nothing, 5000)
             upd.Close()
             Assert.Equal({DeviceMac}, upd.UnitList.ToArray)
             Assert.Equal(DeviceMac & "|" & DeviceIp & "|" & device.Info, info)
