@@ -337,6 +337,29 @@ public class MainFormTests
     }
 
     [Fact]
+    public void ShiftValuesTakesItsOffsetAndAddressesFromItsDialog()
+    {
+        string path = NcFile();
+        ProgramRun.FreshSettings();
+        ProgramRun run = new ProgramRun();
+        run.Answer = f =>
+        {
+            if (!(f is OptionsDialog3))
+                return null;
+            TestKit.Field<RadioButton>(f, "radioOption0").Checked = true;
+            TestKit.Field<Control>(f, "option0PrimaryTextBox").Text = "1";
+            TestKit.Field<Control>(f, "option0SecondaryTextBox").Text = "X";
+            return DialogResult.OK;
+        };
+        run.Run(r =>
+        {
+            r.Drop(path);
+            r.Click("ProfileResetButton");
+            Assert.StartsWith("N10 G0 X2.5 Y2\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+        });
+    }
+
+    [Fact]
     public void ScriptsMenuRunsTheScriptAndReportsItsErrorLine()
     {
         string good = NcFile("N = 0\r\nFOR I = 1 TO 4\r\nN = N + I\r\nNEXT\r\nMSGBOX(N)\r\n", ".bas");
