@@ -221,41 +221,26 @@ public class TabsTests
         });
     }
 
-    private static void OpenThreeFileSet(ProgramRun r, string dir)
+    [Fact]
+    public void ThreeFileSetOpensAsOneSessionTabThatSavesEachPaneAndSplitsIntoPlainTabs()
     {
+        string dir = Files("set.nc", "set.sub", "set.dat");
         string template = Template(dir, s =>
         {
             s.WriteInteger(S(-753090037), S(-753119051), 1);
             s.WriteInteger(S(-753090037), S(-753118459), 6);   // open mode 6: session of three
         });
-        r.Form.OpenDocument(Path.Combine(dir, "set.nc"), null, null, null, string.Empty, ThreeFileProfile(template), null, null);
-    }
-
-    [Fact]
-    public void ThreeFileSetOpensAsOneTab()
-    {
-        string dir = Files("set.nc", "set.sub", "set.dat");
+        string profile = ThreeFileProfile(template);
         ProgramRun.FreshSettings();
         Run(new ProgramRun(), r =>
         {
-            OpenThreeFileSet(r, dir);
+            r.Form.OpenDocument(Path.Combine(dir, "set.nc"), null, null, null, string.Empty, profile, null, null);
             Assert.Equal(1, r.Tabs.Tabs.Count);
             Assert.Equal("EditorTab2", r.Document.GetType().Name);
             Assert.Equal("N10 G0 X1\nN20 M30\n", ((string)Call(r.Document, "GetHeader")).Replace("\r\n", "\n"));
             Assert.Equal("T1 D1\n", ((string)Call(r.Document, "GetFooter")).Replace("\r\n", "\n"));
             Assert.Equal("P1 = 5\nP2 = 7\n", ((string)Call(r.Document, "GetStatus")).Replace("\r\n", "\n"));
             Assert.Equal(Path.Combine(dir, "set.dat"), Call(r.Document, "GetThirdFilePath"));
-        });
-    }
-
-    [Fact]
-    public void SessionTabSavesEachPaneAndSplitsIntoPlainTabs()
-    {
-        string dir = Files("set.nc", "set.sub", "set.dat");
-        ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
-        {
-            OpenThreeFileSet(r, dir);
             IDocumentTab session = r.Document;
             session.GetPreviewEditor().Document.Insert(0, "P0 = 1\n");
             session.SaveFile2(string.Empty);
