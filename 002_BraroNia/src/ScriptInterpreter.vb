@@ -211,10 +211,10 @@ Public Class ScriptInterpreter
                                 If sToken <> "" Then TokenPos = iChar : Return sToken
                         End Select
                     End If
-                ' Each of = < > & comes back as a one-character token, so "<=" arrives as two
-                ' tokens.
+                ' Outside parentheses each of = < > & comes back as a one-character token, so "<="
+                ' arrives as two tokens.
                 Case "=", "<", ">", "&" ' Handle all operators
-                    If InString Then
+                    If InString OrElse Open1 > 0 Then
                         sToken &= sChar : TokenPos = iChar + 1
                     Else
                         If sToken = "" Then

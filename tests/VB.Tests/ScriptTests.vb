@@ -54,6 +54,14 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub AmpersandInsideACallJoinsItsArgument()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript(String.Join(vbCrLf, "N = 3", "REPORT(""N="" & N)", "REPORT(TRIM(""x "") & N)"), errs)
+        Assert.Empty(errs)
+        Assert.Equal({"N=3", "x3"}, r)
+    End Sub
+
+    <Fact>
     Public Sub ErrorInsideDoEndsTheScript()
         Dim errs As List(Of String) = Nothing
         Dim r As List(Of String) = Nothing
