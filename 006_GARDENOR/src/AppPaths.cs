@@ -518,20 +518,19 @@ public static partial class AppPaths
         }
     }
 
-    // ---- header templates (OptionsForm2) ----
+    // ---- renumber preview (OptionsForm2) ----
 
-    /// <summary>Fills the header template's {0}.. placeholders with the curve values in the order given.</summary>
-    public static string buildHeader(string header, int radiusStart, int radius, int scale, string variable, string format,
-        bool option1, bool option2, bool option3, bool option4, bool option5, object tag)
+    /// <summary>The renumber dialog's preview: <see cref="Renumber"/> on the sample text, without a worker.</summary>
+    public static string buildHeader(string text, int start, int step, int maxNumber, string address, string skipChars,
+        bool addMissing, bool skipComments, bool spaceAfter, bool leadingZeros, bool restartAtProgram, object tag)
     {
-        return string.Format(CultureInfo.InvariantCulture, header ?? string.Empty, radiusStart, radius, scale, variable, format,
-            option1, option2, option3, option4, option5);
+        return Renumber(text, start, step, maxNumber, address, skipChars, addMissing, skipComments, spaceAfter, leadingZeros, restartAtProgram, null);
     }
 
-    /// <summary>Fills the file header template's {0} placeholder with the option value.</summary>
-    public static string buildFileHeader(string header, bool option, object tag)
+    /// <summary>The remove mode's preview: <see cref="RemoveBlockNumbers"/> on the sample text, without a worker.</summary>
+    public static string buildFileHeader(string text, bool keepJumpTargets, object tag)
     {
-        return string.Format(CultureInfo.InvariantCulture, header ?? string.Empty, option);
+        return RemoveBlockNumbers(text, keepJumpTargets, null);
     }
 
     // ---- shared folder ----

@@ -288,7 +288,10 @@ public sealed class ColorRuleForm : Form {
 	private void OnOpenClick(object sender, EventArgs e) {
 		OpenFileDialog dialog = new OpenFileDialog();
 		dialog.InitialDirectory = Application.StartupPath + StringResources.GetResourceString(-753103437);
-		dialog.Filter = StringResources.GetResourceString(-753103421);
+		try {
+			dialog.Filter = StringResources.GetResourceString(-753103421);
+		} catch (ArgumentException) {
+		}
 		dialog.DefaultExt = StringResources.GetResourceString(-753103392);
 		if (dialog.ShowDialog() == DialogResult.OK) {
 			this.LoadRules(dialog.FileName);
@@ -299,7 +302,10 @@ public sealed class ColorRuleForm : Form {
 	private void OnSaveAsClick(object sender, EventArgs e) {
 		SaveFileDialog dialog = new SaveFileDialog();
 		dialog.InitialDirectory = Application.StartupPath + StringResources.GetResourceString(-753103437);
-		dialog.Filter = StringResources.GetResourceString(-753103421);
+		try {
+			dialog.Filter = StringResources.GetResourceString(-753103421);
+		} catch (ArgumentException) {
+		}
 		dialog.DefaultExt = StringResources.GetResourceString(-753103392);
 		if (dialog.ShowDialog() == DialogResult.OK) {
 			this.SaveRules(dialog.FileName);

@@ -108,9 +108,15 @@ public sealed class FileBrowserForm3 : Form
 	{
 		cSettings cSettings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
 		SaveFileDialog saveFileDialog = new SaveFileDialog();
-		string text = cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234)) + StringResources.GetResourceString(-753093221) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093230));
-		text = text + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093176)) + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
-		saveFileDialog.Filter = text;
+		try
+		{
+			string text = cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234)) + StringResources.GetResourceString(-753093221) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093230));
+			text = text + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093176)) + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
+			saveFileDialog.Filter = text;
+		}
+		catch (ArgumentException)
+		{
+		}
 		// A filter value equal to the shared resource string is swapped for a fixed default
 		// extension instead of being used as is.
 		if (cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753103091)) == StringResources.GetResourceString(-753093154))

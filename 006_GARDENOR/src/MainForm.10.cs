@@ -677,7 +677,13 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
   {
     OpenFileDialog dlg = new OpenFileDialog();
     dlg.FileName = StringResources.GetResourceString(-753119749);
-    dlg.Filter = StringResources.GetResourceString(-753122807);
+    try
+    {
+      dlg.Filter = StringResources.GetResourceString(-753122807);
+    }
+    catch (ArgumentException)
+    {
+    }
     if (dlg.ShowDialog() == DialogResult.OK)
     {
       string sTarget = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + StringResources.GetResourceString(-753122799);

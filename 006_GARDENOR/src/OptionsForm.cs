@@ -736,7 +736,13 @@ public sealed class OptionsForm : Form
 		OpenFileDialog fileDialog = new OpenFileDialog();
 		fileDialog.Title = StringResources.GetResourceString(-753136440);
 		fileDialog.FileName = StringResources.GetResourceString(-753104422);
-		fileDialog.Filter = StringResources.GetResourceString(-753136409);
+		try
+		{
+			fileDialog.Filter = StringResources.GetResourceString(-753136409);
+		}
+		catch (ArgumentException)
+		{
+		}
 		fileDialog.Multiselect = true;
 		fileDialog.CheckFileExists = true;
 		// Each file that already exists under the target folder is reported and skipped. The rest

@@ -373,9 +373,15 @@ public sealed class ProfileDialog : Form
         if (browseMode == 0)
         {
             OpenFileDialog openDialog = new OpenFileDialog();
-            openDialog.Filter = Path.GetFileNameWithoutExtension(profileSettings.Path) + StringResources.GetResourceString(-753103105)
-                + AppPaths.BuildFilterPattern(profileSettings.ReadString("NcEdit", StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
-            openDialog.Filter += StringResources.GetResourceString(-753103097);
+            try
+            {
+                openDialog.Filter = Path.GetFileNameWithoutExtension(profileSettings.Path) + StringResources.GetResourceString(-753103105)
+                    + AppPaths.BuildFilterPattern(profileSettings.ReadString("NcEdit", StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
+                openDialog.Filter += StringResources.GetResourceString(-753103097);
+            }
+            catch (ArgumentException)
+            {
+            }
             if (openDialog.ShowDialog() == DialogResult.OK)
             {
                 var item = new MainForm.NamedValue();

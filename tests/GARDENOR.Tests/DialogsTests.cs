@@ -497,6 +497,102 @@ public class DialogsTests : IDisposable
         });
     }
 
+    // ---- received programs (FileBrowserForm3, MainForm's inbox) ----
+
+    [Fact]
+    public void InboxMovesTheChosenProgramToWhereTheSaveDialogPointsDespiteItsHiddenFilter()
+    {
+        string inbox = TempDir(), target = Path.Combine(TempDir(), "moved.nc");
+        // The inbox lists its folder's files; it reaches each through the hidden path separator.
+        File.WriteAllText(Path.Combine(inbox, "O1000.nc"), string.Empty);
+        string received = inbox + S(-753104483) + "O1000.nc";
+        File.WriteAllText(received, "G0 X1\n");
+        // The machine the inbox lists when no machine is picked (the stand-in pattern is its id).
+        string machine = AppPaths.biy() + S(-753100275) + S(-753103138);
+        new GARDENOR.cSettings(machine).WriteString(S(-753104426), S(-753104392), inbox);
+        try
+        {
+            OnUiThread(() =>
+            {
+                using (FileBrowserForm3 form = new FileBrowserForm3())
+                {
+                    form.Show();
+                    ListView list = Field<ListView>(form, "lv_backups");
+                    list.Items[0].Selected = true;
+                    Press(form, "btnSave");
+                    form.Close();
+                }
+            }, f =>
+            {
+                if (f.GetType().Name != "DialogForm")
+                    return null;
+                f.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = target;
+                f.Controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
+                return DialogResult.OK;
+            });
+        }
+        finally
+        {
+            File.Delete(machine);
+        }
+        Assert.Equal("G0 X1\n", File.ReadAllText(target));
+        Assert.False(File.Exists(received));
+    }
+
+    // ---- transfer log (SerialTransferForm's owner-drawn log list) ----
+
+    [Fact]
+    public void TransferLogDrawsItsLines()
+    {
+        ProgramRun.FreshSettings();
+        OnUiThread(() =>
+        {
+            using (SerialTransferForm form = new SerialTransferForm())
+            {
+                form.Show();
+                ListBox log = Field<ListBox>(form, "logListBox");
+                log.Visible = true;
+                typeof(SerialTransferForm).GetMethod("AppendLog", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { "MMMMMMMM\nMMMMMMMM" });
+                using (Bitmap bitmap = new Bitmap(log.Width, log.Height))
+                {
+                    log.DrawToBitmap(bitmap, new Rectangle(0, 0, log.Width, log.Height));
+                    bool drawn = false;
+                    for (int x = 2; x < 80 && !drawn; x++)
+                        for (int y = 2; y < log.ItemHeight * 2 && !drawn; y++)
+                            drawn = bitmap.GetPixel(x, y).ToArgb() == Color.Black.ToArgb();
+                    Assert.True(drawn);
+                }
+                form.Close();
+            }
+        });
+    }
+
+    // ---- renumber (OptionsForm2, MainForm's renumber command) ----
+
+    [Fact]
+    public void RenumberPreviewShowsTheProgramRenumberedOrWithoutItsNumbers()
+    {
+        ProgramRun.FreshSettings();
+        OnUiThread(() =>
+        {
+            using (OptionsForm2 form = new OptionsForm2())
+            {
+                form.SetSourceText("N10 G0 X1\nN20 G1 X2");
+                form.Show();
+                foreach (string[] field in new[] { new[] { "editRadiusStart", "100" }, new[] { "editRadius", "5" }, new[] { "editScale", "0" }, new[] { "textBoxX4", "N" }, new[] { "textBoxX3", "%" } })
+                    Field<Control>(form, field[0]).Text = field[1];
+                foreach (string box in new[] { "checkBoxX1", "checkVarDim", "checkShowTool", "checkClearBefore", "checkAutObj" })
+                    Field<CheckBoxX>(form, box).Checked = false;
+                Control preview = Field<Control>(form, "editResult");
+                Press(form, "RadioProgram");
+                Assert.Equal("N100 G0 X1\nN105 G1 X2", preview.Text);
+                Press(form, "RadioFile");
+                Assert.Equal("G0 X1\nG1 X2", preview.Text);
+                form.Close();
+            }
+        });
+    }
+
     // ---- calculator (CalculatorForm from the ribbon) ----
 
     [Fact]
