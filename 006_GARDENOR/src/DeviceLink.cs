@@ -283,7 +283,7 @@ internal sealed partial class DeviceLink
 		}
 		length = (short)text.Length;
 		// The CRC covers the text and end marker but not the start marker.
-		checksum = CrcCalculator.ComputeCrc(0UL, Encoding.Default.GetBytes(string.Concat(text, endMarker))).ToString(StringResources.GetResourceString(-753092657));
+		checksum = CrcCalculator.ComputeCrc(0UL, Encoding.GetEncoding(1252).GetBytes(string.Concat(text, endMarker))).ToString(StringResources.GetResourceString(-753092657));
 		// Digits are reversed, then hex letters a-f become ':' through '?', the characters just
 		// after '9'. Each digit becomes '0' plus its value, so "1a" turns into ":1".
 		checksum = DeviceLink.ReverseString(checksum);
@@ -293,7 +293,7 @@ internal sealed partial class DeviceLink
 		checksum = checksum.Replace('d', '=');
 		checksum = checksum.Replace('e', '>');
 		checksum = checksum.Replace('f', '?');
-		data = Encoding.Default.GetBytes(string.Concat(new string[] { startMarker, text, endMarker, checksum }));
+		data = Encoding.GetEncoding(1252).GetBytes(string.Concat(new string[] { startMarker, text, endMarker, checksum }));
 		this.serialPort.Write(data, 0, data.Length);
 		tickCount = Environment.TickCount;
 		bool answered = false;
@@ -358,7 +358,7 @@ internal sealed partial class DeviceLink
 		// The prefix counts the text plus 2 and is sent as two bytes, high byte first.
 		short length = (short)text.Length;
 		length += 2;
-		byte[] bytes = Encoding.Default.GetBytes(string.Concat(this.EncodeLength(length), startMarker, text, endMarker));
+		byte[] bytes = Encoding.GetEncoding(1252).GetBytes(string.Concat(this.EncodeLength(length), startMarker, text, endMarker));
 		client.Send(bytes);
 		Console.WriteLine(string.Concat(StringResources.GetResourceString(-753092642), text, StringResources.GetResourceString(-753092785), length.ToString(CultureInfo.InvariantCulture), StringResources.GetResourceString(-753092793)));
 		return string.Concat(StringResources.GetResourceString(-753092785), length.ToString(CultureInfo.InvariantCulture), StringResources.GetResourceString(-753092629), text);
@@ -375,7 +375,7 @@ internal sealed partial class DeviceLink
 		// big-endian: 300 becomes 0x01 0x2C.
 		byte[] bytes = BitConverter.GetBytes(length);
 		Array.Reverse(bytes);
-		return Encoding.Default.GetString(bytes);
+		return Encoding.GetEncoding(1252).GetString(bytes);
 	}
 
 	/// <summary>
@@ -389,7 +389,7 @@ internal sealed partial class DeviceLink
 		data = this.tcpBuffer + data;
 		while (data.Length > 2)
 		{
-			byte[] lengthBytes = Encoding.Default.GetBytes(data.ToCharArray(), 0, 2);
+			byte[] lengthBytes = Encoding.GetEncoding(1252).GetBytes(data.ToCharArray(), 0, 2);
 			Array.Reverse(lengthBytes);
 			length = BitConverter.ToUInt16(lengthBytes, 0);
 			if (length > data.Length - 2)

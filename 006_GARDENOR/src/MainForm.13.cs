@@ -249,36 +249,74 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     }
 
     /// <summary>
-    /// Receives a program from the machine, the counterpart of RunOnTempCopy's send. The serial
-    /// transfer (mode 0) receives; the program lands in the profile's folder, the inbox that
-    /// FileBrowserForm3 lists and moves from, named by the time it came. A profile without that
-    /// folder opens it in a new tab.
+    /// Receives programs from the machine, the counterpart of RunOnTempCopy's send, by the
+    /// profile's transfer mode as OpenFileByMode sends: mode 0 over the serial line, 6 through the
+    /// NC9200 unit, 2 from the files picked on the FTP server, 4 from those picked on the device.
+    /// A program lands in the profile's folder, the inbox that FileBrowserForm3 lists and moves
+    /// from, under its name or the time it came. A profile without that folder opens it in a new tab.
     /// </summary>
     private void OnActionClicked(object sender, EventArgs e)
     {
-        if (fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0) != 0)
-            return;
+        int mode = fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
         refreshTimer.Enabled = false;
-        SerialTransferForm serialTransferForm = new SerialTransferForm()
+        if (mode == 0 || mode == 6)
         {
-            Settings = fileSettings,
-            Text = language.GetText(StringResources.GetResourceString(-753097938))
-        };
-        serialTransferForm.SetFilePath(string.Empty);
-        serialTransferForm.PortValueLabel.Text = Path.GetFileNameWithoutExtension(fileSettings.Path);
-        string inbox = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
-        if (serialTransferForm.ShowTransferDialog(this, SerialTransferForm.TransferMode.Receive) == DialogResult.OK && serialTransferForm.GetDataBytes() != null)
+            SerialTransferForm serialTransferForm = mode == 0 ? new SerialTransferForm() : new NewFileDialog();
+            serialTransferForm.Settings = fileSettings;
+            serialTransferForm.Text = language.GetText(StringResources.GetResourceString(-753097938));
+            serialTransferForm.SetFilePath(string.Empty);
+            serialTransferForm.PortValueLabel.Text = Path.GetFileNameWithoutExtension(fileSettings.Path);
+            if (serialTransferForm.ShowTransferDialog(this, SerialTransferForm.TransferMode.Receive) == DialogResult.OK && serialTransferForm.GetDataBytes() != null)
+                LandReceived(DateTime.Now.ToString("yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture), serialTransferForm.GetDataBytes());
+        }
+        else if (mode == 2)
         {
-            if (inbox.Length == 0)
-                CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(serialTransferForm.GetDataText());
-            else
+            ListingBrowserForm browser = new ListingBrowserForm();
+            browser.Settings = fileSettings;
+            if (browser.ShowWithMode(this, ListingBrowserForm.BrowseMode.OpenFile) == DialogResult.OK)
             {
-                Directory.CreateDirectory(inbox);
-                File.WriteAllBytes(Path.Combine(inbox, DateTime.Now.ToString("yyyyMMddHHmmss", System.Globalization.CultureInfo.InvariantCulture)), serialTransferForm.GetDataBytes());
+                TransferDialog2 transferDialog = new TransferDialog2() { appSettings = fileSettings, Text = language.GetText(StringResources.GetResourceString(-753097938)) };
+                transferDialog.SetSourceFiles(browser.GetResults());
+                transferDialog.SetOutputRoot(browser.GetCurrentPath());
+                LandReceived(transferDialog.ShowForOwner(this, TransferDialog2.DialogMode.TempFiles) == DialogResult.OK, transferDialog.GetFileQueue());
+            }
+        }
+        else if (mode == 4)
+        {
+            FileBrowserForm2 browser = new FileBrowserForm2();
+            browser.sourceSettings = fileSettings;
+            if (browser.ShowBrowser(this, FileBrowserForm2.BrowseMode.DownloadFtpFile) == DialogResult.OK)
+            {
+                TransferDialog transferDialog = new TransferDialog() { Settings = fileSettings, Text = language.GetText(StringResources.GetResourceString(-753097938)) };
+                transferDialog.SetSourceFiles(browser.GetSelectedPaths());
+                LandReceived(transferDialog.ShowTransfer(this, TransferDialog.TransferMode.NcDirCopy) == DialogResult.OK, transferDialog.GetTransferList());
             }
         }
         if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137561), true))
             refreshTimer.Enabled = true;
+    }
+
+    /// <summary>The downloads' temporary files (name, path): each lands if the transfer ended well, and goes.</summary>
+    private void LandReceived(bool received, List<KeyValuePair<string, string>> files)
+    {
+        foreach (KeyValuePair<string, string> file in files)
+        {
+            if (received)
+                LandReceived(file.Key, File.ReadAllBytes(file.Value));
+            File.Delete(file.Value);
+        }
+    }
+
+    private void LandReceived(string name, byte[] data)
+    {
+        string inbox = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
+        if (inbox.Length == 0)
+            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(Encoding.GetEncoding(1252).GetString(data));
+        else
+        {
+            Directory.CreateDirectory(inbox);
+            File.WriteAllBytes(Path.Combine(inbox, name), data);
+        }
     }
 
     /// <summary>

@@ -20,13 +20,13 @@ public class SerialTransferForm : Form
 		Receive
 	}
 
-	private TransferMode mode;
+	protected TransferMode mode;
 
 	public cSettings Settings;
 
 	private cSettings appSettings;
 
-	private bool aborted = false;
+	protected bool aborted = false;
 
 	private System.Threading.Timer idleTimer;
 
@@ -106,7 +106,7 @@ public class SerialTransferForm : Form
 
 	private string filePath = string.Empty;
 
-	private byte[] receivedData = new byte[0];
+	protected byte[] receivedData = new byte[0];
 
 	// Mono's SerialPort raises no DataReceived: there the loops that wait for the machine read
 	// the port themselves.

@@ -8,13 +8,15 @@ start marker, the text and an end marker. The protocol's words (markers, command
 acks) are hidden texts of the program: WORDS is a file of name=value lines holding the program's
 StringResources values for them, so both ends agree without any text being decoded. Names:
 header, text, last, block (markers); open, overwrite, new, sep, lineend (upload); list, page,
-lastpage, download, downloadok (list and download); ok (ack).
+lastpage, download, downloadok, path (list and download); ok, end (ack, end of transfer).
 
 Upload: the header frame "open name overwrite|new field0 sep field1 sep" is acked, the text frames
 that follow are the file's lines, and the frame ending with the last-frame marker is acked again;
 the file is stored in FOLDER under its name as "field0,field1" and its lines. List: the list
-request is acked, each page request gets the names in FOLDER in one last page. Download: the file
-comes back as a header frame "downloadok,name,,,,field0,field1" and one last text frame.
+request is acked, page 0 is one last page of the files in FOLDER as "name|date|attributes|size|"
+lines, a later page gets the end-of-transfer frame. Download: the name is taken after its last
+path separator; the file comes back as a header frame "downloadok,name,,,,field0,field1" and one
+last text frame.
 """
 import os
 import socket
@@ -82,11 +84,13 @@ def serve(conn, folder, w):
                     conn.sendall(frame(w['ok']))
             elif text == w['list']:
                 conn.sendall(frame(w['ok']))
+            elif text.startswith(w['page']) and text[len(w['page']):].split(w['sep'])[0] != '0':
+                conn.sendall(frame(w['end']))
             elif text.startswith(w['page']):
-                names = '\n'.join(sorted(os.listdir(folder)))
+                names = '\n'.join('%s|||%d|' % (n, os.path.getsize(os.path.join(folder, n))) for n in sorted(os.listdir(folder)))
                 conn.sendall(frame(w['text'] + w['lastpage'] + names + w['last']))
             elif text.startswith(w['download']):
-                name = text[len(w['download']):].split(w['sep'])[0]
+                name = text[len(w['download']):].split(w['sep'])[0].split(w['path'])[-1]
                 with open(os.path.join(folder, name), encoding='cp1252') as f:
                     header, body = f.read().split('\n', 1)
                 fields = header.split(',')

@@ -111,20 +111,28 @@ namespace NC9200Unit
         static void Reply(UdpClient u, string text, IPEndPoint to) { var b = Enc.GetBytes(text); u.Send(b, b.Length, to); }
 
         // ---- Frames to the PC: "@CNC" len counter machine group code signal payload pad checksum ----
+        // (the byte values as code page 1252 characters, which differ from (char) in 0x80-0x9F).
         string Frame(char code, string payload, int counter)
         {
-            string body = "@CNC" + (char)(12 + payload.Length) + (char)(counter & 255) + (char)Part(1) + (char)Part(2)
+            string body = "@CNC" + C(12 + payload.Length) + C(counter & 255) + C(Part(1)) + C(Part(2))
                           + code + '0' + payload + '\x03';
-            return body + (char)Chk(body);
+            return body + C(Chk(body));
         }
 
-        /// <summary>Sends a command frame to the PC (UDP 17072 of the address the last command came from).</summary>
+        static char C(int b) => Enc.GetString(new[] { (byte)b })[0];
+
+        /// <summary>
+        /// Sends a command frame to the PC: UDP 17072 of its server address (SR) once the settings
+        /// gave one, else of the address the last command came from.
+        /// </summary>
         void SendFrame(char code, string payload = "")
         {
             IPEndPoint to;
+            string sr;
             lock (gate) { to = server; }
             if (to == null) throw new InvalidOperationException("No command from a PC yet.");
-            Reply(command, Frame(code, payload, udpCounter++), new IPEndPoint(to.Address, CommandPort));
+            lock (Settings) Settings.TryGetValue("SR", out sr);
+            Reply(command, Frame(code, payload, udpCounter++), new IPEndPoint(string.IsNullOrEmpty(sr) ? to.Address : IPAddress.Parse(sr), CommandPort));
         }
 
         void SendTcp(char code, string payload)

@@ -195,28 +195,50 @@ public class CommsTests : IDisposable
         }
     }
 
+    /// <summary>
+    /// A mode-6 profile, the NC9200 adapter's MAC and address, and the unit's stand-in there. The
+    /// unit is on 127.0.0.2: it and the program's side each take UDP port 17072 on their address.
+    /// It holds the PC's address as saving the adapter's settings gives it (SR).
+    /// </summary>
+    private static NC9200Unit.Nc9200Unit Adapter()
+    {
+        const string mac = "00.50.C2.7A.1.5";
+        Profile(s => { Mode(s, 6); s.WriteString(Port, S(-753083303), mac); s.WriteString(Port, S(-753083349), "127.0.0.2"); });
+        NC9200Unit.Nc9200Unit unit = new NC9200Unit.Nc9200Unit("127.0.0.2", mac);
+        unit.Settings["SR"] = SettingsForm.ResolveLocalAddress("127.0.0.2");
+        return unit;
+    }
+
     [Fact]
-    public void Mode6SendsAModifiedProgramCutTo2048CharactersAfterTheMachinesXon()
+    public void Mode6SendsAModifiedProgramCutTo2048CharactersToTheNc9200Unit()
     {
         string dir = TempDir();
         File.WriteAllText(dir + "/O2000.nc", NcProgram(120));
-        Profile(s => { Mode(s, 6); SerialLine(s, dir + "/pc", 2); });
-        Process socat = NullModem(dir), machine = null;
         string text = null;
-        try
+        using (NC9200Unit.Nc9200Unit unit = Adapter())
         {
-            machine = Machine(dir, "--xon");
             Send(dir + "/O2000.nc", f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null, "(CHANGED)\r\n",
                 r => text = r.Document.GetFileName());
-            Assert.StartsWith("(CHANGED)", text);
-            Assert.True(text.Length > 2048);
-            string sent = AppPaths.bju(text.Substring(0, 2048), "\r\n");
-            Assert.Equal(sent, Stored(dir + "/store", sent.Length));
+            Assert.True(unit.ProgramReceived.WaitOne(5000));
+            Assert.Equal("O2000.nc", unit.ReceivedName);
+            Assert.Equal(text.Substring(0, 2048), unit.ReceivedProgram);
         }
-        finally
+    }
+
+    [Fact]
+    public void Mode6ReceivesTheProgramTheUnitSendsIntoANewTab()
+    {
+        string program = NcProgram(40);
+        using (NC9200Unit.Nc9200Unit unit = Adapter())
         {
-            Stop(machine);
-            Stop(socat);
+            // The unit sends once the program has made contact, as the machine's output starts.
+            System.Threading.Tasks.Task<bool> sent = System.Threading.Tasks.Task.Run(() => unit.SendProgram("O3000", program, 30000));
+            new ProgramRun { Answer = f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null }.Run(r =>
+            {
+                r.Click("CloseWindowButton");
+                Assert.Equal(program + "\u0004", r.Document.GetFileName());
+            });
+            Assert.True(sent.Result);
         }
     }
 
@@ -329,14 +351,9 @@ public class CommsTests : IDisposable
         return server;
     }
 
-    [Fact]
-    public void Mode2SendsToTheFtpFolderChosenInTheBrowserAfterMakingIt()
+    /// <summary>A mode-2 profile: the FTP server on this machine, the browser's root "/" and the transfers' folder.</summary>
+    private static void FtpProfile(int port, string folder, Action<GARDENOR.cSettings> more)
     {
-        string dir = TempDir(), root = dir + "/ftp";
-        Directory.CreateDirectory(root);
-        string program = NcProgram(30);
-        File.WriteAllText(dir + "/O4000.nc", program);
-        int port = FreePort();
         Profile(s =>
         {
             Mode(s, 2);
@@ -348,10 +365,21 @@ public class CommsTests : IDisposable
                 s.WriteString(section, S(-753096726), "nc@");
             }
             s.WriteString(Port, S(-753097716), "/");
-            s.WriteString("net", "autodetectfolder", "0");
-            s.WriteString("net", "remotecollectionfolder", "/NEW");
+            s.WriteString("net", "remotecollectionfolder", folder);
             s.WriteInteger("net", "autoclose", 0);
+            more(s);
         });
+    }
+
+    [Fact]
+    public void Mode2SendsToTheFtpFolderChosenInTheBrowserAfterMakingIt()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root);
+        string program = NcProgram(30);
+        File.WriteAllText(dir + "/O4000.nc", program);
+        int port = FreePort();
+        FtpProfile(port, "/NEW", s => s.WriteString("net", "autodetectfolder", "0"));
         Process server = FtpServer(root, port);
         bool made = false, folderMade = false;
         try
@@ -383,6 +411,42 @@ public class CommsTests : IDisposable
             });
             Assert.True(Directory.Exists(root + "/NEW"));
             Assert.Equal(program, File.ReadAllText(root + "/NEW/O4000.nc"));
+        }
+        finally
+        {
+            Stop(server);
+        }
+    }
+
+    [Fact]
+    public void Mode2ReceivesTheFilePickedInTheFtpBrowserIntoTheInbox()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root);
+        string program = NcProgram(30);
+        // The browser joins its folder and the file's name with a hidden separator: the remote
+        // name carries its placeholder.
+        File.WriteAllText(root + "/" + S(-753094989) + "O6000.nc", program);
+        int port = FreePort();
+        FtpProfile(port, "/", s => s.WriteString(S(-753104426), S(-753104392), dir + "/inbox"));
+        Process server = FtpServer(root, port);
+        try
+        {
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                if (!(f is ListingBrowserForm))
+                    return KeepTransferOpen(f);
+                if (Field<string>(f, "currentPath") == null)
+                    return DialogResult.None;
+                // The listing's line formats are hidden texts, so the list stays empty: the file
+                // goes into it as the listing puts it, and is opened.
+                Field<ListView>(f, "listFiles").Items.Add("O6000.nc").Selected = true;
+                Press(f, "buttonOpen");
+                return DialogResult.OK;
+            };
+            run.Run(r => r.Click("CloseWindowButton"));
+            Assert.Equal(new[] { program }, Directory.GetFiles(dir + "/inbox").Select(File.ReadAllText));
         }
         finally
         {
@@ -430,7 +494,7 @@ public class CommsTests : IDisposable
             "header=" + S(-753092769), "text=" + S(-753092777), "last=" + S(-753092753), "block=" + S(-753092761),
             "open=" + S(-753093427), "overwrite=" + S(-753093412), "new=" + S(-753093418), "sep=" + S(-753093612),
             "lineend=" + S(-753093384), "list=" + S(-753092619), "page=" + S(-753093629), "lastpage=" + S(-753093588),
-            "download=" + S(-753093354), "downloadok=" + S(-753093319), "ok=" + S(-753092737)
+            "download=" + S(-753093354), "downloadok=" + S(-753093319), "path=" + S(-753094989), "ok=" + S(-753092737), "end=" + S(-753092745)
         });
         Process device = Start("python3", Path.Combine(Stubs, "DeviceMachine", "device_machine.py") + " " + port + " " + folder + " " + words);
         WaitForPort(port);
@@ -472,6 +536,42 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
+    public void Mode4ReceivesTheProgramPickedInTheDeviceBrowserUpToItsHiddenFrameMarkers()
+    {
+        string dir = TempDir(), store = dir + "/device";
+        Directory.CreateDirectory(store);
+        File.WriteAllText(store + "/P7", "PART7,REV2\n" + NcProgram(3));
+        File.WriteAllText(store + "/P8", "PART8,REV1\n" + NcProgram(4));
+        int port = FreePort();
+        DeviceProfile(port);
+        Process device = Device(store, port);
+        try
+        {
+            ProgramRun run = new ProgramRun();
+            run.Answer = f =>
+            {
+                if (!(f is FileBrowserForm2))
+                    return KeepTransferOpen(f);
+                ListViewItem item = Field<ListView>(f, "lvwFtp").Items.Cast<ListViewItem>().FirstOrDefault(i => i.Text == "P8");
+                if (item == null)
+                    return DialogResult.None;
+                item.Selected = true;
+                Press(f, "btnDownload");
+                return DialogResult.OK;
+            };
+            run.Run(r => r.Click("CloseWindowButton"));
+            // The device found P8 and answered; the answer's frame markers are one character in
+            // the program, hidden texts here, so the download stops at them and says so.
+            Assert.False(device.HasExited);
+            Assert.Contains(run.Dialogs, d => d.StartsWith("MessageBoxForm") && d.Contains(S(-753095426)));
+        }
+        finally
+        {
+            Stop(device);
+        }
+    }
+
+    [Fact]
     public void ASendToADeviceThatIsNotRunningReportsTheFailure()
     {
         string dir = TempDir();
@@ -482,20 +582,20 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
-    public void DeviceLinkFramesHaveABigEndianLengthAndJoinAcrossReads()
+    public void DeviceLinkFramesHaveABigEndianLengthInCodePage1252AndJoinAcrossReads()
     {
         Type type = typeof(MainForm).Assembly.GetType("DeviceLink");
         object link = Activator.CreateInstance(type, Enum.Parse(type.GetNestedType("ConnectionKind"), "Tcp"));
         MethodInfo encode = type.GetMethod("EncodeLength", BindingFlags.NonPublic | BindingFlags.Instance);
-        Assert.Equal("\u0001,", encode.Invoke(link, new object[] { (short)300 }));
+        Assert.Equal("\u0001\u00F7", encode.Invoke(link, new object[] { (short)0x1F7 }));
         MethodInfo receive = type.GetMethod("OnTcpReceive", BindingFlags.NonPublic | BindingFlags.Instance);
-        string ack = S(-753092737);
-        string frame = new string(new[] { (char)0, (char)ack.Length }) + ack;
+        // A last text frame 0x01F7 long: its length's low byte is above 0x7F.
+        string start = S(-753092777), end = S(-753092753);
+        string frame = "\u0001\u00F7" + start + new string('X', 0x1F7 - start.Length - end.Length) + end;
         receive.Invoke(link, new object[] { frame.Substring(0, 5) });
-        Assert.Equal(string.Empty, Field<string>(link, "response"));
+        Assert.Equal(string.Empty, Field<string>(link, "receivedData"));
         receive.Invoke(link, new object[] { frame.Substring(5) });
-        Assert.Equal(ack, Field<string>(link, "response"));
-        Assert.True(Field<bool>(link, "responseComplete"));
+        Assert.EndsWith(new string('X', 400), Field<string>(link, "receivedData"));
     }
 
     [Fact]
