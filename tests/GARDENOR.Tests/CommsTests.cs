@@ -175,16 +175,16 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
-    public void Mode0SendsAnUnmodifiedLongProgramWholeOverTheSerialLine()
+    public void Mode0SendsAnUnmodifiedLongProgramWholeOverTheSerialLineAfterTheMachinesXon()
     {
         string dir = TempDir();
         string program = NcProgram(120);
         File.WriteAllText(dir + "/O1000.nc", program);
-        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 0); });
+        Profile(s => { Mode(s, 0); SerialLine(s, dir + "/pc", 2); });
         Process socat = NullModem(dir), machine = null;
         try
         {
-            machine = Machine(dir, "");
+            machine = Machine(dir, "--xon");
             Send(dir + "/O1000.nc", KeepTransferOpen);
             Assert.Equal(program, Stored(dir + "/store", program.Length));
         }
