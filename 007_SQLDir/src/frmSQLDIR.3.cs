@@ -412,9 +412,9 @@ namespace SQLDir
 			
 			while(sql_reader.Read())
 			{
-				// "file"
+				// "file", in this system's separators, as the paths made from it
 				string file = sql_reader.GetString(0);
-				Files.Add(file);
+				Files.Add(file.Replace('\\', Path.DirectorySeparatorChar));
 			}
 			
 			sql_reader.Close();
@@ -469,6 +469,8 @@ namespace SQLDir
 			{
 				System.Windows.Forms.Application.DoEvents();
 			}
+			// The workers have stopped: they may run again.
+			Quit = false;
 			
 			// Folders outside the managed folders are listed straight from disk. Otherwise the
 			// list comes from the database.

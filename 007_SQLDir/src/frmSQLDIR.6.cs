@@ -122,7 +122,8 @@ namespace SQLDir
 					}
 				}
 			}
-			return file;
+			// Keys are stored with backslashes, as the listing's SQL expects, on any system.
+			return file.Replace(Path.DirectorySeparatorChar, '\\');
 		}
 
 		/// <summary>
@@ -139,7 +140,7 @@ namespace SQLDir
 
 			file = ExpandPath(file, CommonRoot, docs, pics, drawings);
 
-			return file;
+			return file.Replace('\\', Path.DirectorySeparatorChar);
 		}
 
 		/// <summary>
@@ -230,21 +231,21 @@ namespace SQLDir
 
 			string prefix = "";
 
-			// Unlike FilenameToConst, this lowercases the whole stored link and replaces every
-			// occurrence of the folder, not only the leading one. When the user accepts a file
-			// outside the folders, it is stored as a full path without a prefix.
+			// A file in the folders is stored under its key (FilenameToConst), in its own case.
+			// When the user accepts a file outside the folders, it is stored as a full path
+			// without a prefix.
 			if (docs != "" && file.ToLower().StartsWith(docs.ToLower())) {
 				prefix = "";
-				file = file.ToLower().Replace(docs.ToLower(), "$doc$");
+				file = FilenameToConst(file, machine);
 			} else if (pics != "" && file.ToLower().StartsWith(pics.ToLower())) {
 				prefix = "";
-				file = file.ToLower().Replace(pics.ToLower(), "$pic$");
+				file = FilenameToConst(file, machine);
 			} else if (drawings != "" && file.ToLower().StartsWith(drawings.ToLower())) {
 				prefix = "";
-				file = file.ToLower().Replace(drawings.ToLower(), "$drawing$");
+				file = FilenameToConst(file, machine);
 			} else if (root != "" && file.ToLower().StartsWith(root.ToLower())) {
 				prefix = "";
-				file = file.ToLower().Replace(root.ToLower(), "$root$");
+				file = FilenameToConst(file, machine);
 			} else {
 				var result = MessageBox.Show("Filen ligger utanför inställda dokumentmappar. Vill du länka den ändå?", "Varning", MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
 				if (result != DialogResult.Yes) {
@@ -566,7 +567,7 @@ namespace SQLDir
 
 			cbi.Items.Clear();
 
-			string[] files = Directory.GetFiles(path, "*.CFG");
+			string[] files = Directory.GetFiles(path, "*.cfg");
 
 			bool first = true;
 			foreach (string filepath in files) {

@@ -172,7 +172,7 @@ public class DbTests
 
             // Stored under the program's key in its own case ($root$ is the common root).
             object[] row = cat.Rows("SELECT path, Field2 FROM NcData").Single();
-            Assert.Equal("$root$" + Path.DirectorySeparatorChar + "Part#Op10.nc", row[0]);
+            Assert.Equal(@"$root$\Part#Op10.nc", row[0]);
             Assert.Equal("Bracket", row[1]);
             Assert.False(File.Exists(assoc));
             Assert.Single(Directory.GetFiles(cat.Root, "*Part*Op10*txt"));
@@ -194,7 +194,7 @@ public class DbTests
                 return DialogResult.OK;
             });
             Assert.True(linked);
-            Assert.Equal("$doc$" + Path.DirectorySeparatorChar + "manual.txt", cat.Rows("SELECT file FROM Links").Single()[0]);
+            Assert.Equal(@"$doc$\manual.txt", cat.Rows("SELECT file FROM Links").Single()[0]);
 
             // The viewer for documents is a script that notes what it was given.
             string opened = Path.Combine(cat.Root, "opened.txt");
@@ -227,6 +227,114 @@ public class DbTests
             {
                 File.Delete(sitodb);
             }
+        }
+    }
+
+    /// <summary>
+    /// The catalogue browser for the test machine as it runs behind its licence check (which
+    /// refuses here): what its Load runs after a passed check, then its Shown handler.
+    /// </summary>
+    private static frmSQLDIR Browser()
+    {
+        // Mono hands every worker's result to one static control, made on the first thread that
+        // used Windows Forms: here it is made on this test's UI thread, as in ProgramRun.
+        Control marshal = new Control();
+        marshal.CreateControl();
+        typeof(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, marshal);
+        frmSQLDIR browser = new frmSQLDIR();
+        browser.DefaultMachine = Catalogue.Machine;
+        MakeHandles(Field<Control>(browser, "tvFolders"));
+        Handler(browser, "LoadSettings");
+        Handler(browser, "frmDBDIR_Shown", browser, EventArgs.Empty);
+        return browser;
+    }
+
+    /// <summary>The window handles that showing makes, so that the folder tree reports its selection.</summary>
+    private static void MakeHandles(Control control)
+    {
+        Assert.NotEqual(IntPtr.Zero, control.Handle);
+        foreach (Control child in control.Controls)
+            MakeHandles(child);
+    }
+
+    private static void Handler(frmSQLDIR browser, string name, params object[] args)
+    {
+        typeof(frmSQLDIR).GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(browser, args);
+    }
+
+    /// <summary>The list's nodes once both of its workers have ended.</summary>
+    private static DevComponents.AdvTree.Node[] Listed(frmSQLDIR browser)
+    {
+        while (Field<System.ComponentModel.BackgroundWorker>(browser, "bwLinks").IsBusy || Field<System.ComponentModel.BackgroundWorker>(browser, "bwDetails").IsBusy)
+            Application.DoEvents();
+        return Field<DevComponents.AdvTree.AdvTree>(browser, "lvFileView").Nodes.Cast<DevComponents.AdvTree.Node>().ToArray();
+    }
+
+    [Fact]
+    public void TheBrowserListsTheMachinesRowsAndMissingFilesAndRenamesAFoldersRows()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(cat.Nc, "O1000.nc"), Catalogue.Machine, new[] { "Flange" });
+            string gone = cat.NewFile(cat.Nc, "O1001.nc");
+            frmSQLDIR.DBUpdateFieldDataEx(gone, Catalogue.Machine, new[] { "Gone" });
+            File.Delete(gone);
+            string sub = Path.Combine(cat.Nc, "Sub");
+            Directory.CreateDirectory(sub);
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(sub, "O2000.nc"), Catalogue.Machine, new[] { "Shaft" });
+            Ui.Run(() =>
+            {
+                frmSQLDIR browser = Browser();
+                Assert.Equal(Catalogue.Machine, Field<DevComponents.DotNetBar.ComboBoxItem>(browser, "cmbMachines").Text);
+                // The rows of the machine's folder, with their fields; the one whose file is gone is struck out.
+                DevComponents.AdvTree.Node[] nodes = Listed(browser);
+                Assert.Equal(new[] { "O1000.nc|Flange", "O1001.nc|Gone" }, nodes.Select(n => n.Text + "|" + n.Cells[1].Text).OrderBy(t => t));
+                Assert.Same(Field<DevComponents.DotNetBar.ElementStyle>(browser, "MissingStyle"), nodes.Single(n => n.Text == "O1001.nc").Style);
+
+                // Renaming the subfolder in the folder tree moves its rows with it.
+                Field<ExpTreeLib.ExpTree>(browser, "tvFolders").SelectPath = sub;
+                Assert.Equal("O2000.nc|Shaft", Listed(browser).Select(n => n.Text + "|" + n.Cells[1].Text).Single());
+                Handler(browser, "bytNamnToolStripMenuItem_Click", browser, EventArgs.Empty);
+                Listed(browser);
+                browser.Dispose();
+                return 0;
+            }, f =>
+            {
+                ((frmRename)f).Filename = "Renamed";
+                return DialogResult.OK;
+            });
+            Assert.Equal(new[] { @"$root$\O1000.nc", @"$root$\O1001.nc", @"$root$\Renamed\O2000.nc" },
+                cat.Rows("SELECT path FROM NcData").Select(r => (string)r[0]).OrderBy(p => p));
+        }
+    }
+
+    [Fact]
+    public void ALinkedFileShowsUnderItsProgramInItsOwnCaseOnEveryRefresh()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            string program = cat.NewFile(cat.Nc, "O1000.nc");
+            string sheet = cat.NewFile(cat.Doc, "Flange_Sheet.txt", "sheet");
+            frmSQLDIR.DBUpdateFieldDataEx(program, Catalogue.Machine, new[] { "Flange" });
+            Ui.Run(() => new frmDBDIR().LinkFile(program, Catalogue.Machine), f =>
+            {
+                ((frmLink)f).LinkFile = sheet;
+                return DialogResult.OK;
+            });
+            Assert.Equal(@"$doc$\Flange_Sheet.txt", cat.Rows("SELECT file FROM Links").Single()[0]);
+            Ui.Run(() =>
+            {
+                frmSQLDIR browser = Browser();
+                for (int i = 0; i < 10; i++)
+                {
+                    DevComponents.AdvTree.Node child = Listed(browser).Single().Nodes.Cast<DevComponents.AdvTree.Node>().Single();
+                    Assert.Equal("Flange_Sheet", child.Text);
+                    Assert.Equal(sheet, ((frmSQLDIR.ExtraInfo)child.Tag).RealFilename);
+                    Field<DevComponents.DotNetBar.ButtonItem>(browser, "biRefresh").RaiseClick();
+                }
+                browser.Dispose();
+                return 0;
+            }, f => null);
         }
     }
 
@@ -378,12 +486,12 @@ public class DbTests
     {
         using (Catalogue cat = new Catalogue())
         {
-            string sep = Path.DirectorySeparatorChar.ToString();
-            Assert.Equal("$doc$" + sep + "A.pdf", frmSQLDIR.FilenameToConst(Path.Combine(cat.Doc, "A.pdf"), Catalogue.Machine));
-            Assert.Equal("$root$" + sep + "Sub" + sep + "P1.NC", frmSQLDIR.FilenameToConst(Path.Combine(cat.Nc, "Sub", "P1.NC"), Catalogue.Machine));
-            Assert.Equal(Path.Combine(cat.Pic, "b.png"), frmSQLDIR.ConstToFilename("$pic$" + sep + "b.png", Catalogue.Machine));
+            // Keys use backslashes, as on Windows; file names this system's separators.
+            Assert.Equal(@"$doc$\A.pdf", frmSQLDIR.FilenameToConst(Path.Combine(cat.Doc, "A.pdf"), Catalogue.Machine));
+            Assert.Equal(@"$root$\Sub\P1.NC", frmSQLDIR.FilenameToConst(Path.Combine(cat.Nc, "Sub", "P1.NC"), Catalogue.Machine));
+            Assert.Equal(Path.Combine(cat.Pic, "b.png"), frmSQLDIR.ConstToFilename(@"$pic$\b.png", Catalogue.Machine));
             // A machine without a .cfg has no folders: only the common root counts, and nothing throws.
-            Assert.Equal("/elsewhere/x.nc", frmSQLDIR.FilenameToConst("/elsewhere/x.nc", "NoSuchMachine"));
+            Assert.Equal(@"\elsewhere\x.nc", frmSQLDIR.FilenameToConst("/elsewhere/x.nc", "NoSuchMachine"));
             Assert.False(frmSQLDIR.InFolders("/elsewhere/x.nc", "NoSuchMachine"));
             Assert.True(frmSQLDIR.InFolders(Path.Combine(cat.Nc, "x.nc"), "NoSuchMachine"));
         }
