@@ -594,6 +594,7 @@ namespace SQLDir
 		}
 
 		private void frmDBDIR_Shown(object sender, EventArgs e) {
+			if (!panel2.Enabled) return;
 			LoadMachines(cmbMachines, NcEditPath(), _SelMachine, Settings);
 			btnFolders.Visible = false;
 		}

@@ -112,14 +112,23 @@ public class DbTests
     {
         using (Catalogue cat = new Catalogue())
         {
+            // Programs on disk, one of them catalogued by an earlier licensed run.
+            for (int i = 1; i <= 5; i++)
+                cat.NewFile(cat.Nc, "O" + i + ".nc");
+            frmSQLDIR.DBUpdateFieldDataEx(Path.Combine(cat.Nc, "O1.nc"), Catalogue.Machine, new[] { "Flange" });
             ProgramRun.FreshSettings(s => s.WriteInteger(ProgramRun.Section, StringResources.GetResourceString(-753093144), edition));
             ProgramRun run = new ProgramRun();
+            int before = 0;
             run.Run(r =>
             {
+                before = r.Dialogs.Count;
                 r.Click("OpenButton");
                 Assert.Equal(0, r.Tabs.Tabs.Count);
             });
-            Assert.Contains(run.Dialogs, d => d.Contains(NoLicence));
+            // Only the refusal: the refused catalogue neither lists its folder nor adds the disk's programs.
+            string[] boxes = run.Dialogs.Skip(before).Where(d => d.StartsWith("MessageBoxForm")).ToArray();
+            Assert.Contains(NoLicence, Assert.Single(boxes));
+            Assert.Single(cat.Rows("SELECT id FROM NcData"));
         }
     }
 
