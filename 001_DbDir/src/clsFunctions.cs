@@ -65,12 +65,19 @@ namespace DbDir
         public static DateTime ExtractDBDIRDate(string path)
         {
             DateTime date;
-            foreach (string field in GDBDIRExtractDataString(path).Split(Sep))
+            return DateField(GDBDIRExtractDataString(path).Split(Sep), out date) < 0 ? new DateTime(0) : date;
+        }
+
+        /// <summary>The index of the first field that is a date, and that date; -1 when none is.</summary>
+        private static int DateField(string[] fields, out DateTime date)
+        {
+            date = new DateTime(0);
+            for (int i = 0; i < fields.Length; i++)
             {
-                if (DateTime.TryParseExact(field, DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out date))
-                    return date;
+                if (DateTime.TryParseExact(fields[i], DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out date))
+                    return i;
             }
-            return new DateTime(0);
+            return -1;
         }
 
         /// <summary>The path with the date field of its data string set to date (added when missing).</summary>
@@ -79,19 +86,12 @@ namespace DbDir
             string data = GDBDIRExtractDataString(path);
             string[] fields = data.Length == 0 ? new string[0] : data.Split(Sep);
             string stamp = date.ToString(DateFormat, CultureInfo.InvariantCulture);
-            DateTime d;
-            bool found = false;
-            for (int i = 0; i < fields.Length; i++)
-            {
-                if (DateTime.TryParseExact(fields[i], DateFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, out d))
-                {
-                    fields[i] = stamp;
-                    found = true;
-                    break;
-                }
-            }
+            DateTime old;
+            int i = DateField(fields, out old);
+            if (i >= 0)
+                fields[i] = stamp;
             data = string.Join(Sep.ToString(), fields);
-            if (!found)
+            if (i < 0)
                 data = data.Length == 0 ? stamp : data + Sep + stamp;
             return GDBDIRNametoName(path) + Sep + data + Path.GetExtension(path);
         }

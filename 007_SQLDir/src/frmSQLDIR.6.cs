@@ -234,16 +234,10 @@ namespace SQLDir
 			// A file in the folders is stored under its key (FilenameToConst), in its own case.
 			// When the user accepts a file outside the folders, it is stored as a full path
 			// without a prefix.
-			if (docs != "" && file.ToLower().StartsWith(docs.ToLower())) {
-				prefix = "";
-				file = FilenameToConst(file, machine);
-			} else if (pics != "" && file.ToLower().StartsWith(pics.ToLower())) {
-				prefix = "";
-				file = FilenameToConst(file, machine);
-			} else if (drawings != "" && file.ToLower().StartsWith(drawings.ToLower())) {
-				prefix = "";
-				file = FilenameToConst(file, machine);
-			} else if (root != "" && file.ToLower().StartsWith(root.ToLower())) {
+			if ((docs != "" && file.ToLower().StartsWith(docs.ToLower()))
+				|| (pics != "" && file.ToLower().StartsWith(pics.ToLower()))
+				|| (drawings != "" && file.ToLower().StartsWith(drawings.ToLower()))
+				|| (root != "" && file.ToLower().StartsWith(root.ToLower()))) {
 				prefix = "";
 				file = FilenameToConst(file, machine);
 			} else {
@@ -314,6 +308,7 @@ namespace SQLDir
 
 		private void bwLinks_DoWork(object sender, DoWorkEventArgs e) {
 			LinksUpdated = false;
+			string commonRoot = CommonRootPath();
 			try {
 				foreach (DevComponents.AdvTree.Node _ParentNode in lvFileView.Nodes) {
 					// Quit lets the form stop this worker between parent nodes. Child nodes
@@ -351,8 +346,8 @@ namespace SQLDir
 						} else if (file.StartsWith("$root$")) {
 							typ = 0;
 							prefix = "";
-							linkfn = file.Replace("$root$", CommonRootPath());
-							filenametruncated = TruncPath(linkfn, CommonRootPath());
+							linkfn = file.Replace("$root$", commonRoot);
+							filenametruncated = TruncPath(linkfn, commonRoot);
 						} else {
 							typ = FileToTyp(file);
 							prefix = "";
