@@ -78,6 +78,9 @@ public sealed class AlignedEditorsControl : UserControl {
     /// </summary>
     private int paneCount = 4;
 
+    /// <summary>Starts the line that holds the active pane's saved hash.</summary>
+    private const string HashMarker = "#ACTIVETEXTHASH";
+
     public int VisiblePaneCount {
         get { return paneCount; }
     }
@@ -398,7 +401,7 @@ public sealed class AlignedEditorsControl : UserControl {
 
         // Stash active text hash
         if (GetActiveTextHash() != string.Empty) {
-            stringBuilder.Append("#ACTIVETEXTHASH");
+            stringBuilder.Append(HashMarker);
             stringBuilder.Append(GetActiveTextHash());
         }
 
@@ -421,7 +424,7 @@ public sealed class AlignedEditorsControl : UserControl {
 
         foreach (string line in lines) {
             // A header is '#' and a digit, or the hash line that BuildMultiTabString writes.
-            bool hashLine = line.StartsWith("#ACTIVETEXTHASH");
+            bool hashLine = line.StartsWith(HashMarker);
             if (hashLine || (line.Length > 1 && line[0] == '#' && char.IsDigit(line[1]))) {
                 int offset = hashLine ? 0 : Convert.ToInt32(line.Substring(1, 1)); // Offset is always one character
 
@@ -485,7 +488,7 @@ public sealed class AlignedEditorsControl : UserControl {
                         break;
                 }
                 // The saved hash starts on its header line, right after the marker.
-                currentString = hashLine ? line.Substring(15) + "\r\n" : string.Empty;
+                currentString = hashLine ? line.Substring(HashMarker.Length) + "\r\n" : string.Empty;
                 currentOffset = offset;
             }
             // Lines starting with "#!SEC" never enter a body. Every other line is added with CRLF

@@ -290,7 +290,7 @@ public static partial class AppPaths
                 errors++;
                 return m.Value;
             }
-            decimal value = decimal.Parse(m.Groups[2].Value + (m.Groups[3].Length == 0 ? "0" : m.Groups[3].Value) + "." + m.Groups[5].Value + "0", CultureInfo.InvariantCulture);
+            decimal value = decimal.Parse(WordNumber(m), CultureInfo.InvariantCulture);
             int decimals = Math.Max(m.Groups[5].Length, deltaDecimals);
             string number = Math.Round(value + delta, decimals).ToString("F" + decimals, CultureInfo.InvariantCulture);
             if (m.Groups[4].Length > 0)
@@ -375,19 +375,26 @@ public static partial class AppPaths
         });
     }
 
+    /// <summary>The invariant number text of a word matched by WordPattern, with a 0 before and after its point.</summary>
+    private static string WordNumber(Match m)
+    {
+        return m.Groups[2].Value + (m.Groups[3].Length == 0 ? "0" : m.Groups[3].Value) + "." + m.Groups[5].Value + "0";
+    }
+
     private static double ReadWord(char address, string line)
     {
         if (line == null)
             return double.NaN;
         double result = double.NaN;
-        Regex word = new Regex(string.Format(CultureInfo.InvariantCulture, WordPattern, Regex.Escape(address.ToString())), RegexOptions.IgnoreCase);
+        // Read for each line of a program: the static Regex methods keep the parsed pattern in their cache.
+        string word = string.Format(CultureInfo.InvariantCulture, WordPattern, Regex.Escape(address.ToString()));
         MapCode(line, delegate(string code)
         {
             if (double.IsNaN(result))
-                foreach (Match m in word.Matches(code))
+                foreach (Match m in Regex.Matches(code, word, RegexOptions.IgnoreCase))
                     if (m.Groups[3].Length > 0 || m.Groups[5].Length > 0)
                     {
-                        result = double.Parse(m.Groups[2].Value + (m.Groups[3].Length == 0 ? "0" : m.Groups[3].Value) + "." + m.Groups[5].Value + "0", CultureInfo.InvariantCulture);
+                        result = double.Parse(WordNumber(m), CultureInfo.InvariantCulture);
                         break;
                     }
             return code;

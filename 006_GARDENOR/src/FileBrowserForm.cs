@@ -62,11 +62,10 @@ public sealed class FileBrowserForm : DevComponents.DotNetBar.Office2007Form
 		this.fileList.MultiSelect = value == BrowseMode.GENPROG;
 	}
 
-	/// <summary>The profile's extension list, such as ".nc, .h"; only matching files are listed.</summary>
+	/// <summary>The profile's extension list, such as ".nc, .h"; only matching files are listed (from Load on).</summary>
 	public void SetExtensionList(string extensions)
 	{
 		this.extensionList = extensions ?? string.Empty;
-		this.ListFiles();
 	}
 
 	/// <summary>The folder shown first, and after OK the folder the files were picked in.</summary>

@@ -49,8 +49,9 @@ public sealed class LogViewerForm : DevComponents.DotNetBar.Office2007Form
 	/// <summary>The status log's first line goes to the label, the last-edit log's lines to the list.</summary>
 	public void ReadLogs()
 	{
-		string status = ReadShared(this.GetStatusFile());
-		string edits = ReadShared(this.GetEditFile());
+		// A log that the machine side holds open is read all the same; a missing or locked one reads as empty.
+		string status = AppPaths.ReadTextFile(this.GetStatusFile()) ?? string.Empty;
+		string edits = AppPaths.ReadTextFile(this.GetEditFile()) ?? string.Empty;
 		string[] statusLines = status.Split(new char[] { '\r', '\n' }, StringSplitOptions.RemoveEmptyEntries);
 		this.statusLabel.Text = statusLines.Length > 0 ? statusLines[0] : string.Empty;
 		this.logText.Text = edits.Replace("\r\n", "\n").Replace("\n", Environment.NewLine);
@@ -64,27 +65,6 @@ public sealed class LogViewerForm : DevComponents.DotNetBar.Office2007Form
 	public string GetStatusText()
 	{
 		return this.statusLabel.Text;
-	}
-
-	/// <summary>Reads a log that the machine side may still hold open; a missing or locked file reads as empty.</summary>
-	private static string ReadShared(string path)
-	{
-		try
-		{
-			if (!File.Exists(path))
-				return string.Empty;
-			using (FileStream stream = new FileStream(path, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-			using (StreamReader reader = new StreamReader(stream, Encoding.Default))
-				return reader.ReadToEnd();
-		}
-		catch (IOException)
-		{
-			return string.Empty;
-		}
-		catch (UnauthorizedAccessException)
-		{
-			return string.Empty;
-		}
 	}
 
 	private void OnRefreshClick(object sender, EventArgs e)
