@@ -64,9 +64,8 @@ namespace AlderiaDevice
             if (!s.StartsWith(prefix)) return null;
             string cmd = s.Substring(prefix.Length);
             int head = Enc.GetByteCount(prefix);
-            if (cmd.Length > 0 && cmd[0] == '\0')                         // application block
-                return Store(cmd.Substring(1, 2), raw, head + 3);
-            if (cmd.Length == 1 + 2 + 128 && cmd[0] == 'D')               // firmware block
+            if ((cmd.Length > 0 && cmd[0] == '\0')                       // application block
+                || (cmd.Length == 1 + 2 + 128 && cmd[0] == 'D'))         // firmware block
                 return Store(cmd.Substring(1, 2), raw, head + 3);
             string code = cmd.TrimEnd("0123456789".ToCharArray());
             switch (code)

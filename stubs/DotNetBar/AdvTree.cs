@@ -72,8 +72,6 @@ namespace DevComponents.AdvTree
         public int Add(ColumnHeader column) { return List.Add(column); }
         public void Insert(int index, ColumnHeader column) { List.Insert(index, column); }
         protected override void OnInsertComplete(int index, object value) { ((ColumnHeader)value).Tree = tree; tree.OnColumnsChanged(); }
-        protected override void OnRemoveComplete(int index, object value) { ((ColumnHeader)value).Tree = null; tree.OnColumnsChanged(); }
-        protected override void OnClearComplete() { tree.OnColumnsChanged(); }
     }
 
     /// <summary>A cell of a node; the first cell holds the node's own text.</summary>
@@ -99,7 +97,6 @@ namespace DevComponents.AdvTree
         public Cell this[int index] { get { return (Cell)List[index]; } }
         public int Add(Cell cell) { return List.Add(cell); }
         protected override void OnInsertComplete(int index, object value) { ((Cell)value).Owner = owner; owner.OnCellChanged((Cell)value); }
-        protected override void OnRemoveComplete(int index, object value) { owner.OnCellChanged(null); }
     }
 
     /// <summary>The child nodes of a tree or a node.</summary>
@@ -132,14 +129,6 @@ namespace DevComponents.AdvTree
             node.ParentNode = parent;
             node.OwnerTree = tree ?? parent?.TreeControl;
             ViewNodes?.Insert(index, node.MakeView());
-        }
-
-        protected override void OnRemoveComplete(int index, object value)
-        {
-            Node node = (Node)value;
-            node.ParentNode = null;
-            node.OwnerTree = null;
-            node.DropView();
         }
 
         protected override void OnClear()
@@ -188,13 +177,13 @@ namespace DevComponents.AdvTree
         public Image Image
         {
             get { return image; }
-            set { image = value; TreeControl?.OnNodeImageChanged(this); }
+            set { image = value; TreeControl?.ApplyImage(this); }
         }
 
         public int ImageIndex
         {
             get { return imageIndex; }
-            set { imageIndex = value; TreeControl?.OnNodeImageChanged(this); }
+            set { imageIndex = value; TreeControl?.ApplyImage(this); }
         }
 
         public bool Expanded
@@ -221,7 +210,7 @@ namespace DevComponents.AdvTree
         internal void OnCellChanged(Cell cell)
         {
             if (View == null) return;
-            if (cell == Cells[0] || cell == null) View.Text = Text;
+            if (cell == Cells[0]) View.Text = Text;
             View.TreeView?.Invalidate();
         }
 
@@ -358,8 +347,6 @@ namespace DevComponents.AdvTree
             header.Invalidate();
             view.Invalidate();
         }
-
-        internal void OnNodeImageChanged(Node node) { ApplyImage(node); }
 
         internal void ApplyImage(Node node)
         {

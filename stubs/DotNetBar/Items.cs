@@ -37,14 +37,6 @@ namespace DevComponents.DotNetBar
             Changed();
         }
 
-        protected override void SetItem(int index, BaseItem item)
-        {
-            Detach(this[index]);
-            base.SetItem(index, item);
-            Attach(item);
-            Changed();
-        }
-
         protected override void RemoveItem(int index)
         {
             Detach(this[index]);
@@ -191,6 +183,16 @@ namespace DevComponents.DotNetBar
         internal static ToolStripItem[] ViewsOf(IEnumerable<BaseItem> items, bool inMenu)
         {
             return items.SelectMany(i => i.CreateViews(inMenu)).ToArray();
+        }
+
+        /// <summary>Takes every view off the strip; the hosted controls are kept, their items show them again.</summary>
+        internal static void ClearViews(ToolStrip strip)
+        {
+            foreach (ToolStripItem old in strip.Items.Cast<ToolStripItem>().ToArray())
+            {
+                strip.Items.Remove(old);
+                if (!(old is ToolStripControlHost)) old.Dispose();
+            }
         }
 
         public override string ToString() { return Text; }
@@ -562,20 +564,13 @@ namespace DevComponents.DotNetBar
         }
     }
 
-    /// <summary>A gallery: a container of items.</summary>
+    /// <summary>A gallery: a container of items, always after a separator.</summary>
     public class GalleryContainer : ItemContainer
     {
+        public GalleryContainer() { BeginGroup = true; }
+
         public bool EnableGalleryPopup { get; set; }
         public bool PopupUsesStandardScrollbars { get; set; }
-
-        internal override IEnumerable<ToolStripItem> CreateViews(bool inMenu)
-        {
-            List<ToolStripItem> list = new List<ToolStripItem>();
-            if (!Visible) return list;
-            list.Add(new ToolStripSeparator());
-            list.AddRange(ViewsOf(SubItems, inMenu));
-            return list;
-        }
     }
 
     /// <summary>The quick access toolbar's customize item; it has no command of its own.</summary>

@@ -98,11 +98,7 @@ namespace DevComponents.DotNetBar
 
         void IItemHost.ItemsChanged()
         {
-            foreach (ToolStripItem old in strip.Items.Cast<ToolStripItem>().ToArray())
-            {
-                strip.Items.Remove(old);
-                if (!(old is ToolStripControlHost)) old.Dispose();
-            }
+            BaseItem.ClearViews(strip);
             strip.Items.AddRange(BaseItem.ViewsOf(Items, false));
             ToolStripItem[] qat = BaseItem.ViewsOf(QuickToolbarItems, false);
             foreach (ToolStripItem item in qat) item.Alignment = ToolStripItemAlignment.Right;
@@ -173,8 +169,6 @@ namespace DevComponents.DotNetBar
             if (Checked) Ribbon?.OnTabChecked(this);
             base.OnCheckedChanged(e);
         }
-
-        internal override void OnStructureChanged() { }
 
         protected override ToolStripItem CreateView(bool inMenu)
         {
@@ -251,11 +245,7 @@ namespace DevComponents.DotNetBar
         void IItemHost.ItemsChanged()
         {
             strip.SuspendLayout();
-            foreach (ToolStripItem old in strip.Items.Cast<ToolStripItem>().ToArray())
-            {
-                strip.Items.Remove(old);
-                if (!(old is ToolStripControlHost)) old.Dispose();
-            }
+            BaseItem.ClearViews(strip);
             strip.LayoutStyle = LayoutOrientation == eOrientation.Vertical
                 ? ToolStripLayoutStyle.VerticalStackWithOverflow : ToolStripLayoutStyle.HorizontalStackWithOverflow;
             strip.Items.AddRange(BaseItem.ViewsOf(Items, false));

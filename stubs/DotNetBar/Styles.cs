@@ -24,7 +24,7 @@ namespace DevComponents.DotNetBar
     public enum eTooltipColor { Yellow, Lemon, Office2007 }
     public enum eTabItemColor { Default, Blue }
     public enum eTabStripStyle { Office2010BackstageTab = 11 }
-    public enum eTabStripAlignment { Top, Bottom, Left, Right }
+    public enum eTabStripAlignment { Top, Left }
     public enum eTabLayoutType { FixedWithNavigationBox = 1, MultilineWithNavigationBox }
     public enum eSuperTabStyle { Office2010BackstageBlue }
     public enum eTabCloseButtonPosition { Left, Right }

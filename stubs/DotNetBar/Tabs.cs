@@ -59,22 +59,6 @@ namespace DevComponents.DotNetBar
         protected override void OnInsertComplete(int index, object value) { owner.OnTabAdded((TabItem)value); }
 
         protected override void OnRemoveComplete(int index, object value) { owner.OnTabRemoved((TabItem)value); }
-
-        private TabItem[] clearing;
-
-        protected override void OnClear() { clearing = InnerList.Cast<TabItem>().ToArray(); }
-
-        protected override void OnClearComplete()
-        {
-            foreach (TabItem item in clearing) owner.OnTabRemoved(item);
-            clearing = null;
-        }
-
-        protected override void OnSetComplete(int index, object oldValue, object newValue)
-        {
-            owner.OnTabRemoved((TabItem)oldValue);
-            owner.OnTabAdded((TabItem)newValue);
-        }
     }
 
     /// <summary>A tab: a button on the strip and the control (panel) it shows.</summary>
@@ -201,11 +185,9 @@ namespace DevComponents.DotNetBar
             set
             {
                 tabAlignment = value;
-                bool side = value == eTabStripAlignment.Left || value == eTabStripAlignment.Right;
-                strip.Dock = value == eTabStripAlignment.Left ? DockStyle.Left
-                    : value == eTabStripAlignment.Right ? DockStyle.Right
-                    : value == eTabStripAlignment.Bottom ? DockStyle.Bottom : DockStyle.Top;
-                strip.LayoutStyle = side ? ToolStripLayoutStyle.VerticalStackWithOverflow : ToolStripLayoutStyle.HorizontalStackWithOverflow;
+                bool left = value == eTabStripAlignment.Left;
+                strip.Dock = left ? DockStyle.Left : DockStyle.Top;
+                strip.LayoutStyle = left ? ToolStripLayoutStyle.VerticalStackWithOverflow : ToolStripLayoutStyle.HorizontalStackWithOverflow;
             }
         }
 

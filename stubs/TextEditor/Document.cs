@@ -13,10 +13,9 @@ namespace ICSharpCode.TextEditor.Document
         FullRow = 1
     }
 
-    /// <summary>How Enter indents the new line: not at all, or like the line before (Smart does the same here).</summary>
+    /// <summary>How Enter indents the new line: like the line before (Smart does the same here).</summary>
     public enum IndentStyle
     {
-        None,
         Auto,
         Smart
     }

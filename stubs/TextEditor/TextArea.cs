@@ -733,13 +733,9 @@ namespace ICSharpCode.TextEditor
             caret.Position = end;
         }
 
-        /// <summary>The leading blanks of the caret line, which a new line gets unless IndentStyle is None.</summary>
+        /// <summary>The leading blanks of the caret line, which a new line gets.</summary>
         private string Indentation()
         {
-            if (motherTextEditorControl.IndentStyle == IndentStyle.None)
-            {
-                return string.Empty;
-            }
             LineSegment line = Document.GetLineSegment(caret.Line);
             int end = line.Offset;
             int limit = Math.Min(line.Offset + line.Length, caret.Offset);

@@ -97,13 +97,7 @@ namespace ICSharpCode.TextEditor
         public bool ShowVRuler { get; set; }
         public LineViewerStyle LineViewerStyle { get; set; }
 
-        private IndentStyle indentStyle = IndentStyle.Auto;
-
-        public IndentStyle IndentStyle
-        {
-            get { return indentStyle; }
-            set { indentStyle = value; }
-        }
+        public IndentStyle IndentStyle { get; set; }
 
         public bool IsInUpdate
         {
