@@ -82,30 +82,23 @@ public class CommsTests : IDisposable
     /// </summary>
     private static void Profile(Action<GARDENOR.cSettings> write, Action<GARDENOR.cSettings> main = null)
     {
-        string name = S(-753104422);
         ProgramRun.FreshSettings(s =>
         {
-            s.WriteString(Section, S(-753130194), name);
+            s.WriteString(Section, S(-753130194), MachineProfile.Profile);
             if (main != null)
                 main(s);
         });
-        foreach (string path in ProfileFiles())
+        foreach (string path in new[] { MachineProfile.ListFile, MachineProfile.ProfileFile })
         {
             File.Delete(path);
             write(new GARDENOR.cSettings(path));
         }
     }
 
-    private static string[] ProfileFiles()
-    {
-        return new[] { AppPaths.GetDataPath() + S(-753104422), AppPaths.biy() + S(-753104422) + S(-753103138) };
-    }
-
     /// <summary>The machine profile goes again, so later tests start without it.</summary>
     public void Dispose()
     {
-        foreach (string path in ProfileFiles())
-            File.Delete(path);
+        MachineProfile.Remove();
     }
 
     private static void Mode(GARDENOR.cSettings s, int mode)

@@ -253,8 +253,8 @@ public class DbTests
         frmSQLDIR browser = new frmSQLDIR();
         browser.DefaultMachine = Catalogue.Machine;
         MakeHandles(Field<Control>(browser, "tvFolders"));
-        Handler(browser, "LoadSettings");
-        Handler(browser, "frmDBDIR_Shown", browser, EventArgs.Empty);
+        Call(browser, "LoadSettings");
+        Call(browser, "frmDBDIR_Shown", browser, EventArgs.Empty);
         return browser;
     }
 
@@ -264,11 +264,6 @@ public class DbTests
         Assert.NotEqual(IntPtr.Zero, control.Handle);
         foreach (Control child in control.Controls)
             MakeHandles(child);
-    }
-
-    private static void Handler(frmSQLDIR browser, string name, params object[] args)
-    {
-        typeof(frmSQLDIR).GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(browser, args);
     }
 
     /// <summary>The list's nodes once both of its workers have ended.</summary>
@@ -303,7 +298,7 @@ public class DbTests
                 // Renaming the subfolder in the folder tree moves its rows with it.
                 Field<ExpTreeLib.ExpTree>(browser, "tvFolders").SelectPath = sub;
                 Assert.Equal("O2000.nc|Shaft", Listed(browser).Select(n => n.Text + "|" + n.Cells[1].Text).Single());
-                Handler(browser, "bytNamnToolStripMenuItem_Click", browser, EventArgs.Empty);
+                Call(browser, "bytNamnToolStripMenuItem_Click", browser, EventArgs.Empty);
                 Listed(browser);
                 browser.Dispose();
                 return 0;

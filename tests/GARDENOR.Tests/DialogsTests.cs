@@ -11,6 +11,7 @@ using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.Controls;
 using ICSharpCode.TextEditor;
 using Xunit;
+using static MachineProfile;
 using static TestKit;
 
 /// <summary>
@@ -26,8 +27,7 @@ public class DialogsTests : IDisposable
     /// </summary>
     public void Dispose()
     {
-        File.Delete(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile);
-        File.Delete(ProfileFile);
+        MachineProfile.Remove();
         File.Delete(Application.StartupPath + S(-753137273));
         File.Delete(Application.StartupPath + S(-753104483) + S(-753104461) + S(-753104447) + ".template");
     }
@@ -43,71 +43,6 @@ public class DialogsTests : IDisposable
         }, answer ?? (f => null));
     }
 
-    /// <summary>
-    /// Answers one kind of dialog through the given function; a failure inside it closes the
-    /// dialog and is thrown by Check once the program has ended.
-    /// </summary>
-    private sealed class Answers
-    {
-        private Exception failure;
-
-        public Func<Form, DialogResult?> Wrap(Func<Form, DialogResult?> answer)
-        {
-            return f =>
-            {
-                try { return answer(f); }
-                catch (Exception ex)
-                {
-                    failure = failure ?? ex;
-                    return DialogResult.Cancel;
-                }
-            };
-        }
-
-        public void Check()
-        {
-            if (failure != null)
-                throw new Exception("answering the dialog failed", failure);
-        }
-    }
-
-    /// <summary>
-    /// A machine profile as the program lists it: the file the profile pattern finds (the stand-in
-    /// pattern is the hidden id itself) and the profile's settings file.
-    /// </summary>
-    private static readonly string Profile = S(-753104422);
-
-    /// <summary>In the data folder ProgramRun gives the program (read after it has set it).</summary>
-    private static string ProfileFile
-    {
-        get { return Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile + S(-753103138); }
-    }
-
-    /// <summary>A profile stamped as already migrated, so the program keeps the values written.</summary>
-    private static GARDENOR.cSettings FreshProfile()
-    {
-        File.WriteAllText(Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile, string.Empty);
-        File.Delete(ProfileFile);
-        GARDENOR.cSettings profile = new GARDENOR.cSettings(ProfileFile);
-        profile.WriteInteger(S(-753104491), S(-753118035), 8);
-        return profile;
-    }
-
-    /// <summary>Picks the profile in the ribbon's profile list, as the user does.</summary>
-    private static void ChooseProfile(ProgramRun r)
-    {
-        ComboBoxItem combo = r.Get<ComboBoxItem>("ProfileCombo");
-        combo.Text = Profile;
-        r.Call("OnProfileChanged", combo, EventArgs.Empty);
-    }
-
-    private static string NcFile(string text)
-    {
-        string path = Path.Combine(TempDir(), "prog.nc");
-        File.WriteAllText(path, text);
-        return path;
-    }
-
     // ---- options (OptionsForm from the ribbon) ----
 
     [Fact]
@@ -115,8 +50,7 @@ public class DialogsTests : IDisposable
     {
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is OptionsForm))
                 return null;
@@ -124,14 +58,13 @@ public class DialogsTests : IDisposable
             Press(f, "applyButton");
             Press(f, "cancelButton");
             return f.DialogResult;
-        });
+        };
         run.Run(r =>
         {
             Assert.False(r.Get<ButtonItem>("ProButton").Visible);
             r.Click("UndoButton");
             Assert.True(r.Get<ButtonItem>("ProButton").Visible);
         });
-        answers.Check();
         Assert.Equal(2, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, S(-753093144), 1));
     }
 
@@ -141,8 +74,7 @@ public class DialogsTests : IDisposable
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
         DialogResult closed = DialogResult.None;
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is OptionsForm))
                 return null;
@@ -150,13 +82,12 @@ public class DialogsTests : IDisposable
             Press(f, "cancelButton");
             closed = f.DialogResult;
             return f.DialogResult;
-        });
+        };
         run.Run(r =>
         {
             r.Click("UndoButton");
             Assert.False(r.Get<ButtonItem>("ProButton").Visible);
         });
-        answers.Check();
         Assert.Equal(DialogResult.Cancel, closed);
         Assert.Equal(-1, new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadInteger(ProgramRun.Section, S(-753093144), -1));
     }
@@ -171,8 +102,7 @@ public class DialogsTests : IDisposable
         List<string> listed = new List<string>();
         bool started = false;
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (f is NamedItemDialog)
             {
@@ -198,9 +128,8 @@ public class DialogsTests : IDisposable
                 }));
             }
             return DialogResult.None;
-        });
+        };
         run.Run(r => r.Click("UndoButton"));
-        answers.Check();
         Assert.Contains(scheme, listed);
         Assert.False(File.Exists(folder + scheme + S(-753103138)));
     }
@@ -219,9 +148,8 @@ public class DialogsTests : IDisposable
         List<string> characters = new List<string>();
         bool inTable = false;
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
         string entered = null;
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (f is CharacterTableForm)
             {
@@ -267,14 +195,13 @@ public class DialogsTests : IDisposable
                 Press(f, "buttonRemoveItem");
             }));
             return DialogResult.None;
-        });
+        };
         run.Run(r =>
         {
             ChooseProfile(r);
             r.Click("RedoButton");
             Assert.Equal(Profile, r.Get<ComboBoxItem>("ProfileCombo").Text);
         });
-        answers.Check();
         Assert.Equal("/nc/programs", shown);
         Assert.Equal(3, shownMode);
         Assert.Equal(4, new GARDENOR.cSettings(ProfileFile).ReadInteger(S(-753104491), S(-753077684), 0));
@@ -304,8 +231,7 @@ public class DialogsTests : IDisposable
         profile.WriteString(S(-753104491), S(-753093211), ".nc");
         List<string> listed = new List<string>();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is FileBrowserForm))
                 return null;
@@ -315,14 +241,13 @@ public class DialogsTests : IDisposable
             files.Items[0].Selected = true;
             Press(f, "okButton");
             return f.DialogResult;
-        });
+        };
         run.Run(r =>
         {
             ChooseProfile(r);
             r.Click("OpenButton");
             Assert.Equal(Path.Combine(folder, "part.nc"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
         });
-        answers.Check();
         Assert.Equal(new[] { "part.nc" }, listed);
     }
 
@@ -331,11 +256,10 @@ public class DialogsTests : IDisposable
     [Fact]
     public void SplitSettingsCutTheProgramIntoOneTabPerBlock()
     {
-        string path = NcFile("O1000 (A)\nG0 X1\nM30\nO2000 (B)\nG1 Y2\nM30\n");
+        string path = MainFormTests.NcFile("O1000 (A)\nG0 X1\nM30\nO2000 (B)\nG1 Y2\nM30\n");
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is ProfileEditorForm))
                 return null;
@@ -349,7 +273,7 @@ public class DialogsTests : IDisposable
             Field<RadioButton>(f, "rdManualCoords").Checked = true;
             Press(f, "btnOk");
             return f.DialogResult;
-        });
+        };
         run.Run(r =>
         {
             r.Drop(path);
@@ -362,7 +286,6 @@ public class DialogsTests : IDisposable
             Assert.Contains("G1 Y2", r.Document.GetFileName());
             Assert.DoesNotContain("G0 X1", r.Document.GetFileName());
         });
-        answers.Check();
     }
 
     // ---- compound document (ProfileDialog from the ribbon) ----
@@ -370,7 +293,7 @@ public class DialogsTests : IDisposable
     [Fact]
     public void ProfileDialogOpensTheChosenFileInTheConfigurationsTabKind()
     {
-        string path = NcFile("G0 X1\n");
+        string path = MainFormTests.NcFile("G0 X1\n");
         string ext = Path.Combine(Application.StartupPath, "Ext");
         bool made = !Directory.Exists(ext);
         Directory.CreateDirectory(ext);
@@ -381,8 +304,7 @@ public class DialogsTests : IDisposable
             ProgramRun.FreshSettings();
             List<string> configs = new List<string>();
             ProgramRun run = new ProgramRun();
-            Answers answers = new Answers();
-            run.Answer = answers.Wrap(f =>
+            run.Answer = f =>
             {
                 if (!(f is ProfileDialog))
                     return null;
@@ -394,7 +316,7 @@ public class DialogsTests : IDisposable
                 Field<ComboBox>(f, "cmb_G").SelectedIndex = 0;
                 Press(f, "btn_GR_Save_as");
                 return f.DialogResult;
-            });
+            };
             run.Run(r =>
             {
                 r.Drop(path);
@@ -403,7 +325,6 @@ public class DialogsTests : IDisposable
                 Assert.Equal("EditorTabPage", r.Document.GetType().Name);
                 Assert.Equal(path, ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
             });
-            answers.Check();
             Assert.Contains("Mill ()", configs);
         }
         finally
@@ -522,14 +443,7 @@ public class DialogsTests : IDisposable
                     Press(form, "btnSave");
                     form.Close();
                 }
-            }, f =>
-            {
-                if (f.GetType().Name != "DialogForm")
-                    return null;
-                f.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = target;
-                f.Controls.OfType<Button>().First(b => b.Text == "Save").PerformClick();
-                return DialogResult.OK;
-            });
+            }, f => ProgramRun.ChooseFile(f, target, "Save"));
         }
         finally
         {
@@ -569,6 +483,15 @@ public class DialogsTests : IDisposable
 
     // ---- renumber (OptionsForm2, MainForm's renumber command) ----
 
+    /// <summary>Fills the renumber dialog: start 100, step 5, no scale, N words, % kept; the options off.</summary>
+    internal static void FillRenumber(Form form)
+    {
+        foreach (string[] field in new[] { new[] { "editRadiusStart", "100" }, new[] { "editRadius", "5" }, new[] { "editScale", "0" }, new[] { "textBoxX4", "N" }, new[] { "textBoxX3", "%" } })
+            Field<Control>(form, field[0]).Text = field[1];
+        foreach (string box in new[] { "checkBoxX1", "checkVarDim", "checkShowTool", "checkClearBefore", "checkAutObj" })
+            Field<CheckBoxX>(form, box).Checked = false;
+    }
+
     [Fact]
     public void RenumberPreviewShowsTheProgramRenumberedOrWithoutItsNumbers()
     {
@@ -579,10 +502,7 @@ public class DialogsTests : IDisposable
             {
                 form.SetSourceText("N10 G0 X1\nN20 G1 X2");
                 form.Show();
-                foreach (string[] field in new[] { new[] { "editRadiusStart", "100" }, new[] { "editRadius", "5" }, new[] { "editScale", "0" }, new[] { "textBoxX4", "N" }, new[] { "textBoxX3", "%" } })
-                    Field<Control>(form, field[0]).Text = field[1];
-                foreach (string box in new[] { "checkBoxX1", "checkVarDim", "checkShowTool", "checkClearBefore", "checkAutObj" })
-                    Field<CheckBoxX>(form, box).Checked = false;
+                FillRenumber(form);
                 Control preview = Field<Control>(form, "editResult");
                 Press(form, "RadioProgram");
                 Assert.Equal("N100 G0 X1\nN105 G1 X2", preview.Text);
@@ -651,8 +571,7 @@ public class DialogsTests : IDisposable
             "E(1,Length,)\nED(2,Depth,5,D)\n#\nG1 X[1] Z[2]\n*IF(E[1]>5*)M8\n*IFNOT(E[1]>5*)M9\n*IF(E[1]<5*)M7\nR¤[1]*2¤\n");
         ProgramRun.FreshSettings(s => s.WriteString("APPLICATION", S(-753077664), gallery));
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is ScriptInputForm))
                 return null;
@@ -661,7 +580,7 @@ public class DialogsTests : IDisposable
             fields[1].Text = "10";
             Press(f, "printButton");
             return f.DialogResult;
-        });
+        };
         FreshProfile();
         run.Run(r =>
         {
@@ -671,7 +590,6 @@ public class DialogsTests : IDisposable
             folder.SubItems[0].GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(folder.SubItems[0], null);
             Assert.Equal("G1 X10 Z5\nM8\nR20.00\n", r.Document.GetFileName().Replace("\r\n", "\n"));
         });
-        answers.Check();
     }
 
     // ---- extremes and curve preview on an NC program (from the ribbon) ----
@@ -681,62 +599,44 @@ public class DialogsTests : IDisposable
     [Fact]
     public void ExtremesShowTheLowestAndHighestValuesOfTheProgram()
     {
-        string path = NcFile(Program);
+        string path = MainFormTests.NcFile(Program);
         ProgramRun.FreshSettings();
         Dictionary<string, string> shown = new Dictionary<string, string>();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is ExtremesForm))
                 return null;
-            foreach (string box in new[] { "minXTextBox", "maxXTextBox", "minZTextBox", "minFeedTextBox", "maxFeedTextBox", "maxSpeedTextBox" })
+            foreach (string box in new[] { "minXTextBox", "maxXTextBox", "minYTextBox", "maxYTextBox", "minZTextBox", "maxRTextBox", "minFeedTextBox", "maxFeedTextBox", "maxSpeedTextBox" })
                 shown[box] = Field<Control>(f, box).Text;
             return DialogResult.Cancel;
-        });
+        };
         run.Run(r =>
         {
             r.Drop(path);
             r.Click("ProfileLoadButton");
         });
-        answers.Check();
         string format = S(-753038430);
         Assert.Equal((-2.5).ToString(format), shown["minXTextBox"]);
         Assert.Equal((1.5).ToString(format), shown["maxXTextBox"]);
+        // A letter of one value shows it as both extremes; a missing letter shows the placeholder.
+        Assert.Equal((2.0).ToString(format), shown["minYTextBox"]);
+        Assert.Equal((2.0).ToString(format), shown["maxYTextBox"]);
         Assert.Equal((-3.0).ToString(format), shown["minZTextBox"]);
+        Assert.Equal(S(-753038402), shown["maxRTextBox"]);
         Assert.Equal((100.0).ToString(format), shown["minFeedTextBox"]);
         Assert.Equal((250.0).ToString(format), shown["maxFeedTextBox"]);
         Assert.Equal(S(-753038402), shown["maxSpeedTextBox"]);
     }
 
     [Fact]
-    public void ExtremesOfOneValueAreThatValueAndMissingLettersShowThePlaceholder()
-    {
-        OnUiThread(() =>
-        {
-            using (ExtremesForm form = new ExtremesForm())
-            {
-                form.SetMeasurementText("G0 Y7\n(no words)\n");
-                form.Show();
-                Application.DoEvents();
-                string format = S(-753038430);
-                Assert.Equal((7.0).ToString(format), Field<Control>(form, "minYTextBox").Text);
-                Assert.Equal((7.0).ToString(format), Field<Control>(form, "maxYTextBox").Text);
-                Assert.Equal(S(-753038402), Field<Control>(form, "minXTextBox").Text);
-                Assert.Equal(S(-753038402), Field<Control>(form, "maxRTextBox").Text);
-            }
-        });
-    }
-
-    [Fact]
     public void CurvePreviewKeepsTheValuesGivenAfterOk()
     {
-        string path = NcFile(Program);
+        string path = MainFormTests.NcFile(Program);
         ProgramRun.FreshSettings();
         List<string> amplitudes = new List<string>();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is CurvePreviewForm))
                 return null;
@@ -745,7 +645,7 @@ public class DialogsTests : IDisposable
             amplitude.Text = "2,5";
             Press(f, "btnOk");
             return DialogResult.OK;
-        });
+        };
         run.Run(r =>
         {
             Thread.CurrentThread.CurrentCulture = new CultureInfo("en-US");
@@ -753,7 +653,6 @@ public class DialogsTests : IDisposable
             r.Click("MacroButton");
             r.Click("MacroButton");
         });
-        answers.Check();
         Assert.Equal(new[] { "1", "2.5" }, amplitudes);
     }
 
@@ -796,18 +695,17 @@ public class DialogsTests : IDisposable
     [Fact]
     public void AnalysisOptionsSetTheDecimalSeparatorTheDecimalToolWrites()
     {
-        string path = NcFile("G1 X1.5 Y2\n");
+        string path = MainFormTests.NcFile("G1 X1.5 Y2\n");
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is OptionsDialog))
                 return null;
             Field<ComboBox>(f, "decimalCombo").Text = ",";
             Press(f, "okButton");
             return f.DialogResult;
-        });
+        };
         run.Run(r =>
         {
             r.Drop(path);
@@ -815,7 +713,6 @@ public class DialogsTests : IDisposable
             r.Click("CheckUpdatesButton");
             Assert.Equal("G1 X1,5 Y2,\n", r.Document.GetFileName().Replace("\r\n", "\n"));
         });
-        answers.Check();
         Assert.Equal(",", new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadString("Editor", "DecimalDot", "."));
     }
 
@@ -839,8 +736,7 @@ public class DialogsTests : IDisposable
         });
         string title = null, status = null, text = null;
         ProgramRun run = new ProgramRun();
-        Answers answers = new Answers();
-        run.Answer = answers.Wrap(f =>
+        run.Answer = f =>
         {
             if (!(f is LogViewerForm))
                 return null;
@@ -848,13 +744,12 @@ public class DialogsTests : IDisposable
             status = ((LogViewerForm)f).GetStatusText();
             text = ((LogViewerForm)f).GetLogText();
             return DialogResult.Cancel;
-        });
+        };
         run.Run(r =>
         {
             BaseItem machine = r.Get<ButtonItem>("RecentFilesMenu").SubItems[0];
             machine.GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(machine, null);
         });
-        answers.Check();
         Assert.Equal("Mill 7", title);
         Assert.Equal("Running", status);
         Assert.StartsWith("2026-01-02 10:00" + S(-753134658) + "part.nc", text);

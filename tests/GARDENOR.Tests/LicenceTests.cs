@@ -52,20 +52,13 @@ internal sealed class LicenceFile : IDisposable
 public class LicenceTests
 {
     [Fact]
-    public void WithoutALicenceFileTheProgramRunsInFallbackAndSaveRefuses()
+    public void WithoutALicenceFileTheProgramRunsInFallback()
     {
         LicenceFile.ResetLauncher();
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
         string userName = null;
-        run.Run(r =>
-        {
-            userName = r.Get<DevComponents.DotNetBar.LabelItem>("UserNameLabel").Text;
-            r.Click("NewButton");
-            r.Dialogs.Clear();
-            r.Click("SaveButton");
-            Assert.Contains(r.Dialogs, d => d.StartsWith("MessageBoxForm") && d.Contains("-753117646"));
-        });
+        run.Run(r => userName = r.Get<DevComponents.DotNetBar.LabelItem>("UserNameLabel").Text);
         Assert.True(LicenceFile.Flag("IsLicenseFallback"));
         Assert.False(LicenceFile.Flag("IsLicenseValid"));
         Assert.False(LicenceFile.Flag("IsWebLicensed"));

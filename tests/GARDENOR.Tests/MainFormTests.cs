@@ -63,7 +63,15 @@ internal sealed class ProgramRun
             if (invokeControl != null)
                 invokeControl.SetValue(null, marshal);
             System.Windows.Forms.Timer answerer = new System.Windows.Forms.Timer { Interval = 100 };
-            answerer.Tick += (s, e) => Ui.AnswerModals(Answer, Dialogs);
+            answerer.Tick += (s, e) => Ui.AnswerModals(f =>
+            {
+                try { return Answer(f); }
+                catch (Exception ex)
+                {
+                    failure = failure ?? ex;
+                    return DialogResult.Cancel;
+                }
+            }, Dialogs);
             answerer.Start();
             System.Windows.Forms.Timer starter = new System.Windows.Forms.Timer { Interval = 200 };
             starter.Tick += (s, e) =>
@@ -124,13 +132,12 @@ internal sealed class ProgramRun
     // Reaching into the form as its own handlers do.
     public T Get<T>(string field)
     {
-        return (T)typeof(MainForm).GetField(field, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Form);
+        return TestKit.Field<T>(Form, field);
     }
 
     public object Call(string method, params object[] args)
     {
-        return typeof(MainForm).GetMethods(BindingFlags.NonPublic | BindingFlags.Public | BindingFlags.Instance)
-            .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(Form, args);
+        return TestKit.Call(Form, method, args);
     }
 
     /// <summary>Clicks a ribbon item the way a user does: only when it is enabled.</summary>
@@ -158,13 +165,13 @@ internal sealed class ProgramRun
         Call("OnDragDropFile", Form, new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy));
     }
 
-    /// <summary>Fills the standard file dialog with a path and presses its open button.</summary>
-    public static DialogResult? ChooseFile(Form dialog, string path)
+    /// <summary>Fills the standard file dialog with a path and presses its open (or the given) button.</summary>
+    public static DialogResult? ChooseFile(Form dialog, string path, string button = "Open")
     {
         if (dialog.GetType().Name != "DialogForm")
             return null;
         dialog.Controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = path;
-        dialog.Controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+        dialog.Controls.OfType<Button>().First(b => b.Text == button).PerformClick();
         return DialogResult.OK;
     }
 }
@@ -174,7 +181,7 @@ public class MainFormTests
 {
     private const string Program = "N10 G0 X1.5 Y2\nn20 g1 x2,5 f100\n\nN30 T1 M6\nN40 T2 M6\nN50 M30\n";
 
-    private static string NcFile(string text = Program, string extension = ".nc")
+    internal static string NcFile(string text = Program, string extension = ".nc")
     {
         string path = Path.Combine(TestKit.TempDir(), "prog" + extension);
         File.WriteAllText(path, text);
@@ -316,13 +323,7 @@ public class MainFormTests
         {
             if (!(f is OptionsForm2))
                 return null;
-            foreach (string[] field in new[] { new[] { "editRadiusStart", "100" }, new[] { "editRadius", "5" }, new[] { "editScale", "0" }, new[] { "textBoxX4", "N" }, new[] { "textBoxX3", "%" } })
-                ((Control)typeof(OptionsForm2).GetField(field[0], BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).Text = field[1];
-            foreach (string box in new[] { "checkBoxX1", "checkVarDim", "checkShowTool", "checkClearBefore", "checkAutObj" })
-            {
-                object check = typeof(OptionsForm2).GetField(box, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f);
-                check.GetType().GetProperty("Checked").SetValue(check, false);
-            }
+            DialogsTests.FillRenumber(f);
             ((RadioButton)typeof(OptionsForm2).GetField("RadioFile", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(f)).Checked = false;
             return DialogResult.OK;
         };
@@ -447,6 +448,7 @@ public class MainFormTests
             r.Editor.ActiveTextAreaControl.TextArea.InsertString("X");
             int before = r.Dialogs.Count;
             r.Click("SaveButton");
+            Assert.Contains(r.Dialogs.Skip(before), d => d.StartsWith("MessageBoxForm") && d.Contains("-753117646"));
             r.Click("OutdentButton");
             Assert.Equal(before + 2, r.Dialogs.Count);
         });

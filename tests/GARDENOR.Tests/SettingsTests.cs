@@ -1,4 +1,3 @@
-using System;
 using System.IO;
 using System.Windows.Forms;
 using Xunit;
@@ -7,15 +6,10 @@ namespace GARDENOR.Tests
 {
     /// <summary>The INI-backed settings file that every form reads and writes (GARDENOR.cSettings).</summary>
     [Collection("MainForm")]
-    public class SettingsTests : IDisposable
+    public class SettingsTests
     {
-        private readonly string folder = Path.Combine(Path.GetTempPath(), "cSettings-" + Guid.NewGuid().ToString("N"));
-
-        public void Dispose()
-        {
-            if (Directory.Exists(folder))
-                Directory.Delete(folder, true);
-        }
+        /// <summary>A folder not made yet, in this run's folder: the first write makes it.</summary>
+        private readonly string folder = Path.Combine(TestKit.TempDir(), "cSettings");
 
         [Fact]
         public void ValuesWrittenAreReadBackAfterReopeningTheFile()

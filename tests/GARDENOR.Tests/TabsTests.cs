@@ -45,24 +45,6 @@ public class TabsTests
         return name;
     }
 
-    private static object Call(object target, string method, params object[] args)
-    {
-        return target.GetType().GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance)
-            .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(target, args);
-    }
-
-    /// <summary>Runs the program with the script, and checks that the script ran to its end.</summary>
-    private static void Run(ProgramRun run, Action<ProgramRun> script)
-    {
-        bool done = false;
-        run.Run(r =>
-        {
-            script(r);
-            done = true;
-        });
-        Assert.True(done, "the script did not run");
-    }
-
     private static string[] Lines(string text)
     {
         return text.Replace("\r\n", "\n").Split('\n');
@@ -93,7 +75,7 @@ public class TabsTests
         });
         string profile = TwoFileProfile(template);
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
             Assert.Equal("EditorTab3", r.Document.GetType().Name);
@@ -116,7 +98,7 @@ public class TabsTests
         string dir = Files("fourpane.txt");
         string template = Template(dir, s => s.WriteInteger(S(-753090037), S(-753118459), openMode));
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             MethodInfo dispatcher = typeof(MainForm).GetMethod("OpenDocument", BindingFlags.NonPublic | BindingFlags.Instance, null,
                 new[] { typeof(string), typeof(string), typeof(string), typeof(string), typeof(object), typeof(object), typeof(object), typeof(object) }, null);
@@ -153,7 +135,7 @@ public class TabsTests
         };
         try
         {
-            Run(run, r =>
+            run.Run(r =>
             {
                 r.Drop(Path.Combine(dir, "prog.nc"));
                 r.Drop(Path.Combine(dir, "prog.sub"));
@@ -186,7 +168,7 @@ public class TabsTests
         });
         string profile = TwoFileProfile(template);
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "prog.nc"), null, null, null, string.Empty, profile, null, null);
             IDocumentTab tab = r.Document;
@@ -232,7 +214,7 @@ public class TabsTests
         });
         string profile = ThreeFileProfile(template);
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "set.nc"), null, null, null, string.Empty, profile, null, null);
             Assert.Equal(1, r.Tabs.Tabs.Count);
@@ -264,7 +246,7 @@ public class TabsTests
             s.WriteString(S(-753076176), S(-753077749), S(-753118284));
         });
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Form.OpenDocument(Path.Combine(dir, "fourpane.txt"), null, null, null, string.Empty, profile, null, null);
             IDocumentTab tab = r.Document;
@@ -289,7 +271,7 @@ public class TabsTests
     {
         string dir = Files("fourpane.txt");
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Drop(Path.Combine(dir, "fourpane.txt"));
             r.Call("ConvertActiveDocument", r.Form, EventArgs.Empty);
@@ -311,7 +293,7 @@ public class TabsTests
     {
         string dir = Files("highlight.nc");
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Drop(Path.Combine(dir, "highlight.nc"));
             TextEditorControl editor = r.Editor;
@@ -329,7 +311,7 @@ public class TabsTests
     {
         string dir = Files("set.nc", "set.sub");
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Drop(Path.Combine(dir, "set.nc"));
             r.Drop(Path.Combine(dir, "set.sub"));
@@ -353,7 +335,7 @@ public class TabsTests
     public void MeasurementConditionDialogInsertsItsText()
     {
         ProgramRun.FreshSettings();
-        Run(new ProgramRun(), r =>
+        new ProgramRun().Run(r =>
         {
             r.Click("NewButton");
             r.Click("BulletButton");
@@ -385,7 +367,7 @@ public class TabsTests
         ProgramRun.FreshSettings();
         try
         {
-            Run(new ProgramRun(), r =>
+            new ProgramRun().Run(r =>
             {
                 r.Drop(Path.Combine(dir, "highlight.nc"));
                 r.Click("foldingItem");
@@ -426,7 +408,7 @@ public class TabsTests
             left = original.Text;
             return DialogResult.Cancel;
         };
-        Run(run, r =>
+        run.Run(r =>
         {
             r.Drop(Path.Combine(dir, "prog.nc"));
             r.Drop(Path.Combine(dir, "prog.sub"));

@@ -55,6 +55,59 @@ internal static class TestKit
         Control control = Field<Control>(owner, button);
         typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
     }
+
+    /// <summary>Calls a method of the object's own type, the overload with as many parameters as arguments given.</summary>
+    public static object Call(object target, string method, params object[] args)
+    {
+        return target.GetType().GetMethods(BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance)
+            .First(m => m.Name == method && m.GetParameters().Length == args.Length).Invoke(target, args);
+    }
+}
+
+/// <summary>
+/// A machine profile as the program lists it: the file the profile pattern finds (the stand-in
+/// pattern is the hidden id itself) and the profile's settings file.
+/// </summary>
+internal static class MachineProfile
+{
+    public static readonly string Profile = TestKit.S(-753104422);
+
+    /// <summary>The file the profile list finds, in the data folder ProgramRun gives the program (read after it has set it).</summary>
+    public static string ListFile
+    {
+        get { return Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar + Profile; }
+    }
+
+    /// <summary>The profile's settings file, beside the list file.</summary>
+    public static string ProfileFile
+    {
+        get { return ListFile + TestKit.S(-753103138); }
+    }
+
+    /// <summary>A profile stamped as already migrated, so the program keeps the values written.</summary>
+    public static GARDENOR.cSettings FreshProfile()
+    {
+        File.WriteAllText(ListFile, string.Empty);
+        File.Delete(ProfileFile);
+        GARDENOR.cSettings profile = new GARDENOR.cSettings(ProfileFile);
+        profile.WriteInteger(TestKit.S(-753104491), TestKit.S(-753118035), 8);
+        return profile;
+    }
+
+    /// <summary>Picks the profile in the ribbon's profile list, as the user does.</summary>
+    public static void ChooseProfile(ProgramRun r)
+    {
+        DevComponents.DotNetBar.ComboBoxItem combo = r.Get<DevComponents.DotNetBar.ComboBoxItem>("ProfileCombo");
+        combo.Text = Profile;
+        r.Call("OnProfileChanged", combo, EventArgs.Empty);
+    }
+
+    /// <summary>Takes the profile away again, so the next start finds none.</summary>
+    public static void Remove()
+    {
+        File.Delete(ListFile);
+        File.Delete(ProfileFile);
+    }
 }
 
 /// <summary>The tests that start the program or its forms share its settings folder: one collection, and the run's folder goes at its end.</summary>

@@ -4,7 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
-using DevComponents.DotNetBar;
 using Xunit;
 using static TestKit;
 
@@ -19,14 +18,9 @@ public class VbJoinsTests
     public void SavingAnAdapterProfileSendsItsSettingsToTheUnitAtItsAddress()
     {
         const string mac = "00.50.C2.7A.1.5";
-        string profile = S(-753104422);
-        string folder = Path.GetDirectoryName(ProgramRun.SettingsFile) + Path.DirectorySeparatorChar;
         ProgramRun.FreshSettings();
-        File.WriteAllText(folder + profile, string.Empty);
-        File.Delete(folder + profile + S(-753103138));
-        GARDENOR.cSettings file = new GARDENOR.cSettings(folder + profile + S(-753103138));
+        GARDENOR.cSettings file = MachineProfile.FreshProfile();
         string section = S(-753095009);
-        file.WriteInteger(S(-753104491), S(-753118035), 8);
         file.WriteInteger(S(-753104491), S(-753077684), 6);     // transfer mode 6: the adapter
         file.WriteString(section, "UnitAddress", "127.0.0.1");
         file.WriteString(section, S(-753083303), mac);
@@ -66,15 +60,13 @@ public class VbJoinsTests
             {
                 run.Run(r =>
                 {
-                    ComboBoxItem combo = r.Get<ComboBoxItem>("ProfileCombo");
-                    combo.Text = profile;
-                    r.Call("OnProfileChanged", combo, EventArgs.Empty);
+                    MachineProfile.ChooseProfile(r);
                     r.Click("RedoButton");
                 });
                 Assert.Null(failure);
                 Assert.True(saved);
                 Assert.DoesNotContain(run.Dialogs, d => d.EndsWith("|" + S(-753077564)));
-                Assert.Equal(profile, unit.Settings["NA"]);
+                Assert.Equal(MachineProfile.Profile, unit.Settings["NA"]);
                 Assert.Equal("127.0.0.1", unit.Settings["IP"]);
                 Assert.Equal(S(-753080390), unit.Settings["BR"]);
                 Assert.Equal("13", unit.Settings["PR"]);
@@ -83,8 +75,7 @@ public class VbJoinsTests
         }
         finally
         {
-            File.Delete(folder + profile);
-            File.Delete(folder + profile + S(-753103138));
+            MachineProfile.Remove();
         }
     }
 
