@@ -112,6 +112,7 @@ namespace DbDir
         // Spara
         private void btnOK_Click(object sender, EventArgs e)
         {
+            if (_CfgFile == null) return;
             clsIniFile iniFile = new clsIniFile(_CfgFile);
             iniFile.WriteString("CNCProgPath", "DocFolder", txtDocFolder.Text);
             iniFile.WriteString("CNCProgPath", "PicFolder", txtImageFolder.Text);

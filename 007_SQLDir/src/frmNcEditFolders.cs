@@ -110,6 +110,7 @@ namespace SQLDir
 
         private void btnOK_Click(object sender, EventArgs e)
         {
+            if (_CfgFile == null) return;
             clsIniFile ini = new clsIniFile(_CfgFile);
             ini.WriteString("CNCProgPath", "DocFolder", txtDocFolder.Text);
             ini.WriteString("CNCProgPath", "PicFolder", txtImageFolder.Text);

@@ -465,6 +465,9 @@ public class DbTests
             {
                 Ui.Run(() => new frmNcEditFolders().ShowDialog(), f =>
                 {
+                    // Save before a machine is chosen has no file to write to, and does nothing.
+                    Field<TextBox>(f, "txtDocFolder").Text = moved;
+                    Field<Button>(f, "btnOK").PerformClick();
                     ToolStripDropDownButton machines = Field<ToolStripDropDownButton>(f, "tsddbMachines");
                     ToolStripItem item = machines.DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == Catalogue.Machine);
                     item.PerformClick();
