@@ -167,9 +167,9 @@ public sealed class CompareForm : DevComponents.DotNetBar.Office2007Form
 
         if (cbxleerkommentar.Checked)
         {
-            // This replacement is applied to the first argument only, so the argument order of the
-            // calls matters.
+            // This replacement is applied to both arguments, so identical lines still compare equal.
             s1 = s1.Replace("%QL%", String.Empty);
+            s2 = s2.Replace("%QL%", String.Empty);
         }
 
         if (s1 == s2)

@@ -459,8 +459,9 @@ public class TabsTests
         // With expandChar, the $M127/$M128 markers do not count as a change.
         Tuple<string, string, List<int>> expanded = Compare("A$M127\nB\n", "A\nX\n", "expandChar");
         Assert.Equal(new List<int> { 1 }, expanded.Item3);
-        // %QL% is dropped from the left side only.
+        // %QL% is dropped from both sides.
         Tuple<string, string, List<int>> comment = Compare("A%QL%\nB\n", "A\nX\n", "cbxleerkommentar");
         Assert.Equal(new List<int> { 1 }, comment.Item3);
+        Assert.Empty(Compare("A%QL%\nB\n", "A%QL%\nB\n", "cbxleerkommentar").Item3);
     }
 }
