@@ -85,7 +85,9 @@ public sealed class CurvePreviewForm : Office2007Form
             // Replacing the comma with a dot lets "1,5" and "1.5" parse alike under the fixed
             // en-GB culture. Assigning Text raises TextChanged again, but the second pass finds no
             // comma and stops there.
+            int caret = txtPt1.SelectionStart;
             txtPt1.Text = txtPt1.Text.Replace(',', '.');
+            txtPt1.SelectionStart = caret;
             // A half-typed or empty value throws and is swallowed, so the amplitude keeps its last
             // good value until the text parses.
             SetAmplitude(float.Parse(txtPt1.Text, sCulture));
@@ -128,6 +130,7 @@ public sealed class CurvePreviewForm : Office2007Form
             if (cPts.Count == 0)
             {
                 imgSurface.Image = ImageResources.LoadBitmap053();
+                SetStep(hsbZoom.Value);
                 return;
             }
 
@@ -186,7 +189,9 @@ public sealed class CurvePreviewForm : Office2007Form
 
         try
         {
+            int caret = txtPt2.SelectionStart;
             txtPt2.Text = txtPt2.Text.Replace(',', '.');
+            txtPt2.SelectionStart = caret;
             SetPeriod(float.Parse(txtPt2.Text, sCulture));
         }
         catch (Exception ex)
