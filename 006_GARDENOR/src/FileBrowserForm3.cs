@@ -157,7 +157,7 @@ public sealed class FileBrowserForm3 : Form
 		if (new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504)).ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1) == 2)
 		{
 			string text3 = SelectDbDirFile(text, text2);
-			if (text3 != string.Empty)
+			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
 			{
 				// Same replace sequence as the save-dialog branch: pass the existing target to
 				// AppPaths.blg first, then delete it, then move the backup in.
@@ -175,7 +175,7 @@ public sealed class FileBrowserForm3 : Form
 		else
 		{
 			string text3 = SelectSaveFile(text, text2);
-			if (text3 != string.Empty)
+			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
 			{
 				// Replacing an existing target: AppPaths.blg is handed the target path and a
 				// folder beside it, and only after that returns is the target deleted, so
@@ -366,7 +366,7 @@ public sealed class FileBrowserForm3 : Form
 				{
 					string path = lv_backups.SelectedItems[0].Tag.ToString();
 					lv_backups.SelectedItems[0].Group.ToString();
-					FileSystem.DeleteFile(path, UIOption.AllDialogs, RecycleOption.SendToRecycleBin);
+					FileSystem.DeleteFile(path, UIOption.AllDialogs, RecycleOption.SendToRecycleBin, UICancelOption.DoNothing);
 					LoadBackupList(string.Empty);
 				}
 			}

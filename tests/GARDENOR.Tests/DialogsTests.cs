@@ -431,6 +431,7 @@ public class DialogsTests : IDisposable
         // The machine the inbox lists when no machine is picked (the stand-in pattern is its id).
         string machine = AppPaths.biy() + S(-753100275) + S(-753103138);
         new GARDENOR.cSettings(machine).WriteString(S(-753104426), S(-753104392), inbox);
+        bool ontoItself = true, pressed = false;
         try
         {
             OnUiThread(() =>
@@ -440,10 +441,25 @@ public class DialogsTests : IDisposable
                     form.Show();
                     ListView list = Field<ListView>(form, "lv_backups");
                     list.Items[0].Selected = true;
+                    // Saving the program onto itself leaves it where it is.
+                    Press(form, "btnSave");
+                    Assert.Equal("G0 X1\n", File.ReadAllText(received));
+                    ontoItself = false;
                     Press(form, "btnSave");
                     form.Close();
                 }
-            }, f => ProgramRun.ChooseFile(f, target, "Save"));
+            }, f =>
+            {
+                if (f.GetType().Name == "MessageBoxForm")
+                    return DialogResult.Yes;
+                if (!ontoItself)
+                    return ProgramRun.ChooseFile(f, target, "Save");
+                // The file exists, so the dialog asks to replace it: its button is pressed outside this answer.
+                if (!pressed)
+                    f.BeginInvoke(new Action(() => ProgramRun.ChooseFile(f, received, "Save")));
+                pressed = true;
+                return DialogResult.None;
+            });
         }
         finally
         {
