@@ -90,6 +90,12 @@ public sealed class IconPickerForm : Form
 
     private void tree_nodes_NodeClick(object sender, TreeNodeMouseEventArgs e)
     {
+        // The root's children are loaded when the form is shown, and its path is its tag alone.
+        if (e.Node == _rootNode)
+        {
+            _selectedFile = e.Node.Tag.ToString();
+            return;
+        }
         // Clearing first means a second click reloads the children instead of adding duplicates.
         e.Node.Nodes.Clear();
         e.Node.Image = _folderIconOpenLarge.ToBitmap();
