@@ -232,9 +232,10 @@ public sealed partial class ListingBrowserForm : System.Windows.Forms.Form
 	}
 
 	/// <summary>
-	/// Lines are tokenised on single spaces after collapsing repeated separators, and each field is
-	/// taken from its offset to the last token. A name that contains spaces therefore keeps only
-	/// its final word, and a line with fewer than five tokens fails the index lookups and throws.
+	/// Lines are tokenised on single spaces after collapsing repeated separators, into at most nine
+	/// fields so that the name, the last field, keeps any spaces inside it. Each other field is
+	/// taken from its offset to the last token, and a line with fewer than five tokens fails the
+	/// index lookups and throws.
 	/// </summary>
 	private void FillFromUnixListing(string[] lines, Node parent, string parentPath, string folderName)
 	{
@@ -248,7 +249,9 @@ public sealed partial class ListingBrowserForm : System.Windows.Forms.Form
 			string size = string.Empty;
 			string modified = string.Empty;
 
-			string[] parts = CollapseSeparators(line).Split(' ');
+			// The split is capped at nine fields: permissions, links, owner, group, size, month,
+			// day, time-or-year and name.
+			string[] parts = CollapseSeparators(line).Split(new char[] { ' ' }, 9);
 			int last = parts.Length - 1;
 
 			if (parts[0].StartsWith(StringResources.GetResourceString(-753097592)))
