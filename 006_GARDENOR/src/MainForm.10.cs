@@ -250,9 +250,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     int iLinesPerPage = settings.ReadInteger(StringResources.GetResourceString(-753136739), StringResources.GetResourceString(-753137511), 1);
     int iHorizOffset = 0;
 
-    // The loop stops at Length - 1, so the part after the last '\n' is never printed. For text
-    // that ends with a newline, that part is the empty trailing piece.
-    for (int count = CaretColumn; count < lines.Length - 1; count++)
+    // The part after the last '\n' is skipped only when it is empty, which is the case for text
+    // that ends with a newline.
+    for (int count = CaretColumn; count < lines.Length - (lines[lines.Length - 1].Length == 0 ? 1 : 0); count++)
     {
       int i = Convert.ToInt32(e.Graphics.MeasureString(lines[count], f).Height);
       iLinesOnThisPage += i;
@@ -539,9 +539,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
           foreach (string sToken in endTokens)
           {
-            // A line exactly as long as the token cannot match. An end line has to carry at least
-            // one more character, since the test needs Length greater than the token's length.
-            if (sLine.Length > sToken.Length)
+            // A line shorter than the token cannot match. A line exactly as long as the token
+            // matches when it equals the token.
+            if (sLine.Length >= sToken.Length)
             {
               bIsEnd = sLine.Substring(0, sToken.Length) == sToken;
               if (bIsEnd)

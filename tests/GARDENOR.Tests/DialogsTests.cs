@@ -256,7 +256,7 @@ public class DialogsTests : IDisposable
     [Fact]
     public void SplitSettingsCutTheProgramIntoOneTabPerBlock()
     {
-        string path = MainFormTests.NcFile("O1000 (A)\nG0 X1\nM30\nO2000 (B)\nG1 Y2\nM30\n");
+        string path = MainFormTests.NcFile("O1000 (A)\nG0 X1\nM30\nJUNK\nO2000 (B)\nG1 Y2\nM30\n");
         ProgramRun.FreshSettings();
         ProgramRun run = new ProgramRun();
         run.Answer = f =>
@@ -281,6 +281,9 @@ public class DialogsTests : IDisposable
             List<string> names = r.Tabs.Tabs.Cast<TabItem>().Select(t => t.Text).ToList();
             // A tab's caption is the block name and the status marks the tab adds.
             Assert.Contains(names, n => n.StartsWith("1000"));
+            // A line that is just the end word ends the block.
+            r.Tabs.SelectedTab = r.Tabs.Tabs.Cast<TabItem>().Single(t => t.Text.StartsWith("1000"));
+            Assert.DoesNotContain("JUNK", r.Document.GetFileName());
             TabItem second = r.Tabs.Tabs.Cast<TabItem>().Single(t => t.Text.StartsWith("2000"));
             r.Tabs.SelectedTab = second;
             Assert.Contains("G1 Y2", r.Document.GetFileName());
