@@ -287,12 +287,15 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         pasteItem.Text = Path.GetFileName(path);
         pasteItem.Tooltip = tooltip;
         pasteItem.Click += new EventHandler(this.OpenRecentEntry);
-        pasteItem.Tag = tag;
+        DocumentTag entry = new DocumentTag();
+        entry.FilePath = path;
+        entry.Description = tag;
+        pasteItem.Tag = entry;
 
         galleryItem = new ButtonItem(path, Path.GetFileName(path));
         galleryItem.Tooltip = tooltip;
         galleryItem.Click += new EventHandler(this.OpenRecentEntry);
-        galleryItem.Tag = tag;
+        galleryItem.Tag = entry;
 
         if (PasteButton.SubItems.Count == 0)
         {
@@ -419,8 +422,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         {
             if (item is ButtonItem)
             {
-                // Items from AddOrReplaceFileItem carry a string tag, and that cast fails here
-                // when such an item is present.
+                // Items from AddOrReplaceFileItem also carry a DocumentTag, so the cast holds
+                // for them as well.
                 DocumentTag entry = (DocumentTag)((ButtonItem)item).Tag;
                 settings.WriteString(section, StringResources.GetResourceString(-753118552) + index.ToString(), entry.FilePath);
                 settings.WriteString(section, StringResources.GetResourceString(-753118558) + index.ToString(), entry.Description);
