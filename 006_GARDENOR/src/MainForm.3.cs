@@ -148,6 +148,10 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// The eight-argument overload is called with the linked settings path first
 					// and both program files after it.
 					result = OpenDocument(settingsPath, filePath, secondPath, null, (object)null, null, null, null);
+					if (result == null)
+					{
+						return null;
+					}
 					// The tag is taken from the selected tab, which relies on the new tab having
 					// been selected when it was created.
 					tag = (DocumentTag)tabControl.SelectedTab.Tag;
@@ -222,6 +226,10 @@ public sealed partial class MainForm : Office2007RibbonForm
 						else
 						{
 							result = CreateDocument(profileDialog);
+							if (result == null)
+							{
+								return null;
+							}
 							tag = (DocumentTag)tabControl.SelectedTab.Tag;
 							tag.FilePath = profileDialog.GetFirstSelectedPath();
 							tag.FileName = profileDialog.GetFirstSelectedPath();
@@ -249,8 +257,8 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// third paths the caller supplied. They are then ordered by extension.
 					if (relatedFiles.Count >= 3 || (!string.IsNullOrEmpty(secondPath) && !string.IsNullOrEmpty(thirdPath)))
 					{
-						secondPath = relatedFiles[1];
-						thirdPath = relatedFiles[2];
+						secondPath = relatedFiles.Count >= 3 ? relatedFiles[1] : secondPath;
+						thirdPath = relatedFiles.Count >= 3 ? relatedFiles[2] : thirdPath;
 						OrderThreeFilePaths(ref filePath, ref secondPath, ref thirdPath);
 						string groupSettingsPath = fileSettings.ReadString(StringResources.GetResourceString(-753076176), StringResources.GetResourceString(-753077713), string.Empty);
 						result = OpenDocument(groupSettingsPath, filePath, secondPath, thirdPath, (object)null, null, null, null);
@@ -538,7 +546,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						ncDBGrid0.SetShowEol(true);
 						DocumentTag openedTs = (DocumentTag)tabControl.SelectedTab.Tag;
 						openedTs.IsChanged = false;
-						openedTs.FilePath = tempFn;
+						openedTs.FilePath = Path.GetTempPath() + (tempFn);
 						openedTs.Description = profile;
 						openedTs.CreatedAt = File.GetLastWriteTimeUtc(openedTs.FilePath);
 						tabControl.SelectedTab.Tag = openedTs;
