@@ -91,7 +91,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				}
 				else if (textEditor is EditorTabPage || (sv != null && sv.HasChanges() == true))
 				{
-					if (textEditor.GetShowEol())
+					if (textEditor.GetShowEol() || (sv != null && sv.HasChanges() == true))
 					{
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
@@ -367,7 +367,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							return string.Empty;
 						}
 						savequeryview = FindDataView(activeTab);
-						savequeryview.CloseFromParent();
+						if (savequeryview != null) savequeryview.CloseFromParent();
 					}
 
 					// The file is written before the tag and caption are updated, so a failed
@@ -448,12 +448,12 @@ public sealed partial class MainForm : Office2007RibbonForm
 							newCalibDTCFile = AppPaths.AppendSeparator(calibFolder) + newCalibDTCFile;
 						}
 
-						// If any of the three targets exists, the user is asked. Only No aborts;
-						// Yes and Cancel both go on and overwrite.
+						// If any of the three targets exists, the user is asked. Only Yes goes
+						// on and overwrites; No and Cancel both abort.
 						if (File.Exists(newFile) || File.Exists(newDefaultDTCFile) || File.Exists(newCalibDTCFile)) {
 							string msg = StringResources.GetResourceString(-753118820);
 							string title = StringResources.GetResourceString(-753118764);
-							if (MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) == DialogResult.No) {
+							if (MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) != DialogResult.Yes) {
 								return string.Empty;
 							}
 						}
@@ -542,11 +542,11 @@ public sealed partial class MainForm : Office2007RibbonForm
 							sourcePathFile = AppPaths.AppendSeparator(sourcePathFolder) + sourcePathFile;
 						}
 
-						// As above, only No stops an overwrite of existing targets.
+						// As above, only Yes allows an overwrite of existing targets.
 						if (File.Exists(headerFile) || File.Exists(footerFile) || File.Exists(sourceNameFile) || File.Exists(sourcePathFile)) {
 							string msg = StringResources.GetResourceString(-753118820);
 							string title = StringResources.GetResourceString(-753118764);
-							if (MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) == DialogResult.No) {
+							if (MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) != DialogResult.Yes) {
 								return string.Empty;
 							}
 						}
