@@ -285,6 +285,10 @@ public class TabsTests
             Assert.Equal("EditorTab4", r.Document.GetType().Name);
             Assert.Equal(3, Call(r.Document, "GetRevision"));
             Assert.Contains("C1", r.Document.GetPreviewEditor().Text);
+            // Reopening as a comparison tab keeps the file the tab stands for.
+            r.Call("ReopenDocument", r.Form, EventArgs.Empty);
+            Assert.Equal("EditorTab3", r.Document.GetType().Name);
+            Assert.Equal(Path.Combine(dir, "fourpane.txt"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
         });
     }
 

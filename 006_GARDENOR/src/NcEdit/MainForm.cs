@@ -388,12 +388,14 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 int num = config.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
                 EditorTab3 diffDocument = null;
                 TabControl tabControl = this.documentTabs;
-                // The comparison tab is created before the tag is changed. The tag is then updated
-                // only in this local copy and is never assigned back to a tab.
+                // The comparison tab is created before the tag is changed. The updated copy is then
+                // assigned to the new tab, which is the selected tab after creation.
                 diffDocument = this.CreateUntitledIndexedTab(StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(tag.FilePath) + StringResources.GetResourceString(-753123180), tabControl);
                 tag.IsChanged = true;
                 tag.Description = this.ProfileCombo.Text;
                 tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+                tag.Document = diffDocument;
+                tabControl.SelectedTab.Tag = tag;
                 if (num == 3)
                 {
                     diffDocument.SetOption(DiffControl.DiffMode.LIBRARY);
