@@ -173,6 +173,7 @@ public sealed class OptionsDialog3 : Office2007Form
 
 	private void OnOkClick(object sender, EventArgs e)
 	{
+		OnValueChanged(sender, e);
 	}
 
 	private void OnOption2Click(object sender, EventArgs e)

@@ -361,6 +361,30 @@ public class MainFormTests
     }
 
     [Fact]
+    public void ShiftValuesDialogHandsOnTheDefaultModesBoxesWhenOkIsPressedAtOnce()
+    {
+        ProgramRun.FreshSettings();
+        string shown = null, primary = null;
+        ProgramRun run = new ProgramRun();
+        run.Answer = f =>
+        {
+            if (!(f is OptionsDialog3))
+                return null;
+            shown = TestKit.Field<Control>(f, "option1PrimaryTextBox").Text;
+            TestKit.Press(f, "okButton");
+            primary = ((OptionsDialog3)f).GetPrimaryValue();
+            return DialogResult.OK;
+        };
+        run.Run(r =>
+        {
+            r.Drop(NcFile());
+            r.Click("ProfileResetButton");
+        });
+        Assert.NotNull(primary);
+        Assert.Equal(shown, primary);
+    }
+
+    [Fact]
     public void ScriptsMenuRunsTheScriptAndReportsItsErrorLine()
     {
         string good = NcFile("N = 0\r\nFOR I = 1 TO 4\r\nN = N + I\r\nNEXT\r\nMSGBOX(N)\r\n", ".bas");
