@@ -726,6 +726,8 @@ public sealed class OptionsForm : Form
 	{
 		if (lvFilter.SelectedItems != null && lvFilter.SelectedItems.Count > 0)
 		{
+			if (lvFilter.SelectedItems[0].Checked)
+				selectedNameBox.Text = string.Empty;
 			lvFilter.SelectedItems[0].Remove();
 			fOptions_ChangeProperty(null, null);
 		}
