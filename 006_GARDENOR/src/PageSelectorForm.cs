@@ -280,8 +280,8 @@ public sealed partial class PageSelectorForm : Form {
                 }
             } else {
                 var item = new ListViewItem(entry.Name);
-                item.SubItems.Add(entry.Modified.ToString());
                 item.SubItems.Add(entry.Size.ToString());
+                item.SubItems.Add(entry.Modified.ToString());
                 item.SubItems.Add(entry.Attributes.ToString());
                 listFiles.Items.Add(item);
             }
@@ -454,9 +454,9 @@ public sealed partial class PageSelectorForm : Form {
                     return;
                 }
 
-                // After the folder call succeeds the parent node is reloaded, because the current
-                // node's listing is no longer valid.
-                OnTreeNodeClick(treeDir, new TreeNodeMouseEventArgs(currentNode.Parent, MouseButtons.None, 0, 0, 0, 0));
+                // After the folder call succeeds the parent node, or the node itself at the top of
+                // the tree, is reloaded, because the current node's listing is no longer valid.
+                OnTreeNodeClick(treeDir, new TreeNodeMouseEventArgs(currentNode.Parent ?? currentNode, MouseButtons.None, 0, 0, 0, 0));
             }
         }
     }

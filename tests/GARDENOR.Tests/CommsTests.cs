@@ -452,6 +452,7 @@ public class CommsTests : IDisposable
     {
         string dir = TempDir(), root = dir + "/ftp";
         Directory.CreateDirectory(root + "/data");
+        File.WriteAllText(root + "/data/P1.nc", "%\nM30");
         string program = NcProgram(30);
         File.WriteAllText(dir + "/O5000.nc", program);
         int port = FreePort();
@@ -463,15 +464,23 @@ public class CommsTests : IDisposable
             s.WriteString("Settings", "Default_Path", "/data");
         });
         Process server = FtpServer(root, port);
+        string length = null;
         try
         {
             Send(dir + "/O5000.nc", f =>
             {
                 if (f is PageSelectorForm)
-                    return Field<string>(f, "currentPath") == null ? DialogResult.None : DialogResult.OK;
+                {
+                    if (Field<string>(f, "currentPath") == null)
+                        return DialogResult.None;
+                    // The columns are name, length and modified.
+                    length = Field<ListView>(f, "listFiles").Items.Cast<ListViewItem>().Single(i => i.Text == "P1.nc").SubItems[1].Text;
+                    return DialogResult.OK;
+                }
                 return KeepTransferOpen(f);
             });
             Assert.Equal(program, File.ReadAllText(root + "/data/O5000.nc"));
+            Assert.Equal("5", length);
         }
         finally
         {
