@@ -1007,7 +1007,7 @@ public sealed partial class QuadEditorControl : UserControl
                 }
                 else if (hasSecond && hasFirst)
                 {
-                    if (sg != -1)
+                    if (fg != -1)
                         break;
                 }
                 else if (hasSecond && hasThird && tg != -1)
