@@ -115,9 +115,12 @@ public sealed class SearchDialog : Office2007Form
 
     private void ConditionDialog_FormClosing(object sender, FormClosingEventArgs e)
     {
-        // Closing only hides the dialog, so one instance and its typed text can be shown again.
-        e.Cancel = true;
-        this.Hide();
+        // A user close only hides the dialog, so one instance and its typed text can be shown again.
+        if (e.CloseReason == CloseReason.UserClosing)
+        {
+            e.Cancel = true;
+            this.Hide();
+        }
     }
 
     private void AnyControl_Click(object sender, EventArgs e)
