@@ -168,16 +168,23 @@ public sealed partial class SettingsForm : Office2007Form {
 			cnc.GW = SecondaryText.Text;
 			cnc.NM = TertiaryText.Text;
 			cnc.SendTimeout = 0;
-			// Convert.ToInt32 throws FormatException on empty or non-numeric text and
-			// OverflowException beyond Int32, which aborts the save after the profile file has
-			// already been written.
-			cnc.RecTimeout = Convert.ToInt32(HostText.Text);
+			// Empty, non-numeric or beyond Int32 text stops here after the profile file has
+			// already been written; the adapter is not programmed and the connection is closed.
+			int recTimeout, bufSize, baud, dataBits, charDelay;
+			if (!int.TryParse(HostText.Text, out recTimeout) || !int.TryParse(OpacityCombo.Text, out bufSize)
+				|| !int.TryParse(AuthModeCombo.Text, out baud) || !int.TryParse(FontCombo.Text, out dataBits)
+				|| !int.TryParse(DatabaseText.Text, out charDelay)) {
+				MessageBox.Show(StringResources.GetResourceString(-753077564 ),StringResources.GetResourceString(-753082888  ), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				cnc.Close();
+				return;
+			}
+			cnc.RecTimeout = recTimeout;
 			cnc.iRecBreak = 0;
-			cnc.BufSize = Convert.ToInt32(OpacityCombo.Text);
-			cnc.iBaud = Convert.ToInt32(AuthModeCombo.Text);
-			cnc.iData = Convert.ToInt32(FontCombo.Text);
+			cnc.BufSize = bufSize;
+			cnc.iBaud = baud;
+			cnc.iData = dataBits;
 			cnc.iKT = 60;
-			cnc.iCharDelay = Convert.ToInt32(DatabaseText.Text);
+			cnc.iCharDelay = charDelay;
 			cnc.bDHCP = ShowPreviewCheck.Checked;
 
 			cnc.MaskinNum = StringResources.GetResourceString(-753092737);

@@ -14,8 +14,10 @@ using static TestKit;
 [Collection("MainForm")]
 public class VbJoinsTests
 {
-    [Fact]
-    public void SavingAnAdapterProfileSendsItsSettingsToTheUnitAtItsAddress()
+    [Theory]
+    [InlineData("30")]
+    [InlineData("")]
+    public void SavingAnAdapterProfileSendsItsSettingsToTheUnitAtItsAddress(string timeout)
     {
         const string mac = "00.50.C2.7A.1.5";
         ProgramRun.FreshSettings();
@@ -27,7 +29,7 @@ public class VbJoinsTests
         file.WriteString(section, S(-753083349), "127.0.0.1");
         file.WriteString(section, S(-753083250), "255.0.0.0");
         file.WriteString(section, S(-753083226), "127.0.0.254");
-        file.WriteString(section, S(-753083097), "30");
+        file.WriteString(section, S(-753083097), timeout);
         file.WriteString(section, S(-753083133), "0");
         file.WriteString(section, S(-753083147), S(-753092737));  // list picks: buffer, baud, data bits
         file.WriteString(section, S(-753083336), S(-753080390));
@@ -65,7 +67,13 @@ public class VbJoinsTests
                 });
                 Assert.Null(failure);
                 Assert.True(saved);
-                Assert.DoesNotContain(run.Dialogs, d => d.EndsWith("|" + S(-753077564)));
+                // A number left empty is reported, and nothing is sent.
+                Assert.Equal(timeout == "", run.Dialogs.Any(d => d.EndsWith("|" + S(-753077564))));
+                if (timeout == "")
+                {
+                    Assert.False(unit.Settings.ContainsKey("IP"));
+                    return;
+                }
                 Assert.Equal(MachineProfile.Profile, unit.Settings["NA"]);
                 Assert.Equal("127.0.0.1", unit.Settings["IP"]);
                 Assert.Equal(S(-753080390), unit.Settings["BR"]);
