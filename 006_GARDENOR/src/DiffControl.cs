@@ -1298,7 +1298,7 @@ public sealed class DiffControl : UserControl
 	private void LayoutColumns(object sender, EventArgs e)
 	{
 		int w = base.Width;
-		int columns = 0;
+		int columns = 1;
 		if (this.leftText.Visible)
 		{
 			columns = 1;

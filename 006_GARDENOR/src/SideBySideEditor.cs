@@ -586,9 +586,9 @@ public sealed class SideBySideEditor : UserControl {
 	/// </summary>
 	private void Control_Resize(object sender, EventArgs e) {
 		int width = this.Width;
-		int num = 0;
+		int num = 1;
 		if(parseTextEditor.Visible) num = 1;
-		if(generateTextEditor.Visible) num = 2;
+		if(sectionCount > 1) num = 2;
 		tailer1.Font = new System.Drawing.Font( parseTextEditor.Font.Name, parseTextEditor.Font.Size);
 		tailer0.Font = new System.Drawing.Font( parseTextEditor.Font.Name, parseTextEditor.Font.Size);
 		parseTextEditor.Width = width/num-vScrollBar1.Width/num;
