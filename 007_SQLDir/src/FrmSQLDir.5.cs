@@ -45,9 +45,9 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = EditPath;
-							// The filename is passed without quotes, so a path containing spaces
-							// reaches the editor as several arguments.
-							myprocess.StartInfo.Arguments = filename;
+							// The filename is passed in quotes, so a path containing spaces
+							// reaches the editor as one argument.
+							myprocess.StartInfo.Arguments = "\"" + filename + "\"";
 			
 							try {
 								myprocess.Start();
@@ -86,7 +86,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = VisdocPath;
-							myprocess.StartInfo.Arguments = filename;
+							myprocess.StartInfo.Arguments = "\"" + filename + "\"";
 			
 							try {
 								myprocess.Start();
@@ -118,7 +118,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = VisbildPath;
-							myprocess.StartInfo.Arguments = filename;
+							myprocess.StartInfo.Arguments = "\"" + filename + "\"";
 			
 							try {
 								myprocess.Start();
@@ -160,7 +160,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = DrawingsEditPath;
-							myprocess.StartInfo.Arguments = filename;
+							myprocess.StartInfo.Arguments = "\"" + filename + "\"";
 			
 							try {
 								myprocess.Start();
@@ -370,9 +370,9 @@ namespace SQLDir
 		
 		void btnSelect_Click(object sender, System.EventArgs e)
 		{
-			// SelectedNode is dereferenced here before the null check in case 0, so case 0 only
-			// reaches its else branch when a node exists.
-			int imagenumber  = this.lvFileView.SelectedNode.ImageIndex;			
+			// With no node selected the typed name is handled as an NC program in case 0.
+			int imagenumber  = this.lvFileView.SelectedNode != null ? this.lvFileView.SelectedNode.ImageIndex : 0;
+			if (this.lvFileView.SelectedNode != null) { Filename = ((ExtraInfo)this.lvFileView.SelectedNode.Tag).RealFilename; }
 			
 			Process myprocess;
 
@@ -411,7 +411,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = VisdocPath;
-							myprocess.StartInfo.Arguments = Filename;
+							myprocess.StartInfo.Arguments = "\"" + Filename + "\"";
 
 							try {
 								myprocess.Start();
@@ -443,7 +443,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = VisbildPath;
-							myprocess.StartInfo.Arguments = Filename;
+							myprocess.StartInfo.Arguments = "\"" + Filename + "\"";
 
 							try {
 								myprocess.Start();
@@ -483,7 +483,7 @@ namespace SQLDir
 						case 0: {
 							myprocess = new Process();
 							myprocess.StartInfo.FileName = DrawingsEditPath;
-							myprocess.StartInfo.Arguments = Filename;
+							myprocess.StartInfo.Arguments = "\"" + Filename + "\"";
 							try {
 								myprocess.Start();
 							} catch (Exception ex) {
@@ -697,7 +697,7 @@ namespace SQLDir
 					// bytes, of which three are read.
 					byte[] effect = new byte[] {0, 0, 0};
 					MemoryStream dropeffect = (MemoryStream)System.Windows.Forms.Clipboard.GetData("Preferred DropEffect");
-					dropeffect.Read(effect, 0, effect.Length);
+					if (dropeffect != null) { dropeffect.Read(effect, 0, effect.Length); }
 					
 					switch (effect[0]) {
 						case 2:
