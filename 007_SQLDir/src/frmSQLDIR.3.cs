@@ -205,10 +205,10 @@ namespace SQLDir
 			
 			SQLiteCommand sql_cmd;
 			sql_cmd = sqlite_conn.CreateCommand();
-			// LIKE with a trailing "%" matches every path under oldPath, including files in
+			// The exact prefix comparison matches every path under oldPath, including files in
 			// subfolders, not only direct children.
-			sql_cmd.CommandText = "SELECT path FROM NcData WHERE path LIKE @oldPath";
-			sql_cmd.Parameters.AddWithValue("@oldPath", oldPath + "%");
+			sql_cmd.CommandText = "SELECT path FROM NcData WHERE SUBSTR(path, 1, LENGTH(@oldPath)) = @oldPath";
+			sql_cmd.Parameters.AddWithValue("@oldPath", oldPath);
 			
 			SQLiteDataReader sql_reader = sql_cmd.ExecuteReader();
 
@@ -499,10 +499,9 @@ namespace SQLDir
 					string file = ConstToFilename(entry[1], cmbMachines.Text);
 					
 					AdvTree.Node node = new AdvTree.Node(Path.GetFileName(file));
-					// The node is selected by comparing the full converted filename with
-					// SelectedFile, which the caller passes as a node's Text. So a match needs
-					// those two strings to be equal.
-					if(file == SelectedFile) lvFileView.SelectedNode = node;
+					// The node is selected when SelectedFile equals the full converted filename
+					// or its file name, which is what a node's Text holds.
+					if(file == SelectedFile || Path.GetFileName(file) == SelectedFile) lvFileView.SelectedNode = node;
 					
 					
 
@@ -582,7 +581,7 @@ namespace SQLDir
 				
 				// Files read from disk have no database row, so Id is -1 and the custom field
 				// cells are left empty.
-				if(filename == SelectedFile) lvFileView.SelectedNode = lvi;
+				if(filename == selectedFile || Path.GetFileName(filename) == selectedFile) lvFileView.SelectedNode = lvi;
 				
 				int ImageIndex = 0;
 

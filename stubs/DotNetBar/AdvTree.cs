@@ -129,6 +129,7 @@ namespace DevComponents.AdvTree
             node.ParentNode = parent;
             node.OwnerTree = tree ?? parent?.TreeControl;
             ViewNodes?.Insert(index, node.MakeView());
+            if (node.OwnerTree != null && node.OwnerTree.PendingSelection == node) node.OwnerTree.SelectedNode = node;
         }
 
         protected override void OnClear()
@@ -304,11 +305,15 @@ namespace DevComponents.AdvTree
             set { imageList = value; foreach (Node n in AllNodes()) ApplyImage(n); }
         }
 
+        /// <summary>A node selected before it was added to the tree: it is selected once added.</summary>
+        internal Node PendingSelection { get; private set; }
+
         public Node SelectedNode
         {
             get { return view.SelectedNode?.Tag as Node; }
             set
             {
+                PendingSelection = value != null && value.View == null ? value : null;
                 extraSelected.Clear();
                 view.SelectedNode = value?.View;
                 if (value == null) UpdateSelection();

@@ -283,9 +283,12 @@ public class DbTests
             string gone = cat.NewFile(cat.Nc, "O1001.nc");
             frmSQLDIR.DBUpdateFieldDataEx(gone, Catalogue.Machine, new[] { "Gone" });
             File.Delete(gone);
-            string sub = Path.Combine(cat.Nc, "Sub");
+            // The folder's "_" matches only itself, not its neighbour's "X".
+            string sub = Path.Combine(cat.Nc, "S_b"), other = Path.Combine(cat.Nc, "SXb");
             Directory.CreateDirectory(sub);
+            Directory.CreateDirectory(other);
             frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(sub, "O2000.nc"), Catalogue.Machine, new[] { "Shaft" });
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(other, "O3000.nc"), Catalogue.Machine, new[] { "Other" });
             Ui.Run(() =>
             {
                 frmSQLDIR browser = Browser();
@@ -294,8 +297,14 @@ public class DbTests
                 DevComponents.AdvTree.Node[] nodes = Listed(browser);
                 Assert.Equal(new[] { "O1000.nc|Flange", "O1001.nc|Gone" }, nodes.Select(n => n.Text + "|" + n.Cells[1].Text).OrderBy(t => t));
                 Assert.Same(Field<DevComponents.DotNetBar.ElementStyle>(browser, "MissingStyle"), nodes.Single(n => n.Text == "O1001.nc").Style);
+                // A refresh keeps the selected row selected.
+                DevComponents.AdvTree.AdvTree list = Field<DevComponents.AdvTree.AdvTree>(browser, "lvFileView");
+                list.SelectedNode = nodes.Single(n => n.Text == "O1000.nc");
+                Field<DevComponents.DotNetBar.ButtonItem>(browser, "biRefresh").RaiseClick();
+                Listed(browser);
+                Assert.Equal("O1000.nc", list.SelectedNode.Text);
 
-                // Renaming the subfolder in the folder tree moves its rows with it.
+                // Renaming the subfolder in the folder tree moves its rows, and only its rows, with it.
                 Field<ExpTreeLib.ExpTree>(browser, "tvFolders").SelectPath = sub;
                 Assert.Equal("O2000.nc|Shaft", Listed(browser).Select(n => n.Text + "|" + n.Cells[1].Text).Single());
                 Call(browser, "bytNamnToolStripMenuItem_Click", browser, EventArgs.Empty);
@@ -307,7 +316,7 @@ public class DbTests
                 ((frmRename)f).Filename = "Renamed";
                 return DialogResult.OK;
             });
-            Assert.Equal(new[] { @"$root$\O1000.nc", @"$root$\O1001.nc", @"$root$\Renamed\O2000.nc" },
+            Assert.Equal(new[] { @"$root$\O1000.nc", @"$root$\O1001.nc", @"$root$\Renamed\O2000.nc", @"$root$\SXb\O3000.nc" },
                 cat.Rows("SELECT path FROM NcData").Select(r => (string)r[0]).OrderBy(p => p));
         }
     }
