@@ -73,13 +73,13 @@ namespace SQLDir
           // out subfolders.
           c.CommandText =
             "SELECT id, path, field1, field2, field3, field4, field5, field6, field7, field8, field9, field10, size, date, " +
-            "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE (path LIKE @pathlike AND slashless NOT LIKE \"%\\%\") ";
+            "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE (path LIKE @pathlike ESCAPE '\\' AND slashless NOT LIKE \"%\\%\") ";
         }
         else
         {
           c.CommandText =
             "SELECT id, path, field1, field2, field3, field4, field5, field6, field7, field8, field9, field10, size, date, " +
-            "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE (path LIKE @pathlike AND slashless NOT LIKE \"%\\%\") " +
+            "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE (path LIKE @pathlike ESCAPE '\\' AND slashless NOT LIKE \"%\\%\") " +
             "AND (path LIKE @pattern ESCAPE '\\' OR Field1 LIKE @pattern ESCAPE '\\' OR Field2 LIKE @pattern " +
             "ESCAPE '\\' OR Field3 LIKE @pattern ESCAPE '\\' OR Field4 LIKE @pattern ESCAPE '\\' OR " +
             "Field5 LIKE @pattern ESCAPE '\\' OR Field6 LIKE @pattern ESCAPE '\\' OR Field7 LIKE @pattern " +
@@ -94,14 +94,15 @@ namespace SQLDir
       {
         c.CommandText =
           "SELECT id, path, field1, field2, field3, field4, field5, field6, field7, field8, field9, field10, size, date, " +
-          "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE path LIKE @pathlike AND Machine=@machine AND " +
+          "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE path LIKE @pathlike ESCAPE '\\' AND Machine=@machine AND " +
           "slashless NOT LIKE \"%\\%\"";
         c.Parameters.AddWithValue("@machine", machine ?? "");
       }
       c.Parameters.AddWithValue("@path", path);
       // The trailing % makes this a prefix match on the folder, so @path must end with a separator
-      // for the child test above to work; BSlash on the first line is applied for that.
-      c.Parameters.AddWithValue("@pathlike", path + "%");
+      // for the child test above to work; BSlash on the first line is applied for that. The
+      // folder's own \, % and _ are escaped, so they match only themselves.
+      c.Parameters.AddWithValue("@pathlike", path.Replace("\\", "\\\\").Replace("%", "\\%").Replace("_", "\\_") + "%");
 
       SQLiteDataReader reader = c.ExecuteReader();
 
@@ -334,9 +335,9 @@ namespace SQLDir
             case 0: // Egna
               Process doc0 = new Process();
               doc0.StartInfo.FileName = visdocpath;
-              // The filename is passed unquoted, so a path with spaces reaches the viewer as
-              // several arguments.
-              doc0.StartInfo.Arguments = Filename;
+              // The filename is passed quoted, so a path with spaces reaches the viewer as
+              // one argument.
+              doc0.StartInfo.Arguments = "\"" + Filename + "\"";
               try
               {
                 doc0.Start();
@@ -369,7 +370,7 @@ namespace SQLDir
             case 0: // Egna
               Process pic0 = new Process();
               pic0.StartInfo.FileName = visbildpath;
-              pic0.StartInfo.Arguments = Filename;
+              pic0.StartInfo.Arguments = "\"" + Filename + "\"";
               try
               {
                 pic0.Start();
@@ -412,7 +413,7 @@ namespace SQLDir
             case 0: // Egna
               Process ncp0 = new Process();
               ncp0.StartInfo.FileName = drawingspath;
-              ncp0.StartInfo.Arguments = Filename;
+              ncp0.StartInfo.Arguments = "\"" + Filename + "\"";
               try
               {
                 ncp0.Start();
@@ -602,7 +603,10 @@ namespace SQLDir
     private void toolStripButton2_Click(object sender, EventArgs e)
     {
       DirectoryInfo p = Directory.GetParent(tvFolders.SelectPath);
-      tvFolders.SelectPath = p.FullName;
+      if (p != null)
+      {
+        tvFolders.SelectPath = p.FullName;
+      }
     }
 
 
