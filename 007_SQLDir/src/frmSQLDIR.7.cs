@@ -121,7 +121,7 @@ namespace SQLDir
                         // A VB Like pattern with * on both sides is a substring match. With
                         // CompareMethod.Binary it is case-sensitive. An empty search text gives
                         // "**", which matches every name.
-                        if (Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(fn, "*" + txtSearch.Text + "*", CompareMethod.Binary))
+                        if (Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(fn, "*" + txtSearch.Text.Replace("[", "[[]") + "*", CompareMethod.Binary))
                         {
                             DevComponents.AdvTree.Node node = new Node(fn);
 
@@ -161,7 +161,7 @@ namespace SQLDir
                         DBTransAddFieldData(sb.ToString());
 
                         LabelText(lblFiler, "Visar...");
-                        lvFileView.Nodes.AddRange(lstAddNodes.ToArray());
+                        this.Invoke((MethodInvoker)delegate { lvFileView.Nodes.AddRange(lstAddNodes.ToArray()); });
                     }
                     catch(Exception)
                     { }
@@ -410,11 +410,12 @@ namespace SQLDir
             // two characters of the NcEditPath result, for example "C:".
             path = path.Replace("[exedir]", NcEditPath());
             path = path.Replace("[exedrive]", NcEditPath().Substring(0, 2));
+            _root = path;
 
             SelectedMachine = machine;
 
-            // The tree is rooted at _root, which holds the path before placeholder expansion, even
-            // though the existence check uses the expanded path.
+            // The tree is rooted at _root, which holds the path after placeholder expansion, the
+            // same path the existence check uses.
             if (!string.IsNullOrEmpty(path) && Directory.Exists(path))
             {
                 tvFolders.RootItem = CShItem.GetCShItem(_root);

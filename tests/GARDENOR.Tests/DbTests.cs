@@ -322,6 +322,26 @@ public class DbTests
     }
 
     [Fact]
+    public void ASearchForABracketStillCataloguesTheFolderNewFiles()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            Ui.Run(() =>
+            {
+                frmSQLDIR browser = Browser();
+                Listed(browser);
+                cat.NewFile(cat.Nc, "O1000.nc");
+                Field<DevComponents.DotNetBar.TextBoxItem>(browser, "txtSearch").Text = "[";
+                Call(browser, "btnSearch_Click", browser, EventArgs.Empty);
+                Listed(browser);
+                browser.Dispose();
+                return 0;
+            }, f => null);
+            Assert.Equal(@"$root$\O1000.nc", cat.Rows("SELECT path FROM NcData").Single()[0]);
+        }
+    }
+
+    [Fact]
     public void ALinkedFileShowsUnderItsProgramInItsOwnCaseOnEveryRefresh()
     {
         using (Catalogue cat = new Catalogue())
