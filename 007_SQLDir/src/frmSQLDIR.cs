@@ -444,9 +444,9 @@ namespace SQLDir
         {
             this.dbpath = frmSQLDIR.DBPath();
             bool flag;
-            // An existing connection object is reused as it is. dbpath is re-read above on every
-            // call, but a connection already created keeps the path it was built with.
-            if (this.sqlite_conn != null)
+            // An open connection object is reused as it is. dbpath is re-read above on every
+            // call, but a connection already open keeps the path it was built with.
+            if (this.sqlite_conn != null && this.sqlite_conn.State == ConnectionState.Open)
             {
                 flag = true;
             }
@@ -498,9 +498,9 @@ namespace SQLDir
             {
                 strs = new List<string>();
                 sQLiteCommand = this.sqlite_conn.CreateCommand();
-                // ORDER BY Var compares the keys as text, so with 13 names the order read back is
-                // FieldName1, FieldName10 … FieldName13, then FieldName2 … FieldName9.
-                sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY Var";
+                // The number after FieldName is compared as a number, so with 13 names the order
+                // read back is FieldName1, FieldName2 … FieldName13.
+                sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
                 sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
                 while (sQLiteDataReader.Read())
                 {
@@ -578,8 +578,8 @@ namespace SQLDir
             }
             List<string> strs = new List<string>();
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
-            // The same text ordering applies here: FieldName10 sorts before FieldName2.
-            sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY Var";
+            // The same numeric ordering applies here: FieldName2 sorts before FieldName10.
+            sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
             SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
             while (sQLiteDataReader.Read())
             {

@@ -100,6 +100,10 @@ public class DbTests
             new ProgramRun().Run(r => { });
             Assert.True(File.Exists(frmSQLDIR.DBPath()));
             Assert.Equal(new[] { "Fält 1", "Fält 2", "Fält 3", "Fält 4", "Fält 5", "Fält 6", "Fält 7", "Fält 8", "Fält 9" }, frmSQLDIR.DBGetFieldNames());
+            // A tenth name comes back after the ninth.
+            string[] ten = Enumerable.Range(1, 10).Select(i => "F" + i).ToArray();
+            frmSQLDIR.DBUpdateFieldNames(ten);
+            Assert.Equal(ten, frmSQLDIR.DBGetFieldNames());
             Assert.Empty(cat.Rows("SELECT id, path, Machine, Field1, Field10, size, date, Memo FROM NcData"));
             Assert.Empty(cat.Rows("SELECT id, file FROM Links"));
         }
