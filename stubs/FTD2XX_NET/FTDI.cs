@@ -1,6 +1,6 @@
 // Stand-in for the FTDI USB driver wrapper (FTD2XX_NET), which can't be had here. It is a device
 // driver, so this plain stand-in reports no device attached: every call answers FT_OK, the device
-// count is zero and the device list stays empty. Only the members SettingsForm.2.cs calls.
+// count is zero and the device list stays empty. Only the members SettingsForm.Handlers.cs calls.
 namespace FTD2XX_NET
 {
     public class FTDI
