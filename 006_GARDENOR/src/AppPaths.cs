@@ -27,7 +27,6 @@ public static partial class AppPaths
         return AppendSeparator(folder);
     }
 
-    public static string biy() { return GetDataPath(); }
     public static string GetDataFolder() { return GetDataPath(); }
     public static string GetDataDirectory() { return GetDataPath(); }
     public static string GetConfigDirectory() { return GetDataPath(); }
@@ -55,7 +54,6 @@ public static partial class AppPaths
         return AppendSeparator(folder);
     }
 
-    public static string biz() { return GetAlternateDataPath(); }
     public static string GetLocalConfPath() { return GetAlternateDataPath(); }
 
     /// <summary>The user's application data folder, without a trailing separator.</summary>
@@ -89,7 +87,6 @@ public static partial class AppPaths
     public static string AppendDirectorySeparator(string path) { return AppendSeparator(path); }
     public static string AddTrailingSeparator(string path) { return AppendSeparator(path); }
     public static string GetPathWithBackslash(string path) { return AppendSeparator(path); }
-    public static string bkp(string path) { return AppendSeparator(path); }
 
     /// <summary>A folder as shown in a folder box: no trailing separator; null gives "".</summary>
     public static string NormalizeFolder(string folder)
@@ -286,8 +283,6 @@ public static partial class AppPaths
         return sb.ToString();
     }
 
-    public static string bjx(string text) { return StandardizeString(text); }
-
     /// <summary>Replaces every occurrence of <paramref name="find"/>; an empty find leaves the text as it is.</summary>
     public static string ReplaceText(string text, string find, string replacement)
     {
@@ -295,8 +290,6 @@ public static partial class AppPaths
             return text;
         return text.Replace(find, replacement ?? string.Empty);
     }
-
-    public static string bjt(string text, string find, string replacement) { return ReplaceText(text, find, replacement); }
 
     /// <summary>Ends every line with <paramref name="delimiter"/> instead of CR LF, CR or LF.</summary>
     public static string bju(string text, string delimiter)
@@ -403,7 +396,6 @@ public static partial class AppPaths
     }
 
     public static string BuildFilter(string extensions) { return BuildFilterPattern(extensions); }
-    public static string blh(string extensions) { return BuildFilterPattern(extensions); }
 
     // ---- icons ----
 
@@ -437,8 +429,6 @@ public static partial class AppPaths
         }
         return (Icon)SystemIcons.Application.Clone();
     }
-
-    public static Icon bje(string file, int index, bool large) { return ExtractIcon(file, index, large); }
 
     /// <summary>The shell icon of a file; the file's associated icon where there is no shell.</summary>
     public static Icon GetIconFromFile(string path, IconSize size, bool open)
@@ -551,7 +541,7 @@ public static partial class AppPaths
     /// of the shared folder itself when there is no such subfolder) into the data folder, where the
     /// shared copy is newer. True when the shared folder was there and the copy ran.
     /// </summary>
-    public static bool bkz(string share, string department)
+    public static bool SyncFromShare(string share, string department)
     {
         if (string.IsNullOrEmpty(share) || !Directory.Exists(share))
             return false;
@@ -577,11 +567,6 @@ public static partial class AppPaths
             return false;
         }
         return true;
-    }
-
-    public static void SyncFromShare(string share, string department)
-    {
-        bkz(share, department);
     }
 
     /// <summary>

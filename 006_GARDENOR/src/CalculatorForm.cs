@@ -151,7 +151,7 @@ public sealed class CalculatorForm : DevComponents.DotNetBar.Office2007Form
         this.InitializeComponent();
         // The settings must load before the language file path is built, because the path takes
         // the selected language from these settings.
-        this.settings = new GARDENOR.cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+        this.settings = new GARDENOR.cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
         this.language = new GARDENOR.cLanguage.CLanguage();
         // The language name read from the settings goes between a fixed prefix and suffix under
         // the startup folder. The last argument to ReadString is the value used when the entry is

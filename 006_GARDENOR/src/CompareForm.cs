@@ -56,7 +56,7 @@ public sealed class CompareForm : DevComponents.DotNetBar.Office2007Form
 
         // Programmsprache laden
 
-        GARDENOR.cSettings Einstellungen = new GARDENOR.cSettings(AppPaths.biy() + @"\settings.ini");
+        GARDENOR.cSettings Einstellungen = new GARDENOR.cSettings(AppPaths.GetDataPath() + @"\settings.ini");
         _LS = new GARDENOR.cLanguage.CLanguage();
         // The language file name comes from the settings entry, with "Deutsch" as the fallback.
         _LS.LanguageFile = Application.StartupPath + @"\language\" + Einstellungen.ReadString("PCProgrammsprache", "Deutsch", "Deutsch") + ".txt";

@@ -50,7 +50,7 @@ internal sealed class EditorTab5 : IDocumentTab
         // Colour settings for the highlighter come from a separate file built from the application
         // path, CurrentDir and a resource name. The remaining colours and the font come from the
         // Settings argument.
-        cSettings highlightSettings = new cSettings(global::AppPaths.biy() + CurrentDir + global::StringResources.GetResourceString(-753103138));
+        cSettings highlightSettings = new cSettings(global::AppPaths.GetDataPath() + CurrentDir + global::StringResources.GetResourceString(-753103138));
         highlightSettings.ReadString(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753092959), global::StringResources.GetResourceString(-753092943));
         ((TextEditorControlBase)this.editor).BeginUpdate();
         // A new highlighter per tab. Its colours are set below through SetColorFor, so they do not

@@ -34,12 +34,12 @@ public sealed class FileBrowserForm : DevComponents.DotNetBar.Office2007Form
 	public FileBrowserForm()
 	{
 		this.InitializeComponent();
-		this.settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+		this.settings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
 		this.language = new CLanguage();
 		this.language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
 		this.language.Translate(this);
 		// The same profile list that SettingsForm and MainForm build.
-		foreach (string file in Directory.GetFiles(AppPaths.biy(), StringResources.GetResourceString(-753104422)))
+		foreach (string file in Directory.GetFiles(AppPaths.GetDataPath(), StringResources.GetResourceString(-753104422)))
 			this.profileCombo.Items.Add(Path.GetFileNameWithoutExtension(file));
 	}
 
@@ -105,7 +105,7 @@ public sealed class FileBrowserForm : DevComponents.DotNetBar.Office2007Form
 	/// <summary>The profile's program folder, the one its save dialogs start in.</summary>
 	private string ProfileFolder()
 	{
-		cSettings profileSettings = new cSettings(AppPaths.biy() + this.profileCombo.Text + StringResources.GetResourceString(-753103138));
+		cSettings profileSettings = new cSettings(AppPaths.GetDataPath() + this.profileCombo.Text + StringResources.GetResourceString(-753103138));
 		return profileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
 	}
 

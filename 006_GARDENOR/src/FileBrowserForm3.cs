@@ -13,7 +13,7 @@ public sealed class FileBrowserForm3 : Form
 	public FileBrowserForm3()
 	{
 		InitializeComponent();
-		PopulateMachineMenu(categoryBtn, AppPaths.biy(), null, string.Empty);
+		PopulateMachineMenu(categoryBtn, AppPaths.GetDataPath(), null, string.Empty);
 		LoadBackupList(string.Empty);
 	}
 
@@ -23,7 +23,7 @@ public sealed class FileBrowserForm3 : Form
 	/// </summary>
 	public static bool HasEntries(string backupName)
 	{
-		string[] array = AppPaths.blb(new cSettings(AppPaths.biy() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
+		string[] array = AppPaths.blb(new cSettings(AppPaths.GetDataPath() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
 		if (array == null)
 		{
 			return false;
@@ -45,7 +45,7 @@ public sealed class FileBrowserForm3 : Form
 		}
 		// Each matching settings file becomes one group; an empty category falls back to a
 		// resource pattern, so the list shows every machine rather than none.
-		string[] files = Directory.GetFiles(AppPaths.biy(), category + StringResources.GetResourceString(-753103138));
+		string[] files = Directory.GetFiles(AppPaths.GetDataPath(), category + StringResources.GetResourceString(-753103138));
 		foreach (string path in files)
 		{
 			cSettings cSettings = new cSettings(path);
@@ -106,7 +106,7 @@ public sealed class FileBrowserForm3 : Form
 
 	private string SelectSaveFile(string outputFile, string currentMachine)
 	{
-		cSettings cSettings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
+		cSettings cSettings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
 		SaveFileDialog saveFileDialog = new SaveFileDialog();
 		try
 		{
@@ -154,7 +154,7 @@ public sealed class FileBrowserForm3 : Form
 		string text2 = lv_backups.SelectedItems[0].Group.ToString();
 		// Setting value 2 routes the move through the frmDBDIR picker; any other value, including
 		// the default of 1 when the key is absent, uses the plain save dialog.
-		if (new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504)).ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1) == 2)
+		if (new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504)).ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1) == 2)
 		{
 			string text3 = SelectDbDirFile(text, text2);
 			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))

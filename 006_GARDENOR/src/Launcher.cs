@@ -19,7 +19,7 @@ internal static class Launcher
     {
         // The settings file decides whether the single-instance check below runs at all; when it
         // is off, every start opens the main window.
-        cSettings cSetting = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+        cSettings cSetting = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
         bool alreadyRunning = false;
         if (cSetting.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137229), true))
             try

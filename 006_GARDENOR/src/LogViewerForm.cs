@@ -24,7 +24,7 @@ public sealed class LogViewerForm : DevComponents.DotNetBar.Office2007Form
 	public LogViewerForm(int id, string name, string share)
 	{
 		this.InitializeComponent();
-		this.settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+		this.settings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
 		this.language = new CLanguage();
 		this.language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
 		this.language.Translate(this);

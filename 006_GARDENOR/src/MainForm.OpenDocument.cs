@@ -63,7 +63,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		// must be assigned before they run.
 		if (templateTab is EditorTab5 || templateTab == null)
 		{
-			fileSettings = new GARDENOR.cSettings(AppPaths.biy() + profile + StringResources.GetResourceString(-753103138));
+			fileSettings = new GARDENOR.cSettings(AppPaths.GetDataPath() + profile + StringResources.GetResourceString(-753103138));
 			int fileMode = fileSettings.ReadInteger(StringResources.GetResourceString(-753076176), StringResources.GetResourceString(-753077697), 1);
 			string fileKind = fileSettings.ReadString(StringResources.GetResourceString(-753076176), StringResources.GetResourceString(-753077749), string.Empty).ToLower();
 			if (fileMode == 1)
@@ -659,7 +659,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			// "description|pattern" form, the dialog keeps listing every file.
 			try
 			{
-				dlg.Filter = Path.GetFileNameWithoutExtension(fileSettings.Path) + StringResources.GetResourceString(-753103105) + AppPaths.blh(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
+				dlg.Filter = Path.GetFileNameWithoutExtension(fileSettings.Path) + StringResources.GetResourceString(-753103105) + AppPaths.BuildFilterPattern(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
 				dlg.Filter += StringResources.GetResourceString(-753103097);
 			}
 			catch (ArgumentException)
@@ -691,7 +691,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				egh = fofm.GetPendingSelection();
 				// Reloads fileSettings for the current profile before opening, because
 				// OpenDocument's helpers read this field.
-				fileSettings = new GARDENOR.cSettings(AppPaths.biy() + ProfileCombo.Text + StringResources.GetResourceString(-753103138));
+				fileSettings = new GARDENOR.cSettings(AppPaths.GetDataPath() + ProfileCombo.Text + StringResources.GetResourceString(-753103138));
 				foreach (string files in fofm.GetSelectedPaths())
 				{
 					// The wait cursor is set again for each file, since opening can raise dialogs

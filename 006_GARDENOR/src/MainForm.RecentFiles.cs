@@ -147,7 +147,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 {
                     ButtonItem folderItem = new ButtonItem();
                     folderItem.Text = Path.GetFileNameWithoutExtension(folder);
-                    string folderImage = AppPaths.bkp(folder) + StringResources.GetResourceString(-753118713);
+                    string folderImage = AppPaths.AppendSeparator(folder) + StringResources.GetResourceString(-753118713);
                     if (File.Exists(folderImage))
                     {
                         folderItem.Image = new Bitmap(folderImage);

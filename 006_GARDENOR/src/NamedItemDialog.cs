@@ -31,14 +31,14 @@ public sealed class NamedItemDialog : DevComponents.DotNetBar.Office2007Form
 	public NamedItemDialog(DocumentKind kind, string text, bool listOnly)
 	{
 		this.InitializeComponent();
-		this.settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+		this.settings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
 		this.language = new CLanguage();
 		this.language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
 		this.language.Translate(this);
-		if (kind == DocumentKind.ColorScheme && Directory.Exists(AppPaths.biy()))
+		if (kind == DocumentKind.ColorScheme && Directory.Exists(AppPaths.GetDataPath()))
 		{
 			string suffix = StringResources.GetResourceString(-753103138);
-			foreach (string file in Directory.GetFiles(AppPaths.biy()))
+			foreach (string file in Directory.GetFiles(AppPaths.GetDataPath()))
 			{
 				if (file.EndsWith(suffix, StringComparison.OrdinalIgnoreCase))
 				{

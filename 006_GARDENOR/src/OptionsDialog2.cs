@@ -52,7 +52,7 @@ public sealed class OptionsDialog2 : Form
         InitializeComponent();
         // Reads the language choice from the settings file and applies the translation to every
         // control before the dialog is shown.
-        settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+        settings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
         language = new CLanguage();
         language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
         language.Translate(this);

@@ -180,7 +180,7 @@ public sealed class OptionsForm : Form
 		InitializeComponent();
 
 		//Settings initialization
-		fSettings  = new GARDENOR.cSettings(AppPaths.biy()+StringResources.GetResourceString(-753104504));
+		fSettings  = new GARDENOR.cSettings(AppPaths.GetDataPath()+StringResources.GetResourceString(-753104504));
 
 		//Language initizalization
 		fLang = new GARDENOR.cLanguage.CLanguage();
@@ -267,14 +267,14 @@ public sealed class OptionsForm : Form
 	private void fOptions_Load(object sender, System.EventArgs e)
 	{
 		//settings
-		fSettings = new GARDENOR.cSettings(AppPaths.biy()+StringResources.GetResourceString(-753104504));
+		fSettings = new GARDENOR.cSettings(AppPaths.GetDataPath()+StringResources.GetResourceString(-753104504));
 		//color scheme
 		fSettings.LoadSetting(StringResources.GetResourceString(-753105371), cb_useGrayCol, StringResources.GetResourceString(-753104491), false);
 		// The gray-colour flag is always read from the first settings file. When it is set, every
 		// later read comes from the file of the same name in the other folder.
 		if(cb_useGrayCol.Checked)
 		{
-			fSettings = new GARDENOR.cSettings(AppPaths.biz()+StringResources.GetResourceString(-753104504));
+			fSettings = new GARDENOR.cSettings(AppPaths.GetAlternateDataPath()+StringResources.GetResourceString(-753104504));
 		}
 
 		//language
@@ -415,11 +415,11 @@ public sealed class OptionsForm : Form
 	private void fOptions_Save(object sender, System.EventArgs e)
 	{
 		//settings
-		fSettings = new GARDENOR.cSettings(AppPaths.biy()+StringResources.GetResourceString(-753104504));
+		fSettings = new GARDENOR.cSettings(AppPaths.GetDataPath()+StringResources.GetResourceString(-753104504));
 		fSettings.SaveSetting(StringResources.GetResourceString(-753105371), cb_useGrayCol, StringResources.GetResourceString(-753104491));
 		if (cb_useGrayCol.Checked)
 		{
-			fSettings = new GARDENOR.cSettings(AppPaths.biz()+StringResources.GetResourceString(-753104504));
+			fSettings = new GARDENOR.cSettings(AppPaths.GetAlternateDataPath()+StringResources.GetResourceString(-753104504));
 		}
 		fSettings.SaveSetting(StringResources.GetResourceString(-753136950), cbConvertArrayComplete, StringResources.GetResourceString(-753104491));
 		fSettings.SaveSetting(StringResources.GetResourceString(-753136929), cbConvertArrayInit, StringResources.GetResourceString(-753104491));
@@ -642,7 +642,7 @@ public sealed class OptionsForm : Form
 	/// </summary>
 	private void btnSearchHelp_Click(object sender, System.EventArgs e)
 	{
-		if (AppPaths.bkz(selectedNameBox.Text, Syntax1.Text))
+		if (AppPaths.SyncFromShare(selectedNameBox.Text, Syntax1.Text))
 		{
 			MessageBox.Show(StringResources.GetResourceString(-753137174), StringResources.GetResourceString(-753137166), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 			DirtyFlag = true;
@@ -756,13 +756,13 @@ public sealed class OptionsForm : Form
 			{
 				foreach (string file in fileDialog.FileNames)
 				{
-					if (File.Exists(AppPaths.biy() + Path.GetFileName(file)))
+					if (File.Exists(AppPaths.GetDataPath() + Path.GetFileName(file)))
 					{
 						MessageBox.Show(StringResources.GetResourceString(-753136381) + Path.GetFileNameWithoutExtension(file) + StringResources.GetResourceString(-753136337), StringResources.GetResourceString(-753136307), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 					}
 					else
 					{
-						File.Copy(file, AppPaths.biy() + Path.GetFileNameWithoutExtension(file) + StringResources.GetResourceString(-753103138));
+						File.Copy(file, AppPaths.GetDataPath() + Path.GetFileNameWithoutExtension(file) + StringResources.GetResourceString(-753103138));
 					}
 				}
 				MessageBox.Show(string.Format(fLang.GetText(StringResources.GetResourceString(-753136278)), string.Empty), StringResources.GetResourceString(-753136197), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -786,14 +786,14 @@ public sealed class OptionsForm : Form
 				return;
 			// The target name is refused when it already exists, because File.Move would fail on
 			// an existing file.
-			if (File.Exists(AppPaths.biy() + newName + StringResources.GetResourceString(-753103138)))
+			if (File.Exists(AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138)))
 			{
 				MessageBox.Show(StringResources.GetResourceString(-753135787), StringResources.GetResourceString(-753136582), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				return;
 			}
 			try
 			{
-				File.Move(AppPaths.biy() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.biy() + newName + StringResources.GetResourceString(-753103138));
+				File.Move(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{
@@ -814,14 +814,14 @@ public sealed class OptionsForm : Form
 			// File.Copy without overwrite throws.
 			if (newName == string.Empty)
 				return;
-			if (File.Exists(AppPaths.biy() + newName + StringResources.GetResourceString(-753103138)))
+			if (File.Exists(AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138)))
 			{
 				MessageBox.Show(StringResources.GetResourceString(-753135787), StringResources.GetResourceString(-753135734), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				return;
 			}
 			try
 			{
-				File.Copy(AppPaths.biy() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.biy() + newName + StringResources.GetResourceString(-753103138));
+				File.Copy(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{
@@ -840,7 +840,7 @@ public sealed class OptionsForm : Form
 		{
 			try
 			{
-				File.Delete(AppPaths.biy() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138));
+				File.Delete(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{

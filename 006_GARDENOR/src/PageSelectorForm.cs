@@ -117,7 +117,7 @@ public sealed partial class PageSelectorForm : Form {
 
     public PageSelectorForm() {
         InitializeComponent();
-        appSettings = new GARDENOR.cSettings(AppPaths.biy() + "\\ALDERIA_NET\\ALDERIA_NET.cfg");
+        appSettings = new GARDENOR.cSettings(AppPaths.GetDataPath() + "\\ALDERIA_NET\\ALDERIA_NET.cfg");
         language = new GARDENOR.cLanguage.CLanguage();
         language.LanguageFile = Application.StartupPath + "\\Language\\" + appSettings.ReadString("MAIN", "Language", "english") + ".sslx";
         language.Translate(this);
@@ -203,10 +203,10 @@ public sealed partial class PageSelectorForm : Form {
 
         defaultPath = documentSettings.ReadString("Settings", "Default_Path", "/");
         client = CreateClient();
-        folderIcon = AppPaths.bje("bin", 3, false);
-        openFolderIcon = AppPaths.bje("bin", 4, false);
-        rootIcon = AppPaths.bje("bin", 9, false);
-        otherIcon = AppPaths.bje("bin", 7, false);
+        folderIcon = AppPaths.ExtractIcon("bin", 3, false);
+        openFolderIcon = AppPaths.ExtractIcon("bin", 4, false);
+        rootIcon = AppPaths.ExtractIcon("bin", 9, false);
+        otherIcon = AppPaths.ExtractIcon("bin", 7, false);
         folderBitmap = folderIcon.ToBitmap();
         Graphics.FromImage(folderBitmap).DrawImage(ImageResources.LoadBitmap078(), 4, 2);
         treeDir.Nodes.Clear();

@@ -31,7 +31,7 @@ public sealed partial class ScriptInputForm : Form
 	public ScriptInputForm()
 	{
 		InitializeComponent();
-		settings = new GARDENOR.cSettings(AppPaths.biy() + "NcEdit.ini");
+		settings = new GARDENOR.cSettings(AppPaths.GetDataPath() + "NcEdit.ini");
 		language = new GARDENOR.cLanguage.CLanguage();
 		language.LanguageFile = Application.StartupPath + "\\" + settings.ReadString("System", "Language", "hu-HU") + ".xml";
 		language.Translate(this);

@@ -118,7 +118,7 @@ public class SerialTransferForm : Form
 	public SerialTransferForm()
 	{
 		InitializeComponent();
-		appSettings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+		appSettings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
 		language = new CLanguage();
 		language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + appSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
 		language.Translate(this);
@@ -731,20 +731,20 @@ public class SerialTransferForm : Form
 		int handshakeSetting = Settings.ReadInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 0);
 		if (dataMode != 2)
 		{
-			string delimiter = AppPaths.bjx(Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753086458)));
+			string delimiter = AppPaths.StandardizeString(Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753086458)));
 			content = AppPaths.bju(content, delimiter);
-			content = AppPaths.bjt(content, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), string.Empty), string.Empty);
+			content = AppPaths.ReplaceText(content, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), string.Empty), string.Empty);
 			content = AppPaths.bjv(content, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086429), string.Empty));
 			content = AppPaths.bjw(content, delimiter, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086402), string.Empty));
 			string header = Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), string.Empty);
 			if (!string.IsNullOrEmpty(header))
 			{
-				content = AppPaths.bjx(header) + content;
+				content = AppPaths.StandardizeString(header) + content;
 			}
 			string footer = Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086370), string.Empty);
 			if (!string.IsNullOrEmpty(footer))
 			{
-				content += AppPaths.bjx(footer);
+				content += AppPaths.StandardizeString(footer);
 			}
 			if (dataMode == 1)
 			{

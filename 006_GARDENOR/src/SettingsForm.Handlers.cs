@@ -18,7 +18,7 @@ using NC9200;
 
 public sealed partial class SettingsForm : Office2007Form {
 	private void SaveSettings(String as1) {
-		settings.Path = AppPaths.biy() + as1+StringResources.GetResourceString(-753103138 );
+		settings.Path = AppPaths.GetDataPath() + as1+StringResources.GetResourceString(-753103138 );
 		settings.SaveSetting(StringResources.GetResourceString(-753074418 )	, ConnectionTypeCombo 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753083336 )	, AuthModeCombo	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753074351)	, LayoutCombo 	, StringResources.GetResourceString(-753074351));
@@ -288,7 +288,7 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 		lastSelectedIndex = ProfileCombo.SelectedIndex;
 		String name = ProfileCombo.Items[lastSelectedIndex].ToString();
-		settings.Path = AppPaths.biy() + name + StringResources.GetResourceString(-753103138);
+		settings.Path = AppPaths.GetDataPath() + name + StringResources.GetResourceString(-753103138);
 		settings.LoadSetting(StringResources.GetResourceString(-753074418 ), ConnectionTypeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
 		settings.LoadSetting(StringResources.GetResourceString(-753083336 ), AuthModeCombo, StringResources.GetResourceString(-753095009 ), String.Empty);
 		settings.LoadSetting(StringResources.GetResourceString(-753074351), LayoutCombo, StringResources.GetResourceString(-753074351), String.Empty);
@@ -619,7 +619,7 @@ public sealed partial class SettingsForm : Office2007Form {
 					}
 				}
 				// WriteAllText overwrites an existing profile of the same name without asking.
-				File.WriteAllText(AppPaths.biy() + s+ StringResources.GetResourceString(-753103138 ), s2);
+				File.WriteAllText(AppPaths.GetDataPath() + s+ StringResources.GetResourceString(-753103138 ), s2);
 				LoadFileList(s);
 				SelectComboItem(ref ProfileCombo, s);
 				// Marked dirty so the user is prompted or can save immediately; the new file so

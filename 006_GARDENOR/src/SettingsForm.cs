@@ -275,7 +275,7 @@ public sealed partial class SettingsForm : Office2007Form {
     /// </summary>
     public SettingsForm(string inputFile, string configPath) {
         InitializeComponent();
-        settings = new cSettings(AppPaths.biy() + StringResources.GetResourceString(-753104504));
+        settings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504));
         language = new CLanguage();
         // The language file path is the startup folder, then a prefix, then the language name read
         // from the settings, then a suffix. If the language key is absent, the third argument is
@@ -283,11 +283,11 @@ public sealed partial class SettingsForm : Office2007Form {
         // below.
         language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
         language.Translate((Form) this);
-        // When this flag is set, settings are reopened from the folder returned by AppPaths.biz
+        // When this flag is set, settings are reopened from the folder returned by AppPaths.GetAlternateDataPath
         // under the same file name. Only fields read after this point use the second file. The
         // language chosen above is not read again.
         if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753105371), false)) {
-            settings = new cSettings(AppPaths.biz() + StringResources.GetResourceString(-753104504));
+            settings = new cSettings(AppPaths.GetAlternateDataPath() + StringResources.GetResourceString(-753104504));
         }
         // Both port combos get the same snapshot of port names, taken once. Ports that appear or
         // vanish later are not listed until the form is opened again. If there are no ports, both
@@ -376,12 +376,12 @@ public sealed partial class SettingsForm : Office2007Form {
     }
 
     /// <summary>
-    /// Lists every matching file in the AppPaths.biy folder by name without extension. The one
+    /// Lists every matching file in the AppPaths.GetDataPath folder by name without extension. The one
     /// equal to Config becomes selected. If several match, the last one wins. If none match,
     /// nothing is selected. A missing folder throws here, because this method has no try block.
     /// </summary>
     private void LoadFileList(string Config) {
-        string[] files = Directory.GetFiles(AppPaths.biy(), StringResources.GetResourceString(-753104422));
+        string[] files = Directory.GetFiles(AppPaths.GetDataPath(), StringResources.GetResourceString(-753104422));
         ProfileCombo.Items.Clear();
         foreach (string str in files) {
             ProfileCombo.Items.Add(Path.GetFileNameWithoutExtension(str));

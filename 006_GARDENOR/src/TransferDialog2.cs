@@ -283,7 +283,7 @@ public sealed class TransferDialog2 : Form
     public TransferDialog2()
     {
         InitializeComponent();
-        homeSettings = new cSettings(AppPaths.biy() + "edsethome.txt");
+        homeSettings = new cSettings(AppPaths.GetDataPath() + "edsethome.txt");
         language = new CLanguage();
         language.LanguageFile = Application.StartupPath + @"\" + homeSettings.ReadString("language", "langfile", "install_english") + ".txt";
         language.Translate(this);

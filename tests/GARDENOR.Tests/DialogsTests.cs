@@ -432,7 +432,7 @@ public class DialogsTests : IDisposable
         string received = inbox + S(-753104483) + "O1000.nc";
         File.WriteAllText(received, "G0 X1\n");
         // The machine the inbox lists when no machine is picked (the stand-in pattern is its id).
-        string machine = AppPaths.biy() + S(-753100275) + S(-753103138);
+        string machine = AppPaths.GetDataPath() + S(-753100275) + S(-753103138);
         new GARDENOR.cSettings(machine).WriteString(S(-753104426), S(-753104392), inbox);
         bool ontoItself = true, pressed = false;
         try

@@ -39,7 +39,7 @@ public class TabsTests
     private static string Profile(Action<GARDENOR.cSettings> write)
     {
         string name = "tabs" + Guid.NewGuid().ToString("N");
-        string path = AppPaths.biy() + name + S(-753103138);
+        string path = AppPaths.GetDataPath() + name + S(-753103138);
         File.Delete(path);
         write(new GARDENOR.cSettings(path));
         return name;
