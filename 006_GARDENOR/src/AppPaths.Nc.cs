@@ -321,7 +321,7 @@ public static partial class AppPaths
     }
 
     /// <summary>The block number of a line removed, for comparing programs whatever their numbering.</summary>
-    public static string bkg(string line)
+    public static string StripBlockNumber(string line)
     {
         return BlockNumber.Replace(line ?? string.Empty, m => m.Groups[1].Value).Trim();
     }
@@ -403,13 +403,13 @@ public static partial class AppPaths
     }
 
     /// <summary>The value of the first <paramref name="address"/> word in the code of a line; NaN when there is none.</summary>
-    public static double bkc(char address, string line)
+    public static double ReadAddressValue(char address, string line)
     {
         return ReadWord(address, line);
     }
 
     /// <summary>The whole-number value of the first <paramref name="address"/> word of a line; int.MaxValue when there is none.</summary>
-    public static int bkd(char address, string line)
+    public static int ReadAddressInt(char address, string line)
     {
         double value = ReadWord(address, line);
         return double.IsNaN(value) ? int.MaxValue : (int)value;

@@ -150,7 +150,7 @@ public static partial class AppPaths
     /// <paramref name="target"/> (sorted by name), with <paramref name="separator"/> between them,
     /// so a folder can be handed on as one file.
     /// </summary>
-    public static void CopyFile(string target, string separator, string folder)
+    public static void JoinFolderFiles(string target, string separator, string folder)
     {
         string[] files = Directory.GetFiles(folder);
         Array.Sort(files, StringComparer.OrdinalIgnoreCase);
@@ -171,7 +171,7 @@ public static partial class AppPaths
     /// Unpacks a zip archive into the temp folder and returns the names of the files written
     /// there (relative to the temp folder); null when the archive can't be read.
     /// </summary>
-    public static List<string> bjj(string archivePath)
+    public static List<string> ExtractZipToTemp(string archivePath)
     {
         try
         {
@@ -199,7 +199,7 @@ public static partial class AppPaths
     }
 
     /// <summary>The names of the files in a folder, sorted; null when the folder does not exist.</summary>
-    public static string[] blb(string folder)
+    public static string[] GetSortedFileNames(string folder)
     {
         if (string.IsNullOrEmpty(folder) || !Directory.Exists(folder))
             return null;
@@ -211,7 +211,7 @@ public static partial class AppPaths
     }
 
     /// <summary>A file's size as text: in KB (rounded up) when <paramref name="kilobytes"/>, else in bytes; "" when missing.</summary>
-    public static string bjm(string path, bool kilobytes)
+    public static string FormatFileSize(string path, bool kilobytes)
     {
         if (!File.Exists(path))
             return string.Empty;
@@ -225,7 +225,7 @@ public static partial class AppPaths
     /// Only the newest <paramref name="keep"/> backups of that file stay. When
     /// <paramref name="silent"/>, a failure is ignored.
     /// </summary>
-    public static void blg(string file, string folder, int keep, bool move, string suffix, bool silent)
+    public static void KeepBackup(string file, string folder, int keep, bool move, string suffix, bool silent)
     {
         try
         {
@@ -292,7 +292,7 @@ public static partial class AppPaths
     }
 
     /// <summary>Ends every line with <paramref name="delimiter"/> instead of CR LF, CR or LF.</summary>
-    public static string bju(string text, string delimiter)
+    public static string ReplaceLineEnds(string text, string delimiter)
     {
         if (string.IsNullOrEmpty(delimiter))
             return text;
@@ -300,7 +300,7 @@ public static partial class AppPaths
     }
 
     /// <summary>Replaces the text's leading <paramref name="oldStart"/> (if any) by <paramref name="newStart"/>.</summary>
-    public static string bjv(string text, string oldStart, string newStart)
+    public static string ReplaceStart(string text, string oldStart, string newStart)
     {
         if (!string.IsNullOrEmpty(oldStart) && text.StartsWith(oldStart, StringComparison.Ordinal))
             text = text.Substring(oldStart.Length);
@@ -311,7 +311,7 @@ public static partial class AppPaths
     /// Replaces the text's trailing <paramref name="oldEnd"/> (if any) by <paramref name="newEnd"/>,
     /// in front of a final line <paramref name="delimiter"/>.
     /// </summary>
-    public static string bjw(string text, string delimiter, string oldEnd, string newEnd)
+    public static string ReplaceEnd(string text, string delimiter, string oldEnd, string newEnd)
     {
         bool endsWithDelimiter = !string.IsNullOrEmpty(delimiter) && text.EndsWith(delimiter, StringComparison.Ordinal);
         if (endsWithDelimiter)
@@ -327,7 +327,7 @@ public static partial class AppPaths
     /// set where needed so that every character has an even number of one bits. Null when the
     /// text holds a character outside 7-bit ASCII.
     /// </summary>
-    public static string bjr(string text)
+    public static string ToEvenParity(string text)
     {
         StringBuilder sb = new StringBuilder(text.Length);
         foreach (char c in text)
@@ -343,7 +343,7 @@ public static partial class AppPaths
     }
 
     /// <summary>The name a file is stored under on the machine: its name without extension.</summary>
-    public static string bjg(string fileName)
+    public static string GetMachineFileName(string fileName)
     {
         return Path.GetFileNameWithoutExtension(fileName);
     }
@@ -353,7 +353,7 @@ public static partial class AppPaths
     /// nor a tape start (%): the text of a leading comment ("(FOLDER\NAME.NC)"), else the first
     /// word ("O1000"). Null when the file can't be read or names nothing.
     /// </summary>
-    public static string bjf(string path)
+    public static string ReadProgramName(string path)
     {
         string content = ReadTextFile(path);
         if (content == null)
@@ -511,14 +511,14 @@ public static partial class AppPaths
     // ---- renumber preview (OptionsForm2) ----
 
     /// <summary>The renumber dialog's preview: <see cref="Renumber"/> on the sample text, without a worker.</summary>
-    public static string buildHeader(string text, int start, int step, int maxNumber, string address, string skipChars,
+    public static string RenumberPreview(string text, int start, int step, int maxNumber, string address, string skipChars,
         bool addMissing, bool skipComments, bool spaceAfter, bool leadingZeros, bool restartAtProgram, object tag)
     {
         return Renumber(text, start, step, maxNumber, address, skipChars, addMissing, skipComments, spaceAfter, leadingZeros, restartAtProgram, null);
     }
 
     /// <summary>The remove mode's preview: <see cref="RemoveBlockNumbers"/> on the sample text, without a worker.</summary>
-    public static string buildFileHeader(string text, bool keepJumpTargets, object tag)
+    public static string RemoveBlockNumbersPreview(string text, bool keepJumpTargets, object tag)
     {
         return RemoveBlockNumbers(text, keepJumpTargets, null);
     }
@@ -526,7 +526,7 @@ public static partial class AppPaths
     // ---- shared folder ----
 
     /// <summary>The department folders (subfolders) of the shared folder; empty when it is not there.</summary>
-    public static List<string> bky(string share)
+    public static List<string> GetShareDepartments(string share)
     {
         List<string> names = new List<string>();
         if (!string.IsNullOrEmpty(share) && Directory.Exists(share))
@@ -575,7 +575,7 @@ public static partial class AppPaths
     /// </summary>
     public static string TranslateLanguage(string share, string tag)
     {
-        foreach (string department in bky(share))
+        foreach (string department in GetShareDepartments(share))
             if (string.Equals(department, tag, StringComparison.OrdinalIgnoreCase))
                 return department;
         return tag;

@@ -161,8 +161,8 @@ public sealed class CompareForm : DevComponents.DotNetBar.Office2007Form
         
         if (checkBoxX1.Checked)
         {
-            s1 = AppPaths.bkg(s1);
-            s2 = AppPaths.bkg(s2);
+            s1 = AppPaths.StripBlockNumber(s1);
+            s2 = AppPaths.StripBlockNumber(s2);
         }
 
         if (cbxleerkommentar.Checked)

@@ -56,12 +56,12 @@ public sealed partial class ExtremesForm : Office2007Form
 		// feed in a single pass.
 		foreach (string line in lines)
 		{
-			double x = AppPaths.bkc('X', line);
-			double y = AppPaths.bkc('Y', line);
-			double z = AppPaths.bkc('Z', line);
-			double r = AppPaths.bkc('R', line);
-			double feed = AppPaths.bkc('F', line);
-			double speed = AppPaths.bkc('S', line);
+			double x = AppPaths.ReadAddressValue('X', line);
+			double y = AppPaths.ReadAddressValue('Y', line);
+			double z = AppPaths.ReadAddressValue('Z', line);
+			double r = AppPaths.ReadAddressValue('R', line);
+			double feed = AppPaths.ReadAddressValue('F', line);
+			double speed = AppPaths.ReadAddressValue('S', line);
 			// A NaN result is skipped, so a line without this letter leaves the extreme unchanged.
 			// Dropping this check would let NaN through, and because NaN fails both comparisons it
 			// would stay silent rather than raise an error.

@@ -18,12 +18,12 @@ public sealed class FileBrowserForm3 : Form
 	}
 
 	/// <summary>
-	/// True only when AppPaths.blb returns a non-empty array for the folder stored in this backup's
+	/// True only when AppPaths.GetSortedFileNames returns a non-empty array for the folder stored in this backup's
 	/// settings file; null counts as no entries.
 	/// </summary>
 	public static bool HasEntries(string backupName)
 	{
-		string[] array = AppPaths.blb(new cSettings(AppPaths.GetDataPath() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
+		string[] array = AppPaths.GetSortedFileNames(new cSettings(AppPaths.GetDataPath() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
 		if (array == null)
 		{
 			return false;
@@ -51,11 +51,11 @@ public sealed class FileBrowserForm3 : Form
 			cSettings cSettings = new cSettings(path);
 			ListViewGroup listViewGroup = lv_backups.Groups.Add(Path.GetFileNameWithoutExtension(path), Path.GetFileNameWithoutExtension(path));
 			string @string = cSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
-			// A machine with no folder value, or one for which AppPaths.blb returns null, still
+			// A machine with no folder value, or one for which AppPaths.GetSortedFileNames returns null, still
 			// gets an empty group header.
 			if (!String.IsNullOrEmpty(@string))
 			{
-				string[] array = AppPaths.blb(@string);
+				string[] array = AppPaths.GetSortedFileNames(@string);
 				if (array != null)
 				{
 					foreach (string item in array)
@@ -65,7 +65,7 @@ public sealed class FileBrowserForm3 : Form
 						ListViewItem listViewItem = lv_backups.Items.Add(File.GetLastWriteTime(@string + StringResources.GetResourceString(-753104483) + item).ToString());
 						listViewItem.Group = listViewGroup;
 						listViewItem.SubItems.Add(item);
-						listViewItem.SubItems.Add(AppPaths.bjm(@string + StringResources.GetResourceString(-753104483) + item, true));
+						listViewItem.SubItems.Add(AppPaths.FormatFileSize(@string + StringResources.GetResourceString(-753104483) + item, true));
 						listViewItem.Tag = @string + StringResources.GetResourceString(-753104483) + item;
 					}
 				}
@@ -160,10 +160,10 @@ public sealed class FileBrowserForm3 : Form
 			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
 			{
 				// Same replace sequence as the save-dialog branch: pass the existing target to
-				// AppPaths.blg first, then delete it, then move the backup in.
+				// AppPaths.KeepBackup first, then delete it, then move the backup in.
 				if (File.Exists(text3))
 				{
-					AppPaths.blg(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
+					AppPaths.KeepBackup(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
 					File.Delete(text3);
 				}
 				// A move, not a copy: the backup leaves its folder, so the list is reloaded to
@@ -177,13 +177,13 @@ public sealed class FileBrowserForm3 : Form
 			string text3 = SelectSaveFile(text, text2);
 			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
 			{
-				// Replacing an existing target: AppPaths.blg is handed the target path and a
+				// Replacing an existing target: AppPaths.KeepBackup is handed the target path and a
 				// folder beside it, and only after that returns is the target deleted, so
 				// File.Move never finds a file already at the destination (it throws if one
 				// exists).
 				if (File.Exists(text3))
 				{
-					AppPaths.blg(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
+					AppPaths.KeepBackup(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
 					File.Delete(text3);
 				}
 				File.Move(text, text3);

@@ -199,7 +199,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         List<double> tools = new List<double>();
         foreach (string line in activeDocument.GetFileName().Split('\n'))
         {
-            double tool = AppPaths.bkc('T', line);
+            double tool = AppPaths.ReadAddressValue('T', line);
             if (!double.IsNaN(tool) && !tools.Contains(tool))
                 tools.Add(tool);
         }

@@ -535,7 +535,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			{
 				// Files are read from the temp folder under the names returned here. The loop
 				// returns after the first one, so only one tab opens. A null list opens nothing.
-				List<string> extractedFiles = AppPaths.bjj(filePath);
+				List<string> extractedFiles = AppPaths.ExtractZipToTemp(filePath);
 				if (extractedFiles != null)
 				{
 					foreach (string tempFn in extractedFiles)

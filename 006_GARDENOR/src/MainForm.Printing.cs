@@ -375,7 +375,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       // GetTempFileName creates an empty file. It can only fail the Exists check if the copy
       // removed or replaced it.
       String sTmpFile = Path.GetTempFileName();
-      AppPaths.CopyFile(sTmpFile, String.Empty, cl.GetSelectedPath());
+      AppPaths.JoinFolderFiles(sTmpFile, String.Empty, cl.GetSelectedPath());
       if (File.Exists(sTmpFile))
       {
         OpenSingleFile(fileSettings, Path.GetFileName(cl.GetSelectedPath()) + StringResources.GetResourceString(-753119935), sTmpFile);

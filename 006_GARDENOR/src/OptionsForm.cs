@@ -379,9 +379,9 @@ public sealed class OptionsForm : Form
 		// Both lists must be refilled from the current selection before LoadSetting tries to
 		// select the stored entry in them.
 		Syntax1.Items.Clear();
-		Syntax1.Items.AddRange(AppPaths.bky(selectedNameBox.Text).ToArray());
+		Syntax1.Items.AddRange(AppPaths.GetShareDepartments(selectedNameBox.Text).ToArray());
 		Syntax2.Items.Clear();
-		Syntax2.Items.AddRange(AppPaths.bky(selectedNameBox.Text).ToArray());
+		Syntax2.Items.AddRange(AppPaths.GetShareDepartments(selectedNameBox.Text).ToArray());
 		fSettings.LoadSetting(StringResources.GetResourceString(-753137416), Syntax1, StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753100275));
 		fSettings.LoadSetting(StringResources.GetResourceString(-753137408), Syntax2, StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753100275));
 
@@ -682,9 +682,9 @@ public sealed class OptionsForm : Form
 	{
 		fOptions_ChangeProperty(sender, e);
 		Syntax1.Items.Clear();
-		Syntax1.Items.AddRange(AppPaths.bky(selectedNameBox.Text).ToArray());
+		Syntax1.Items.AddRange(AppPaths.GetShareDepartments(selectedNameBox.Text).ToArray());
 		Syntax2.Items.Clear();
-		Syntax2.Items.AddRange(AppPaths.bky(selectedNameBox.Text).ToArray());
+		Syntax2.Items.AddRange(AppPaths.GetShareDepartments(selectedNameBox.Text).ToArray());
 	}
 
 	/// <summary>

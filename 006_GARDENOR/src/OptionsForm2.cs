@@ -147,11 +147,11 @@ public sealed class OptionsForm2 : DevComponents.DotNetBar.Office2007Form
 		try{
 			if (RadioFile.Checked)
 			{
-			    editResult.Text = AppPaths.buildFileHeader(mHeader, checkVarDim.Checked, null);
+			    editResult.Text = AppPaths.RemoveBlockNumbersPreview(mHeader, checkVarDim.Checked, null);
 			}
 			else
 			{
-                editResult.Text = AppPaths.buildHeader(mHeader, System.Convert.ToInt32(editRadiusStart.Text), System.Convert.ToInt32(editRadius.Text), System.Convert.ToInt32(editScale.Text), textBoxX4.Text, textBoxX3.Text, checkBoxX1.Checked, checkVarDim.Checked, checkShowTool.Checked, checkClearBefore.Checked, checkAutObj.Checked, null);		
+                editResult.Text = AppPaths.RenumberPreview(mHeader, System.Convert.ToInt32(editRadiusStart.Text), System.Convert.ToInt32(editRadius.Text), System.Convert.ToInt32(editScale.Text), textBoxX4.Text, textBoxX3.Text, checkBoxX1.Checked, checkVarDim.Checked, checkShowTool.Checked, checkClearBefore.Checked, checkAutObj.Checked, null);		
 
 			}
 		}catch (System.Exception ){}

@@ -732,10 +732,10 @@ public class SerialTransferForm : Form
 		if (dataMode != 2)
 		{
 			string delimiter = AppPaths.StandardizeString(Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753086458)));
-			content = AppPaths.bju(content, delimiter);
+			content = AppPaths.ReplaceLineEnds(content, delimiter);
 			content = AppPaths.ReplaceText(content, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), string.Empty), string.Empty);
-			content = AppPaths.bjv(content, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086429), string.Empty));
-			content = AppPaths.bjw(content, delimiter, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086402), string.Empty));
+			content = AppPaths.ReplaceStart(content, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086429), string.Empty));
+			content = AppPaths.ReplaceEnd(content, delimiter, string.Empty, Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086402), string.Empty));
 			string header = Settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), string.Empty);
 			if (!string.IsNullOrEmpty(header))
 			{
@@ -748,7 +748,7 @@ public class SerialTransferForm : Form
 			}
 			if (dataMode == 1)
 			{
-				content = AppPaths.bjr(content);
+				content = AppPaths.ToEvenParity(content);
 			}
 			if (content == null)
 			{

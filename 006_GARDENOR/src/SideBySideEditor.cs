@@ -219,9 +219,9 @@ public sealed class SideBySideEditor : UserControl {
 		int edit = 0;
 		bool fInfo = false;
 		foreach (String str in aray) {
-			if(AppPaths.bkd('G', str) == 13 || 
-			   AppPaths.bkd('G', str) == 14) {
-				int nDit = AppPaths.bkd('G', str) - 12;
+			if(AppPaths.ReadAddressInt('G', str) == 13 || 
+			   AppPaths.ReadAddressInt('G', str) == 14) {
+				int nDit = AppPaths.ReadAddressInt('G', str) - 12;
 				
 				switch (edit) {
 					case 0:
@@ -281,10 +281,10 @@ public sealed class SideBySideEditor : UserControl {
 		SetHeaderText(string.Empty);
 		
 		foreach (String str in aray) {
-			if (AppPaths.bkd('G', str) == 13 || 
-			    AppPaths.bkd('G', str) == 14) {
+			if (AppPaths.ReadAddressInt('G', str) == 13 || 
+			    AppPaths.ReadAddressInt('G', str) == 14) {
 				int nDit = 0; 
-				nDit = AppPaths.bkd('G', str) - 12;
+				nDit = AppPaths.ReadAddressInt('G', str) - 12;
 				
 				// multEdit tracks the maximum rather than the last marker, so a file ending in
 				// section 1 still reports two sections if a 14 appeared earlier.
@@ -326,7 +326,7 @@ public sealed class SideBySideEditor : UserControl {
 	/// A marker number counts as balanced when it occurs an even number of times across both
 	/// editors together. The list acts as a toggle set: the first occurrence adds the number, the
 	/// next removes it. For example, P5 on the left and P5 on the right leave the set empty, so the
-	/// result is true. P5 three times leaves 5 behind, so the result is false. Lines where bkd
+	/// result is true. P5 three times leaves 5 behind, so the result is false. Lines where ReadAddressInt
 	/// returns int.MaxValue carry no marker and are ignored.
 	/// </summary>
 	private bool AreMarkersBalanced() {
@@ -341,7 +341,7 @@ public sealed class SideBySideEditor : UserControl {
 				text = string.Empty;
 			}
 			
-			int bsInfo = AppPaths.bkd('P', text);
+			int bsInfo = AppPaths.ReadAddressInt('P', text);
 			if(bsInfo != int.MaxValue) {
 				if(pDicValue.Contains(bsInfo)) {
 					pDicValue.Remove(bsInfo);
@@ -359,7 +359,7 @@ public sealed class SideBySideEditor : UserControl {
 				text = string.Empty;
 			}
 			
-			int bsInfo = AppPaths.bkd('P', text);
+			int bsInfo = AppPaths.ReadAddressInt('P', text);
 			if(bsInfo != int.MaxValue) {
 				if(pDicValue.Contains(bsInfo)) {
 					pDicValue.Remove(bsInfo);
@@ -463,8 +463,8 @@ public sealed class SideBySideEditor : UserControl {
 			} catch (Exception) {
 				break;
 			}
-			int pMark = AppPaths.bkd('P', pString);
-			int gMark = AppPaths.bkd('P', gString);
+			int pMark = AppPaths.ReadAddressInt('P', pString);
+			int gMark = AppPaths.ReadAddressInt('P', gString);
 			if (pMark != int.MaxValue || gMark != int.MaxValue) {
 				startLine = i;
 				Console.WriteLine(StringResources.GetResourceString(-753026411) + i.ToString() + StringResources.GetResourceString(-753026394) + pMark.ToString() + StringResources.GetResourceString(-753026377) + gMark.ToString());
@@ -505,8 +505,8 @@ public sealed class SideBySideEditor : UserControl {
 				} catch (Exception) {
 					break;
 				}
-				int pMark = AppPaths.bkd('P', pString);
-				int gMark = AppPaths.bkd('P', gString);
+				int pMark = AppPaths.ReadAddressInt('P', pString);
+				int gMark = AppPaths.ReadAddressInt('P', gString);
 				if (pMark != int.MaxValue) {
 					parseLine = i;
 					foundInParse = true;
@@ -524,7 +524,7 @@ public sealed class SideBySideEditor : UserControl {
 			if (foundInGenerate) {
 				for(int i=startLine; i < parseTextEditor.Document.TotalNumberOfLines; i++) {
 					string text = parseTextEditor.Document.GetText(parseTextEditor.Document.GetLineSegment(i));
-					if (AppPaths.bkd('P', text) == matchNumber) {
+					if (AppPaths.ReadAddressInt('P', text) == matchNumber) {
 						if (i > targetLine) {
 							targetLine = i;
 						}
@@ -537,7 +537,7 @@ public sealed class SideBySideEditor : UserControl {
 			if (foundInParse) {
 				for(int i=startLine; i < generateTextEditor.Document.TotalNumberOfLines; i++) {
 					string text = generateTextEditor.Document.GetText(generateTextEditor.Document.GetLineSegment(i));
-					if (AppPaths.bkd('P', text) == matchNumber) {
+					if (AppPaths.ReadAddressInt('P', text) == matchNumber) {
 						if (i > targetLine) {
 							targetLine = i;
 						}
@@ -675,7 +675,7 @@ public sealed class SideBySideEditor : UserControl {
 		try {
 			string oneLine = ((TextView)s).Document.GetText(((TextView)s).Document.GetLineSegment(line));
 			
-			if (AppPaths.bkd('P', oneLine) != int.MaxValue) { //Error
+			if (AppPaths.ReadAddressInt('P', oneLine) != int.MaxValue) { //Error
 				color = new SolidBrush(System.Drawing.Color.Orange);
 				return;
 			}
@@ -685,8 +685,8 @@ public sealed class SideBySideEditor : UserControl {
 				return;
 			}
 			
-			if (AppPaths.bkd('G', oneLine) == 13 ||
-			    AppPaths.bkd('G', oneLine) == 14) {
+			if (AppPaths.ReadAddressInt('G', oneLine) == 13 ||
+			    AppPaths.ReadAddressInt('G', oneLine) == 14) {
 				 color = System.Drawing.Brushes.LightBlue;
 			}
 		}  catch(Exception e1) {

@@ -722,11 +722,11 @@ public sealed class TransferDialog2 : Form
 						string target = source;
 
 						if (autoDetectFolder == true)
-							target = Path.GetDirectoryName(source) + @"\" + AppPaths.bjg(Path.GetFileName(source));
+							target = Path.GetDirectoryName(source) + @"\" + AppPaths.GetMachineFileName(Path.GetFileName(source));
 
 						if (sourceFiles.Length == 1) {
 							if (defineDestination == true) {
-								target = AppPaths.bjf(targetPath);
+								target = AppPaths.ReadProgramName(targetPath);
 								if (target == null) {
 									MessageBox.Show("No valid folder-file defined!", "Transmisson parameter", MessageBoxButtons.OK, MessageBoxIcon.Hand);
 									DialogResult = DialogResult.Cancel;
@@ -739,7 +739,7 @@ public sealed class TransferDialog2 : Form
 							fileQueue.Add(new KeyValuePair<string, string>(Path.GetFileName(target), targetPath));
 						} else {
 							if (defineDestination == true)
-								target = AppPaths.bjf(source);
+								target = AppPaths.ReadProgramName(source);
 
 							fileQueue.Add(new KeyValuePair<string, string>(Path.GetFileName(target), source));
 						}
