@@ -5,10 +5,10 @@ using System.Net;
 using System.Text;
 
 /// <summary>
-/// FTP client of the remote file server (transfer mode 2). ListingBrowserForm calls it by the
-/// readable names, which answer true or false and keep the reason for GetLastError. TransferDialog2
-/// and IconPickerForm call it by the short names inside try/catch, so those hand on to the readable
-/// ones and throw when the server refuses.
+/// FTP client of the remote file server (transfer mode 2). Its members answer true or false and
+/// keep the reason for GetLastError (ListingBrowserForm uses them); ChangeDirectoryOrThrow,
+/// DownloadOrThrow, UploadOrThrow and ListRecords throw an IOException with that reason instead,
+/// for TransferDialog2 (inside try/catch) and IconPickerForm.
 /// </summary>
 public sealed class EntrySource
 {
@@ -111,17 +111,7 @@ public sealed class EntrySource
 		return Attempt(() => Run(method, Resolve(path), null, renameTo));
 	}
 
-	public bool fju()
-	{
-		return Connect();
-	}
-
-	public void fjw()
-	{
-		Disconnect();
-	}
-
-	public void fks(string path)
+	public void ChangeDirectoryOrThrow(string path)
 	{
 		if (!ChangeDirectory(path))
 		{
@@ -129,13 +119,7 @@ public sealed class EntrySource
 		}
 	}
 
-	/// <summary>Removes an older copy before an upload; a file that is not there is no failure.</summary>
-	public bool fkd(string name)
-	{
-		return DeleteFile(name);
-	}
-
-	public void fkg(string remoteName, string localPath)
+	public void DownloadOrThrow(string remoteName, string localPath)
 	{
 		if (!DownloadFile(remoteName, localPath))
 		{
@@ -144,7 +128,7 @@ public sealed class EntrySource
 	}
 
 	/// <summary>The server runs no virus scan, so scan changes nothing here.</summary>
-	public void fkl(string remoteName, string localPath, bool append, bool scan)
+	public void UploadOrThrow(string remoteName, string localPath, bool append, bool scan)
 	{
 		if (!UploadFile(remoteName, localPath, append))
 		{
@@ -153,7 +137,7 @@ public sealed class EntrySource
 	}
 
 	/// <summary>The current folder as records "RT=D;size;name" (folders) and "RT=F;size;name" (files).</summary>
-	public IEnumerable<string> fjz()
+	public IEnumerable<string> ListRecords()
 	{
 		List<string> records = new List<string>();
 		string[] lines = ListDirectory(string.Empty);

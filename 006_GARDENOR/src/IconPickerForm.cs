@@ -68,8 +68,8 @@ public sealed class IconPickerForm : Form
 
     private void file_selection_Shown(object sender, EventArgs e)
     {
-        _parser.fks(_path);
-        foreach (string rec in _parser.fjz())
+        _parser.ChangeDirectoryOrThrow(_path);
+        foreach (string rec in _parser.ListRecords())
         {
             string[] fields = rec.Split(';');
             // Only records whose first field is "RT=D" are added as folders. The folder name is
@@ -104,8 +104,8 @@ public sealed class IconPickerForm : Form
         // "A".
         _selectedFile = (tag) + e.Node.Text;
         // The lookup is built from the base path followed by the node's own path.
-        _parser.fks((_path) + tag + e.Node.Text);
-        foreach (string rec in _parser.fjz())
+        _parser.ChangeDirectoryOrThrow((_path) + tag + e.Node.Text);
+        foreach (string rec in _parser.ListRecords())
         {
             string[] fields = rec.Split(';');
             if ((fields.Length > 0) &&

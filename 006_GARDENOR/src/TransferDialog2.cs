@@ -303,12 +303,12 @@ public sealed class TransferDialog2 : Form
             var localFile = entry.Value;
             try {
                 targetFolder = baseFolder + outputRoot + Path.GetDirectoryName(remoteFile);
-                entrySource.fks(targetFolder);
+                entrySource.ChangeDirectoryOrThrow(targetFolder);
                 SetTitleText(language.GetText("tcpclient_status_sendingfile"));
                 Application.DoEvents();
                 statusPicture.Image = ImageResources.LoadBitmap035();
                 Application.DoEvents();
-                entrySource.fkg(remoteFile, localFile);
+                entrySource.DownloadOrThrow(remoteFile, localFile);
                 UpdateProgress(index + 1);
             } catch (Exception) {
                 titleLabel.Text = language.GetText("tcpclient_status_disconnected");
@@ -322,7 +322,7 @@ public sealed class TransferDialog2 : Form
         SetTitleText(language.GetText("tcpclient_status_receivingcomplete"));
         Application.DoEvents();
         Thread.Sleep(500);
-        entrySource.fjw();
+        entrySource.Disconnect();
         
         if (cancelled) {
             SetTitleText(language.GetText("tcpclient_status_uploadfailed"));
@@ -467,16 +467,17 @@ public sealed class TransferDialog2 : Form
 				string targetFile = file.Value;
 
 				try {
-					entrySource.fks(fullTargetFolder);
+					entrySource.ChangeDirectoryOrThrow(fullTargetFolder);
 
 					statusPicture.Image = ImageResources.LoadBitmap113();
 					SetTitleText(language.GetText(StringResources.GetResourceString(-753094708)));
 					SetCurrentFileText(sourceName);
 					Application.DoEvents();
 
-					entrySource.fkd(sourceName);
+					// Removes an older copy before the upload; a file that is not there is no failure.
+					entrySource.DeleteFile(sourceName);
 
-					entrySource.fkl(sourceName, targetFile, false, aviraScan);
+					entrySource.UploadOrThrow(sourceName, targetFile, false, aviraScan);
 					UpdateProgress(index + 1);
 				} catch (Exception) {
 					titleLabel.Text = language.GetText("tcpclient_status_disconnected");
@@ -489,7 +490,7 @@ public sealed class TransferDialog2 : Form
 			SetTitleText(language.GetText("tcpclient_status_receivingcomplete"));
 			Application.DoEvents();
 			Thread.Sleep(500);
-			entrySource.fjw();
+			entrySource.Disconnect();
 
 			int autoClose = appSettings.ReadInteger("net", "autoclose", 2) * 1000;
 			if (autoClose > 0 & cancelled == false) {
@@ -703,7 +704,7 @@ public sealed class TransferDialog2 : Form
 			SetTitleText(language.GetText("tcpclient_status_connecting"));
 			Application.DoEvents();
 			entrySource = CreateEntrySource();
-			entrySource.fju();
+			entrySource.Connect();
 			statusPicture.Image = ImageResources.LoadBitmap120();
 			SetTitleText(language.GetText("tcpclient_status_preparetransfer"));
 			locationTextBox.Text = outputRoot;
