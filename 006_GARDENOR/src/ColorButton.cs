@@ -30,42 +30,42 @@ public sealed class ColorButton : UserControl
 		this.swatch.Enabled = false;
 		this.button.Controls.Add(this.swatch);
 		this.Controls.Add(this.button);
-		this.bao(0);
+		this.SetOleColor(0);
 	}
 
 	/// <summary>Sets the caption beside the swatch.</summary>
-	public void baq(string caption)
+	public void SetCaption(string caption)
 	{
 		this.button.Text = caption;
 		this.OnResize(EventArgs.Empty);
 	}
 
 	/// <summary>Sets the colour of the button face around the swatch.</summary>
-	public void bam(Color face)
+	public void SetFaceColor(Color face)
 	{
 		this.button.BackColor = face;
 	}
 
-	public void bak(ButtonStyle value)
+	public void SetButtonStyle(ButtonStyle value)
 	{
 		this.button.FlatStyle = (value == ButtonStyle.Flat) ? FlatStyle.Flat : FlatStyle.Standard;
 	}
 
 	/// <summary>Adds a handler that runs when the user picks a new colour.</summary>
-	public void bah(EventHandler handler)
+	public void AddColorChangedHandler(EventHandler handler)
 	{
 		this.colorChanged += handler;
 	}
 
 	/// <summary>Sets the colour from an OLE integer.</summary>
-	public void bao(int value)
+	public void SetOleColor(int value)
 	{
 		this.oleColor = value;
 		this.swatch.BackColor = ColorTranslator.FromOle(value);
 	}
 
 	/// <summary>Returns the colour as an OLE integer.</summary>
-	public int ban()
+	public int GetOleColor()
 	{
 		return this.oleColor;
 	}
@@ -89,7 +89,7 @@ public sealed class ColorButton : UserControl
 			dialog.FullOpen = true;
 			if (dialog.ShowDialog(this) != DialogResult.OK)
 				return;
-			this.bao(ColorTranslator.ToOle(dialog.Color));
+			this.SetOleColor(ColorTranslator.ToOle(dialog.Color));
 		}
 		if (this.colorChanged != null)
 			this.colorChanged(this, EventArgs.Empty);

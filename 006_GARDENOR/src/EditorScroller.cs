@@ -54,13 +54,13 @@ public sealed class EditorScroller : UserControl
     }
 
     /// <summary>Pixels per text line.</summary>
-    public int aox()
+    public int GetPixelsPerLine()
     {
         return this.zoom;
     }
 
     /// <summary>Marks a line (zero-based) at the given pixels per line; with scroll the marked line is kept in view.</summary>
-    public void apm(int line, bool scroll, int pixelsPerLine)
+    public void MarkLine(int line, bool scroll, int pixelsPerLine)
     {
         this.markedLine = line;
         this.zoom = Math.Max(1, pixelsPerLine);
@@ -70,7 +70,7 @@ public sealed class EditorScroller : UserControl
     }
 
     /// <summary>The text shown.</summary>
-    public void aro(string text)
+    public void ShowText(string text)
     {
         this.lines = (text ?? string.Empty).Replace("\r\n", "\n").Split('\n');
         this.AutoScrollMinSize = new Size(0, this.lines.Length * this.zoom);

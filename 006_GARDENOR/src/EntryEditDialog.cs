@@ -36,16 +36,16 @@ public sealed class EntryEditDialog : DevComponents.DotNetBar.Office2007Form
 	}
 
 	/// <summary>The MAC address.</summary>
-	public string gdm() { return this.macBox.Text.Trim(); }
+	public string GetMacAddress() { return this.macBox.Text.Trim(); }
 
 	/// <summary>The IP address; empty when none was entered.</summary>
-	public string gdp() { return this.ipBox.Text.Trim(); }
+	public string GetIpAddress() { return this.ipBox.Text.Trim(); }
 
 	/// <summary>The net mask; empty when none was entered.</summary>
-	public string gdt() { return this.maskBox.Text.Trim(); }
+	public string GetNetMask() { return this.maskBox.Text.Trim(); }
 
 	/// <summary>The gateway; empty when none was entered.</summary>
-	public string gdr() { return this.gatewayBox.Text.Trim(); }
+	public string GetGateway() { return this.gatewayBox.Text.Trim(); }
 
 	/// <summary>The address boxes take an empty text or an IPv4 address.</summary>
 	private void OnOkClick(object sender, EventArgs e)

@@ -118,7 +118,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             if (resultPanel != null)
             {
                 Console.WriteLine(StringResources.GetResourceString(-753117723) + Environment.TickCount.ToString());
-                resultPanel.apm(editor.ActiveTextAreaControl.Caret.Line, true, resultPanel.aox());
+                resultPanel.MarkLine(editor.ActiveTextAreaControl.Caret.Line, true, resultPanel.GetPixelsPerLine());
             }
             // Caret line and column are zero-based and are shown one-based.
             DateLabel.Text = string.Format(language.GetText(StringResources.GetResourceString(-753116889)),
@@ -731,7 +731,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     public void PassStringTo(EditorScroller target, string text)
     {
-        target.aro(text);
+        target.ShowText(text);
     }
 
     #endregion

@@ -56,11 +56,6 @@ public sealed class NamedItemDialog : DevComponents.DotNetBar.Office2007Form
 	}
 
 	/// <summary>The chosen name.</summary>
-	public string ctm()
-	{
-		return this.nameBox.Text.Trim();
-	}
-
 	public string GetEnteredText()
 	{
 		return this.nameBox.Text.Trim();

@@ -304,15 +304,15 @@ public sealed class OptionsForm : Form
 		checkBoxX1.Checked = fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753097954), 1) == 1;
 
 		//colors
-		BackColor1.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103637), 0));
+		BackColor1.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103637), 0));
 		// Colour defaults as RGB integers: 16777215 is 0xFFFFFF, 12632256 is 0xC0C0C0, 64 is 0x40,
 		// 8421504 is 0x808080 and 12615680 is 0xC08000. Together with 0 for BackColor1 they match
 		// the set that fOptions_ChangeProperty maps to index 2.
-		BackColor2.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103617), 16777215));
-		BackColor3.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103530), 12632256));
-		BackColorMulti.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103493), 64));
-		ForeColor1.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103598), 8421504));
-		ForeColor2.bao(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103577), 12615680));
+		BackColor2.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103617), 16777215));
+		BackColor3.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103530), 12632256));
+		BackColorMulti.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103493), 64));
+		ForeColor1.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103598), 8421504));
+		ForeColor2.SetOleColor(fSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103577), 12615680));
 
 		//fonts
 		oFtp_Password.SelectFont(fSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)));
@@ -437,12 +437,12 @@ public sealed class OptionsForm : Form
 		fSettings.SaveSetting(StringResources.GetResourceString(-753136805), checkBoxX4, StringResources.GetResourceString(-753104491));
 
 		//colors
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103637), BackColor1.ban());
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103617), BackColor2.ban());
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103530), BackColor3.ban());
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103493), BackColorMulti.ban());
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103598), ForeColor1.ban());
-		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103577), ForeColor2.ban());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103637), BackColor1.GetOleColor());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103617), BackColor2.GetOleColor());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103530), BackColor3.GetOleColor());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103493), BackColorMulti.GetOleColor());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103598), ForeColor1.GetOleColor());
+		fSettings.WriteInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103577), ForeColor2.GetOleColor());
 
 		//fonts
 		fSettings.WriteString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103478), oFtp_Password.GetSelectedFontName());
@@ -531,18 +531,18 @@ public sealed class OptionsForm : Form
 	/// </summary>
 	private void fOptions_ChangeProperty(object sender, System.EventArgs e){
 		//set color
-		if (BackColor1.ban() == 0 && BackColor2.ban() == 16777215 &&
-		    BackColor3.ban() == 12632256 && BackColorMulti.ban() == 64 &&
-		    ForeColor1.ban() == 8421504 && ForeColor2.ban() == 12615680)
+		if (BackColor1.GetOleColor() == 0 && BackColor2.GetOleColor() == 16777215 &&
+		    BackColor3.GetOleColor() == 12632256 && BackColorMulti.GetOleColor() == 64 &&
+		    ForeColor1.GetOleColor() == 8421504 && ForeColor2.GetOleColor() == 12615680)
 		{
 			// Setting SelectedIndex fires cbTextLightDark_SelectedIndexChanged, which writes back
 			// the same colours it just matched. The two methods do not loop, because the values
 			// are unchanged.
 			cbTextLightDark.SelectedIndex = 2;
 		}
-		else if (BackColor1.ban() == 16777215 && BackColor2.ban() == 0 &&
-		         BackColor3.ban() == 12632256 && BackColorMulti.ban() ==12632319 &&
-		         ForeColor1.ban() == 8421504 && ForeColor2.ban() == 12615680)
+		else if (BackColor1.GetOleColor() == 16777215 && BackColor2.GetOleColor() == 0 &&
+		         BackColor3.GetOleColor() == 12632256 && BackColorMulti.GetOleColor() ==12632319 &&
+		         ForeColor1.GetOleColor() == 8421504 && ForeColor2.GetOleColor() == 12615680)
 		{
 			cbTextLightDark.SelectedIndex = 1;
 		}
@@ -562,20 +562,20 @@ public sealed class OptionsForm : Form
 		switch (cbTextLightDark.SelectedIndex)
 		{
 		case 1:
-			BackColor1.bao(16777215);
-			BackColor2.bao(0);
-			BackColor3.bao(12632256);
-			BackColorMulti.bao(12632319);
-			ForeColor1.bao(8421504);
-			ForeColor2.bao(12615680);
+			BackColor1.SetOleColor(16777215);
+			BackColor2.SetOleColor(0);
+			BackColor3.SetOleColor(12632256);
+			BackColorMulti.SetOleColor(12632319);
+			ForeColor1.SetOleColor(8421504);
+			ForeColor2.SetOleColor(12615680);
 			break;
 		case 2:
-			BackColor1.bao(0);
-			BackColor2.bao(16777215);
-			BackColor3.bao(12632256);
-			BackColorMulti.bao(64);
-			ForeColor1.bao(8421504);
-			ForeColor2.bao(12615680);
+			BackColor1.SetOleColor(0);
+			BackColor2.SetOleColor(16777215);
+			BackColor3.SetOleColor(12632256);
+			BackColorMulti.SetOleColor(64);
+			ForeColor1.SetOleColor(8421504);
+			ForeColor2.SetOleColor(12615680);
 			break;
 		}
 		applyButton.Enabled = true;
@@ -779,7 +779,7 @@ public sealed class OptionsForm : Form
 		NamedItemDialog schemeDialog = new NamedItemDialog(NamedItemDialog.DocumentKind.ColorScheme, string.Empty, false);
 		if (schemeDialog.ShowDialog() == DialogResult.OK)
 		{
-			string newName = Interaction.InputBox(StringResources.GetResourceString(-753135631) + schemeDialog.ctm() + StringResources.GetResourceString(-753093529), StringResources.GetResourceString(-753136593), string.Empty, -1, -1);
+			string newName = Interaction.InputBox(StringResources.GetResourceString(-753135631) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753093529), StringResources.GetResourceString(-753136593), string.Empty, -1, -1);
 			// InputBox returns an empty string when it is cancelled, so cancel and an empty name
 			// both end here.
 			if (newName == string.Empty)
@@ -793,14 +793,14 @@ public sealed class OptionsForm : Form
 			}
 			try
 			{
-				File.Move(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
+				File.Move(AppPaths.GetDataPath() + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{
 				MessageBox.Show(StringResources.GetResourceString(-753136574), StringResources.GetResourceString(-753082888), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				return;
 			}
-			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.ctm() + StringResources.GetResourceString(-753136528) + newName, StringResources.GetResourceString(-753136508), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753136528) + newName, StringResources.GetResourceString(-753136508), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 		}
 	}
 
@@ -809,7 +809,7 @@ public sealed class OptionsForm : Form
 		NamedItemDialog schemeDialog = new NamedItemDialog(NamedItemDialog.DocumentKind.ColorScheme, string.Empty, false);
 		if (schemeDialog.ShowDialog() == DialogResult.OK)
 		{
-			string newName = Interaction.InputBox(StringResources.GetResourceString(-753135841) + schemeDialog.ctm() + StringResources.GetResourceString(-753093529), StringResources.GetResourceString(-753135801), string.Empty, -1, -1);
+			string newName = Interaction.InputBox(StringResources.GetResourceString(-753135841) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753093529), StringResources.GetResourceString(-753135801), string.Empty, -1, -1);
 			// An empty result means cancel. An existing target is refused before copying, because
 			// File.Copy without overwrite throws.
 			if (newName == string.Empty)
@@ -821,14 +821,14 @@ public sealed class OptionsForm : Form
 			}
 			try
 			{
-				File.Copy(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
+				File.Copy(AppPaths.GetDataPath() + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753103138), AppPaths.GetDataPath() + newName + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{
 				MessageBox.Show(StringResources.GetResourceString(-753135726), StringResources.GetResourceString(-753082888), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				return;
 			}
-			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.ctm() + StringResources.GetResourceString(-753135680) + newName, StringResources.GetResourceString(-753135658), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753135680) + newName, StringResources.GetResourceString(-753135658), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 		}
 	}
 
@@ -836,18 +836,18 @@ public sealed class OptionsForm : Form
 	{
 		NamedItemDialog schemeDialog = new NamedItemDialog(NamedItemDialog.DocumentKind.ColorScheme, string.Empty, false);
 		// The file is deleted only when the user answers Yes; No and Cancel both leave it.
-		if (schemeDialog.ShowDialog() == DialogResult.OK && MessageBox.Show(StringResources.GetResourceString(-753136063) + schemeDialog.ctm() + StringResources.GetResourceString(-753095291), StringResources.GetResourceString(-753135989), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) == DialogResult.Yes)
+		if (schemeDialog.ShowDialog() == DialogResult.OK && MessageBox.Show(StringResources.GetResourceString(-753136063) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753095291), StringResources.GetResourceString(-753135989), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation) == DialogResult.Yes)
 		{
 			try
 			{
-				File.Delete(AppPaths.GetDataPath() + schemeDialog.ctm() + StringResources.GetResourceString(-753103138));
+				File.Delete(AppPaths.GetDataPath() + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753103138));
 			}
 			catch (System.Exception)
 			{
 				MessageBox.Show(StringResources.GetResourceString(-753135960), StringResources.GetResourceString(-753082888), MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				return;
 			}
-			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.ctm() + StringResources.GetResourceString(-753135899), StringResources.GetResourceString(-753135881), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+			MessageBox.Show(StringResources.GetResourceString(-753135912) + schemeDialog.GetEnteredText() + StringResources.GetResourceString(-753135899), StringResources.GetResourceString(-753135881), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 		}
 	}
 
@@ -1727,80 +1727,80 @@ public sealed class OptionsForm : Form
 		// ForeColor2
 		// 
 		this.ForeColor2.BackColor = System.Drawing.Color.Transparent;
-		this.ForeColor2.baq(StringResources.GetResourceString(-753138265));
-		this.ForeColor2.bam(System.Drawing.Color.White);
+		this.ForeColor2.SetCaption(StringResources.GetResourceString(-753138265));
+		this.ForeColor2.SetFaceColor(System.Drawing.Color.White);
 		this.ForeColor2.Location = new System.Drawing.Point(249, 142);
 		this.ForeColor2.Name = StringResources.GetResourceString(-753138235);
-		this.ForeColor2.bao(16777215);
+		this.ForeColor2.SetOleColor(16777215);
 		this.ForeColor2.Size = new System.Drawing.Size(175, 28);
-		this.ForeColor2.bak(default(ColorButton.ButtonStyle));
+		this.ForeColor2.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.ForeColor2.TabIndex = 6;
-		this.ForeColor2.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.ForeColor2.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		// 
 		// ForeColor1
 		// 
 		this.ForeColor1.BackColor = System.Drawing.Color.Transparent;
-		this.ForeColor1.baq(StringResources.GetResourceString(-753138195));
-		this.ForeColor1.bam(System.Drawing.Color.White);
+		this.ForeColor1.SetCaption(StringResources.GetResourceString(-753138195));
+		this.ForeColor1.SetFaceColor(System.Drawing.Color.White);
 		this.ForeColor1.Location = new System.Drawing.Point(249, 108);
 		this.ForeColor1.Name = StringResources.GetResourceString(-753138185);
-		this.ForeColor1.bao(16777215);
+		this.ForeColor1.SetOleColor(16777215);
 		this.ForeColor1.Size = new System.Drawing.Size(175, 28);
-		this.ForeColor1.bak(default(ColorButton.ButtonStyle));
+		this.ForeColor1.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.ForeColor1.TabIndex = 5;
-		this.ForeColor1.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.ForeColor1.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		// 
 		// BackColor1
 		// 
 		this.BackColor1.BackColor = System.Drawing.Color.Transparent;
-		this.BackColor1.baq(StringResources.GetResourceString(-753124857));
-		this.BackColor1.bam(System.Drawing.Color.White);
+		this.BackColor1.SetCaption(StringResources.GetResourceString(-753124857));
+		this.BackColor1.SetFaceColor(System.Drawing.Color.White);
 		this.BackColor1.Location = new System.Drawing.Point(16, 74);
 		this.BackColor1.Name = StringResources.GetResourceString(-753124807);
-		this.BackColor1.bao(16777215);
+		this.BackColor1.SetOleColor(16777215);
 		this.BackColor1.Size = new System.Drawing.Size(175, 28);
-		this.BackColor1.bak(default(ColorButton.ButtonStyle));
+		this.BackColor1.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.BackColor1.TabIndex = 1;
-		this.BackColor1.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.BackColor1.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		// 
 		// BackColor2
 		// 
 		this.BackColor2.BackColor = System.Drawing.Color.Transparent;
-		this.BackColor2.baq(StringResources.GetResourceString(-753124789));
-		this.BackColor2.bam(System.Drawing.Color.White);
+		this.BackColor2.SetCaption(StringResources.GetResourceString(-753124789));
+		this.BackColor2.SetFaceColor(System.Drawing.Color.White);
 		this.BackColor2.Location = new System.Drawing.Point(16, 108);
 		this.BackColor2.Name = StringResources.GetResourceString(-753124760);
-		this.BackColor2.bao(16777215);
+		this.BackColor2.SetOleColor(16777215);
 		this.BackColor2.Size = new System.Drawing.Size(175, 28);
-		this.BackColor2.bak(default(ColorButton.ButtonStyle));
+		this.BackColor2.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.BackColor2.TabIndex = 2;
-		this.BackColor2.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.BackColor2.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		// 
 		// BackColor3
 		// 
 		this.BackColor3.BackColor = System.Drawing.Color.Transparent;
-		this.BackColor3.baq(StringResources.GetResourceString(-753124742));
-		this.BackColor3.bam(System.Drawing.Color.White);
+		this.BackColor3.SetCaption(StringResources.GetResourceString(-753124742));
+		this.BackColor3.SetFaceColor(System.Drawing.Color.White);
 		this.BackColor3.Location = new System.Drawing.Point(249, 74);
 		this.BackColor3.Name = StringResources.GetResourceString(-753124706);
-		this.BackColor3.bao(16777215);
+		this.BackColor3.SetOleColor(16777215);
 		this.BackColor3.Size = new System.Drawing.Size(175, 28);
-		this.BackColor3.bak(default(ColorButton.ButtonStyle));
+		this.BackColor3.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.BackColor3.TabIndex = 3;
-		this.BackColor3.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.BackColor3.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		// 
 		// BackColorMulti
 		// 
 		this.BackColorMulti.BackColor = System.Drawing.Color.Transparent;
-		this.BackColorMulti.baq(StringResources.GetResourceString(-753124703));
-		this.BackColorMulti.bam(System.Drawing.Color.White);
+		this.BackColorMulti.SetCaption(StringResources.GetResourceString(-753124703));
+		this.BackColorMulti.SetFaceColor(System.Drawing.Color.White);
 		this.BackColorMulti.Location = new System.Drawing.Point(16, 142);
 		this.BackColorMulti.Name = StringResources.GetResourceString(-753124642);
-		this.BackColorMulti.bao(16777215);
+		this.BackColorMulti.SetOleColor(16777215);
 		this.BackColorMulti.Size = new System.Drawing.Size(230, 28);
-		this.BackColorMulti.bak(default(ColorButton.ButtonStyle));
+		this.BackColorMulti.SetButtonStyle(default(ColorButton.ButtonStyle));
 		this.BackColorMulti.TabIndex = 4;
-		this.BackColorMulti.bah(new System.EventHandler(this.fOptions_ChangeProperty));
+		this.BackColorMulti.AddColorChangedHandler(new System.EventHandler(this.fOptions_ChangeProperty));
 		this.BackColorMulti.Click += new System.EventHandler(this.fOptions_ChangeProperty);
 		// 
 		// superTabItemColors

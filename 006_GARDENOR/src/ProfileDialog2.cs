@@ -46,13 +46,13 @@ public sealed class ProfileDialog2 : DevComponents.DotNetBar.Office2007Form
 	}
 
 	/// <summary>The new profile's name.</summary>
-	public string alj()
+	public string GetProfileName()
 	{
 		return this.nameBox.Text.Trim();
 	}
 
 	/// <summary>The template index, 0 to 7.</summary>
-	public int alh()
+	public int GetTemplateIndex()
 	{
 		return this.templateCombo.SelectedIndex;
 	}

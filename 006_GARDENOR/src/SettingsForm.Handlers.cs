@@ -65,17 +65,17 @@ public sealed partial class SettingsForm : Office2007Form {
 		settings.SaveSetting(StringResources.GetResourceString(-753075113 )	, SubtitleText 	, StringResources.GetResourceString(-753104491 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753075097 )	, CaptionText 	, StringResources.GetResourceString(-753104491 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753092959 )	, DisplayCombo 	, StringResources.GetResourceString(-753104491 ));
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075082), bindingOne.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075047), bindingFive.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075032), bindingFour.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075013), bindingThree.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074998), bindingTwo.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074979), bindingSix.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074964), bindingSeven.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074945), bindingEight.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074930), bindingNine.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074927), bindingTen.ban());
-		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753092915), bindingEleven.ban());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075082), bindingOne.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075047), bindingFive.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075032), bindingFour.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075013), bindingThree.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074998), bindingTwo.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074979), bindingSix.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074964), bindingSeven.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074945), bindingEight.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074930), bindingNine.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074927), bindingTen.GetOleColor());
+		settings.WriteInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753092915), bindingEleven.GetOleColor());
 		
 		settings.SaveSetting(StringResources.GetResourceString(-753083097 )	, HostText 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753083133)	, DatabaseText 	, StringResources.GetResourceString(-753095009));
@@ -367,17 +367,17 @@ public sealed partial class SettingsForm : Office2007Form {
 		SelectIndex(ZoomCombo, settings.ReadInteger(StringResources.GetResourceString(-753095009 ), StringResources.GetResourceString(-753083159 ), -1));
 		SelectIndex(AlignCombo, settings.ReadInteger(StringResources.GetResourceString(-753095009 ), StringResources.GetResourceString(-753085441), -1));
 		SelectIndex(LayoutCombo, settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753077684), LayoutCombo.SelectedIndex));
-		bindingOne.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075082), 16777215));
-		bindingFive.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075047), 16777215));
-		bindingFour.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075032), 16777215));
-		bindingThree.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075013), 16777215));
-		bindingTwo.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074998), 16777215));
-		bindingSix.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074979), 16777215));
-		bindingSeven.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074964), 16777215));
-		bindingEight.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074945), 16777215));
-		bindingNine.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074930), 16777215));
-		bindingTen.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074927), 16777215));
-		bindingEleven.bao(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753092915), 16777215));
+		bindingOne.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075082), 16777215));
+		bindingFive.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075047), 16777215));
+		bindingFour.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075032), 16777215));
+		bindingThree.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753075013), 16777215));
+		bindingTwo.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074998), 16777215));
+		bindingSix.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074979), 16777215));
+		bindingSeven.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074964), 16777215));
+		bindingEight.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074945), 16777215));
+		bindingNine.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074930), 16777215));
+		bindingTen.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753074927), 16777215));
+		bindingEleven.SetOleColor(settings.ReadInteger(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753092915), 16777215));
 		comboDelimiter.Text = settings.ReadString(StringResources.GetResourceString(-753104491 ), StringResources.GetResourceString(-753077618), String.Empty);
 		switch (settings.ReadInteger(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077697), 1)) {
 			case 2:
@@ -581,34 +581,34 @@ public sealed partial class SettingsForm : Office2007Form {
 		ProfileDialog2 aeVar = new ProfileDialog2(iniPath);
 
 		if (aeVar.ShowDialog(this) == DialogResult.OK) {
-			String s = aeVar.alj();
+			String s = aeVar.GetProfileName();
 			// An empty name from the dialog creates nothing; otherwise the file is created from a
-			// template picked by alh() values 0 to 7, with any other value keeping the default
+			// template picked by GetTemplateIndex() values 0 to 7, with any other value keeping the default
 			// template.
 			if (s != String.Empty) {
 				String s2 = StringResources.GetResourceString(-753077492 );
-				if (aeVar.alh() == 0) {
+				if (aeVar.GetTemplateIndex() == 0) {
 					s2 = StringResources.GetResourceString(-753077476 );
 				} else {
-					if (aeVar.alh() == 1) {
+					if (aeVar.GetTemplateIndex() == 1) {
 						s2 = StringResources.GetResourceString(-753077447 );
 					} else {
-						if (aeVar.alh() == 2) {
+						if (aeVar.GetTemplateIndex() == 2) {
 							s2 = StringResources.GetResourceString(-753077438 );
 						} else {
-							if (aeVar.alh() == 3) {
+							if (aeVar.GetTemplateIndex() == 3) {
 								s2 = StringResources.GetResourceString(-753077393 );
 							} else {
-								if (aeVar.alh() == 4) {
+								if (aeVar.GetTemplateIndex() == 4) {
 									s2 = StringResources.GetResourceString(-753077368 );
 								} else {
-									if (aeVar.alh() == 5) {
+									if (aeVar.GetTemplateIndex() == 5) {
 										s2 = StringResources.GetResourceString(-753077325 );
 									} else {
-										if (aeVar.alh() == 6) {
+										if (aeVar.GetTemplateIndex() == 6) {
 											s2 = StringResources.GetResourceString(-753077284);
 										} else {
-											if (aeVar.alh() == 7) {
+											if (aeVar.GetTemplateIndex() == 7) {
 												s2 = StringResources.GetResourceString(-753077255 );
 											}
 										}
