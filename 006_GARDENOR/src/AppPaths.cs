@@ -418,8 +418,8 @@ public static partial class AppPaths
                 if (handle != IntPtr.Zero)
                 {
                     Icon icon = (Icon)Icon.FromHandle(handle).Clone();
-                    dn.ddh(big[0]);
-                    dn.ddh(small[0]);
+                    IconHandles.Destroy(big[0]);
+                    IconHandles.Destroy(small[0]);
                     return icon;
                 }
             }

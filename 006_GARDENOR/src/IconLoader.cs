@@ -12,11 +12,11 @@ public sealed partial class IconLoader {
         UInt32 flags = 272;
         if (open) flags += 32768;
         if (id == IconSize.Small) flags += 1;
-        al.azj(pth, 128, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
+        ShellNative.SHGetFileInfo(pth, 128, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
         // The icon is cloned before the handle is released, so the returned Icon keeps its own
         // copy after the native handle is freed.
         System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.Handle).Clone();
-        dn.ddh(SHFI.Handle);
+        IconHandles.Destroy(SHFI.Handle);
         return icon;
     }
 
@@ -28,10 +28,10 @@ public sealed partial class IconLoader {
         NativeFileInfo SHFI = new NativeFileInfo();
         // Only the system directory path is queried here, so the icon returned is that of a folder
         // and never that of a particular file.
-        al.azj(Environment.SystemDirectory, 16, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
+        ShellNative.SHGetFileInfo(Environment.SystemDirectory, 16, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
         System.Drawing.Icon.FromHandle(SHFI.Handle);
         System.Drawing.Icon icon = (System.Drawing.Icon)System.Drawing.Icon.FromHandle(SHFI.Handle).Clone();
-        dn.ddh(SHFI.Handle);
+        IconHandles.Destroy(SHFI.Handle);
         return icon;
     }
 }

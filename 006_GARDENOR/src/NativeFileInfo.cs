@@ -3,7 +3,7 @@ using System.Runtime.InteropServices;
 
 
 /// <summary>
-/// WIN32 API FIND A FILE STRUCTURE
+/// The shell's file information (SHFILEINFO) that SHGetFileInfo fills in.
 /// </summary>
 [StructLayout(LayoutKind.Sequential, CharSet=CharSet.Auto)]
 public struct NativeFileInfo
@@ -14,13 +14,13 @@ public struct NativeFileInfo
 	/// </summary>
 	public IntPtr Handle;
 
-	public Int32 Flags;
+	public Int32 IconIndex;
 	public UInt32 Attributes;
 	/// <summary>
 	/// The fixed 260-character buffer includes the terminator, so longer names are truncated.
 	/// </summary>
 	[MarshalAs(UnmanagedType.ByValTStr, SizeConst = 260)]
-	public string Name;
+	public string DisplayName;
 	[MarshalAs(UnmanagedType.ByValTStr, SizeConst = 80)]
-	public string AlternateName;
+	public string TypeName;
 }
