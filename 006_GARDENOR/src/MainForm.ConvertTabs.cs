@@ -148,7 +148,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     // 1601 UTC placeholder time, so CreatedAt can hold that value for a path that
                     // does not exist.
                     multiTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(multiTag.FilePath);
-                    multiTag.Document = (multiTag.Document = newDocument3);
+                    multiTag.Document = newDocument3;
                     tabControl.SelectedTab.Tag = multiTag;
                     newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetSecondFilePath()), this.documentTabs);
                     newDocument3.SetFileName(multiDocument.GetFooter());
@@ -158,7 +158,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     multiTag.IsChanged = true;
                     multiTag.Description = this.ProfileCombo.Text;
                     multiTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(multiTag.FilePath);
-                    multiTag.Document = (multiTag.Document = newDocument3);
+                    multiTag.Document = newDocument3;
                     tabControl.SelectedTab.Tag = multiTag;
 
                     // The third and fourth tabs do not assign Document on their tag, unlike the
@@ -235,7 +235,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         libraryTag.IsChanged = true;
                         libraryTag.Description = this.ProfileCombo.Text;
                         libraryTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(libraryTag.FilePath);
-                        libraryTag.Document = (libraryTag.Document = newDocument5);
+                        libraryTag.Document = newDocument5;
                         tabControl2.SelectedTab.Tag = libraryTag;
                         // In these branches the active document and active tab are not reassigned
                         // and ActivateDocument is not called, unlike the other conversions.
@@ -254,7 +254,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
-                        modeTag.Document = (modeTag.Document = newDocument6);
+                        modeTag.Document = newDocument6;
                         tabControl2.SelectedTab.Tag = modeTag;
                         newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetFooterText()), this.documentTabs);
                         newDocument6.SetFileName(diffDocument.GetStatusText());
@@ -264,7 +264,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
-                        modeTag.Document = (modeTag.Document = newDocument6);
+                        modeTag.Document = newDocument6;
                         tabControl2.SelectedTab.Tag = modeTag;
                         this.documentTabs.Tabs.Remove(diffDocument.GetTab());
                         this.documentTabs.Refresh();

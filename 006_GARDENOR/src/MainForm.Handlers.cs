@@ -842,7 +842,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         DocumentTag TagOld = (DocumentTag)documentTabs.SelectedTab.Tag;
         DocumentTag TagNew = new DocumentTag();
         TagNew.Description = TagOld.Description;
-        TagNew.Control = ThisTextEditor;
+        TagNew.Document = ThisTextEditor;
         TagNew.FilePath = TagOld.FilePath;
         TagNew.ModifiedAt = TagOld.ModifiedAt;
         TagNew.IsChanged = TagOld.IsChanged;
@@ -897,7 +897,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         DocumentTag TagOld = (DocumentTag)secondaryTabs.SelectedTab.Tag;
         DocumentTag TagNew = new DocumentTag();
         TagNew.Description = TagOld.Description;
-        TagNew.Control = ThisTextEditor;
+        TagNew.Document = ThisTextEditor;
         TagNew.FilePath = TagOld.FilePath;
         TagNew.ModifiedAt = TagOld.ModifiedAt;
         TagNew.IsChanged = TagOld.IsChanged;

@@ -70,7 +70,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			{
 				EditorTab5 editorTab = null;
 				// Opens one tab for each non-empty path, in order. editorTab ends up holding the
-				// last tab opened, and that is what is returned and stored in tag.exp.
+				// last tab opened, and that is what is returned and stored in tag.Document.
 				for (int pathIndex = 1; pathIndex < 4; pathIndex++)
 				{
 					string currentPath = null;
@@ -120,7 +120,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							editorTab.GetDocument().FoldingManager.UpdateFoldings(null);
 						}
 						editorTab.SetShowEol(false);
-						tag.exp = editorTab;
+						tag.Document = editorTab;
 						// Reset after loading and styling, so setup alone does not leave the tab
 						// marked as modified.
 						editorTab.ResetModified();
@@ -165,7 +165,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// CreatedAt is the UTC last-write time of FilePath, so FilePath must be set
 					// first.
 					tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-					tag.exp = result;
+					tag.Document = result;
 				}
 				else
 				{
@@ -220,7 +220,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							tag.IsChanged = false;
 							tag.Description = ProfileCombo.Text;
 							tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-							tag.exp = result;
+							tag.Document = result;
 							singleTab.ResetModified();
 						}
 						else
@@ -239,7 +239,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							tag.IsChanged = false;
 							tag.Description = ProfileCombo.Text;
 							tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-							tag.exp = result;
+							tag.Document = result;
 						}
 					}
 				}
@@ -271,7 +271,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						tag.IsChanged = false;
 						tag.Description = ProfileCombo.Text;
 						tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-						tag.exp = result;
+						tag.Document = result;
 					}
 					else
 					{
@@ -307,7 +307,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							tag.IsChanged = false;
 							tag.Description = ProfileCombo.Text;
 							tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-							tag.exp = result;
+							tag.Document = result;
 						}
 					}
 					documentTabs.Refresh();
@@ -358,7 +358,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// The whole file text, already read with code page 1252, is handed over in one
 					// call.
 					listedTab.SetFileName(content);
-					tag.exp = listedTab;
+					tag.Document = listedTab;
 					listedTab.SetShowEol(false);
 					result = listedTab;
 					documentTabs.Refresh();
@@ -396,7 +396,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							break;
 					}
 					groupedTitle = groupedTitle + Path.GetFileName(filePath);
-					tag.exp = groupedTab;
+					tag.Document = groupedTab;
 					groupedTab.SetShowEol(false);
 					// The title goes on activeTab, which relies on the new tab being the active
 					// one at this point.
@@ -439,7 +439,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				plainTab.GetEditor().Document.FoldingManager.UpdateFoldings(null);
 			}
 			plainTab.SetShowEol(false);
-			tag.exp = plainTab;
+			tag.Document = plainTab;
 			plainTab.ResetModified();
 			result = plainTab;
 		}

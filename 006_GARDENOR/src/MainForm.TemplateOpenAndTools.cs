@@ -44,7 +44,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			frmTextEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
 			frmTextEditor.SetFilePath(FilePath);
 			frmTextEditor.SetShowEol(true);
-			tpl.Editor = frmTextEditor;
+			tpl.Document = frmTextEditor;
 			documentTabs.SelectedTab.Tag = tpl;
 			documentTabs.Refresh();
 			secondaryTabs.Refresh();
@@ -71,7 +71,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			frmRichEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
 			frmRichEditor.SetTitle(FilePath);
 			frmRichEditor.SetShowEol(true);
-			tpl.Editor = frmRichEditor;
+			tpl.Document = frmRichEditor;
 			documentTabs.SelectedTab.Tag = tpl;
 			documentTabs.Refresh();
 			secondaryTabs.Refresh();
@@ -125,7 +125,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				tpl.IsChanged = false;
 				tpl.Description = ProfileCombo.Text;
 				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-				tpl.Editor = frmTextEditor;
+				tpl.Document = frmTextEditor;
 				frmTextEditor.ResetModified();
 				return frmTextEditor;
 			} else {
@@ -233,7 +233,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			tpl.IsChanged = true;
 			tpl.Description = EncMode;
 			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			tpl.Editor = tmp;
+			tpl.Document = tmp;
 			tpl.FileName = FilePath;
 			tpl.Title = FilePath2;
 			tpl.Comment = null;

@@ -22,12 +22,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         public string Description;
         public DateTime CreatedAt;
         public DateTime ModifiedAt;
-        public IDocumentTab Tab;
-        // The document link is read under several names; each is this one field.
-        public IDocumentTab Document { get { return Tab; } set { Tab = value; } }
-        public IDocumentTab exp { get { return Tab; } set { Tab = value; } }
-        public IDocumentTab Editor { get { return Tab; } set { Tab = value; } }
-        public IDocumentTab Control { get { return Tab; } set { Tab = value; } }
+        public IDocumentTab Document;
     }
     /// <summary>
     /// Labelled value for lists; the tag field carries extra data separate from the value.
