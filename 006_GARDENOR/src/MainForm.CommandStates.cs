@@ -31,7 +31,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         {
             UnderlineButton, ColorButton, AlignButton, ItalicButton, ClearRecentButton, NewWindowButton,
             CutButton, SaveButton, OutdentButton, TrimSpacesButton, IndentButton, SaveAsButton,
-            CommentButton, ProjectRunButton, SqlDisconnectButton, SqlConnectButton, end, ProfileRenameButton,
+            CommentButton, ProjectRunButton, SqlDisconnectButton, SqlConnectButton, SqlLinkButton, ProfileRenameButton,
             ProfileDeleteButton, ProfileImportButton, SnippetDeleteButton, ProfileCopyButton, ShowToolbarButton, SelectAllButton,
             ZoomInButton, ZoomOutButton, ZoomMenuButton, ZoomResetButton, FindButton, SqlExplainButton,
             BulletButton, NumberingButton, ExportPdfButton, ExportHtmlButton, ExportTextButton, highlightItem,
@@ -411,19 +411,19 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             {
                 if (content.Contains(StringResources.GetResourceString(-753120453)))
                 {
-                    env.Enabled = true;
+                    ConvertAlternateButton.Enabled = true;
                     PlayMacroButton.Enabled = false;
                 }
                 else
                 {
                     PlayMacroButton.Enabled = true;
-                    env.Enabled = false;
+                    ConvertAlternateButton.Enabled = false;
                 }
             }
             else
             {
                 PlayMacroButton.Enabled = false;
-                env.Enabled = false;
+                ConvertAlternateButton.Enabled = false;
             }
 
             StopMacroButton.Enabled = documentTabs.Tabs.Count >= 2;
@@ -438,7 +438,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         SaveMacroButton.Enabled = false;
         StopMacroButton.Enabled = false;
         PlayMacroButton.Enabled = false;
-        env.Enabled = false;
+        ConvertAlternateButton.Enabled = false;
     }
 
     private void OnSelectedTabClicked(object sender, EventArgs e)

@@ -474,7 +474,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 // Reset before the run so the message below reports only errors from this pass.
                 // Zero means the success message is shown.
                 this.errorCount = 0;
-                this.ShowBusy(this);
+                this.BeginProcessing(this);
                 // The worker receives the command and a snapshot of the current text. It is
                 // expected to fill processedText and errorCount, which are read only after the
                 // loop below ends.
@@ -511,7 +511,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 {
                     this.activeDocument.SetFileName(this.processedText);
                 }
-                this.HideBusy();
+                this.EndProcessing();
                 if (this.errorCount > 0)
                 {
                     string text = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());

@@ -18,18 +18,14 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     private ButtonItem ConvertAlternateButton;
     private ToolStripMenuItem ContextSelectAllItem;
     /// <summary>Worker result, written by OnWorkCompleted.</summary>
-    private string NeuText;
+    private string processedText;
     /// <summary>Cleared by RunUpdater so that its restart skips the exit prompt.</summary>
     private bool FormClose = true;
-    private string egh = string.Empty;
-    private string egi = string.Empty;
+    private string lastBrowsedName = string.Empty;
+    private string lastBrowsedFolder = string.Empty;
     private string lastSelectedFile = string.Empty;
 
     // Second names of existing members.
-    private ButtonItem end { get { return SqlLinkButton; } }
-    private ButtonItem env { get { return ConvertAlternateButton; } }
-    private string processedText { get { return NeuText; } }
-    private ColorSlot[] cMacros { get { return colorSlots; } }
     private TextLocation bookmarked { get { return lastFoundLocation; } set { lastFoundLocation = value; } }
 
     #region Documents
@@ -121,8 +117,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     #region Busy window
 
     /// <summary>
-    /// Shows the busy window that OnWorkProgress moves while the worker runs. The other three
-    /// pairs of names call this one.
+    /// Shows the busy window that OnWorkProgress moves while the worker runs.
     /// </summary>
     private void BeginProcessing(Form owner)
     {
@@ -138,13 +133,6 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             ViewState = null;
         }
     }
-
-    private void ParallelRun(Form owner) { BeginProcessing(owner); }
-    private void ResetWorkState() { EndProcessing(); }
-    private void BeginBusy(Form owner) { BeginProcessing(owner); }
-    private void EndBusy() { EndProcessing(); }
-    private void ShowBusy(Form owner) { BeginProcessing(owner); }
-    private void HideBusy() { EndProcessing(); }
 
     #endregion
 

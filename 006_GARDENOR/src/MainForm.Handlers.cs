@@ -133,7 +133,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     /// <summary>
     /// Paints a whole line in the colour of the first of the ten set words it contains. The order
-    /// of cMacros decides which colour wins when a line holds several words.
+    /// of colorSlots decides which colour wins when a line holds several words.
     /// </summary>
     private void ColorizeLine(object sender, int Pos, ref System.Drawing.Brush ForeBrush)
     {
@@ -152,11 +152,11 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             TextEditorControl editor = activeDocument.GetEditor();
             string LineText = editor.Document.GetText(editor.Document.GetLineSegment(Pos));
 
-            // Slots 0 to 9 are checked, so cMacros must hold at least ten entries. The catch below
+            // Slots 0 to 9 are checked, so colorSlots must hold at least ten entries. The catch below
             // swallows anything that goes wrong, and the line then keeps its default brush.
             for (int i = 0; i <= 9; i++)
             {
-                string Parameter = cMacros[i].Text;
+                string Parameter = colorSlots[i].Text;
                 // An empty word would match every line, so empty slots are skipped.
                 if (!string.IsNullOrEmpty(Parameter))
                 {
@@ -164,7 +164,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                     found = LineText.IndexOf(Parameter, found);
                     if (found != -1)
                     {
-                        Color C = cMacros[i].Color;
+                        Color C = colorSlots[i].Color;
                         ForeBrush = new SolidBrush(C);
                         // Returns at the first hit, so later slots never override an earlier
                         // match.
@@ -249,14 +249,14 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         // Reset before the run, because the worker adds to errorCount by reference and the count
         // decides which message is shown below.
         errorCount = 0;
-        ParallelRun(this);
+        BeginProcessing(this);
         object[] cmdLine = new object[3];
         cmdLine[0] = EditCommand.DecimalPoint;
         cmdLine[1] = Text;
         cmdLine[2] = settings.ReadString("Editor", "DecimalDot", ".");
         worker.RunWorkerAsync(cmdLine);
         // Blocks here until the worker finishes, while DoEvents keeps the window painting and lets
-        // OnWorkCompleted store the result in NeuText. Since this pumps messages, the user can
+        // OnWorkCompleted store the result in processedText. Since this pumps messages, the user can
         // trigger other commands in the meantime.
         while (worker.IsBusy)
         {
@@ -265,7 +265,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
         if (activeDocument.GetEditor() == null)
         {
-            activeDocument.SetFileName(NeuText);
+            activeDocument.SetFileName(processedText);
         }
         else if (activeDocument is EditorTab5)
         {
@@ -273,14 +273,14 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             // whole original text.
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
             activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetFileName().Length);
-            activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, NeuText);
+            activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, processedText);
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else
         {
-            activeDocument.SetFileName(NeuText);
+            activeDocument.SetFileName(processedText);
         }
-        ResetWorkState();
+        EndProcessing();
 
         string SetDecimalDot;
         if (errorCount > 0)
@@ -615,12 +615,12 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     }
 
     /// <summary>
-    /// Runs back on the UI thread before IsBusy goes false, so the waiting loops can read NeuText
+    /// Runs back on the UI thread before IsBusy goes false, so the waiting loops can read processedText
     /// once the worker is done.
     /// </summary>
     private void OnWorkCompleted(object sender, RunWorkerCompletedEventArgs e)
     {
-        NeuText = (string)e.Result;
+        processedText = (string)e.Result;
     }
 
     private void OnWorkProgress(object sender, ProgressChangedEventArgs e)

@@ -679,16 +679,16 @@ public sealed partial class MainForm : Office2007RibbonForm
 			fofm.SetExtensionList(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
 			// The previous folder and selection are restored only when the profile has not changed
 			// since the last browse.
-			if (LastSearchText == ProfileCombo.Text)
+			if (lastBrowsedProfile == ProfileCombo.Text)
 			{
-				fofm.SetPendingSelection(egh);
-				fofm.SetChosenPath(egi);
+				fofm.SetPendingSelection(lastBrowsedName);
+				fofm.SetChosenPath(lastBrowsedFolder);
 			}
-			LastSearchText = ProfileCombo.Text;
+			lastBrowsedProfile = ProfileCombo.Text;
 			if (fofm.ShowDialog(this) == DialogResult.OK && fofm.GetSelectedPaths() != null)
 			{
-				egi = fofm.GetChosenPath();
-				egh = fofm.GetPendingSelection();
+				lastBrowsedFolder = fofm.GetChosenPath();
+				lastBrowsedName = fofm.GetPendingSelection();
 				// Reloads fileSettings for the current profile before opening, because
 				// OpenDocument's helpers read this field.
 				fileSettings = new GARDENOR.cSettings(AppPaths.GetDataPath() + ProfileCombo.Text + StringResources.GetResourceString(-753103138));

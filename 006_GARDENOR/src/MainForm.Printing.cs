@@ -422,7 +422,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     {
       string sText = activeDocument.GetFileName();
       errorCount = 0;
-      BeginBusy(this);
+      BeginProcessing(this);
       object[] args = new object[5];
       args[0] = EditCommand.ShiftValues;
       args[1] = sText;
@@ -456,7 +456,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       {
         activeDocument.SetFileName(processedText);
       }
-      EndBusy();
+      EndProcessing();
 
       if (errorCount > 0)
       {

@@ -49,7 +49,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     private int CaretColumn;
     private string replaceText = string.Empty;
     private string findPattern = string.Empty;
-    private string LastSearchText;
+    private string lastBrowsedProfile;
     private bool searchDown = true;
     /// <summary>
     /// (-1,-1) means nothing has been found yet.
