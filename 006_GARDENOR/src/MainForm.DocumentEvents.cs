@@ -10,7 +10,7 @@ using BraroNia;
 
 /// <summary>
 /// Members the other parts use and that stood nowhere: the designer-wired handlers, document
-/// registration, the busy window pair and the fields read under second names.
+/// registration, the busy window pair and some fields.
 /// </summary>
 public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonForm
 {
@@ -24,9 +24,6 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     private string lastBrowsedName = string.Empty;
     private string lastBrowsedFolder = string.Empty;
     private string lastSelectedFile = string.Empty;
-
-    // Second names of existing members.
-    private TextLocation bookmarked { get { return lastFoundLocation; } set { lastFoundLocation = value; } }
 
     #region Documents
 

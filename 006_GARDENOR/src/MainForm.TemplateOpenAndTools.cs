@@ -522,25 +522,25 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 	{
 		// A column of -1 means no mark is set; the first call records the caret, the second
 		// selects between the mark and the caret and clears the mark.
-		if (bookmarked.Column != -1) {
+		if (bookmarkLocation.Column != -1) {
 			ICSharpCode.TextEditor.TextLocation p1 = activeDocument.GetEditor().ActiveTextAreaControl.Caret.Position;
 			// The two positions are swapped when needed so the selection always runs from the
 			// earlier location to the later one.
-			if (bookmarked > p1) {
-				ICSharpCode.TextEditor.TextLocation temp = new ICSharpCode.TextEditor.TextLocation(bookmarked.Column, bookmarked.Line);
-				bookmarked = p1;
+			if (bookmarkLocation > p1) {
+				ICSharpCode.TextEditor.TextLocation temp = new ICSharpCode.TextEditor.TextLocation(bookmarkLocation.Column, bookmarkLocation.Line);
+				bookmarkLocation = p1;
 				p1 = temp;
 			}
-			activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SetSelection(bookmarked, p1);
-			bookmarked = new ICSharpCode.TextEditor.TextLocation(-1, -1);
+			activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SetSelection(bookmarkLocation, p1);
+			bookmarkLocation = new ICSharpCode.TextEditor.TextLocation(-1, -1);
 			activeDocument.GetEditor().Document.BookmarkManager.Clear();
 		} else {
-			bookmarked = activeDocument.GetEditor().ActiveTextAreaControl.Caret.Position;
-			LastBookmark = new ICSharpCode.TextEditor.Document.Bookmark(activeDocument.GetEditor().Document, bookmarked);
+			bookmarkLocation = activeDocument.GetEditor().ActiveTextAreaControl.Caret.Position;
+			LastBookmark = new ICSharpCode.TextEditor.Document.Bookmark(activeDocument.GetEditor().Document, bookmarkLocation);
 			activeDocument.GetEditor().Document.BookmarkManager.AddMark(LastBookmark);
 		}
 		// Both toggle items mirror whether a mark is currently set.
-		SqlExplainButton.Checked = (bookmarked.Column != -1);
+		SqlExplainButton.Checked = (bookmarkLocation.Column != -1);
 		ExportJsonItem.Checked = (SqlExplainButton.Checked);
 		activeDocument.Redo();
 	}

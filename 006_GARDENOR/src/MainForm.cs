@@ -52,9 +52,9 @@ public sealed partial class MainForm : Office2007RibbonForm
     private string lastBrowsedProfile;
     private bool searchDown = true;
     /// <summary>
-    /// (-1,-1) means nothing has been found yet.
+    /// (-1,-1) means no mark is set.
     /// </summary>
-    private ICSharpCode.TextEditor.TextLocation lastFoundLocation = new ICSharpCode.TextEditor.TextLocation(-1,-1);
+    private ICSharpCode.TextEditor.TextLocation bookmarkLocation = new ICSharpCode.TextEditor.TextLocation(-1,-1);
     private Bookmark LastBookmark;
 
     private System.ComponentModel.IContainer Components;
