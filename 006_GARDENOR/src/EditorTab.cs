@@ -293,14 +293,14 @@ sealed class EditorTab : IDocumentTab
 		textEditorControl1_Main.IsReadOnly = value;
 	}
 	
-	public string GetFileName()
+	public string GetText()
 	{
 		return textEditorControl1_Main.Text;
 	}
 	
-	public void SetFileName(string fileName)
+	public void SetText(string text)
 	{
-		textEditorControl1_Main.Text = fileName;
+		textEditorControl1_Main.Text = text;
 	}
 	
 	public TextEditorControl GetEditor()

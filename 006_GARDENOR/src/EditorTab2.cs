@@ -173,7 +173,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// </summary>
     public void OpenFile(string fileName)
     {
-        this.SetFileName(System.IO.File.ReadAllText(fileName, System.Text.Encoding.GetEncoding(0x4e4)));
+        this.SetText(System.IO.File.ReadAllText(fileName, System.Text.Encoding.GetEncoding(0x4e4)));
     }
 
     /// <summary>
@@ -355,7 +355,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Returns null, not an empty string, when there is no control. The same holds for the four
     /// text getters below.
     /// </summary>
-    public string GetFileName()
+    public string GetText()
     {
         if (this.editorControl != null)
         {
@@ -364,7 +364,7 @@ internal sealed class EditorTab2 : IDocumentTab
         return null;
     }
 
-    public void SetFileName(string value)
+    public void SetText(string value)
     {
         if (this.editorControl != null)
         {

@@ -162,8 +162,8 @@ internal sealed class EditorTab3 : IDocumentTab
     public void OpenFile(String FilenameNC)
     {
         // The file is read as Windows-1252 and the text goes into the result pane through
-        // SetFileName.
-        SetFileName(File.ReadAllText(FilenameNC, Encoding.GetEncoding(1252)));
+        // SetText.
+        SetText(File.ReadAllText(FilenameNC, Encoding.GetEncoding(1252)));
     }
     public void SaveFile2(String FilenameNC)
     {
@@ -263,13 +263,13 @@ internal sealed class EditorTab3 : IDocumentTab
     {
     }
 
-    public String GetFileName()
+    public String GetText()
     {
         if (_editorNC != null)
             return _editorNC.GetResultText();
         return null;
     }
-    public void SetFileName(String value)
+    public void SetText(String value)
     {
         if (_editorNC != null)
             _editorNC.SetResultText(value);

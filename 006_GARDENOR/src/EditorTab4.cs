@@ -202,7 +202,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// </summary>
     public void OpenFile(string fileName)
         {
-        SetFileName(File.ReadAllText(fileName, Encoding.GetEncoding(1252)));
+        SetText(File.ReadAllText(fileName, Encoding.GetEncoding(1252)));
         // SetShowEol(false) sets the merge view's saved state, and GetShowEol reads it back
         // through HasUnsavedChanges.
         SetShowEol(false);
@@ -210,8 +210,7 @@ internal sealed class EditorTab4 : IDocumentTab
 
     public void SaveFile2(string fileName)
         {
-        // GetFileName returns the editor content, not a path, so this writes the text.
-        File.WriteAllText(fileName, GetFileName(), Encoding.GetEncoding(1252));
+        File.WriteAllText(fileName, GetText(), Encoding.GetEncoding(1252));
         SetShowEol(false);
         }
 
@@ -328,15 +327,14 @@ internal sealed class EditorTab4 : IDocumentTab
         }
 
     /// <summary>
-    /// Returns or replaces the whole text of the merge view. This is the text, not a path. It
-    /// returns null before Open.
+    /// Returns or replaces the whole text of the merge view. It returns null before Open.
     /// </summary>
-    public string GetFileName()
+    public string GetText()
         {
         return this.editor == null ? null : this.editor.GetContent();
         }
 
-    public void SetFileName(string value)
+    public void SetText(string value)
         {
         if (this.editor != null)
             this.editor.SetContent(value);

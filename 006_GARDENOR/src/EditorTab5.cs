@@ -397,7 +397,7 @@ internal sealed class EditorTab5 : IDocumentTab
         this.tabItem = value;
     }
     [SpecialName]
-    public string GetFileName()
+    public string GetText()
     {
         if (this.editor != null)
         {
@@ -406,7 +406,7 @@ internal sealed class EditorTab5 : IDocumentTab
         return string.Empty;
     }
     [SpecialName]
-    public void SetFileName(string value)
+    public void SetText(string value)
     {
         if (this.editor != null)
         {
@@ -702,7 +702,7 @@ internal sealed class EditorTab5 : IDocumentTab
     /// </summary>
     public void CopySettingsFrom(IDocumentTab aOrgWindow)
     {
-        ((Control)this.editor).Text = aOrgWindow.GetFileName();
+        ((Control)this.editor).Text = aOrgWindow.GetText();
         ((TextEditorControlBase)this.editor).ShowBackgroundLines = aOrgWindow.GetShowTabs();
         ((TextEditorControlBase)this.editor).ShowEOLMarkers = aOrgWindow.GetShowSpaces();
         ((TextEditorControlBase)this.editor).ShowSpaces = aOrgWindow.GetAutoIndent();

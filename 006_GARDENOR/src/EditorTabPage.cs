@@ -183,7 +183,7 @@ internal sealed class EditorTabPage : IDocumentTab
 	{
 		// Files are read as Windows-1252 whatever bytes they hold, so characters outside that code
 		// page do not survive a load and save.
-		SetFileName(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
+		SetText(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
 		// Passing false resets the panes' baseline right after loading, so the freshly loaded text
 		// counts as unchanged.
 		SetShowEol(false);
@@ -193,7 +193,7 @@ internal sealed class EditorTabPage : IDocumentTab
 	{
 		// Written with the same Windows-1252 code page used by OpenFile, so a round trip keeps the
 		// same byte mapping.
-		System.IO.File.WriteAllText(path, GetFileName(), System.Text.Encoding.GetEncoding(1252));
+		System.IO.File.WriteAllText(path, GetText(), System.Text.Encoding.GetEncoding(1252));
 		// After writing, the baseline is reset so the saved text counts as unchanged.
 		SetShowEol(false);
 	}
@@ -306,13 +306,13 @@ internal sealed class EditorTabPage : IDocumentTab
 
 	#region Helpers
 
-	public string GetFileName( )
+	public string GetText( )
 	{
 		// Returns the panes' text content, or null before Open has created the panes.
 		return editors != null ? this.editors.GetContent() : null;
 	}
 
-	public void SetFileName( string value )
+	public void SetText( string value )
 	{
 		if (editors != null)
 		{

@@ -78,10 +78,10 @@ public interface IDocumentTab
 
 	 void SetFoldingEnabled(bool p0);
 
-	 string GetFileName();
+	 string GetText();
 
 
-	 void SetFileName(string p0);
+	 void SetText(string p0);
 
 	PrintDocument GetPrintDocument();
 
@@ -187,7 +187,7 @@ internal static class DocumentTabs
 	/// </summary>
 	public static void CopyOptions(IDocumentTab tab, IDocumentTab other)
 	{
-		tab.SetFileName(other.GetFileName());
+		tab.SetText(other.GetText());
 		tab.SetShowTabs(other.GetShowTabs());
 		tab.SetShowSpaces(other.GetShowSpaces());
 		tab.SetAutoIndent(other.GetAutoIndent());

@@ -126,7 +126,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 (editor.ActiveTextAreaControl.Caret.Column + 1).ToString());
             TimeLabel.Text = string.Format(language.GetText(StringResources.GetResourceString(-753116849)),
                 editor.Document.TotalNumberOfLines.ToString(),
-                activeDocument.GetFileName().Length.ToString());
+                activeDocument.GetText().Length.ToString());
         }
         else
         {
@@ -390,7 +390,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             SnippetTab.Visible = false;
             ribbon.Refresh();
 
-            string content = activeDocument.GetFileName();
+            string content = activeDocument.GetText();
             SaveMacroButton.Enabled = content.Contains(StringResources.GetResourceString(-753120486))
                 && content.Contains(StringResources.GetResourceString(-753120489))
                 && content.Contains(StringResources.GetResourceString(-753120479));
@@ -478,7 +478,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             IDocumentTab document = activeDocument;
             TabItem tab = activeTab;
             CreateUntitledDocumentTab(StringResources.GetResourceString(-753120462) + tab.Text, GetTabControl(document))
-                .SetFileName(ToHexDump(document.GetFileName()));
+                .SetText(ToHexDump(document.GetText()));
         }
         RefreshCommandStates();
     }

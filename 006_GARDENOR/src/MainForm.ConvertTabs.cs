@@ -93,7 +93,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     EditorTabPage page = (EditorTabPage)this.activeDocument;
                     MainForm.DocumentTag pageTag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                     IDocumentTab newDocument = this.CreateUntitledDocumentTab(page.GetFilePath(), this.documentTabs);
-                    newDocument.SetFileName(page.GetFileName());
+                    newDocument.SetText(page.GetText());
                     newDocument.SetShowEol(page.GetShowEol());
                     // The tag is a struct copy, so it must be assigned back to SelectedTab.Tag for
                     // the new Document reference to take effect.
@@ -115,7 +115,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     IDocumentTab textDocument = this.activeDocument;
                     MainForm.DocumentTag textTag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                     IDocumentTab newDocument2 = this.CreateUntitledDocumentTab(tabText, this.documentTabs);
-                    newDocument2.SetFileName(textDocument.GetFileName());
+                    newDocument2.SetText(textDocument.GetText());
                     newDocument2.SetShowEol(textDocument.GetShowEol());
                     textTag.Document = newDocument2;
                     this.documentTabs.SelectedTab.Tag = textTag;
@@ -139,7 +139,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     TabControl tabControl = this.documentTabs;
                     MainForm.DocumentTag multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                     newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFirstFilePath()), this.documentTabs);
-                    newDocument3.SetFileName(multiDocument.GetHeader());
+                    newDocument3.SetText(multiDocument.GetHeader());
                     newDocument3.SetShowEol(multiDocument.GetShowEol());
                     multiTag.FilePath = multiDocument.GetFirstFilePath();
                     multiTag.IsChanged = true;
@@ -151,7 +151,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     multiTag.Document = newDocument3;
                     tabControl.SelectedTab.Tag = multiTag;
                     newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetSecondFilePath()), this.documentTabs);
-                    newDocument3.SetFileName(multiDocument.GetFooter());
+                    newDocument3.SetText(multiDocument.GetFooter());
                     newDocument3.SetShowEol(multiDocument.GetShowEol());
                     multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                     multiTag.FilePath = multiDocument.GetSecondFilePath();
@@ -166,7 +166,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     if (multiDocument.GetThirdFilePath() != null)
                     {
                         newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetThirdFilePath()), this.documentTabs);
-                        newDocument3.SetFileName(multiDocument.GetStatus());
+                        newDocument3.SetText(multiDocument.GetStatus());
                         newDocument3.SetShowEol(multiDocument.GetShowEol());
                         multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                         multiTag.FilePath = multiDocument.GetThirdFilePath();
@@ -178,7 +178,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     if (multiDocument.GetFourthFilePath() != null)
                     {
                         newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFourthFilePath()), this.documentTabs);
-                        newDocument3.SetFileName(multiDocument.GetSource());
+                        newDocument3.SetText(multiDocument.GetSource());
                         newDocument3.SetShowEol(multiDocument.GetShowEol());
                         multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                         multiTag.FilePath = multiDocument.GetFourthFilePath();
@@ -205,7 +205,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     IDocumentTab oldDocument = this.activeDocument;
                     MainForm.DocumentTag oldTag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                     IDocumentTab newDocument4 = this.CreateUntitledDocumentTab(tabText2, this.documentTabs);
-                    newDocument4.SetFileName(oldDocument.GetFileName());
+                    newDocument4.SetText(oldDocument.GetText());
                     newDocument4.SetShowEol(oldDocument.GetShowEol());
                     oldTag.Document = newDocument4;
                     this.documentTabs.SelectedTab.Tag = oldTag;
@@ -229,7 +229,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     {
                         MainForm.DocumentTag libraryTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
                         IDocumentTab newDocument5 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetHeaderText()), this.documentTabs);
-                        newDocument5.SetFileName(diffDocument.GetFileName());
+                        newDocument5.SetText(diffDocument.GetText());
                         newDocument5.SetShowEol(diffDocument.GetShowEol());
                         libraryTag.FilePath = diffDocument.GetHeaderText();
                         libraryTag.IsChanged = true;
@@ -248,7 +248,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     {
                         MainForm.DocumentTag modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
                         IDocumentTab newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetHeaderText()), this.documentTabs);
-                        newDocument6.SetFileName(diffDocument.GetDocumentText());
+                        newDocument6.SetText(diffDocument.GetDocumentText());
                         newDocument6.SetShowEol(diffDocument.GetShowEol());
                         modeTag.FilePath = diffDocument.GetHeaderText();
                         modeTag.IsChanged = true;
@@ -257,7 +257,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         modeTag.Document = newDocument6;
                         tabControl2.SelectedTab.Tag = modeTag;
                         newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetFooterText()), this.documentTabs);
-                        newDocument6.SetFileName(diffDocument.GetStatusText());
+                        newDocument6.SetText(diffDocument.GetStatusText());
                         newDocument6.SetShowEol(diffDocument.GetShowEol());
                         modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
                         modeTag.FilePath = diffDocument.GetFooterText();
@@ -296,7 +296,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 }
                 else
                     return;
-                newDocument.SetFileName(oldDocument.GetFileName());
+                newDocument.SetText(oldDocument.GetText());
                 newDocument.SetShowEol(oldDocument.GetShowEol());
                 tag.Document = newDocument;
                 this.documentTabs.SelectedTab.Tag = tag;
@@ -420,7 +420,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     diffDocument.SetFilter(config.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
                     // Loads the whole file from disk, so this can throw if the path no longer
                     // exists.
-                    diffDocument.SetFileName(System.IO.File.ReadAllText(tag.FilePath));
+                    diffDocument.SetText(System.IO.File.ReadAllText(tag.FilePath));
                 }
                 diffDocument.RefreshLayout();
                 diffDocument.SetShowEol(false);
@@ -470,7 +470,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         {
             if (this.activeDocument != null && this.activeTab != null)
             {
-                string source = this.activeDocument.GetFileName();
+                string source = this.activeDocument.GetText();
                 // Reset before the run so the message below reports only errors from this pass.
                 // Zero means the success message is shown.
                 this.errorCount = 0;
@@ -493,7 +493,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 // history.
                 if (this.activeDocument.GetEditor() == null)
                 {
-                    this.activeDocument.SetFileName(this.processedText);
+                    this.activeDocument.SetText(this.processedText);
                 }
                 else if (this.activeDocument is EditorTab5)
                 {
@@ -503,13 +503,13 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
                     // The length comes from the editor's current text, so the whole document is
                     // replaced. An empty document removes zero characters and only inserts.
-                    this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+                    this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
                     this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
                     this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
                 }
                 else
                 {
-                    this.activeDocument.SetFileName(this.processedText);
+                    this.activeDocument.SetText(this.processedText);
                 }
                 this.EndProcessing();
                 if (this.errorCount > 0)
@@ -569,7 +569,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 }
                 else
                     return;
-                newDocument.SetFileName(oldDocument.GetFileName());
+                newDocument.SetText(oldDocument.GetText());
                 newDocument.SetShowEol(oldDocument.GetShowEol());
                 tag.Document = newDocument;
                 this.documentTabs.SelectedTab.Tag = tag;

@@ -148,12 +148,12 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         if (activeDocument.GetEditor() != null && activeDocument is EditorTab5)
         {
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetFileName().Length);
+            activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetText().Length);
             activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, processedText);
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else
-            activeDocument.SetFileName(processedText);
+            activeDocument.SetText(processedText);
         EndProcessing();
     }
 
@@ -165,7 +165,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     {
         if (activeDocument == null || activeTab == null)
             return;
-        string text = activeDocument.GetFileName();
+        string text = activeDocument.GetText();
         OptionsForm2 dialog = new OptionsForm2();
         dialog.SetSourceText(text);
         if (dialog.ShowDialog(this) != DialogResult.OK)
@@ -182,7 +182,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         if (activeDocument == null || activeTab == null)
             return;
         List<double> tools = new List<double>();
-        foreach (string line in activeDocument.GetFileName().Split('\n'))
+        foreach (string line in activeDocument.GetText().Split('\n'))
         {
             double tool = AppPaths.ReadAddressValue('T', line);
             if (!double.IsNaN(tool) && !tools.Contains(tool))
@@ -200,7 +200,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         if (activeDocument == null || activeTab == null)
             return;
         ExtremesForm form = new ExtremesForm();
-        form.SetMeasurementText(activeDocument.GetFileName());
+        form.SetMeasurementText(activeDocument.GetText());
         form.ShowDialog(this);
     }
 
@@ -296,7 +296,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     {
         string inbox = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
         if (inbox.Length == 0)
-            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(Encoding.GetEncoding(1252).GetString(data));
+            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetText(Encoding.GetEncoding(1252).GetString(data));
         else
         {
             Directory.CreateDirectory(inbox);
@@ -316,7 +316,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             return;
         if (activeDocument == null || activeDocument.GetEditor() == null)
         {
-            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetFileName(form.FirstOutput);
+            CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetText(form.FirstOutput);
             return;
         }
         TextEditorControl editor = activeDocument.GetEditor();

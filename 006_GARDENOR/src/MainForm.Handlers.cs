@@ -244,7 +244,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             return;
         }
 
-        string Text = activeDocument.GetFileName();
+        string Text = activeDocument.GetText();
 
         // Reset before the run, because the worker adds to errorCount by reference and the count
         // decides which message is shown below.
@@ -265,20 +265,20 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
         if (activeDocument.GetEditor() == null)
         {
-            activeDocument.SetFileName(processedText);
+            activeDocument.SetText(processedText);
         }
         else if (activeDocument is EditorTab5)
         {
             // For EditorTab5 the replace runs as one undo group, so a single undo restores the
             // whole original text.
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetFileName().Length);
+            activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetText().Length);
             activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, processedText);
             activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else
         {
-            activeDocument.SetFileName(processedText);
+            activeDocument.SetText(processedText);
         }
         EndProcessing();
 

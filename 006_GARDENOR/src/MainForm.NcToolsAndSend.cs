@@ -150,9 +150,9 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        // GetFileName returns the document text in this class, which is why it is passed to the
-        // worker and its length is used in the Remove calls below.
-        string text = this.activeDocument.GetFileName();
+        // The document text is passed to the worker, and its length is used in the Remove calls
+        // below.
+        string text = this.activeDocument.GetText();
         this.BeginProcessing(this);
         object[] value = new object[] { EditCommand.Expand, text };
         this.worker.RunWorkerAsync(value);
@@ -166,7 +166,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // processedText is set by the worker. A document with no editor control takes the new text
         // directly, and no undo record is kept for it.
         if(this.activeDocument.GetEditor() == null) {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
         else
             if((this.activeDocument is EditorTab5)) {
@@ -179,16 +179,16 @@ public sealed partial class MainForm : Office2007RibbonForm {
                 // The length is read again at this point rather than taken from the text captured
                 // earlier. If the document changed while messages were pumped, the whole current
                 // text is still removed.
-                this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+                this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
                 this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
                 this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
             }
             else {
-                this.activeDocument.SetFileName(this.processedText);
+                this.activeDocument.SetText(this.processedText);
             }
         }
         else {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
 
         this.EndProcessing();
@@ -199,7 +199,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetFileName();
+        string text = this.activeDocument.GetText();
         this.BeginProcessing(this);
         object[] value = new object[] { EditCommand.Compress, text };
         this.worker.RunWorkerAsync(value);
@@ -208,18 +208,18 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
 
         if(this.activeDocument.GetEditor() == null) {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
         else
             if((this.activeDocument is EditorTab5)) {
             // Grouping the full replace lets one Undo revert the compression in a single step.
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
 
         this.EndProcessing();
@@ -230,7 +230,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetFileName();
+        string text = this.activeDocument.GetText();
         // errorCount is reset before the worker starts, because the worker adds to it and the
         // summary below depends on it.
         this.errorCount = 0;
@@ -242,19 +242,19 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
 
         if(this.activeDocument.GetEditor() == null) {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
         else
             if((this.activeDocument is EditorTab5)) {
             // The whole-text replace is grouped so that one Undo restores the text exactly as it
             // was before clearing.
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
 
         // EndProcessing runs before the message box, so the busy state has already ended while the
@@ -281,7 +281,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetFileName();
+        string text = this.activeDocument.GetText();
         // The count is reset so that the message afterwards reflects only this run.
         this.errorCount = 0;
         this.BeginProcessing(this);
@@ -292,17 +292,17 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
 
         if(this.activeDocument.GetEditor() == null) {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
         else
             if((this.activeDocument is EditorTab5)) {
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
 
         this.EndProcessing();
@@ -327,7 +327,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetFileName();
+        string text = this.activeDocument.GetText();
         // The count is reset before the run for the same reason as in the other clean-ups.
         this.errorCount = 0;
         this.BeginProcessing(this);
@@ -338,17 +338,17 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
 
         if(this.activeDocument.GetEditor() == null) {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
         else
             if((this.activeDocument is EditorTab5)) {
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetFileName().Length);
+            this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, this.activeDocument.GetText().Length);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, this.processedText);
             this.activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
         }
         else {
-            this.activeDocument.SetFileName(this.processedText);
+            this.activeDocument.SetText(this.processedText);
         }
 
         this.EndProcessing();
@@ -556,7 +556,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // the transfer does not read the file on disk.
         if(this.activeDocument.GetShowEol()) {
             string tempFileName = Path.GetTempFileName();
-            string tabText = this.activeDocument.GetFileName();
+            string tabText = this.activeDocument.GetText();
             // In license fallback mode only the first 2048 characters are sent, and the warning
             // above has already told the user.
             if(Launcher.IsLicenseFallback && tabText.Length > 2048) {

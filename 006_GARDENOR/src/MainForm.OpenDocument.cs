@@ -357,7 +357,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
 					// The whole file text, already read with code page 1252, is handed over in one
 					// call.
-					listedTab.SetFileName(content);
+					listedTab.SetText(content);
 					tag.Document = listedTab;
 					listedTab.SetShowEol(false);
 					result = listedTab;
@@ -376,7 +376,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					tag.IsChanged = false;
 					tag.Description = ProfileCombo.Text;
 					tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
-					groupedTab.SetFileName(File.ReadAllText(filePath, Encoding.GetEncoding(1252)));
+					groupedTab.SetText(File.ReadAllText(filePath, Encoding.GetEncoding(1252)));
 					string groupedTitle = string.Empty;
 					// Revisions 1 to 4 choose a title prefix. Any other revision leaves the prefix
 					// empty, so the title is just the file name.

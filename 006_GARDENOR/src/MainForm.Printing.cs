@@ -242,7 +242,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     e.HasMorePages = false;
     // The text is split on '\n' only, so any '\r' stays on each line and is passed to
     // MeasureString and DrawString.
-    string[] lines = activeDocument.GetFileName().Split('\n');
+    string[] lines = activeDocument.GetText().Split('\n');
 
     int iCurrentLine = 1;
     // This is the number of text columns per sheet, not lines. For example, with a value of 2 and
@@ -420,7 +420,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     OptionsDialog3 dlg = new OptionsDialog3();
     if (dlg.ShowDialog(this) == DialogResult.OK)
     {
-      string sText = activeDocument.GetFileName();
+      string sText = activeDocument.GetText();
       errorCount = 0;
       BeginProcessing(this);
       object[] args = new object[5];
@@ -440,7 +440,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
       if (activeDocument.GetEditor() == null)
       {
-        activeDocument.SetFileName(processedText);
+        activeDocument.SetText(processedText);
       }
       else if (activeDocument is EditorTab5)
       {
@@ -448,13 +448,13 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         // the text as it was before the edit. Removing by the old text's length clears the whole
         // document.
         activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.StartUndoGroup();
-        activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetFileName().Length);
+        activeDocument.GetEditor().ActiveTextAreaControl.Document.Remove(0, activeDocument.GetText().Length);
         activeDocument.GetEditor().ActiveTextAreaControl.Document.Insert(0, processedText);
         activeDocument.GetEditor().ActiveTextAreaControl.Document.UndoStack.EndUndoGroup();
       }
       else
       {
-        activeDocument.SetFileName(processedText);
+        activeDocument.SetText(processedText);
       }
       EndProcessing();
 
@@ -480,7 +480,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       progress.Show();
       try
       {
-        string sText = activeDocument.GetFileName();
+        string sText = activeDocument.GetText();
         sText = AppPaths.ReplaceText(sText, dlg.GetFirstText(), string.Empty);
         if (dlg.IsAutoCheckChecked())
         {

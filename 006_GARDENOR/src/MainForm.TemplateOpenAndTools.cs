@@ -41,7 +41,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			// GetLastWriteTimeUtc runs before ReadAllText, so a file that vanished is not reported
 			// here but by the read on the next line.
 			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			frmTextEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
+			frmTextEditor.SetText(System.IO.File.ReadAllText(FilePath));
 			frmTextEditor.SetFilePath(FilePath);
 			frmTextEditor.SetShowEol(true);
 			tpl.Document = frmTextEditor;
@@ -68,7 +68,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			tpl.IsChanged = true;
 			tpl.Description = EncMode;
 			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			frmRichEditor.SetFileName(System.IO.File.ReadAllText(FilePath));
+			frmRichEditor.SetText(System.IO.File.ReadAllText(FilePath));
 			frmRichEditor.SetTitle(FilePath);
 			frmRichEditor.SetShowEol(true);
 			tpl.Document = frmRichEditor;
@@ -302,7 +302,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 					tmp.GetRecentFiles().Add(tmple);
 				}
 				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetFileName(System.IO.File.ReadAllText(FilePath));
+				tmp.SetText(System.IO.File.ReadAllText(FilePath));
 			} else if ((OpenMode == 4)) {
 				tmp.SetOption(DiffControl.DiffMode.G4);
 				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());

@@ -477,11 +477,11 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void SaveFile2(string filename) {
     }
 
-    public string GetFileName() {
+    public string GetText() {
         return string.Empty;
     }
 
-    public void SetFileName(string value) {
+    public void SetText(string value) {
     }
 
     public System.Drawing.Printing.PrintDocument GetPrintDocument() {

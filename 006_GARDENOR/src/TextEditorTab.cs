@@ -175,13 +175,13 @@ sealed class TextEditorTab : IDocumentTab {
         // The file is always read as code page 1252, whatever fileEncoding or GetEncoding hold.
         // Bytes are mapped one to one, so a file in another encoding loads without an error but
         // shows the wrong characters.
-        this.SetFileName(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
+        this.SetText(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
     }
 
     public void SaveFile2(string path) {
         // The combined text of both editors is written in code page 1252. Characters outside that
         // code page are replaced by the encoder's fallback, so they do not survive a round trip.
-        System.IO.File.WriteAllText(path, this.GetFileName(), System.Text.Encoding.GetEncoding(1252));
+        System.IO.File.WriteAllText(path, this.GetText(), System.Text.Encoding.GetEncoding(1252));
 
         //
         // Aufrufen des Setters
@@ -280,7 +280,7 @@ sealed class TextEditorTab : IDocumentTab {
     public void SetFoldingEnabled(bool value) {
     }
 
-    public string GetFileName() {
+    public string GetText() {
         if (this.editor != null) {
             // Returns null before Open, otherwise the text of both editors combined.
             return this.editor.GetCombinedText();
@@ -289,7 +289,7 @@ sealed class TextEditorTab : IDocumentTab {
         return null;
     }
 
-    public void SetFileName(string value) {
+    public void SetText(string value) {
         if (this.editor != null) {
             // Does nothing before Open, so text loaded earlier than that is lost.
             this.editor.SetCombinedText(value);

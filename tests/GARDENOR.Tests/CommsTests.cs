@@ -211,7 +211,7 @@ public class CommsTests : IDisposable
         using (NC9200Unit.Nc9200Unit unit = Adapter())
         {
             Send(dir + "/O2000.nc", f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null, "(CHANGED)\r\n",
-                r => text = r.Document.GetFileName());
+                r => text = r.Document.GetText());
             Assert.True(unit.ProgramReceived.WaitOne(5000));
             Assert.Equal("O2000.nc", unit.ReceivedName);
             Assert.Equal(text.Substring(0, 2048), unit.ReceivedProgram);
@@ -229,7 +229,7 @@ public class CommsTests : IDisposable
             new ProgramRun { Answer = f => f is NewFileDialog ? DialogResult.None : (DialogResult?)null }.Run(r =>
             {
                 r.Click("CloseWindowButton");
-                Assert.Equal(program + "\u0004", r.Document.GetFileName());
+                Assert.Equal(program + "\u0004", r.Document.GetText());
             });
             Assert.True(sent.Result);
         }

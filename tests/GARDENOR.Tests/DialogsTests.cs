@@ -283,11 +283,11 @@ public class DialogsTests : IDisposable
             Assert.Contains(names, n => n.StartsWith("1000"));
             // A line that is just the end word ends the block.
             r.Tabs.SelectedTab = r.Tabs.Tabs.Cast<TabItem>().Single(t => t.Text.StartsWith("1000"));
-            Assert.DoesNotContain("JUNK", r.Document.GetFileName());
+            Assert.DoesNotContain("JUNK", r.Document.GetText());
             TabItem second = r.Tabs.Tabs.Cast<TabItem>().Single(t => t.Text.StartsWith("2000"));
             r.Tabs.SelectedTab = second;
-            Assert.Contains("G1 Y2", r.Document.GetFileName());
-            Assert.DoesNotContain("G0 X1", r.Document.GetFileName());
+            Assert.Contains("G1 Y2", r.Document.GetText());
+            Assert.DoesNotContain("G0 X1", r.Document.GetText());
         });
     }
 
@@ -607,7 +607,7 @@ public class DialogsTests : IDisposable
             ChooseProfile(r);
             ButtonItem folder = (ButtonItem)r.Get<ItemContainer>("BookmarkContainer").SubItems[0];
             folder.SubItems[0].GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(folder.SubItems[0], null);
-            Assert.Equal("G1 X10 Z5\nM8\nR20.00\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal("G1 X10 Z5\nM8\nR20.00\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 
@@ -730,7 +730,7 @@ public class DialogsTests : IDisposable
             r.Drop(path);
             r.Call("ShowOptions2", r.Form, EventArgs.Empty);
             r.Click("CheckUpdatesButton");
-            Assert.Equal("G1 X1,5 Y2,\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal("G1 X1,5 Y2,\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
         Assert.Equal(",", new GARDENOR.cSettings(ProgramRun.SettingsFile).ReadString("Editor", "DecimalDot", "."));
     }

@@ -213,7 +213,7 @@ public class MainFormTests
             r.Click("NewButton");
             Assert.Equal(1, r.Tabs.Tabs.Count);
             Assert.True(r.Tabs.Visible);
-            Assert.Equal(string.Empty, r.Document.GetFileName());
+            Assert.Equal(string.Empty, r.Document.GetText());
         });
     }
 
@@ -227,7 +227,7 @@ public class MainFormTests
         run.Run(r =>
         {
             r.Click("OpenButton");
-            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal(Program, r.Document.GetText().Replace("\r\n", "\n"));
             Assert.Equal(path, ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
         });
     }
@@ -240,19 +240,19 @@ public class MainFormTests
         {
             r.Click("NewButton");
             r.Editor.ActiveTextAreaControl.TextArea.InsertString("G0 X1");
-            Assert.Equal("G0 X1", r.Document.GetFileName());
+            Assert.Equal("G0 X1", r.Document.GetText());
             r.Click("FindButton");          // select all
             r.Click("ZoomInButton");        // cut
-            Assert.Equal(string.Empty, r.Document.GetFileName());
+            Assert.Equal(string.Empty, r.Document.GetText());
             r.Click("ZoomResetButton");     // paste
             r.Click("ZoomResetButton");
-            Assert.Equal("G0 X1G0 X1", r.Document.GetFileName());
+            Assert.Equal("G0 X1G0 X1", r.Document.GetText());
             r.Click("FindButton");
             r.Click("ZoomOutButton");       // copy
             r.Click("ZoomMenuButton");      // delete
-            Assert.Equal(string.Empty, r.Document.GetFileName());
+            Assert.Equal(string.Empty, r.Document.GetText());
             r.Click("SelectAllButton");     // undo
-            Assert.Equal("G0 X1G0 X1", r.Document.GetFileName());
+            Assert.Equal("G0 X1G0 X1", r.Document.GetText());
         });
     }
 
@@ -294,7 +294,7 @@ public class MainFormTests
             int errors = 0;
             foreach (string tool in new[] { "ProfileDeleteButton", "ProfileRenameButton", "ProfileCopyButton", "ProfileImportButton", "ProfileExportButton", "CheckUpdatesButton" })
             {
-                string before = r.Document.GetFileName();
+                string before = r.Document.GetText();
                 r.Click(tool);
                 string expected = tool == "ProfileDeleteButton" ? AppPaths.ExpandNc(before, worker)
                     : tool == "ProfileRenameButton" ? AppPaths.CompressNc(before, worker)
@@ -302,14 +302,14 @@ public class MainFormTests
                     : tool == "ProfileImportButton" ? AppPaths.Capitalize(before, worker)
                     : tool == "ProfileExportButton" ? AppPaths.RemoveEmptyLines(before, worker, ref errors)
                     : AppPaths.SetDecimalPoint(before, ".", worker, ref errors);
-                Assert.Equal(expected, r.Document.GetFileName());
+                Assert.Equal(expected, r.Document.GetText());
                 r.Call("OnEditorClick", r.Editor, EventArgs.Empty);
                 r.Click("SelectAllButton");
-                Assert.Equal(before, r.Document.GetFileName());
+                Assert.Equal(before, r.Document.GetText());
                 r.Click(tool);
             }
-            Assert.DoesNotContain("n20", r.Document.GetFileName());
-            Assert.DoesNotContain("\n\n", r.Document.GetFileName());
+            Assert.DoesNotContain("n20", r.Document.GetText());
+            Assert.DoesNotContain("\n\n", r.Document.GetText());
         });
     }
 
@@ -330,10 +330,10 @@ public class MainFormTests
         run.Run(r =>
         {
             r.Drop(path);
-            string before = r.Document.GetFileName();
+            string before = r.Document.GetText();
             r.Click("ProfileNewButton");
-            Assert.Equal(AppPaths.Renumber(before, 100, 5, 0, "N", "%", false, false, false, false, false, new BackgroundWorker { WorkerReportsProgress = true }), r.Document.GetFileName());
-            Assert.StartsWith("N100", r.Document.GetFileName());
+            Assert.Equal(AppPaths.Renumber(before, 100, 5, 0, "N", "%", false, false, false, false, false, new BackgroundWorker { WorkerReportsProgress = true }), r.Document.GetText());
+            Assert.StartsWith("N100", r.Document.GetText());
         });
     }
 
@@ -356,7 +356,7 @@ public class MainFormTests
         {
             r.Drop(path);
             r.Click("ProfileResetButton");
-            Assert.StartsWith("N10 G0 X2.5 Y2\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.StartsWith("N10 G0 X2.5 Y2\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 
@@ -409,7 +409,7 @@ public class MainFormTests
         new ProgramRun().Run(r =>
         {
             r.Drop(path);
-            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal(Program, r.Document.GetText().Replace("\r\n", "\n"));
             Assert.DoesNotContain(r.Get<ButtonItem>("PasteButton").SubItems.OfType<ButtonItem>(), i => i.Name == path);
         });
     }
@@ -424,8 +424,8 @@ public class MainFormTests
             r.Drop(path);
             r.Call("OnKeyDown", r.Form, new KeyEventArgs(Keys.H | Keys.Control | Keys.Alt));
             Assert.Equal(2, r.Tabs.Tabs.Count);
-            Assert.Contains("AB", r.Document.GetFileName());
-            Assert.NotEqual("AB", r.Document.GetFileName());
+            Assert.Contains("AB", r.Document.GetText());
+            Assert.NotEqual("AB", r.Document.GetText());
         });
     }
 
@@ -439,7 +439,7 @@ public class MainFormTests
         {
             ButtonItem recent = r.Get<ButtonItem>("PasteButton").SubItems.OfType<ButtonItem>().First(i => i.Name == path);
             recent.RaiseClick();
-            Assert.Equal(Program, r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal(Program, r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 
@@ -456,7 +456,7 @@ public class MainFormTests
             File.SetLastWriteTimeUtc(path, DateTime.UtcNow.AddMinutes(1));
             r.Answer = f => DialogResult.Yes;
             r.Call("RefreshOnActivate", r.Form, EventArgs.Empty);
-            Assert.Equal("N10 M30\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal("N10 M30\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 

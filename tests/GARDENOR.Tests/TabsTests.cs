@@ -85,7 +85,7 @@ public class TabsTests
             MainForm.DocumentTag tag = (MainForm.DocumentTag)r.Tabs.SelectedTab.Tag;
             Assert.Equal(Path.Combine(dir, "prog.sub"), tag.Title);
             // With no pane focused, the tab's text is the left pane's.
-            Assert.Equal((string)Call(r.Document, "GetDocumentText"), r.Document.GetFileName());
+            Assert.Equal((string)Call(r.Document, "GetDocumentText"), r.Document.GetText());
         });
     }
 
@@ -105,7 +105,7 @@ public class TabsTests
             IDocumentTab tab = (IDocumentTab)dispatcher.Invoke(r.Form, new object[] { template, Path.Combine(dir, "fourpane.txt"), null, null, null, null, null, null });
             Assert.Equal(kind, tab.GetType().Name);
             Assert.Same(tab, r.Document);
-            Assert.Contains("B1", tab.GetFileName());
+            Assert.Contains("B1", tab.GetText());
         });
     }
 
@@ -186,7 +186,7 @@ public class TabsTests
             r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
             Assert.Equal(2, r.Tabs.Tabs.Count);
             Assert.Equal(Path.Combine(dir, "prog.sub"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
-            Assert.Contains("T3 D3", ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).Document.GetFileName());
+            Assert.Contains("T3 D3", ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).Document.GetText());
         });
     }
 
@@ -232,7 +232,7 @@ public class TabsTests
             r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
             Assert.Equal(3, r.Tabs.Tabs.Count);
             Assert.All(r.Tabs.Tabs.Cast<TabItem>(), t => Assert.Equal("EditorTab5", ((MainForm.DocumentTag)t.Tag).Document.GetType().Name));
-            Assert.StartsWith("P0 = 1", r.Document.GetFileName());
+            Assert.StartsWith("P0 = 1", r.Document.GetText());
         });
     }
 
@@ -254,14 +254,14 @@ public class TabsTests
             Assert.Equal(3, Call(tab, "GetRevision"));
             Assert.Contains("B1", tab.GetSplitEditor().Text);
             tab.GetSplitEditor().Document.Insert(0, "B0\r\n");
-            string saved = tab.GetFileName();
+            string saved = tab.GetText();
             Assert.Contains("#ACTIVETEXTHASHH1", saved);
             // Loading what was saved, hash line included, keeps the panes and the hash.
-            tab.SetFileName(saved);
-            tab.SetFileName(tab.GetFileName());
+            tab.SetText(saved);
+            tab.SetText(tab.GetText());
             Assert.Contains("B0", tab.GetSplitEditor().Text);
             Assert.Contains("C1", tab.GetPreviewEditor().Text);
-            Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetFileName());
+            Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetText());
             Assert.Equal(3, Call(tab, "GetRevision"));
         });
     }
@@ -280,7 +280,7 @@ public class TabsTests
             Assert.Contains("B1", r.Document.GetSplitEditor().Text);
             r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab5", r.Document.GetType().Name);
-            Assert.Contains("#ACTIVETEXTHASHH1", r.Document.GetFileName());
+            Assert.Contains("#ACTIVETEXTHASHH1", r.Document.GetText());
             r.Call("ConvertToAlternateDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab4", r.Document.GetType().Name);
             Assert.Equal(3, Call(r.Document, "GetRevision"));
@@ -325,13 +325,13 @@ public class TabsTests
             Assert.Equal(1, r.Tabs.Tabs.Count);
             Assert.Equal(1, second.Tabs.Count);
             Assert.Same(second, r.Document.GetTabControl());
-            Assert.Equal("T1 D1\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal("T1 D1\n", r.Document.GetText().Replace("\r\n", "\n"));
             Assert.True(r.Editor.ShowSpaces);
             Assert.Equal(Path.Combine(dir, "set.sub"), ((MainForm.DocumentTag)second.SelectedTab.Tag).FilePath);
             r.Click("SplitVerticalButton");
             Assert.Equal(2, r.Tabs.Tabs.Count);
             Assert.Equal(0, second.Tabs.Count);
-            Assert.Equal("T1 D1\n", r.Document.GetFileName().Replace("\r\n", "\n"));
+            Assert.Equal("T1 D1\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 
@@ -348,11 +348,11 @@ public class TabsTests
             Field<TextBox>(dialog, "txt1").Text = "R1 > 5";
             Field<TextBox>(dialog, "txt2").Text = "GOTO 10";
             Field<Button>(dialog, "btnReplace").PerformClick();       // condition
-            Assert.Equal("R1 > 5" + Environment.NewLine + "GOTO 10" + Environment.NewLine, r.Document.GetFileName());
+            Assert.Equal("R1 > 5" + Environment.NewLine + "GOTO 10" + Environment.NewLine, r.Document.GetText());
             Field<RadioButton>(dialog, "rBtn1").Checked = true;
             Field<TextBox>(dialog, "txt1").Text = "M1";
             Field<Button>(dialog, "btnSearch").PerformClick();        // measurement
-            Assert.EndsWith("GOTO 10" + Environment.NewLine + "M1" + Environment.NewLine, r.Document.GetFileName());
+            Assert.EndsWith("GOTO 10" + Environment.NewLine + "M1" + Environment.NewLine, r.Document.GetText());
             dialog.Close();
             Assert.False(dialog.IsDisposed);   // closing only hides it
             dialog.Dispose();
