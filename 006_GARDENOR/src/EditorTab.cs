@@ -273,12 +273,12 @@ sealed class EditorTab : IDocumentTab
 		textEditorControl1_Main.ShowBackgroundLines = value;
 	}
 	
-	public bool GetShowEol()
+	public bool HasUnsavedChanges()
 	{
 		return textEditorControl1_Main.IsDirty;
 	}
 	
-	public void SetShowEol(bool value)
+	public void SetUnsavedChanges(bool value)
 	{
 		textEditorControl1_Main.IsDirty = value;
 	}

@@ -328,13 +328,13 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public bool GetShowEol()
+    public bool HasUnsavedChanges()
     {
         // There is no null check here, unlike the option getters above.
         return this.editorControl.HasUnsavedChanges();
     }
 
-    public void SetShowEol(bool value)
+    public void SetUnsavedChanges(bool value)
     {
         this.editorControl.SetUnsavedChanges(value);
     }

@@ -167,9 +167,9 @@ internal sealed class EditorTab3 : IDocumentTab
     }
     public void SaveFile2(String FilenameNC)
     {
-        // After saving, the unsaved-changes flag is cleared through SetShowEol(false).
+        // After saving, the unsaved-changes flag is cleared through SetUnsavedChanges(false).
         _editorNC.SaveFiles(FilenameNC);
-        SetShowEol(false);
+        SetUnsavedChanges(false);
     }
 
     /// <summary>
@@ -244,11 +244,11 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Unlike the getters and setters above, these two do not check _editorNC for null.
     /// </summary>
-    public bool GetShowEol()
+    public bool HasUnsavedChanges()
     {
         return _editorNC.HasUnsavedChanges();
     }
-    public void SetShowEol(bool value)
+    public void SetUnsavedChanges(bool value)
     {
         _editorNC.SetUnsavedChanges(value);
     }

@@ -203,15 +203,15 @@ internal sealed class EditorTab4 : IDocumentTab
     public void OpenFile(string fileName)
         {
         SetText(File.ReadAllText(fileName, Encoding.GetEncoding(1252)));
-        // SetShowEol(false) sets the merge view's saved state, and GetShowEol reads it back
-        // through HasUnsavedChanges.
-        SetShowEol(false);
+        // SetUnsavedChanges(false) sets the merge view's saved state, and HasUnsavedChanges reads
+        // it back.
+        SetUnsavedChanges(false);
         }
 
     public void SaveFile2(string fileName)
         {
         File.WriteAllText(fileName, GetText(), Encoding.GetEncoding(1252));
-        SetShowEol(false);
+        SetUnsavedChanges(false);
         }
 
     public bool IsModified()
@@ -307,12 +307,12 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Unlike the other options, there is no null check here, so calling this before Open throws.
     /// </summary>
-    public bool GetShowEol()
+    public bool HasUnsavedChanges()
         {
         return this.editor.HasUnsavedChanges();
         }
 
-    public void SetShowEol(bool value)
+    public void SetUnsavedChanges(bool value)
         {
         this.editor.ResetBaseline(value);
         }

@@ -344,14 +344,14 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool GetShowEol()
+    public bool HasUnsavedChanges()
     {
         // Reads IsDirty. CopySettingsFrom restores IsDirty from this getter, so a copied tab keeps
         // the original's dirty state.
         return this.editor != null && ((TextEditorControlBase)this.editor).IsDirty;
     }
     [SpecialName]
-    public void SetShowEol(bool value)
+    public void SetUnsavedChanges(bool value)
     {
         if (this.editor != null)
         {
@@ -710,7 +710,7 @@ internal sealed class EditorTab5 : IDocumentTab
         ((TextEditorControlBase)this.editor).ShowLineNumbers = aOrgWindow.GetWordWrap();
         ((TextEditorControlBase)this.editor).Document.HighlightingStrategy = ((TextEditorControlBase)aOrgWindow.GetEditor()).Document.HighlightingStrategy;
         ((Control)this.editor).Cursor = ((Control)aOrgWindow.GetEditor()).Cursor;
-        ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.GetShowEol();
+        ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.HasUnsavedChanges();
     }
     public void SetLinkedTab(IDocumentTab aOrgWindow)
     {

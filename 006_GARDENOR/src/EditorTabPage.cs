@@ -186,7 +186,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		SetText(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
 		// Passing false resets the panes' baseline right after loading, so the freshly loaded text
 		// counts as unchanged.
-		SetShowEol(false);
+		SetUnsavedChanges(false);
 	}
 
 	public void SaveFile2(string path)
@@ -195,7 +195,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		// same byte mapping.
 		System.IO.File.WriteAllText(path, GetText(), System.Text.Encoding.GetEncoding(1252));
 		// After writing, the baseline is reset so the saved text counts as unchanged.
-		SetShowEol(false);
+		SetUnsavedChanges(false);
 	}
 
 	public bool IsModified()
@@ -281,14 +281,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool GetShowEol( )
+	public bool HasUnsavedChanges( )
 	{
-		// Reports whether the panes hold changes since the last baseline reset, not an end-of-line
-		// display flag.
+		// Reports whether the panes hold changes since the last baseline reset.
 		return editors.HasUnsavedChanges();
 	}
 
-	public void SetShowEol( bool value )
+	public void SetUnsavedChanges( bool value )
 	{
 		// Resets the panes' change baseline with the given flag; OpenFile and SaveFile2 both call
 		// this with false.

@@ -70,9 +70,9 @@ public interface IDocumentTab
 
 	 void SetShowTabs(bool p0);
 
-	 bool GetShowEol();
+	 bool HasUnsavedChanges();
 
-	 void SetShowEol(bool p0);
+	 void SetUnsavedChanges(bool p0);
 
 	 bool GetFoldingEnabled();
 
@@ -193,6 +193,6 @@ internal static class DocumentTabs
 		tab.SetAutoIndent(other.GetAutoIndent());
 		tab.SetShowLineNumbers(other.GetShowLineNumbers());
 		tab.SetWordWrap(other.GetWordWrap());
-		tab.SetShowEol(other.GetShowEol());
+		tab.SetUnsavedChanges(other.HasUnsavedChanges());
 	}
 }

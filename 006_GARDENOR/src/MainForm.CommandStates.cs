@@ -135,7 +135,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
 
         string eolMarker = StringResources.GetResourceString(-753117700);
-        if (activeDocument.GetShowEol())
+        if (activeDocument.HasUnsavedChanges())
         {
             // The marker is appended only if it is not already the last two characters, so
             // repeated refreshes do not stack it. Removal cuts exactly two characters, so the
@@ -202,7 +202,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                     {
                         IDocumentTab document = GetDocumentFromTab(documentTabs.Tabs[index]);
                         document.OpenFile(tag.FilePath);
-                        document.SetShowEol(false);
+                        document.SetUnsavedChanges(false);
                         // Yes reloads the file. No keeps the text. In both cases the new write
                         // time is stored, so the same change is not asked about again.
                         tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
@@ -232,7 +232,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                     DialogResult answer = MessageBox.Show(this, message, caption, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Exclamation);
                     if (answer == DialogResult.Yes)
                     {
-                        GetDocumentFromTab(documentTabs.Tabs[index]).SetShowEol(true);
+                        GetDocumentFromTab(documentTabs.Tabs[index]).SetUnsavedChanges(true);
                         // Keeps the tab open but clears its stamp and its changed flag.
                         tag.CreatedAt = new DateTime(0L);
                         tag.IsChanged = false;
@@ -289,7 +289,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                             tag.IsChanged = false;
                             tag.Description = ProfileCombo.Text;
                             activeTab.Tag = tag;
-                            activeDocument.SetShowEol(true);
+                            activeDocument.SetUnsavedChanges(true);
                         }
                         else
                         {
@@ -328,7 +328,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                         tag.IsChanged = false;
                         tag.Description = ProfileCombo.Text;
                         activeTab.Tag = tag;
-                        activeDocument.SetShowEol(true);
+                        activeDocument.SetUnsavedChanges(true);
                     }
                     else
                     {

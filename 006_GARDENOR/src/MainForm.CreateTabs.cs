@@ -252,7 +252,7 @@ public sealed partial class MainForm : Office2007RibbonForm
           this.activeTab.Text = Path.GetFileName(fo.Filename);
           this.tooltipManager.SetSuperTooltip((IComponent) this.activeTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, clsFunctions.MakeToolTip(fo.Filename), (Image) null, (Image) null, (eTooltipColor) 17));
           document.SaveFile2(fo.Filename);
-          document.SetShowEol(false);
+          document.SetUnsavedChanges(false);
           // The timestamp is read after SaveFile2, so it holds the write time of the file just
           // saved. Later comparisons against the file on disk start from this value.
           tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);

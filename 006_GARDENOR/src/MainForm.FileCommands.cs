@@ -60,7 +60,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					ctb = null;
 				}
 				else if (textEditor is EditorTab2) {
-					if (textEditor.GetShowEol() || (sv != null && sv.HasChanges() == true)) {
+					if (textEditor.HasUnsavedChanges() || (sv != null && sv.HasChanges() == true)) {
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
 						DialogResult dr = MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);
@@ -74,7 +74,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				}
 				else if (textEditor is TextEditorTab)
 				{
-					if (textEditor.GetShowEol() || (sv != null && sv.HasChanges() == true))
+					if (textEditor.HasUnsavedChanges() || (sv != null && sv.HasChanges() == true))
 					{
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
@@ -91,7 +91,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				}
 				else if (textEditor is EditorTabPage || (sv != null && sv.HasChanges() == true))
 				{
-					if (textEditor.GetShowEol() || (sv != null && sv.HasChanges() == true))
+					if (textEditor.HasUnsavedChanges() || (sv != null && sv.HasChanges() == true))
 					{
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
@@ -107,7 +107,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					}
 				}
 				else if (textEditor is EditorTab3 || (sv != null && sv.HasChanges() == true)) {
-					if (textEditor.GetShowEol()) {
+					if (textEditor.HasUnsavedChanges()) {
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
 						DialogResult dr = MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);
@@ -380,7 +380,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					tooltipManager.SetSuperTooltip(activeTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, DbDir.clsFunctions.MakeToolTip(saveFileDlg.FileName), null, null, eTooltipColor.Office2007));
 					AddRecentEntry(at, true);
 					// This clears the document's modified flag after a successful write.
-					doc.SetShowEol(false);
+					doc.SetUnsavedChanges(false);
 					at.CreatedAt = File.GetLastWriteTimeUtc(at.FilePath);
 					activeTab.Tag = at;
 
@@ -628,7 +628,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						view.SaveChanges();
 					}
 					filedoc.SaveFile2(at.FilePath);
-					filedoc.SetShowEol(false);
+					filedoc.SetUnsavedChanges(false);
 					// The stored time is refreshed from disk after the write, so later change
 					// checks compare against this save.
 					at.CreatedAt = File.GetLastWriteTimeUtc(at.FilePath);

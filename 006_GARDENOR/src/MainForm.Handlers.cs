@@ -734,7 +734,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     /// <summary>
     /// Runs on the timer, which is stopped while it works so message boxes cannot stack up. Tabs
-    /// that pass the GetShowEol check and are more than 10 minutes past ModifiedAt are offered for
+    /// that pass the HasUnsavedChanges check and are more than 10 minutes past ModifiedAt are offered for
     /// saving.
     /// </summary>
     private void CheckTabTimeouts(object sender, System.EventArgs e)
@@ -748,9 +748,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 IDocumentTab B = GetDocumentFromTab(documentTabs.Tabs[i]);
                 if (B != null)
                 {
-                    if (!B.GetShowEol())
+                    if (!B.HasUnsavedChanges())
                     {
-                        // Tabs for which GetShowEol is false are skipped entirely, and their
+                        // Tabs for which HasUnsavedChanges is false are skipped entirely, and their
                         // ModifiedAt is not refreshed.
                         continue;
                     }

@@ -554,7 +554,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
         // For this case the current text is written to a temporary file and sent from there, so
         // the transfer does not read the file on disk.
-        if(this.activeDocument.GetShowEol()) {
+        if(this.activeDocument.HasUnsavedChanges()) {
             string tempFileName = Path.GetTempFileName();
             string tabText = this.activeDocument.GetText();
             // In license fallback mode only the first 2048 characters are sent, and the warning

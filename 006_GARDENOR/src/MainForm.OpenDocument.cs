@@ -100,7 +100,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						// Code page 1252 is set before OpenFile so the file is decoded with it.
 						editorTab.SetEncoding(Encoding.GetEncoding(1252));
 						editorTab.OpenFile(currentPath);
-						editorTab.SetShowEol(false);
+						editorTab.SetUnsavedChanges(false);
 						// The colour slots are loaded before the highlighter is built.
 						LoadColorSlots();
 						if (highlightItem.Checked)
@@ -119,7 +119,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							editorTab.GetDocument().FoldingManager.FoldingStrategy = null;
 							editorTab.GetDocument().FoldingManager.UpdateFoldings(null);
 						}
-						editorTab.SetShowEol(false);
+						editorTab.SetUnsavedChanges(false);
 						tag.Document = editorTab;
 						// Reset after loading and styling, so setup alone does not leave the tab
 						// marked as modified.
@@ -191,7 +191,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							EditorTab5 singleTab = CreateUntitledDocumentTab(tabTitle, tabControl);
 							singleTab.SetEncoding(Encoding.GetEncoding(1252));
 							singleTab.OpenFile(profileDialog.GetFirstSelectedPath());
-							singleTab.SetShowEol(false);
+							singleTab.SetUnsavedChanges(false);
 							LoadColorSlots();
 							if (highlightItem.Checked)
 							{
@@ -210,7 +210,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 								singleTab.GetDocument().FoldingManager.UpdateFoldings(null);
 							}
 							result = singleTab;
-							singleTab.SetShowEol(false);
+							singleTab.SetUnsavedChanges(false);
 							tag = (DocumentTag)tabControl.SelectedTab.Tag;
 							tag.FilePath = profileDialog.GetFirstSelectedPath();
 							tag.FileName = profileDialog.GetFirstSelectedPath();
@@ -359,7 +359,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// call.
 					listedTab.SetText(content);
 					tag.Document = listedTab;
-					listedTab.SetShowEol(false);
+					listedTab.SetUnsavedChanges(false);
 					result = listedTab;
 					documentTabs.Refresh();
 					UpdateMenuState();
@@ -397,7 +397,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					}
 					groupedTitle = groupedTitle + Path.GetFileName(filePath);
 					tag.Document = groupedTab;
-					groupedTab.SetShowEol(false);
+					groupedTab.SetUnsavedChanges(false);
 					// The title goes on activeTab, which relies on the new tab being the active
 					// one at this point.
 					activeTab.Text = groupedTitle;
@@ -423,7 +423,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			plainTab = CreatePlainDocumentTab(tabTitle, string.Empty, tabControl);
 			plainTab.SetEncoding(Encoding.GetEncoding(1252));
 			plainTab.OpenFile(filePath);
-			plainTab.SetShowEol(false);
+			plainTab.SetUnsavedChanges(false);
 			LoadColorSlots();
 			if (System.IO.File.Exists(Application.StartupPath + StringResources.GetResourceString(-753119157)))
 			{
@@ -438,7 +438,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				plainTab.GetEditor().Document.FoldingManager.FoldingStrategy = null;
 				plainTab.GetEditor().Document.FoldingManager.UpdateFoldings(null);
 			}
-			plainTab.SetShowEol(false);
+			plainTab.SetUnsavedChanges(false);
 			tag.Document = plainTab;
 			plainTab.ResetModified();
 			result = plainTab;
@@ -543,7 +543,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						EditorTabPage ncDBGrid0 = CreateUntitledListedTab(tempFn, tabControl);
 						ncDBGrid0.OpenFile(Path.GetTempPath() + (tempFn));
 						ncDBGrid0.SetEncoding(Encoding.GetEncoding(1252));
-						ncDBGrid0.SetShowEol(true);
+						ncDBGrid0.SetUnsavedChanges(true);
 						DocumentTag openedTs = (DocumentTag)tabControl.SelectedTab.Tag;
 						openedTs.IsChanged = false;
 						openedTs.FilePath = Path.GetTempPath() + (tempFn);
@@ -563,7 +563,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				EditorTabPage ncDBGrid = CreateUntitledListedTab(tabTitle, tabControl);
 				ncDBGrid.SetEncoding(Encoding.GetEncoding(1252));
 				ncDBGrid.OpenFile(filePath);
-				ncDBGrid.SetShowEol(false);
+				ncDBGrid.SetUnsavedChanges(false);
 				ncDBGrid.ResetModified();
 				DocumentTag openedTs = (DocumentTag)tabControl.SelectedTab.Tag;
 				openedTs.FilePath = filePath;
@@ -596,7 +596,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			ncTab = CreateUntitledDocumentTab(tabTitle, tabControl);
 			ncTab.SetEncoding(Encoding.GetEncoding(1252));
 			ncTab.OpenFile(filePath);
-			ncTab.SetShowEol(false);
+			ncTab.SetUnsavedChanges(false);
 			LoadColorSlots();
 			if (highlightItem.Checked)
 			{
@@ -625,7 +625,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			tabControl.SelectedTab.Tag = openedTs;
 			tooltipManager.SetSuperTooltip(tabControl.SelectedTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, DbDir.clsFunctions.MakeToolTip(filePath), null, null, eTooltipColor.Lemon));
 
-			ncTab.SetShowEol(false);
+			ncTab.SetUnsavedChanges(false);
 			ncTab.ResetModified();
 			if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136789), true))
 			{

@@ -587,7 +587,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
               else
               {
                 EditorTab5 tab = CreateDocumentTab(sBlockName, AppPaths.StandardizeString(dlg.GetThirdText()) + sBlockText + AppPaths.StandardizeString(dlg.GetFourthText()), documentTabs);
-                tab.SetShowEol(true);
+                tab.SetUnsavedChanges(true);
                 DocumentTag tag = (DocumentTag)GetTabItem(tab).Tag;
                 tag.IsChanged = true;
                 tag.FilePath = sBlockName;
@@ -613,7 +613,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
               else
               {
                 EditorTab5 tab = CreateDocumentTab(sBlockName, AppPaths.StandardizeString(dlg.GetThirdText()) + sBlockText + AppPaths.StandardizeString(dlg.GetFourthText()), documentTabs);
-                tab.SetShowEol(true);
+                tab.SetUnsavedChanges(true);
                 DocumentTag tag = (DocumentTag)GetTabItem(tab).Tag;
                 tag.IsChanged = true;
                 tag.FilePath = sBlockName;
@@ -654,7 +654,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
           else
           {
             EditorTab5 tab = CreateDocumentTab(sBlockName, AppPaths.StandardizeString(dlg.GetThirdText()) + sBlockText + AppPaths.StandardizeString(dlg.GetFourthText()), documentTabs);
-            tab.SetShowEol(true);
+            tab.SetUnsavedChanges(true);
             DocumentTag tag = (DocumentTag)GetTabItem(tab).Tag;
             tag.IsChanged = true;
             tag.FilePath = sBlockName;
@@ -720,7 +720,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
   }
   private void OpenTextTab(object sender, EventArgs e)
   {
-    CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetShowEol(false);
+    CreateUntitledDocumentTab(language.GetText(StringResources.GetResourceString(-753103069)), documentTabs).SetUnsavedChanges(false);
   }
   private void EditEntry(object sender, EventArgs e)
   {

@@ -458,7 +458,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 // Only this branch sets activeDocument in this method. The data view step further
                 // down uses whatever activeDocument holds at that time.
                 this.activeDocument = this.CreateUntitledDocumentTab(this.language.GetText(StringResources.GetResourceString(-753103069)), this.documentTabs);
-                this.activeDocument.SetShowEol(false);
+                this.activeDocument.SetUnsavedChanges(false);
                 this.ApplyDocumentSettings(this.activeDocument);
                 // The new blank document starts unmodified, so closing it at once asks no
                 // question.
@@ -686,7 +686,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 EditorTab5 editorTab = this.CreateUntitledDocumentTab(Path.GetFileName(DbDir.clsFunctions.GDBDIRNametoName(dbDirName)), this.documentTabs);
                 // This tab shows end-of-line marks, unlike the template path, which turns them
                 // off.
-                editorTab.SetShowEol(true);
+                editorTab.SetUnsavedChanges(true);
                 editorTab.ResetModified();
 
                 DocumentTag documentTag = (DocumentTag)this.GetTabItem(editorTab).Tag;

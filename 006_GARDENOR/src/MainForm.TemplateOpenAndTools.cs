@@ -43,7 +43,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
 			frmTextEditor.SetText(System.IO.File.ReadAllText(FilePath));
 			frmTextEditor.SetFilePath(FilePath);
-			frmTextEditor.SetShowEol(true);
+			frmTextEditor.SetUnsavedChanges(true);
 			tpl.Document = frmTextEditor;
 			documentTabs.SelectedTab.Tag = tpl;
 			documentTabs.Refresh();
@@ -70,7 +70,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
 			frmRichEditor.SetText(System.IO.File.ReadAllText(FilePath));
 			frmRichEditor.SetTitle(FilePath);
-			frmRichEditor.SetShowEol(true);
+			frmRichEditor.SetUnsavedChanges(true);
 			tpl.Document = frmRichEditor;
 			documentTabs.SelectedTab.Tag = tpl;
 			documentTabs.Refresh();
@@ -95,7 +95,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				// ProfileCombo.
 				frmTextEditor.SetEncoding(System.Text.Encoding.GetEncoding(1252));
 				frmTextEditor.OpenFile(FilePath);
-				frmTextEditor.SetShowEol(false);
+				frmTextEditor.SetUnsavedChanges(false);
 				LoadColorSlots();
 				if ((highlightItem.Checked)) {
 					// Highlighting and folding both load the same profile-named file under the
@@ -113,7 +113,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 					frmTextEditor.GetDocument().FoldingManager.FoldingStrategy = null;
 					frmTextEditor.GetDocument().FoldingManager.UpdateFoldings(null);
 				}
-				frmTextEditor.SetShowEol(false);
+				frmTextEditor.SetUnsavedChanges(false);
 				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
 				tpl.FilePath = FilePath;
 				tpl.FileName = FilePath;
@@ -169,7 +169,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				// ReloadEditor runs after all three texts and paths are set, so the view is built
 				// from the complete set.
 				editCon.ReloadEditor();
-				editCon.SetShowEol(false);
+				editCon.SetUnsavedChanges(false);
 				documentTabs.Refresh();
 				UpdateMenuState();
 				RefreshCommandStates();
@@ -213,7 +213,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
 			}
 			editCon.ReloadEditor();
-			editCon.SetShowEol(false);
+			editCon.SetUnsavedChanges(false);
 			documentTabs.Refresh();
 			UpdateMenuState();
 			RefreshCommandStates();
@@ -332,7 +332,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			// Layout is refreshed once after the mode-specific setup and before the old tabs are
 			// removed.
 			tmp.RefreshLayout();
-			tmp.SetShowEol(false);
+			tmp.SetUnsavedChanges(false);
 			if ((tp1 != null)) {
 				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
 			}

@@ -288,11 +288,11 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void SetShowTabs(bool value) {
     }
 
-    public bool GetShowEol() {
+    public bool HasUnsavedChanges() {
         return false;
     }
 
-    public void SetShowEol(bool value) {
+    public void SetUnsavedChanges(bool value) {
     }
 
     public bool GetFoldingEnabled() {

@@ -186,7 +186,7 @@ sealed class TextEditorTab : IDocumentTab {
         //
         // Aufrufen des Setters
         //
-        this.SetShowEol(false);
+        this.SetUnsavedChanges(false);
     }
     #endregion
 
@@ -261,13 +261,13 @@ sealed class TextEditorTab : IDocumentTab {
         }
     }
 
-    public bool GetShowEol() {
+    public bool HasUnsavedChanges() {
         // Reports the editor's unsaved-changes state. There is no null check on the editor here,
         // so this must not be called before Open.
         return this.editor.HasUnsavedChanges();
     }
 
-    public void SetShowEol(bool value) {
+    public void SetUnsavedChanges(bool value) {
         // Same precondition as the getter: Open must have created the editor first.
         this.editor.MarkSaved(value);
     }
