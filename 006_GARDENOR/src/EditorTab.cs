@@ -283,12 +283,12 @@ sealed class EditorTab : IDocumentTab
 		textEditorControl1_Main.IsDirty = value;
 	}
 	
-	public bool GetFoldingEnabled()
+	public bool GetIsReadOnly()
 	{
 		return textEditorControl1_Main.IsReadOnly;
 	}
 	
-	public void SetFoldingEnabled(bool value)
+	public void SetIsReadOnly(bool value)
 	{
 		textEditorControl1_Main.IsReadOnly = value;
 	}

@@ -342,12 +342,12 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Always false. The matching setter ignores its value.
     /// </summary>
-    public bool GetFoldingEnabled()
+    public bool GetIsReadOnly()
     {
         return false;
     }
 
-    public void SetFoldingEnabled(bool value)
+    public void SetIsReadOnly(bool value)
     {
     }
 

@@ -253,13 +253,13 @@ internal sealed class EditorTab3 : IDocumentTab
         _editorNC.SetUnsavedChanges(value);
     }
     /// <summary>
-    /// Folding is always off and the setter ignores its value.
+    /// The tab is never read-only and the setter ignores its value.
     /// </summary>
-    public bool GetFoldingEnabled()
+    public bool GetIsReadOnly()
     {
         return false;
     }
-    public void SetFoldingEnabled(bool value)
+    public void SetIsReadOnly(bool value)
     {
     }
 

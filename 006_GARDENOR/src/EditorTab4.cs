@@ -317,12 +317,12 @@ internal sealed class EditorTab4 : IDocumentTab
         this.editor.ResetBaseline(value);
         }
 
-    public bool GetFoldingEnabled()
+    public bool GetIsReadOnly()
         {
         return false;
         }
 
-    public void SetFoldingEnabled(bool value)
+    public void SetIsReadOnly(bool value)
         {
         }
 

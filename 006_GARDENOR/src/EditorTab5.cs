@@ -506,14 +506,14 @@ internal sealed class EditorTab5 : IDocumentTab
         return this.editor != null && this.editor.EnableUndo;
     }
     [SpecialName]
-    public bool GetFoldingEnabled()
+    public bool GetIsReadOnly()
     {
         // With no editor this returns true, unlike the other flag getters, which return false
         // without one.
         return this.editor == null || ((TextEditorControlBase)this.editor).IsReadOnly;
     }
     [SpecialName]
-    public void SetFoldingEnabled(bool value)
+    public void SetIsReadOnly(bool value)
     {
         if (this.editor != null)
         {

@@ -294,12 +294,12 @@ internal sealed class EditorTabPage : IDocumentTab
 		editors.ResetBaseline(value);
 	}
 
-	public bool GetFoldingEnabled( )
+	public bool GetIsReadOnly( )
 	{
 		return false;
 	}
 
-	public void SetFoldingEnabled( bool value )
+	public void SetIsReadOnly( bool value )
 	{
 	}
 

@@ -74,9 +74,9 @@ public interface IDocumentTab
 
 	 void SetUnsavedChanges(bool p0);
 
-	 bool GetFoldingEnabled();
+	 bool GetIsReadOnly();
 
-	 void SetFoldingEnabled(bool p0);
+	 void SetIsReadOnly(bool p0);
 
 	 string GetText();
 

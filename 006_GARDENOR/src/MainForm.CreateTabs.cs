@@ -142,8 +142,8 @@ public sealed partial class MainForm : Office2007RibbonForm
         IDocumentTab document = this.OpenWithTab(dialog.Filename, Path.GetFileName(clsFunctions.GDBDIRNametoName(dialog.Filename)), dialog.SelectedMachine, this.documentTabs, null);
         if (document != null)
         {
-          // Folding is switched by whether the file name matches the filter list.
-          document.SetFoldingEnabled(this.MatchesExcludedPattern(dialog.Filename));
+          // Read-only is switched by whether the file name matches the filter list.
+          document.SetIsReadOnly(this.MatchesExcludedPattern(dialog.Filename));
           // lastSelectedFile only moves forward when a tab was actually created.
           this.lastSelectedFile = dialog.Filename;
         }
@@ -194,7 +194,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         IDocumentTab document = this.OpenWithTab(dialog.Filename, Path.GetFileName(dialog.Filename), dialog.SelectedMachine, this.documentTabs, null);
         if (document != null)
         {
-          document.SetFoldingEnabled(this.MatchesExcludedPattern(dialog.Filename));
+          document.SetIsReadOnly(this.MatchesExcludedPattern(dialog.Filename));
           this.lastSelectedFile = dialog.Filename;
         }
         if (this.ProfileCombo.Text != dialog.SelectedMachine)

@@ -668,7 +668,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			if (dlg.ShowDialog() == DialogResult.OK)
 			{
 				IDocumentTab ths = OpenWithTab(dlg.FileName, string.Empty, ProfileCombo.Text, documentTabs, null);
-				ths.SetFoldingEnabled(MatchesExcludedPattern(dlg.FileName));
+				ths.SetIsReadOnly(MatchesExcludedPattern(dlg.FileName));
 			}
 		}
 		else if (defOpenFileType == 1)
@@ -700,7 +700,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					IDocumentTab newItem = OpenWithTab(files, string.Empty, fofm.GetSelectedProfile(), documentTabs, null);
 					if (newItem != null)
 					{
-						newItem.SetFoldingEnabled(MatchesExcludedPattern(files));
+						newItem.SetIsReadOnly(MatchesExcludedPattern(files));
 					}
 				}
 				// The combo box follows the profile picked in the browser, after all files are

@@ -295,11 +295,11 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void SetUnsavedChanges(bool value) {
     }
 
-    public bool GetFoldingEnabled() {
+    public bool GetIsReadOnly() {
         return true;
     }
 
-    public void SetFoldingEnabled(bool value) {
+    public void SetIsReadOnly(bool value) {
     }
 
     #endregion

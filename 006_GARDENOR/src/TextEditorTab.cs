@@ -272,12 +272,12 @@ sealed class TextEditorTab : IDocumentTab {
         this.editor.MarkSaved(value);
     }
 
-    public bool GetFoldingEnabled() {
-        // Folding is never supported; the setter ignores its value.
+    public bool GetIsReadOnly() {
+        // Read-only is never supported; the setter ignores its value.
         return false;
     }
 
-    public void SetFoldingEnabled(bool value) {
+    public void SetIsReadOnly(bool value) {
     }
 
     public string GetText() {
