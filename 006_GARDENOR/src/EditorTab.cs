@@ -223,52 +223,52 @@ sealed class EditorTab : IDocumentTab
 		textEditorControl1_Main.Encoding = encoding;
 	}
 	
-	public bool GetAutoIndent()
+	public bool GetShowSpaces()
 	{
 		return textEditorControl1_Main.ShowSpaces;
 	}
 	
-	public void SetAutoIndent(bool value)
+	public void SetShowSpaces(bool value)
 	{
 		textEditorControl1_Main.ShowSpaces = value;
 	}
 	
-	public bool GetWordWrap()
+	public bool GetShowLineNumbers()
 	{
 		return textEditorControl1_Main.ShowLineNumbers;
 	}
 	
-	public void SetWordWrap(bool value)
+	public void SetShowLineNumbers(bool value)
 	{
 		textEditorControl1_Main.ShowLineNumbers = value;
 	}
 	
-	public bool GetShowLineNumbers()
+	public bool GetShowTabs()
 	{
 		return textEditorControl1_Main.ShowTabs;
 	}
 	
-	public void SetShowLineNumbers(bool value)
+	public void SetShowTabs(bool value)
 	{
 		textEditorControl1_Main.ShowTabs = value;
 	}
 	
-	public bool GetShowSpaces()
+	public bool GetShowEolMarkers()
 	{
 		return textEditorControl1_Main.ShowEOLMarkers;
 	}
 	
-	public void SetShowSpaces(bool value)
+	public void SetShowEolMarkers(bool value)
 	{
 		textEditorControl1_Main.ShowEOLMarkers = value;
 	}
 	
-	public bool GetShowTabs()
+	public bool GetShowBackgroundLines()
 	{
 		return textEditorControl1_Main.ShowBackgroundLines;
 	}
 	
-	public void SetShowTabs(bool value)
+	public void SetShowBackgroundLines(bool value)
 	{
 		textEditorControl1_Main.ShowBackgroundLines = value;
 	}

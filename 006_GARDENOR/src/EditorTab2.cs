@@ -261,14 +261,14 @@ internal sealed class EditorTab2 : IDocumentTab
         this.editorControl.Focus();
     }
 
-    public bool GetAutoIndent()
+    public bool GetShowSpaces()
     {
         // Each option getter below returns false when there is no control. The setters do nothing
         // in that case.
         return ((this.editorControl != null) && this.editorControl.GetShowSpaces());
     }
 
-    public void SetAutoIndent(bool value)
+    public void SetShowSpaces(bool value)
     {
         if (this.editorControl != null)
         {
@@ -276,12 +276,12 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public bool GetWordWrap()
+    public bool GetShowLineNumbers()
     {
         return ((this.editorControl != null) && this.editorControl.GetShowLineNumbers());
     }
 
-    public void SetWordWrap(bool value)
+    public void SetShowLineNumbers(bool value)
     {
         if (this.editorControl != null)
         {
@@ -289,12 +289,12 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public bool GetShowLineNumbers()
+    public bool GetShowTabs()
     {
         return ((this.editorControl != null) && this.editorControl.GetShowTabs());
     }
 
-    public void SetShowLineNumbers(bool value)
+    public void SetShowTabs(bool value)
     {
         if (this.editorControl != null)
         {
@@ -302,12 +302,12 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public bool GetShowSpaces()
+    public bool GetShowEolMarkers()
     {
         return ((this.editorControl != null) && this.editorControl.GetShowEolMarkers());
     }
 
-    public void SetShowSpaces(bool value)
+    public void SetShowEolMarkers(bool value)
     {
         if (this.editorControl != null)
         {
@@ -315,12 +315,12 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public bool GetShowTabs()
+    public bool GetShowBackgroundLines()
     {
         return ((this.editorControl != null) && this.editorControl.GetShowBackgroundLines());
     }
 
-    public void SetShowTabs(bool value)
+    public void SetShowBackgroundLines(bool value)
     {
         if (this.editorControl != null)
         {

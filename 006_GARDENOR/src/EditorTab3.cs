@@ -196,47 +196,47 @@ internal sealed class EditorTab3 : IDocumentTab
         _editorNC.Focus();
     }
 
-    public bool GetAutoIndent()
-    {
-        return _editorNC != null && _editorNC.GetShowSpaces();
-    }
-    public void SetAutoIndent(bool value)
-    {
-        if (_editorNC != null)
-            _editorNC.SetShowSpaces(value);
-    }
-    public bool GetWordWrap()
-    {
-        return _editorNC != null && _editorNC.GetShowLineNumbers();
-    }
-    public void SetWordWrap(bool value)
-    {
-        if (_editorNC != null)
-            _editorNC.SetShowLineNumbers(value);
-    }
-    public bool GetShowLineNumbers()
-    {
-        return _editorNC != null && _editorNC.GetShowTabs();
-    }
-    public void SetShowLineNumbers(bool value)
-    {
-        if (_editorNC != null)
-            _editorNC.SetShowTabs(value);
-    }
     public bool GetShowSpaces()
     {
-        return _editorNC != null && _editorNC.GetShowEolMarkers();
+        return _editorNC != null && _editorNC.GetShowSpaces();
     }
     public void SetShowSpaces(bool value)
     {
         if (_editorNC != null)
-            _editorNC.SetShowEolMarkers(value);
+            _editorNC.SetShowSpaces(value);
+    }
+    public bool GetShowLineNumbers()
+    {
+        return _editorNC != null && _editorNC.GetShowLineNumbers();
+    }
+    public void SetShowLineNumbers(bool value)
+    {
+        if (_editorNC != null)
+            _editorNC.SetShowLineNumbers(value);
     }
     public bool GetShowTabs()
     {
-        return _editorNC != null && _editorNC.GetShowBackgroundLines();
+        return _editorNC != null && _editorNC.GetShowTabs();
     }
     public void SetShowTabs(bool value)
+    {
+        if (_editorNC != null)
+            _editorNC.SetShowTabs(value);
+    }
+    public bool GetShowEolMarkers()
+    {
+        return _editorNC != null && _editorNC.GetShowEolMarkers();
+    }
+    public void SetShowEolMarkers(bool value)
+    {
+        if (_editorNC != null)
+            _editorNC.SetShowEolMarkers(value);
+    }
+    public bool GetShowBackgroundLines()
+    {
+        return _editorNC != null && _editorNC.GetShowBackgroundLines();
+    }
+    public void SetShowBackgroundLines(bool value)
     {
         if (_editorNC != null)
             _editorNC.SetShowBackgroundLines(value);

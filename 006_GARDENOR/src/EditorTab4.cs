@@ -251,55 +251,54 @@ internal sealed class EditorTab4 : IDocumentTab
     #region " Handle Toolstrip Item Properties "
 
     /// <summary>
-    /// Each Get/Set pair below forwards to a different merge-view option than its name says. For
-    /// example, AutoIndent controls visible spaces.
+    /// Each Get/Set pair below forwards to the merge-view option it names.
     /// </summary>
-    public bool GetAutoIndent()
+    public bool GetShowSpaces()
         {
         return this.editor != null && this.editor.GetShowSpaces();
         }
 
-    public void SetAutoIndent(bool value)
+    public void SetShowSpaces(bool value)
         {
         if (this.editor != null) this.editor.SetShowSpaces(value);
         }
 
-    public bool GetWordWrap()
+    public bool GetShowLineNumbers()
         {
         return this.editor != null && this.editor.GetShowLineNumbers();
         }
 
-    public void SetWordWrap(bool value)
+    public void SetShowLineNumbers(bool value)
         {
         if (this.editor != null) this.editor.SetShowLineNumbers(value);
         }
 
-    public bool GetShowLineNumbers()
+    public bool GetShowTabs()
         {
         return this.editor != null && this.editor.GetShowTabs();
         }
 
-    public void SetShowLineNumbers(bool value)
+    public void SetShowTabs(bool value)
         {
         if (this.editor != null) this.editor.SetShowTabs(value);
         }
 
-    public bool GetShowSpaces()
+    public bool GetShowEolMarkers()
         {
         return this.editor != null && this.editor.GetShowEndOfLineMarkers();
         }
 
-    public void SetShowSpaces(bool value)
+    public void SetShowEolMarkers(bool value)
         {
         if (this.editor != null) this.editor.SetShowEndOfLineMarkers(value);
         }
 
-    public bool GetShowTabs()
+    public bool GetShowBackgroundLines()
         {
         return this.editor != null && this.editor.GetShowBackgroundLines();
         }
 
-    public void SetShowTabs(bool value)
+    public void SetShowBackgroundLines(bool value)
         {
         if (this.editor != null) this.editor.SetShowBackgroundLines(value);
         }

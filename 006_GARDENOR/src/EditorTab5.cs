@@ -8,8 +8,7 @@ using global::System.Text;
 using global::System.Windows.Forms;
 
 /// <summary>
-/// One editor tab. Several accessors read or write editor properties other than the ones their
-/// names give, and CopySettingsFrom relies on each getter and setter pair using the same property,
+/// One editor tab. CopySettingsFrom relies on each getter and setter pair using the same property,
 /// so change any pair together with CopySettingsFrom.
 /// </summary>
 internal sealed class EditorTab5 : IDocumentTab
@@ -141,14 +140,14 @@ internal sealed class EditorTab5 : IDocumentTab
         return ((TextEditorControlBase)this.editor).ActiveTextAreaControl.Document;
     }
     [SpecialName]
-    public bool GetAutoIndent()
+    public bool GetShowSpaces()
     {
-        // Reads ShowSpaces, not an indent setting. CopySettingsFrom copies this value into
-        // ShowSpaces, so the pairing must stay symmetric.
+        // Reads ShowSpaces. CopySettingsFrom copies this value into ShowSpaces, so the pairing
+        // must stay symmetric.
         return this.editor != null && ((TextEditorControlBase)this.editor).ShowSpaces;
     }
     [SpecialName]
-    public void SetAutoIndent(bool value)
+    public void SetShowSpaces(bool value)
     {
         if (this.editor != null)
         {
@@ -156,14 +155,14 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool GetWordWrap()
+    public bool GetShowLineNumbers()
     {
         // Reads ShowLineNumbers. CopySettingsFrom feeds this getter into ShowLineNumbers on the
         // new tab.
         return this.editor != null && ((TextEditorControlBase)this.editor).ShowLineNumbers;
     }
     [SpecialName]
-    public void SetWordWrap(bool value)
+    public void SetShowLineNumbers(bool value)
     {
         if (this.editor != null)
         {
@@ -171,13 +170,13 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool GetShowLineNumbers()
+    public bool GetShowTabs()
     {
         // Reads ShowTabs. CopySettingsFrom feeds this getter into ShowTabs on the new tab.
         return this.editor != null && ((TextEditorControlBase)this.editor).ShowTabs;
     }
     [SpecialName]
-    public void SetShowLineNumbers(bool value)
+    public void SetShowTabs(bool value)
     {
         if (this.editor != null)
         {
@@ -373,13 +372,13 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool GetShowSpaces()
+    public bool GetShowEolMarkers()
     {
         // Reads ShowEOLMarkers, which CopySettingsFrom copies through this getter.
         return this.editor != null && ((TextEditorControlBase)this.editor).ShowEOLMarkers;
     }
     [SpecialName]
-    public void SetShowSpaces(bool value)
+    public void SetShowEolMarkers(bool value)
     {
         if (this.editor != null)
         {
@@ -486,13 +485,13 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool GetShowTabs()
+    public bool GetShowBackgroundLines()
     {
         // Reads ShowBackgroundLines, which CopySettingsFrom copies through this getter.
         return this.editor != null && ((TextEditorControlBase)this.editor).ShowBackgroundLines;
     }
     [SpecialName]
-    public void SetShowTabs(bool value)
+    public void SetShowBackgroundLines(bool value)
     {
         if (this.editor != null)
         {
@@ -703,11 +702,11 @@ internal sealed class EditorTab5 : IDocumentTab
     public void CopySettingsFrom(IDocumentTab aOrgWindow)
     {
         ((Control)this.editor).Text = aOrgWindow.GetText();
-        ((TextEditorControlBase)this.editor).ShowBackgroundLines = aOrgWindow.GetShowTabs();
-        ((TextEditorControlBase)this.editor).ShowEOLMarkers = aOrgWindow.GetShowSpaces();
-        ((TextEditorControlBase)this.editor).ShowSpaces = aOrgWindow.GetAutoIndent();
-        ((TextEditorControlBase)this.editor).ShowTabs = aOrgWindow.GetShowLineNumbers();
-        ((TextEditorControlBase)this.editor).ShowLineNumbers = aOrgWindow.GetWordWrap();
+        ((TextEditorControlBase)this.editor).ShowBackgroundLines = aOrgWindow.GetShowBackgroundLines();
+        ((TextEditorControlBase)this.editor).ShowEOLMarkers = aOrgWindow.GetShowEolMarkers();
+        ((TextEditorControlBase)this.editor).ShowSpaces = aOrgWindow.GetShowSpaces();
+        ((TextEditorControlBase)this.editor).ShowTabs = aOrgWindow.GetShowTabs();
+        ((TextEditorControlBase)this.editor).ShowLineNumbers = aOrgWindow.GetShowLineNumbers();
         ((TextEditorControlBase)this.editor).Document.HighlightingStrategy = ((TextEditorControlBase)aOrgWindow.GetEditor()).Document.HighlightingStrategy;
         ((Control)this.editor).Cursor = ((Control)aOrgWindow.GetEditor()).Cursor;
         ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.HasUnsavedChanges();
@@ -737,11 +736,11 @@ internal sealed class EditorTab5 : IDocumentTab
     }
     /// <summary>
     /// MainForm stores this setting with WrapLinesCheck, whose state it reads back through
-    /// GetShowTabs, so it sets the same property.
+    /// GetShowBackgroundLines, so it sets the same property.
     /// </summary>
     public void SetAutoSave(bool value)
     {
-        this.SetShowTabs(value);
+        this.SetShowBackgroundLines(value);
     }
     public void Validate()
     {

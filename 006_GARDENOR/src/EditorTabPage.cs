@@ -210,14 +210,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		this.editors.Focus( );
 	}
 
-	public bool GetAutoIndent()
+	public bool GetShowSpaces()
 	{
-		// Each display getter and setter here forwards to a different pane setting than its name;
-		// these read and write the show-spaces flag.
+		// Reads the show-spaces flag of the panes.
 		return this.editors != null ? this.editors.GetShowSpaces() : false;
 	}
 
-	public void SetAutoIndent( bool value )
+	public void SetShowSpaces( bool value )
 	{
 		if(this.editors != null)
 		{
@@ -225,13 +224,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool GetWordWrap()
+	public bool GetShowLineNumbers()
 	{
 		// Reads the line-number display flag of the panes.
 		return editors != null ? editors.GetShowLineNumbers() : false;
 	}
 
-	public void SetWordWrap(bool value)
+	public void SetShowLineNumbers(bool value)
 	{
 		if (editors != null)
 		{
@@ -239,13 +238,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool GetShowLineNumbers( )
+	public bool GetShowTabs( )
 	{
 		// Reads the tab-marker display flag of the panes.
 		return editors != null ? editors.GetShowTabs() : false;
 	}
 
-	public void SetShowLineNumbers( bool value )
+	public void SetShowTabs( bool value )
 	{
 		if (editors != null)
 		{
@@ -253,13 +252,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool GetShowSpaces( )
+	public bool GetShowEolMarkers( )
 	{
 		// Reads the end-of-line marker flag of the panes.
 		return editors != null ? editors.GetShowEndOfLineMarkers() : false;
 	}
 
-	public void SetShowSpaces( bool value )
+	public void SetShowEolMarkers( bool value )
 	{
 		if (editors != null)
 		{
@@ -267,13 +266,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool GetShowTabs( )
+	public bool GetShowBackgroundLines( )
 	{
 		// Reads the background-line flag of the panes.
 		return editors != null ? editors.GetShowBackgroundLines() : false;
 	}
 
-	public void SetShowTabs( bool value )
+	public void SetShowBackgroundLines( bool value )
 	{
 		if (editors != null)
 		{

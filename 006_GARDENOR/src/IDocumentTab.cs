@@ -50,25 +50,25 @@ public interface IDocumentTab
 
 	 void SetEncoding(System.Text.Encoding p0);
 
-	bool GetAutoIndent();
-
-	 void SetAutoIndent(bool p0);
-
-	bool GetWordWrap();
-
-	 void SetWordWrap(bool p0);
-
-	 bool GetShowLineNumbers();
-
-	 void SetShowLineNumbers(bool p0);
-
-	 bool GetShowSpaces();
+	bool GetShowSpaces();
 
 	 void SetShowSpaces(bool p0);
+
+	bool GetShowLineNumbers();
+
+	 void SetShowLineNumbers(bool p0);
 
 	 bool GetShowTabs();
 
 	 void SetShowTabs(bool p0);
+
+	 bool GetShowEolMarkers();
+
+	 void SetShowEolMarkers(bool p0);
+
+	 bool GetShowBackgroundLines();
+
+	 void SetShowBackgroundLines(bool p0);
 
 	 bool HasUnsavedChanges();
 
@@ -188,11 +188,11 @@ internal static class DocumentTabs
 	public static void CopyOptions(IDocumentTab tab, IDocumentTab other)
 	{
 		tab.SetText(other.GetText());
-		tab.SetShowTabs(other.GetShowTabs());
+		tab.SetShowBackgroundLines(other.GetShowBackgroundLines());
+		tab.SetShowEolMarkers(other.GetShowEolMarkers());
 		tab.SetShowSpaces(other.GetShowSpaces());
-		tab.SetAutoIndent(other.GetAutoIndent());
+		tab.SetShowTabs(other.GetShowTabs());
 		tab.SetShowLineNumbers(other.GetShowLineNumbers());
-		tab.SetWordWrap(other.GetWordWrap());
 		tab.SetUnsavedChanges(other.HasUnsavedChanges());
 	}
 }

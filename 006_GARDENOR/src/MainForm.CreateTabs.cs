@@ -366,11 +366,11 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTab5 o = new EditorTab5();
     o.Open(filename, tabName, has_ref_tabcontrol, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    // Auto indent and smart indent read the same key, so they are always on or off together. The
+    // Show spaces and smart indent read the same key, so they are always on or off together. The
     // same holds for every creator below.
-    o.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    o.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    o.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    o.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     o.SetAutoSave(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false));
     o.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     o.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
@@ -404,9 +404,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTab o = new EditorTab();
     o.Open(filename, tabName, has_ref_tabcontrol, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    o.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    o.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    o.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    o.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     o.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     o.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     o.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -448,9 +448,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTabPage new_view_type = new EditorTabPage();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -485,9 +485,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTab4 new_view_type = new EditorTab4();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -522,9 +522,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTab3 new_view_type = new EditorTab3();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -559,9 +559,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     EditorTab2 new_view_type = new EditorTab2();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -596,9 +596,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     TextEditorTab new_view_type = new TextEditorTab();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
@@ -633,9 +633,9 @@ public sealed partial class MainForm : Office2007RibbonForm
   {
     MazFileTab new_view_type = new MazFileTab();
     new_view_type.Open(filename, tabName, tab_ref_control, this.tabContextMenu, this.ProfileCombo.Text, this.settings);
-    new_view_type.SetAutoIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
+    new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
-    new_view_type.SetWordWrap(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
+    new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     new_view_type.AddClosedHandler(new EventHandler(this.OnDocumentClosed));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));

@@ -746,7 +746,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			if(activeDocument == null || activeTab == null)return;
 
 			if (activeTab.Tag != null) {
-				activeDocument.SetShowSpaces(wordWrapItem.Checked);
+				activeDocument.SetShowEolMarkers(wordWrapItem.Checked);
 			}
 		}
 
@@ -754,7 +754,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if(activeDocument == null || activeTab == null)return;
 			if (activeTab.Tag != null) {
-				activeDocument.SetWordWrap(lineNumbersItem.Checked);
+				activeDocument.SetShowLineNumbers(lineNumbersItem.Checked);
 			}
 		}
 

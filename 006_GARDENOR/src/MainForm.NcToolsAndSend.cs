@@ -676,7 +676,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        this.activeDocument.SetAutoIndent(this.StatusBarCheck.Checked);
+        this.activeDocument.SetShowSpaces(this.StatusBarCheck.Checked);
         this.activeDocument.SetIndentOption(this.StatusBarCheck.Checked);
     }
 
@@ -708,9 +708,9 @@ public sealed partial class MainForm : Office2007RibbonForm {
         this.StatusBarCheck.Enabled = true;
         this.wordWrapItem.Enabled = true;
         this.lineNumbersItem.Enabled = true;
-        this.StatusBarCheck.Checked = this.activeDocument.GetAutoIndent();
-        this.wordWrapItem.Checked = this.activeDocument.GetShowSpaces();
-        this.lineNumbersItem.Checked = this.activeDocument.GetWordWrap();
+        this.StatusBarCheck.Checked = this.activeDocument.GetShowSpaces();
+        this.wordWrapItem.Checked = this.activeDocument.GetShowEolMarkers();
+        this.lineNumbersItem.Checked = this.activeDocument.GetShowLineNumbers();
         this.ProfileExportButton.Enabled = true;
         this.ProfileResetButton.Enabled = true;
         this.BookmarkButton.Enabled = true;
@@ -735,7 +735,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             this.foldingItem.Enabled = false;
         }
 
-        this.WrapLinesCheck.Checked = this.activeDocument.GetShowTabs();
+        this.WrapLinesCheck.Checked = this.activeDocument.GetShowBackgroundLines();
         this.CommentButton.Enabled = true;
 
         DevComponents.DotNetBar.TabControl visualTabControl = this.GetTabControl(this.activeDocument);

@@ -253,18 +253,11 @@ internal sealed partial class MazFileTab : IDocumentTab {
 
     #region Editor properties
 
-    public bool GetAutoIndent() {
+    public bool GetShowSpaces() {
         return false;
     }
 
-    public void SetAutoIndent(bool value) {
-    }
-
-    public bool GetWordWrap() {
-        return false;
-    }
-
-    public void SetWordWrap(bool value) {
+    public void SetShowSpaces(bool value) {
     }
 
     public bool GetShowLineNumbers() {
@@ -274,18 +267,25 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void SetShowLineNumbers(bool value) {
     }
 
-    public bool GetShowSpaces() {
-        return false;
-    }
-
-    public void SetShowSpaces(bool value) {
-    }
-
     public bool GetShowTabs() {
         return false;
     }
 
     public void SetShowTabs(bool value) {
+    }
+
+    public bool GetShowEolMarkers() {
+        return false;
+    }
+
+    public void SetShowEolMarkers(bool value) {
+    }
+
+    public bool GetShowBackgroundLines() {
+        return false;
+    }
+
+    public void SetShowBackgroundLines(bool value) {
     }
 
     public bool HasUnsavedChanges() {

@@ -209,53 +209,53 @@ sealed class TextEditorTab : IDocumentTab {
         this.editor.Focus();
     }
 
-    public bool GetAutoIndent() {
-        // Each display getter and setter below forwards to a different editor option, as written
-        // in its body. The null checks make them return false or do nothing before Open.
+    public bool GetShowSpaces() {
+        // Each display getter and setter below forwards to the editor option it names. The null
+        // checks make them return false or do nothing before Open.
         return this.editor != null && this.editor.GetShowSpaces();
     }
 
-    public void SetAutoIndent(bool value) {
+    public void SetShowSpaces(bool value) {
         if (this.editor != null) {
             this.editor.SetShowSpaces(value);
         }
     }
 
-    public bool GetWordWrap() {
+    public bool GetShowLineNumbers() {
         return this.editor != null && this.editor.GetShowLineNumbers();
     }
 
-    public void SetWordWrap(bool value) {
+    public void SetShowLineNumbers(bool value) {
         if (this.editor != null) {
             this.editor.SetShowLineNumbers(value);
         }
     }
 
-    public bool GetShowLineNumbers() {
+    public bool GetShowTabs() {
         return this.editor != null && this.editor.GetShowTabs();
     }
 
-    public void SetShowLineNumbers(bool value) {
+    public void SetShowTabs(bool value) {
         if (this.editor != null) {
             this.editor.SetShowTabs(value);
         }
     }
 
-    public bool GetShowSpaces() {
+    public bool GetShowEolMarkers() {
         return this.editor != null && this.editor.GetShowEolMarkers();
     }
 
-    public void SetShowSpaces(bool value) {
+    public void SetShowEolMarkers(bool value) {
         if (this.editor != null) {
             this.editor.SetShowEolMarkers(value);
         }
     }
 
-    public bool GetShowTabs() {
+    public bool GetShowBackgroundLines() {
         return this.editor != null && this.editor.GetShowBackgroundLines();
     }
 
-    public void SetShowTabs(bool value) {
+    public void SetShowBackgroundLines(bool value) {
         if (this.editor != null) {
             this.editor.SetShowBackgroundLines(value);
         }
