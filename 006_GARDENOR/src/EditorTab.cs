@@ -173,7 +173,7 @@ sealed class EditorTab : IDocumentTab
 		return this;
 	}
 	
-	public void Redo()
+	public void RefreshView()
 	{
 		textEditorControl1_Main.Refresh();
 	}
@@ -203,7 +203,7 @@ sealed class EditorTab : IDocumentTab
 	{
 	}
 	
-	public bool IsModified()
+	public bool CanUndo()
 	{
 		return textEditorControl1_Main.EnableUndo;
 	}
@@ -402,7 +402,7 @@ sealed class EditorTab : IDocumentTab
 		ModifiedChanged -= handler;
 	}
 	
-	public bool IsDirty()
+	public bool Undo()
 	{
 		this.textEditorControl1_Main.Undo();
 		return true;
@@ -455,30 +455,28 @@ sealed class EditorTab : IDocumentTab
 	{
 	}
 	
-	// Hide, Save, Reload, Close and Undo2 are select all, cut, copy, paste and delete, as in the
-	// other tabs.
-	public void Hide()
+	public void SelectAll()
 	{
 		TextArea area = textEditorControl1_Main.ActiveTextAreaControl.TextArea;
 		area.SelectionManager.SetSelection(new TextLocation(0, 0), area.Document.OffsetToPosition(area.Document.TextLength));
 	}
 	
-	public void Save()
+	public void Cut()
 	{
 		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
 	}
 	
-	public void Reload()
+	public void Copy()
 	{
 		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
 	}
 	
-	public void Close()
+	public void Paste()
 	{
 		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
 	}
 	
-	public void Undo2()
+	public void DeleteSelection()
 	{
 		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
 	}

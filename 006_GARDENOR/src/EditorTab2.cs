@@ -100,7 +100,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Selects the whole document in the active pane. If the whole document is already selected, it
     /// returns without changing anything.
     /// </summary>
-    public void Hide()
+    public void SelectAll()
     {
         if (this.GetEditor() != null)
         {
@@ -131,7 +131,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Cuts the active pane's selection to the clipboard. Does nothing when there is no active
     /// editor.
     /// </summary>
-    public void Save()
+    public void Cut()
     {
         if (this.GetEditor() != null)
         {
@@ -143,7 +143,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Copies the active pane's selection to the clipboard. Does nothing when there is no active
     /// editor.
     /// </summary>
-    public void Reload()
+    public void Copy()
     {
         if (this.GetEditor() != null)
         {
@@ -154,7 +154,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Pastes the clipboard into the active pane. Does nothing when there is no active editor.
     /// </summary>
-    public void Close()
+    public void Paste()
     {
         if (this.GetEditor() != null)
         {
@@ -162,7 +162,7 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public void Redo()
+    public void RefreshView()
     {
         this.editorControl.Refresh();
     }
@@ -251,7 +251,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Reports the active editor's EnableUndo setting. Returns false when there is no active
     /// editor.
     /// </summary>
-    public bool IsModified()
+    public bool CanUndo()
     {
         return ((this.GetEditor() != null) && this.GetEditor().EnableUndo);
     }
@@ -755,7 +755,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Undoes one step in the active editor and always returns true.
     /// </summary>
-    public bool IsDirty()
+    public bool Undo()
     {
         this.GetEditor().Undo();
         return true;
@@ -832,7 +832,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Deletes the active pane's selection. Does nothing when there is no active editor.
     /// </summary>
-    public void Undo2()
+    public void DeleteSelection()
     {
         if (this.GetEditor() != null)
         {

@@ -109,7 +109,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// Selects the whole text of the focused editor. If everything is already selected, it returns
     /// early so the caret and selection are left alone.
     /// </summary>
-    public void Hide()
+    public void SelectAll()
     {
         if (GetEditor() != null)
         {
@@ -133,7 +133,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Cuts the focused editor's selection to the clipboard. Does nothing when no editor has focus.
     /// </summary>
-    public void Save()
+    public void Cut()
     {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
@@ -141,7 +141,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Copies the focused editor's selection to the clipboard.
     /// </summary>
-    public void Reload()
+    public void Copy()
     {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
@@ -149,12 +149,12 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Pastes the clipboard into the focused editor.
     /// </summary>
-    public void Close()
+    public void Paste()
     {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
     }
-    public void Redo()
+    public void RefreshView()
     {
         _editorNC.Refresh();
     }
@@ -187,7 +187,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Reports the focused editor's EnableUndo value. Returns false when no editor has focus.
     /// </summary>
-    public bool IsModified()
+    public bool CanUndo()
     {
         return GetEditor() == null ? false : GetEditor().EnableUndo;
     }
@@ -483,7 +483,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Calls Undo on the focused editor and always returns true. Throws if no editor has focus.
     /// </summary>
-    public bool IsDirty()
+    public bool Undo()
     {
         GetEditor().Undo();
         return true;
@@ -594,7 +594,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// <summary>
     /// Deletes the active pane's selection. Does nothing when there is no active editor.
     /// </summary>
-    public void Undo2()
+    public void DeleteSelection()
     {
         if (this.GetEditor() != null)
         {

@@ -133,7 +133,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// selected or the first selection differs from (0,0) to the end, so running it twice has no
     /// further effect.
     /// </summary>
-    public void Hide()
+    public void SelectAll()
         {
         if (GetEditor() != null)
             {
@@ -164,7 +164,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Cuts the selection of the active pane to the clipboard.
     /// </summary>
-    public void Save()
+    public void Cut()
         {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
@@ -173,7 +173,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Copies the selection of the active pane to the clipboard.
     /// </summary>
-    public void Reload()
+    public void Copy()
         {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
@@ -182,16 +182,16 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Pastes the clipboard into the active pane.
     /// </summary>
-    public void Close()
+    public void Paste()
         {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
         }
 
     /// <summary>
-    /// Only repaints the view. No edit is redone.
+    /// Only repaints the view.
     /// </summary>
-    public void Redo()
+    public void RefreshView()
         {
         this.editor.Refresh();
         }
@@ -214,7 +214,7 @@ internal sealed class EditorTab4 : IDocumentTab
         SetUnsavedChanges(false);
         }
 
-    public bool IsModified()
+    public bool CanUndo()
         {
         // Reports whether undo is enabled on the active pane, not whether the text changed.
         return GetEditor() != null && GetEditor().EnableUndo;
@@ -231,7 +231,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Deletes the selection of the active pane.
     /// </summary>
-    public void Undo2()
+    public void DeleteSelection()
         {
         if (GetEditor() != null)
             GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
@@ -240,7 +240,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Performs an Undo Action on the active editor
     /// </summary>
-    public bool IsDirty()
+    public bool Undo()
         {
         if (GetEditor() != null)
             GetEditor().Undo();

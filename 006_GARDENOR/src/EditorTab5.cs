@@ -301,7 +301,7 @@ internal sealed class EditorTab5 : IDocumentTab
             this.colorLineHandler(sender, lineNumber, ref brush);
         }
     }
-    public void Hide()
+    public void SelectAll()
     {
         if (this.editor != null)
         {
@@ -321,21 +321,21 @@ internal sealed class EditorTab5 : IDocumentTab
             ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SetDesiredColumn();
         }
     }
-    public void Save()
+    public void Cut()
     {
         if (this.editor != null)
         {
             ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
         }
     }
-    public void Reload()
+    public void Copy()
     {
         if (this.editor != null)
         {
             ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
         }
     }
-    public void Close()
+    public void Paste()
     {
         if (this.editor != null)
         {
@@ -364,7 +364,7 @@ internal sealed class EditorTab5 : IDocumentTab
             ((TextEditorControlBase)this.editor).LoadFile(filename, false, true);
         }
     }
-    public void Redo()
+    public void RefreshView()
     {
         if (this.editor != null)
         {
@@ -499,7 +499,7 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public bool IsModified()
+    public bool CanUndo()
     {
         // Reports the control's EnableUndo flag, not whether the text changed.
         return this.editor != null && this.editor.EnableUndo;
@@ -597,7 +597,7 @@ internal sealed class EditorTab5 : IDocumentTab
         }
         while (drawWordHandler != drawWordHandler2);
     }
-    public void Undo2()
+    public void DeleteSelection()
     {
         if (this.editor != null)
         {
@@ -622,7 +622,7 @@ internal sealed class EditorTab5 : IDocumentTab
             ((TextEditorControlBase)this.editor).Encoding = value;
         }
     }
-    public bool IsDirty()
+    public bool Undo()
     {
         if (this.editor != null)
         {

@@ -116,7 +116,7 @@ internal sealed class EditorTabPage : IDocumentTab
 	{
 	}
 
-	public void Hide( )
+	public void SelectAll( )
 	{
 		if(GetEditor() != null)
 		{
@@ -146,7 +146,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Save( )
+	public void Cut( )
 	{
 		if(GetEditor() != null)
 		{
@@ -156,7 +156,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Reload( )
+	public void Copy( )
 	{
 		if(GetEditor() != null)
 		{
@@ -165,7 +165,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Close( )
+	public void Paste( )
 	{
 		if(GetEditor() != null)
 		{
@@ -174,7 +174,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Redo( )
+	public void RefreshView( )
 	{
 		editors.Refresh( );
 	}
@@ -198,7 +198,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		SetUnsavedChanges(false);
 	}
 
-	public bool IsModified()
+	public bool CanUndo()
 	{
 		// Returns the focused pane's EnableUndo setting, or false when no pane has focus.
 		return GetEditor() != null ? GetEditor().EnableUndo : false;
@@ -525,7 +525,7 @@ internal sealed class EditorTabPage : IDocumentTab
 	}
 
 
-	public void Undo2( )
+	public void DeleteSelection( )
 	{
 		if(GetEditor() != null)
 		{
@@ -555,7 +555,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public bool IsDirty( )
+	public bool Undo( )
 	{
 		// Undoes one step in the focused pane as a side effect; the result is always true.
 		if(GetEditor( ) != null)

@@ -22,17 +22,17 @@ public interface IDocumentTab
 
 	void Show2();
 
-	void Hide();
+	void SelectAll();
 
-	void Save();
+	void Cut();
 
-	void Reload();
+	void Copy();
 
-	void Close();
+	void Paste();
 
-	void Undo2();
+	void DeleteSelection();
 
-	void Redo();
+	void RefreshView();
 
 	 void OpenFile(string p0);
 
@@ -42,7 +42,7 @@ public interface IDocumentTab
 
 	void ShowPrintPreview();
 
-	bool IsModified();
+	bool CanUndo();
 
 	void ResetModified();
 
@@ -152,9 +152,9 @@ public interface IDocumentTab
 	 void RemoveModifiedChangedHandler(EventHandler p0);
 
 	/// <summary>
-	/// This is a separate member from IsModified. Keep both if the interface changes.
+	/// This is a separate member from CanUndo. Keep both if the interface changes.
 	/// </summary>
-	bool IsDirty();
+	bool Undo();
 
 	void Dispose2();
 

@@ -93,7 +93,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
 
         // Everything below needs an active document.
-        SelectAllButton.Enabled = activeDocument.IsModified();
+        SelectAllButton.Enabled = activeDocument.CanUndo();
 
         TextEditorControlBase editor = activeDocument.GetEditor();
         if (editor != null)

@@ -65,7 +65,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.activeDocument.GetEditor().Document.FoldingManager.FoldingStrategy = strategy;
                 // Passing null makes the folding manager recompute folds for the whole document.
                 this.activeDocument.GetEditor().Document.FoldingManager.UpdateFoldings((string)null, null);
-                this.activeDocument.Redo();
+                this.activeDocument.RefreshView();
             }
         }
 

@@ -321,7 +321,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
         TextEditorControl editor = activeDocument.GetEditor();
         editor.Document.Insert(editor.Document.PositionToOffset(editor.ActiveTextAreaControl.Caret.Position), form.FirstOutput);
-        activeDocument.Redo();
+        activeDocument.RefreshView();
     }
 
     #endregion

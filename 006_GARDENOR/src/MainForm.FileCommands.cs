@@ -650,7 +650,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		private void OnUndoClicked(object sender, EventArgs e)
 		{
 			if (activeDocument == null || activeTab == null) return;
-			activeDocument.IsDirty();
+			activeDocument.Undo();
 			RefreshCommandStates();
 		}
 
@@ -658,7 +658,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
-				activeDocument.Save();
+				activeDocument.Cut();
 				RefreshCommandStates();
 			}
 		}
@@ -667,7 +667,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
-				activeDocument.Reload();
+				activeDocument.Copy();
 				RefreshCommandStates();
 			}
 		}
@@ -676,7 +676,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
-				activeDocument.Close();
+				activeDocument.Paste();
 				RefreshCommandStates();
 			}
 		}
@@ -685,7 +685,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
-				activeDocument.Undo2();
+				activeDocument.DeleteSelection();
 				RefreshCommandStates();
 			}
 		}
@@ -694,7 +694,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
-				activeDocument.Hide();
+				activeDocument.SelectAll();
 				RefreshCommandStates();
 			}
 		}
@@ -762,7 +762,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if(activeDocument == null || activeTab == null)return;
 			if (activeTab.Tag != null) {
-				activeDocument.Redo();
+				activeDocument.RefreshView();
 			}
 		}
 
@@ -805,7 +805,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				at.Description = ProfileCombo.Text;
 				activeTab.Tag = at;
 				if (activeDocument != null) {
-					activeDocument.Redo();
+					activeDocument.RefreshView();
 				}
 			}
 

@@ -127,7 +127,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 // With the strategy cleared, this update removes the existing fold markers.
                 activeDocument.GetEditor().Document.FoldingManager.UpdateFoldings(null);
             }
-            activeDocument.Redo();
+            activeDocument.RefreshView();
         }
     }
 
@@ -454,7 +454,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
 
         activeDocument.SetShowLineNumbers(WrapLinesCheck.Checked);
-        activeDocument.Redo();
+        activeDocument.RefreshView();
     }
 
     private void OpenWebsite(object sender, EventArgs e)

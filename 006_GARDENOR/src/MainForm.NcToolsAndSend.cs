@@ -667,8 +667,8 @@ public sealed partial class MainForm : Office2007RibbonForm {
             this.ApplyDocumentSettings(this.activeDocument);
         }
 
-        // Redo is called on the document after the highlighter changes.
-        this.activeDocument.Redo();
+        // The document's view is refreshed after the highlighter changes.
+        this.activeDocument.RefreshView();
     }
 
     private void ApplyLineOptions(object sender, EventArgs e) {

@@ -51,6 +51,6 @@ public sealed partial class MainForm
             }
         }
         activeDocument.GetEditor().ActiveTextAreaControl.TextArea.InsertString(text);
-        activeDocument.Redo();
+        activeDocument.RefreshView();
     }
 }

@@ -542,7 +542,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 		// Both toggle items mirror whether a mark is currently set.
 		SqlExplainButton.Checked = (bookmarkLocation.Column != -1);
 		ExportJsonItem.Checked = (SqlExplainButton.Checked);
-		activeDocument.Redo();
+		activeDocument.RefreshView();
 	}
 	protected override void Dispose(bool disposing)
 	{

@@ -236,8 +236,8 @@ internal sealed partial class MazFileTab : IDocumentTab {
 
     }
 
-    public bool IsModified() {
-        // The view is read-only, so the tab never reports edits even though IsDirty returns true.
+    public bool CanUndo() {
+        // The view is read-only, so there is never anything to undo, even though Undo returns true.
         return false;
     }
 
@@ -445,7 +445,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     }
     #endregion
 
-    public bool IsDirty() {
+    public bool Undo() {
         return true;
     }
 
@@ -453,19 +453,19 @@ internal sealed partial class MazFileTab : IDocumentTab {
     // The view holds no editable text, so the edit commands (select all, cut, copy, paste,
     // delete), printing, saving and taking over another tab do nothing here.
 
-    public void Hide() {
+    public void SelectAll() {
     }
 
-    public void Save() {
+    public void Cut() {
     }
 
-    public void Reload() {
+    public void Copy() {
     }
 
-    public void Close() {
+    public void Paste() {
     }
 
-    public void Undo2() {
+    public void DeleteSelection() {
     }
 
     public void Print() {
@@ -511,7 +511,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     }
     #endregion
 
-    public void Redo() {
+    public void RefreshView() {
         mzDraw.Refresh();
     }
 

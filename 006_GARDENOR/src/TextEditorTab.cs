@@ -107,7 +107,7 @@ sealed class TextEditorTab : IDocumentTab {
     //
     // Zusammenfassung:
     //     select the whole text
-    public void Hide() {
+    public void SelectAll() {
         if (this.GetEditor() != null) {
             TextArea textArea = this.GetEditor().ActiveTextAreaControl.TextArea;
             // Auto-clear is turned off so that moving the caret below does not drop the selection
@@ -138,21 +138,21 @@ sealed class TextEditorTab : IDocumentTab {
     //
     // Zusammenfassung:
     //     cut selected text
-    public void Save() {
+    public void Cut() {
         if (this.GetEditor() != null) {
             // Acts on the active editor only, and only when one exists.
             this.GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
         }
     }
 
-    public void Reload() {
+    public void Copy() {
         if (this.GetEditor() != null) {
             // Copies the selection of the active editor to the clipboard.
             this.GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
         }
     }
 
-    public void Close() {
+    public void Paste() {
         if (this.GetEditor() != null) {
             // Pastes into the active editor, replacing any selection.
             this.GetEditor().ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
@@ -162,12 +162,12 @@ sealed class TextEditorTab : IDocumentTab {
     //
     // Zusammenfassung:
     //     refresh the underlying control
-    public void Redo() {
+    public void RefreshView() {
         // Throws if Open has not been called yet, since the editor is still null.
         this.editor.Refresh();
     }
 
-    public void Undo2() {
+    public void DeleteSelection() {
     }
 
     #region Datei
@@ -199,7 +199,7 @@ sealed class TextEditorTab : IDocumentTab {
         editor.EndUndoGroup();
     }
 
-    public bool IsModified() {
+    public bool CanUndo() {
         // Returns false when there is no active editor, otherwise the editor's EnableUndo flag.
         return this.GetEditor() != null && this.GetEditor().EnableUndo;
     }
@@ -559,7 +559,7 @@ sealed class TextEditorTab : IDocumentTab {
         this.GetEditor().Encoding = value;
     }
 
-    public bool IsDirty() {
+    public bool Undo() {
         // Always true, whatever the editor state.
         return true;
     }
