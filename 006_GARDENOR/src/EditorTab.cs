@@ -443,15 +443,15 @@ sealed class EditorTab : IDocumentTab
 	}
 	
 	// Split views exist only in EditorTab5.
-	public void Activate()
+	public void ToggleSplit()
 	{
 	}
 	
-	public void Deactivate()
+	public void SplitVertically()
 	{
 	}
 	
-	public void Show2()
+	public void Unsplit()
 	{
 	}
 	

@@ -74,15 +74,15 @@ internal sealed class EditorTab2 : IDocumentTab
         return this;
     }
 
-    public void Activate()
+    public void ToggleSplit()
     {
     }
 
-    public void Deactivate()
+    public void SplitVertically()
     {
     }
 
-    public void Show2()
+    public void Unsplit()
     {
     }
 

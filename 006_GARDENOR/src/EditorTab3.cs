@@ -95,13 +95,13 @@ internal sealed class EditorTab3 : IDocumentTab
         return this;
     }
 
-    public void Activate()
+    public void ToggleSplit()
     {
     }
-    public void Deactivate()
+    public void SplitVertically()
     {
     }
-    public void Show2()
+    public void Unsplit()
     {
     }
 

@@ -118,11 +118,11 @@ internal sealed class EditorTab4 : IDocumentTab
 
     #region Necessary but not implemented
 
-    public void Activate() { }
+    public void ToggleSplit() { }
 
-    public void Deactivate() { }
+    public void SplitVertically() { }
 
-    public void Show2() { }
+    public void Unsplit() { }
 
     #endregion
 

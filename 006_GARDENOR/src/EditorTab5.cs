@@ -117,7 +117,7 @@ internal sealed class EditorTab5 : IDocumentTab
         this.tabControl = TabControl;
         return this;
     }
-    public void Activate()
+    public void ToggleSplit()
     {
         if (this.editor != null)
         {
@@ -126,7 +126,7 @@ internal sealed class EditorTab5 : IDocumentTab
             this.editor.Split();
         }
     }
-    public void Deactivate()
+    public void SplitVertically()
     {
         if (this.editor != null)
         {
@@ -418,7 +418,7 @@ internal sealed class EditorTab5 : IDocumentTab
     public void ShowPrintPreview()
     {
     }
-    public void Show2()
+    public void Unsplit()
     {
         if (this.editor != null)
         {

@@ -104,15 +104,15 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Activate( )
+	public void ToggleSplit( )
 	{
 	}
 
-	public void Deactivate( )
+	public void SplitVertically( )
 	{
 	}
 
-	public void Show2( )
+	public void Unsplit( )
 	{
 	}
 

@@ -16,11 +16,11 @@ public interface IDocumentTab
 	/// tab.
 	/// </summary>
 	IDocumentTab Open(string p0, string p1, DevComponents.DotNetBar.TabControl p2, System.Windows.Forms.ContextMenuStrip p3, string p4, GARDENOR.cSettings p5);
-	void Activate();
+	void ToggleSplit();
 
-	void Deactivate();
+	void SplitVertically();
 
-	void Show2();
+	void Unsplit();
 
 	void SelectAll();
 

@@ -93,20 +93,20 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         SqlExecuteButton.Checked = FindDataView(tab) != null;
     }
 
-    /// <summary>Divide, beside Split (RefreshActiveDocument).</summary>
+    /// <summary>SplitVertically, beside ToggleSplit (RefreshActiveDocument).</summary>
     private void OnExportPdfClicked(object sender, EventArgs e)
     {
         if (activeDocument == null || activeTab == null)
             return;
-        activeDocument.Deactivate();
+        activeDocument.SplitVertically();
     }
 
-    /// <summary>NoSplit, beside Split (RefreshActiveDocument).</summary>
+    /// <summary>Unsplit, beside ToggleSplit (RefreshActiveDocument).</summary>
     private void OnExportTextClicked(object sender, EventArgs e)
     {
         if (activeDocument == null || activeTab == null)
             return;
-        activeDocument.Show2();
+        activeDocument.Unsplit();
     }
 
     #endregion

@@ -392,7 +392,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             return;
         }
 
-        this.activeDocument.Activate();
+        this.activeDocument.ToggleSplit();
     }
 
     private void OnTabStripAction(object sender, TabStripActionEventArgs e)

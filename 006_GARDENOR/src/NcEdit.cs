@@ -195,13 +195,13 @@ internal sealed partial class MazFileTab : IDocumentTab {
         return this;
     }
 
-    public void Activate() {
+    public void ToggleSplit() {
     }
 
-    public void Deactivate() {
+    public void SplitVertically() {
     }
 
-    public void Show2() {
+    public void Unsplit() {
     }
 
     public void OpenFile(string ncfilename) {

@@ -95,13 +95,13 @@ sealed class TextEditorTab : IDocumentTab {
         return this;
     }
 
-    public void Activate() {
+    public void ToggleSplit() {
     }
 
-    public void Deactivate() {
+    public void SplitVertically() {
     }
 
-    public void Show2() {
+    public void Unsplit() {
     }
 
     //
