@@ -208,7 +208,7 @@ sealed class EditorTab : IDocumentTab
 		return textEditorControl1_Main.EnableUndo;
 	}
 	
-	public void ResetModified()
+	public void FocusEditor()
 	{
 		textEditorControl1_Main.Focus();
 	}

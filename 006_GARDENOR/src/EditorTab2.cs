@@ -256,7 +256,7 @@ internal sealed class EditorTab2 : IDocumentTab
         return ((this.GetEditor() != null) && this.GetEditor().EnableUndo);
     }
 
-    public void ResetModified()
+    public void FocusEditor()
     {
         this.editorControl.Focus();
     }

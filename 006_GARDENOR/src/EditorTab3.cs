@@ -191,7 +191,7 @@ internal sealed class EditorTab3 : IDocumentTab
     {
         return GetEditor() == null ? false : GetEditor().EnableUndo;
     }
-    public void ResetModified()
+    public void FocusEditor()
     {
         _editorNC.Focus();
     }

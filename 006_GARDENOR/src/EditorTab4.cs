@@ -223,7 +223,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Only moves focus to the merge view.
     /// </summary>
-    public void ResetModified()
+    public void FocusEditor()
         {
         this.editor.Focus();
         }

@@ -477,7 +477,7 @@ internal sealed class EditorTab5 : IDocumentTab
     public void SetPrintDocument(global::System.Drawing.Printing.PrintDocument value)
     {
     }
-    public void ResetModified()
+    public void FocusEditor()
     {
         if (this.editor != null)
         {

@@ -204,7 +204,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		return GetEditor() != null ? GetEditor().EnableUndo : false;
 	}
 
-	public void ResetModified( )
+	public void FocusEditor( )
 	{
 		// Only moves focus to the panes; the change baseline is left as it is.
 		this.editors.Focus( );

@@ -44,7 +44,7 @@ public interface IDocumentTab
 
 	bool CanUndo();
 
-	void ResetModified();
+	void FocusEditor();
 
 	System.Text.Encoding GetEncoding();
 

@@ -79,7 +79,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
 
         /// <summary>
         /// Replaces the active document with a plain untitled document tab holding the same content
-        /// and end-of-line setting, then removes the old tab. The order matters: the replacement is
+        /// and unsaved-changes state, then removes the old tab. The order matters: the replacement is
         /// created and its tag updated before the old tab is removed, so the selection moves onto
         /// the new tab.
         /// </summary>
@@ -105,7 +105,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeDocument = newDocument;
                     this.activeTab = this.documentTabs.SelectedTab;
                     // The copied content would otherwise mark the new tab as modified.
-                    newDocument.ResetModified();
+                    newDocument.FocusEditor();
                     this.ActivateDocument(newDocument);
                     return;
                 }
@@ -124,7 +124,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.secondaryTabs.Refresh();
                     this.activeDocument = newDocument2;
                     this.activeTab = this.documentTabs.SelectedTab;
-                    newDocument2.ResetModified();
+                    newDocument2.FocusEditor();
                     this.ActivateDocument(newDocument2);
                     return;
                 }
@@ -195,7 +195,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeTab = this.documentTabs.SelectedTab;
                     this.documentTabs.Refresh();
                     this.secondaryTabs.Refresh();
-                    newDocument3.ResetModified();
+                    newDocument3.FocusEditor();
                     this.ActivateDocument(newDocument3);
                     return;
                 }
@@ -214,7 +214,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.secondaryTabs.Refresh();
                     this.activeDocument = newDocument4;
                     this.activeTab = this.documentTabs.SelectedTab;
-                    newDocument4.ResetModified();
+                    newDocument4.FocusEditor();
                     this.ActivateDocument(newDocument4);
                     return;
                 }
@@ -305,7 +305,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.secondaryTabs.Refresh();
                 this.activeDocument = newDocument;
                 this.activeTab = this.documentTabs.SelectedTab;
-                newDocument.ResetModified();
+                newDocument.FocusEditor();
                 this.ActivateDocument(newDocument);
                 this.UpdateMenuState();
                 this.RefreshCommandStates();
@@ -578,7 +578,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.secondaryTabs.Refresh();
                 this.activeDocument = newDocument;
                 this.activeTab = this.documentTabs.SelectedTab;
-                newDocument.ResetModified();
+                newDocument.FocusEditor();
                 this.ActivateDocument(newDocument);
                 this.UpdateMenuState();
                 this.RefreshCommandStates();

@@ -859,7 +859,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         activeDocument = ThisTextEditor;
         activeTab = secondaryTabs.SelectedTab;
 
-        ThisTextEditor.ResetModified();
+        ThisTextEditor.FocusEditor();
         AttachDocument(ThisTextEditor);
 
         activeTab.AttachedControl.Focus();
@@ -918,7 +918,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             secondaryTabs.Width = 0;
         }
 
-        ThisTextEditor.ResetModified();
+        ThisTextEditor.FocusEditor();
         AttachDocument(ThisTextEditor);
 
         activeTab.AttachedControl.Focus();

@@ -123,7 +123,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						tag.Document = editorTab;
 						// Reset after loading and styling, so setup alone does not leave the tab
 						// marked as modified.
-						editorTab.ResetModified();
+						editorTab.FocusEditor();
 					}
 				}
 				result = editorTab;
@@ -221,7 +221,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 							tag.Description = ProfileCombo.Text;
 							tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
 							tag.Document = result;
-							singleTab.ResetModified();
+							singleTab.FocusEditor();
 						}
 						else
 						{
@@ -440,7 +440,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			}
 			plainTab.SetUnsavedChanges(false);
 			tag.Document = plainTab;
-			plainTab.ResetModified();
+			plainTab.FocusEditor();
 			result = plainTab;
 		}
 		if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136789), true))
@@ -564,7 +564,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				ncDBGrid.SetEncoding(Encoding.GetEncoding(1252));
 				ncDBGrid.OpenFile(filePath);
 				ncDBGrid.SetUnsavedChanges(false);
-				ncDBGrid.ResetModified();
+				ncDBGrid.FocusEditor();
 				DocumentTag openedTs = (DocumentTag)tabControl.SelectedTab.Tag;
 				openedTs.FilePath = filePath;
 				openedTs.IsChanged = true;
@@ -626,7 +626,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			tooltipManager.SetSuperTooltip(tabControl.SelectedTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, DbDir.clsFunctions.MakeToolTip(filePath), null, null, eTooltipColor.Lemon));
 
 			ncTab.SetUnsavedChanges(false);
-			ncTab.ResetModified();
+			ncTab.FocusEditor();
 			if (settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136789), true))
 			{
 				ApplyHighlighting(null, null);

@@ -460,9 +460,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 this.activeDocument = this.CreateUntitledDocumentTab(this.language.GetText(StringResources.GetResourceString(-753103069)), this.documentTabs);
                 this.activeDocument.SetUnsavedChanges(false);
                 this.ApplyDocumentSettings(this.activeDocument);
-                // The new blank document starts unmodified, so closing it at once asks no
-                // question.
-                this.activeDocument.ResetModified();
+                // The new blank document was marked unmodified above, so closing it at once asks
+                // no question.
+                this.activeDocument.FocusEditor();
             }
             else if (fileCount > 1)
             {
@@ -684,14 +684,14 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             {
                 // The tab title is the file-name part of the converted directory name.
                 EditorTab5 editorTab = this.CreateUntitledDocumentTab(Path.GetFileName(DbDir.clsFunctions.GDBDIRNametoName(dbDirName)), this.documentTabs);
-                // This tab shows end-of-line marks, unlike the template path, which turns them
-                // off.
+                // This tab starts marked as unsaved, unlike the template path, which clears the
+                // mark.
                 editorTab.SetUnsavedChanges(true);
-                editorTab.ResetModified();
+                editorTab.FocusEditor();
 
                 DocumentTag documentTag = (DocumentTag)this.GetTabItem(editorTab).Tag;
-                // Marked changed right after ResetModified, so the tag records a change even
-                // though the editor holds no edits.
+                // The tag is marked changed as well, so it records a change even though the
+                // editor holds no edits.
                 documentTag.IsChanged = true;
                 documentTag.FilePath = dbDirName;
                 // If the path does not exist, File.GetLastWriteTimeUtc returns a fixed placeholder

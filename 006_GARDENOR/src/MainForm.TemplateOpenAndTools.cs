@@ -23,8 +23,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 		string EncMode = ProfileCombo.Text;
 		DevComponents.DotNetBar.TabControl tabStrip = documentTabs;
 		DocumentTag tpl;
-		// Modes 10 and 20 mark the tag as changed and rely on ResetModified afterwards so the
-		// editor itself starts unmodified.
+		// Modes 10 and 20 mark both the tag and the editor as changed, then focus the editor.
 		if ((OpenMode == 10)) {
 			if ((FilePath == null)) {
 				return null;
@@ -50,7 +49,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			secondaryTabs.Refresh();
 			activeDocument = frmTextEditor;
 			activeTab = documentTabs.SelectedTab;
-			frmTextEditor.ResetModified();
+			frmTextEditor.FocusEditor();
 			documentTabs.Refresh();
 			UpdateMenuState();
 			RefreshCommandStates();
@@ -77,7 +76,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			secondaryTabs.Refresh();
 			activeDocument = frmRichEditor;
 			activeTab = documentTabs.SelectedTab;
-			frmRichEditor.ResetModified();
+			frmRichEditor.FocusEditor();
 			documentTabs.Refresh();
 			UpdateMenuState();
 			RefreshCommandStates();
@@ -126,7 +125,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				tpl.Description = ProfileCombo.Text;
 				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
 				tpl.Document = frmTextEditor;
-				frmTextEditor.ResetModified();
+				frmTextEditor.FocusEditor();
 				return frmTextEditor;
 			} else {
 				if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {

@@ -247,7 +247,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     /// <summary>
     /// Nothing can be modified here, so this call only moves focus back to the view.
     /// </summary>
-    public void ResetModified() {
+    public void FocusEditor() {
         mzDraw.Focus();
     }
 

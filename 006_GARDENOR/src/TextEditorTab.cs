@@ -204,7 +204,7 @@ sealed class TextEditorTab : IDocumentTab {
         return this.GetEditor() != null && this.GetEditor().EnableUndo;
     }
 
-    public void ResetModified() {
+    public void FocusEditor() {
         // Moves input focus to the side-by-side editor.
         this.editor.Focus();
     }
