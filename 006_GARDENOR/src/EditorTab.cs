@@ -199,7 +199,7 @@ sealed class EditorTab : IDocumentTab
 		}
 	}
 	
-	public void Print()
+	public void BeginUndoGroup()
 	{
 	}
 	
@@ -481,7 +481,7 @@ sealed class EditorTab : IDocumentTab
 		textEditorControl1_Main.ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
 	}
 	
-	public void ShowPrintPreview()
+	public void EndUndoGroup()
 	{
 	}
 	

@@ -840,11 +840,11 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public void Print()
+    public void BeginUndoGroup()
     {
     }
 
-    public void ShowPrintPreview()
+    public void EndUndoGroup()
     {
     }
 

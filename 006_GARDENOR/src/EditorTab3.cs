@@ -173,13 +173,13 @@ internal sealed class EditorTab3 : IDocumentTab
     }
 
     /// <summary>
-    /// Must be paired with ShowPrintPreview, which closes the undo group opened here.
+    /// Must be paired with EndUndoGroup, which closes the undo group opened here.
     /// </summary>
-    public void Print()
+    public void BeginUndoGroup()
     {
         _editorNC.BeginUndoGroup();
     }
-    public void ShowPrintPreview()
+    public void EndUndoGroup()
     {
         _editorNC.EndUndoGroup();
     }

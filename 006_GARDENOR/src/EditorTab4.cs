@@ -635,11 +635,11 @@ internal sealed class EditorTab4 : IDocumentTab
             this.tabControlPanel.Dispose();
         }
 
-    public void Print()
+    public void BeginUndoGroup()
     {
     }
 
-    public void ShowPrintPreview()
+    public void EndUndoGroup()
     {
     }
 

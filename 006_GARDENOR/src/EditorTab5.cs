@@ -412,10 +412,10 @@ internal sealed class EditorTab5 : IDocumentTab
             ((Control)this.editor).Text = value;
         }
     }
-    public void Print()
+    public void BeginUndoGroup()
     {
     }
-    public void ShowPrintPreview()
+    public void EndUndoGroup()
     {
     }
     public void Unsplit()

@@ -644,11 +644,11 @@ internal sealed class EditorTabPage : IDocumentTab
 		}
 	}
 
-	public void Print()
+	public void BeginUndoGroup()
 	{
 	}
 
-	public void ShowPrintPreview()
+	public void EndUndoGroup()
 	{
 	}
 

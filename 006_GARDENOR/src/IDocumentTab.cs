@@ -38,9 +38,9 @@ public interface IDocumentTab
 
 	 void SaveFile2(string p0);
 
-	void Print();
+	void BeginUndoGroup();
 
-	void ShowPrintPreview();
+	void EndUndoGroup();
 
 	bool CanUndo();
 

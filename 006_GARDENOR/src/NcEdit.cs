@@ -451,7 +451,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
 
     #region Read-only view
     // The view holds no editable text, so the edit commands (select all, cut, copy, paste,
-    // delete), printing, saving and taking over another tab do nothing here.
+    // delete), undo grouping, saving and taking over another tab do nothing here.
 
     public void SelectAll() {
     }
@@ -468,10 +468,10 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void DeleteSelection() {
     }
 
-    public void Print() {
+    public void BeginUndoGroup() {
     }
 
-    public void ShowPrintPreview() {
+    public void EndUndoGroup() {
     }
 
     public void SaveFile2(string filename) {

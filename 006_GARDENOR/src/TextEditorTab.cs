@@ -190,12 +190,12 @@ sealed class TextEditorTab : IDocumentTab {
     }
     #endregion
 
-    public void Print() {
-        // Begin and end group calls on the editor must be paired, Print before ShowPrintPreview.
+    public void BeginUndoGroup() {
+        // Begin and end group calls on the editor must be paired, BeginUndoGroup before EndUndoGroup.
         editor.BeginUndoGroup();
     }
 
-    public void ShowPrintPreview() {
+    public void EndUndoGroup() {
         editor.EndUndoGroup();
     }
 
