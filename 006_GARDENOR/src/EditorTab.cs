@@ -595,11 +595,11 @@ sealed class EditorTab : IDocumentTab
 		}
 	}
 	
-	public void Validate()
+	public void InsertSharedEntry()
 	{
 	}
 	
-	public bool IsValid()
+	public bool CanInsertSharedEntry()
 	{
 		return false;
 	}

@@ -887,7 +887,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Forwards to the control's InsertFromDialog.
     /// </summary>
-    public void Validate()
+    public void InsertSharedEntry()
     {
         this.editorControl.InsertFromDialog();
     }
@@ -895,7 +895,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Always true. No state is checked.
     /// </summary>
-    public bool IsValid()
+    public bool CanInsertSharedEntry()
     {
         return true;
     }

@@ -638,14 +638,14 @@ internal sealed class EditorTab3 : IDocumentTab
         this.SetSmartIndent(value);
     }
 
-    public void Validate()
+    public void InsertSharedEntry()
     {
         _editorNC.InsertSnippet();
     }
     /// <summary>
     /// True only when both the left and the right insert templates are non-empty.
     /// </summary>
-    public bool IsValid()
+    public bool CanInsertSharedEntry()
     {
         return !string.IsNullOrEmpty(_editorNC.LeftInsertTemplate) && !string.IsNullOrEmpty(_editorNC.RightInsertTemplate);
     }

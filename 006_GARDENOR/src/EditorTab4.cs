@@ -682,12 +682,12 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Inserts a shared line into the merge view.
     /// </summary>
-    public void Validate()
+    public void InsertSharedEntry()
         {
         this.editor.InsertMarkers();
         }
 
-    public bool IsValid()
+    public bool CanInsertSharedEntry()
         {
         return true;
         }

@@ -742,10 +742,10 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         this.SetShowBackgroundLines(value);
     }
-    public void Validate()
+    public void InsertSharedEntry()
     {
     }
-    public bool IsValid()
+    public bool CanInsertSharedEntry()
     {
         // Always false.
         return false;

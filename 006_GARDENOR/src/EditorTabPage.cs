@@ -688,13 +688,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		this.SetSmartIndent(value);
 	}
 
-	public void Validate()
+	public void InsertSharedEntry()
 	{
-		// Inserts markers into the panes; IsValid below always reports true regardless.
+		// Inserts markers into the panes; CanInsertSharedEntry below always reports true regardless.
 		editors.InsertMarkers();
 	}
 
-	public bool IsValid()
+	public bool CanInsertSharedEntry()
 	{
 		return true;
 	}

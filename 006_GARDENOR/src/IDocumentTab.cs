@@ -172,9 +172,9 @@ public interface IDocumentTab
 
 	void SetIndentOption(bool p0);
 
-	 void Validate();
+	 void InsertSharedEntry();
 
-	bool IsValid();
+	bool CanInsertSharedEntry();
 }
 
 /// <summary>

@@ -433,7 +433,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
         SnippetTab.Visible = true;
         ribbon.Refresh();
-        ProjectNewButton.Enabled = activeDocument.IsValid();
+        ProjectNewButton.Enabled = activeDocument.CanInsertSharedEntry();
         RecordMacroButton.Enabled = true;
         SaveMacroButton.Enabled = false;
         StopMacroButton.Enabled = false;

@@ -528,7 +528,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
 
         private void RefreshActiveDocument2(object sender, EventArgs e)
         {
-            this.activeDocument.Validate();
+            this.activeDocument.InsertSharedEntry();
         }
 
         /// <summary>

@@ -524,10 +524,10 @@ internal sealed partial class MazFileTab : IDocumentTab {
             tcpcEditor.Dispose();
     }
 
-    public void Validate() {
+    public void InsertSharedEntry() {
     }
 
-    public bool IsValid() {
+    public bool CanInsertSharedEntry() {
         return false;
     }
 }

@@ -589,9 +589,9 @@ sealed class TextEditorTab : IDocumentTab {
         this.SetSmartIndent(value);
     }
 
-    public void Validate() { }
+    public void InsertSharedEntry() { }
 
-    public bool IsValid() {
+    public bool CanInsertSharedEntry() {
         return false;
     }
 }
