@@ -104,7 +104,7 @@ sealed class EditorTab : IDocumentTab
 		
 		textEditorControl1_Main = new ICSharpCode.TextEditor.TextEditorControl();
 		textEditorControl1_Main.Dock = System.Windows.Forms.DockStyle.Fill;
-		// Forwards editor clicks to handlers added through AddClosedHandler.
+		// Forwards editor clicks to handlers added through AddClickHandler.
 		textEditorControl1_Main.Click += new System.EventHandler((sedr,a) => {
 		                	if(EditorClicked != null)EditorClicked(this,a);
 		                                  });
@@ -362,12 +362,12 @@ sealed class EditorTab : IDocumentTab
 		DrawWord -= handler;
 	}
 	
-	public void AddClosedHandler(EventHandler handler)
+	public void AddClickHandler(EventHandler handler)
 	{
 		EditorClicked += handler;
 	}
 	
-	public void RemoveClosedHandler(EventHandler handler)
+	public void RemoveClickHandler(EventHandler handler)
 	{
 		EditorClicked -= handler;
 	}

@@ -18,7 +18,7 @@ internal sealed class EditorTab2 : IDocumentTab
     private string fourthFilePath;
     private ICSharpCode.TextEditor.TextView.ColorLineHandler colorLineHandler;
     private ICSharpCode.TextEditor.TextView.DrawWordHandler drawWordHandler;
-    private EventHandler closedHandler;
+    private EventHandler clickHandler;
     private MouseEventHandler mouseClickHandler;
     private EventHandler activatedHandler;
     private EventHandler modifiedChangedHandler;
@@ -34,13 +34,13 @@ internal sealed class EditorTab2 : IDocumentTab
         this.tab = new TabItem();
         this.editorControl = new QuadEditorControl();
         this.editorControl.Dock = DockStyle.Fill;
-        // A click on the editor raises the closed handlers, with this tab as sender. A null check
+        // A click on the editor raises the click handlers, with this tab as sender. A null check
         // guards the case where no handler is attached.
         this.editorControl.Click += delegate (object sender, EventArgs e)
         {
-            if (this.closedHandler != null)
+            if (this.clickHandler != null)
             {
-                this.closedHandler(this, e);
+                this.clickHandler(this, e);
             }
         };
         this.editorControl.ContextMenuStrip = menu;
@@ -610,15 +610,15 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public void AddClosedHandler(EventHandler handler)
+    public void AddClickHandler(EventHandler handler)
     {
         while (true)
         {
-            var oldValue = this.closedHandler;
+            var oldValue = this.clickHandler;
             // Delegate.Combine with a null oldValue returns handler itself. The first subscription
             // needs no special case.
             var newValue = (EventHandler)Delegate.Combine(oldValue, handler);
-            var compareValue = System.Threading.Interlocked.CompareExchange(ref this.closedHandler, newValue, oldValue);
+            var compareValue = System.Threading.Interlocked.CompareExchange(ref this.clickHandler, newValue, oldValue);
             if (ReferenceEquals(compareValue, oldValue))
             {
                 return;
@@ -626,13 +626,13 @@ internal sealed class EditorTab2 : IDocumentTab
         }
     }
 
-    public void RemoveClosedHandler(EventHandler handler)
+    public void RemoveClickHandler(EventHandler handler)
     {
         while (true)
         {
-            var oldValue = this.closedHandler;
+            var oldValue = this.clickHandler;
             var newValue = (EventHandler)Delegate.Remove(oldValue, handler);
-            var compareValue = System.Threading.Interlocked.CompareExchange(ref this.closedHandler, newValue, oldValue);
+            var compareValue = System.Threading.Interlocked.CompareExchange(ref this.clickHandler, newValue, oldValue);
             if (ReferenceEquals(compareValue, oldValue))
             {
                 return;

@@ -29,7 +29,7 @@ internal sealed class EditorTab3 : IDocumentTab
 
     ColorLineHandler _ColorLine;
     DrawWordHandler _DrawWord;
-    EventHandler _Closed;
+    EventHandler _Click;
     MouseEventHandler _MouseDown;
     EventHandler _Activated;
     EventHandler _ModifiedChanged;
@@ -47,10 +47,10 @@ internal sealed class EditorTab3 : IDocumentTab
 
         _editorNC = new DiffControl();
         _editorNC.Dock = DockStyle.Fill;
-        // A click on the compare view raises the Closed handlers with this tab as the sender.
+        // A click on the compare view raises the click handlers with this tab as the sender.
         _editorNC.Click += (sender, e) =>
                             {
-                                if (_Closed != null) { _Closed(this, e); }
+                                if (_Click != null) { _Click(this, e); }
                             };
         _editorNC.ContextMenuStrip = cms2;
 
@@ -415,13 +415,13 @@ internal sealed class EditorTab3 : IDocumentTab
     {
         _DrawWord -= value;
     }
-    public void AddClosedHandler(EventHandler value)
+    public void AddClickHandler(EventHandler value)
     {
-        _Closed += value;
+        _Click += value;
     }
-    public void RemoveClosedHandler(EventHandler value)
+    public void RemoveClickHandler(EventHandler value)
     {
-        _Closed -= value;
+        _Click -= value;
     }
     public void AddMouseClickHandler(MouseEventHandler value)
     {

@@ -25,7 +25,7 @@ internal sealed class EditorTab4 : IDocumentTab
     // event handlers
     private ColorLineHandler ColorLine;
     private DrawWordHandler DrawWord;
-    private EventHandler EditorGotFocus;
+    private EventHandler EditorClicked;
     private MouseEventHandler EditorMouseDown;
     private EventHandler EditorSelectionChanged;
     private EventHandler EditorTextChanged;
@@ -48,12 +48,12 @@ internal sealed class EditorTab4 : IDocumentTab
         this.tabItem = new DevComponents.DotNetBar.TabItem();
         this.editor = new AlignedEditorsControl();
         this.editor.Dock = System.Windows.Forms.DockStyle.Fill;
-        // A click on the merge view raises the EditorGotFocus handlers, which are the ones
-        // registered through AddClosedHandler.
+        // A click on the merge view raises the EditorClicked handlers, which are the ones
+        // registered through AddClickHandler.
         this.editor.Click += delegate(object sender, EventArgs e)
         {
-            if (this.EditorGotFocus != null)
-                this.EditorGotFocus(this, e);
+            if (this.EditorClicked != null)
+                this.EditorClicked(this, e);
         };
         this.tabControlPanel.Controls.Add(this.editor);
         this.tabControlPanel.Dock = System.Windows.Forms.DockStyle.Fill;
@@ -446,32 +446,32 @@ internal sealed class EditorTab4 : IDocumentTab
         }
 
     /// <summary>
-    /// These methods fill EditorGotFocus, which is raised on a click on the merge view.
+    /// These methods fill EditorClicked, which is raised on a click on the merge view.
     /// </summary>
-    public void AddClosedHandler(EventHandler value)
+    public void AddClickHandler(EventHandler value)
         {
             // Add Remove Events as they past to and fro
-            EventHandler prev = this.EditorGotFocus;
+            EventHandler prev = this.EditorClicked;
             EventHandler curr;
             do
                 {
                 curr = prev;
                 EventHandler next = (EventHandler)Delegate.Combine(curr, value);
-                prev = Interlocked.CompareExchange<EventHandler>(ref EditorGotFocus, next, curr);
+                prev = Interlocked.CompareExchange<EventHandler>(ref EditorClicked, next, curr);
                 }
             while (prev != curr);
         }
 
-    public void RemoveClosedHandler(EventHandler value)
+    public void RemoveClickHandler(EventHandler value)
         {
             // Add Remove Events as they past to and fro
-            EventHandler prev = this.EditorGotFocus;
+            EventHandler prev = this.EditorClicked;
             EventHandler curr;
             do
                 {
                 curr = prev;
                 EventHandler next = (EventHandler)Delegate.Remove(curr, value);
-                prev = Interlocked.CompareExchange<EventHandler>(ref EditorGotFocus, next, curr);
+                prev = Interlocked.CompareExchange<EventHandler>(ref EditorClicked, next, curr);
                 }
             while (prev != curr);
         }

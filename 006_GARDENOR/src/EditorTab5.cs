@@ -17,7 +17,7 @@ internal sealed class EditorTab5 : IDocumentTab
     private TabItem tabItem;
     private TabControlPanel tabPanel;
     private DevComponents.DotNetBar.TabControl tabControl;
-    private EventHandler closedHandler;
+    private EventHandler clickHandler;
     private EventHandler activatedHandler;
     private EventHandler modifiedChangedHandler;
     private MouseEventHandler mouseClickHandler;
@@ -184,33 +184,33 @@ internal sealed class EditorTab5 : IDocumentTab
         }
     }
     [SpecialName]
-    public void AddClosedHandler(EventHandler value)
+    public void AddClickHandler(EventHandler value)
     {
         // Lock-free add. The combined delegate is stored only if the field still holds the value
         // it was built from; otherwise the loop retries with the newer value, so concurrent adds
         // are not lost.
-        EventHandler eventHandler = this.closedHandler;
+        EventHandler eventHandler = this.clickHandler;
         EventHandler eventHandler2;
         do
         {
             eventHandler2 = eventHandler;
             EventHandler value2 = (EventHandler)System.Delegate.Combine(eventHandler2, value);
-            eventHandler = System.Threading.Interlocked.CompareExchange<EventHandler>(ref this.closedHandler, value2, eventHandler2);
+            eventHandler = System.Threading.Interlocked.CompareExchange<EventHandler>(ref this.clickHandler, value2, eventHandler2);
         }
         while (eventHandler != eventHandler2);
     }
     [SpecialName]
-    public void RemoveClosedHandler(EventHandler value)
+    public void RemoveClickHandler(EventHandler value)
     {
         // Lock-free remove, using the same retry loop as the add. Removing a handler that is not
         // subscribed leaves the list unchanged.
-        EventHandler eventHandler = this.closedHandler;
+        EventHandler eventHandler = this.clickHandler;
         EventHandler eventHandler2;
         do
         {
             eventHandler2 = eventHandler;
             EventHandler value2 = (EventHandler)System.Delegate.Remove(eventHandler2, value);
-            eventHandler = System.Threading.Interlocked.CompareExchange<EventHandler>(ref this.closedHandler, value2, eventHandler2);
+            eventHandler = System.Threading.Interlocked.CompareExchange<EventHandler>(ref this.clickHandler, value2, eventHandler2);
         }
         while (eventHandler != eventHandler2);
     }
@@ -268,11 +268,11 @@ internal sealed class EditorTab5 : IDocumentTab
     }
     private void OnEditorClicked(object sender, EventArgs e)
     {
-        // Click and caret moves raise the handler stored in closedHandler, with this tab as
+        // Click and caret moves raise the handler stored in clickHandler, with this tab as
         // sender.
-        if (this.closedHandler != null)
+        if (this.clickHandler != null)
         {
-            this.closedHandler(this, e);
+            this.clickHandler(this, e);
         }
     }
     private void OnEditorMouseDown(object sender, MouseEventArgs e)

@@ -18,7 +18,7 @@ internal sealed class EditorTabPage : IDocumentTab
 	private string filePath = null;
 	private ColorLineHandler colorLineHandlers;
 	private DrawWordHandler drawWordHandlers;
-	private EventHandler closedHandlers;
+	private EventHandler clickHandlers;
 	private MouseEventHandler mouseClickHandlers;
 	private EventHandler activatedHandlers;
 	private EventHandler modifiedChangedHandlers;
@@ -44,13 +44,13 @@ internal sealed class EditorTabPage : IDocumentTab
 		editors = new AlignedEditorsControl();
 
 		this.editors.Dock = DockStyle.Fill;
-		// A click on the panel raises the closed handlers with the click's EventArgs; nothing is
+		// A click on the panel raises the click handlers with the click's EventArgs; nothing is
 		// raised when none are attached.
 		this.editors.Click += delegate(object sender, EventArgs e)
 		{
-			if(closedHandlers != null)
+			if(clickHandlers != null)
 			{
-				this.closedHandlers(this, e);
+				this.clickHandlers(this, e);
 			}
 		};
 
@@ -420,29 +420,29 @@ internal sealed class EditorTabPage : IDocumentTab
 		} while((object)current != (object)previous);
 	}
 
-	public void AddClosedHandler( EventHandler handler )
+	public void AddClickHandler( EventHandler handler )
 	{
 		EventHandler previous;
-		EventHandler current = this.closedHandlers;
+		EventHandler current = this.clickHandlers;
 		do
 		{
 			previous = current;
 			EventHandler combined = (EventHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
-					ref this.closedHandlers, combined, previous);
+					ref this.clickHandlers, combined, previous);
 		} while((object)current != (object)previous);
 	}
 
-	public void RemoveClosedHandler( EventHandler handler )
+	public void RemoveClickHandler( EventHandler handler )
 	{
 		EventHandler previous;
-		EventHandler current = this.closedHandlers;
+		EventHandler current = this.clickHandlers;
 		do
 		{
 			previous = current;
 			EventHandler combined = (EventHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
-					ref this.closedHandlers, combined, previous);
+					ref this.clickHandlers, combined, previous);
 		} while((object)current != (object)previous);
 	}
 

@@ -135,9 +135,9 @@ public interface IDocumentTab
 
 	 void RemoveDrawWordHandler(DrawWordHandler p0);
 
-	void AddClosedHandler(EventHandler p0);
+	void AddClickHandler(EventHandler p0);
 
-	void RemoveClosedHandler(EventHandler p0);
+	void RemoveClickHandler(EventHandler p0);
 
 	void AddMouseClickHandler(MouseEventHandler p0);
 

@@ -133,7 +133,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     private DevComponents.DotNetBar.TabControl tcFiles;
     private ICSharpCode.TextEditor.TextView.ColorLineHandler colorLine;
     private ICSharpCode.TextEditor.TextView.DrawWordHandler drawWord;
-    private System.EventHandler closed;
+    private System.EventHandler click;
     private System.Windows.Forms.MouseEventHandler mouseClick;
     private System.EventHandler activated;
     private System.EventHandler modifiedChanged;
@@ -396,12 +396,12 @@ internal sealed partial class MazFileTab : IDocumentTab {
         drawWord -= handler;
     }
 
-    public void AddClosedHandler(System.EventHandler handler) {
-        closed += handler;
+    public void AddClickHandler(System.EventHandler handler) {
+        click += handler;
     }
 
-    public void RemoveClosedHandler(System.EventHandler handler) {
-        closed -= handler;
+    public void RemoveClickHandler(System.EventHandler handler) {
+        click -= handler;
     }
 
     public void AddMouseClickHandler(System.Windows.Forms.MouseEventHandler handler) {

@@ -29,7 +29,7 @@ sealed class TextEditorTab : IDocumentTab {
 
     private ICSharpCode.TextEditor.TextView.ColorLineHandler colorLineHandler;
     private ICSharpCode.TextEditor.TextView.DrawWordHandler drawWordHandler;
-    private EventHandler closedHandler;
+    private EventHandler clickHandler;
     private System.Windows.Forms.MouseEventHandler mouseClickHandler;
     private EventHandler activatedHandler;
     private EventHandler modifiedChangedHandler;
@@ -50,11 +50,11 @@ sealed class TextEditorTab : IDocumentTab {
 
         this.editor = new SideBySideEditor();
         this.editor.Dock = System.Windows.Forms.DockStyle.Fill;
-        // A click on the editor raises the handlers stored in closedHandler, with this tab as
+        // A click on the editor raises the handlers stored in clickHandler, with this tab as
         // sender. The null check covers the case where none are registered.
         this.editor.Click += delegate(object sender, EventArgs e) {
-            if (this.closedHandler != null) {
-                this.closedHandler(this, e);
+            if (this.clickHandler != null) {
+                this.clickHandler(this, e);
             }
         };
 
@@ -449,25 +449,25 @@ sealed class TextEditorTab : IDocumentTab {
         } while (current != previous);
     }
 
-    public void AddClosedHandler(EventHandler value) {
-        System.EventHandler current = this.closedHandler;
+    public void AddClickHandler(EventHandler value) {
+        System.EventHandler current = this.clickHandler;
         System.EventHandler previous;
         do {
             previous = current;
             System.EventHandler combined = (System.EventHandler)System.Delegate.Combine(previous, value);
             current = System.Threading.Interlocked.CompareExchange(
-                    ref this.closedHandler, combined, previous);
+                    ref this.clickHandler, combined, previous);
         } while (current != previous);
     }
 
-    public void RemoveClosedHandler(EventHandler value) {
-        System.EventHandler current = this.closedHandler;
+    public void RemoveClickHandler(EventHandler value) {
+        System.EventHandler current = this.clickHandler;
         System.EventHandler previous;
         do {
             previous = current;
             System.EventHandler combined = (System.EventHandler)System.Delegate.Remove(previous, value);
             current = System.Threading.Interlocked.CompareExchange(
-                    ref this.closedHandler, combined, previous);
+                    ref this.clickHandler, combined, previous);
         } while (current != previous);
     }
 
