@@ -187,7 +187,7 @@ sealed class EditorTab : IDocumentTab
 		}
 	}
 	
-	public void SaveFile2(string FileName)
+	public void SaveFile(string FileName)
 	{
 		if (this.textEditorControl1_Main != null)
 		{
@@ -408,7 +408,7 @@ sealed class EditorTab : IDocumentTab
 		return true;
 	}
 	
-	public void Dispose2()
+	public void DisposeControls()
 	{
 		textEditorControl1_Main.Dispose();
 	}

@@ -179,7 +179,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// <summary>
     /// Writes each visible pane to its own file, in the same code page used for reading.
     /// </summary>
-    public void SaveFile2(string fileName)
+    public void SaveFile(string fileName)
     {
         string path = string.Empty;
         string str2 = string.Empty;
@@ -482,7 +482,7 @@ internal sealed class EditorTab2 : IDocumentTab
 
     /// <summary>
     /// Returns -1 when there is no control, so callers can tell that apart from zero visible panes.
-    /// SaveFile2 then writes only the first file.
+    /// SaveFile then writes only the first file.
     /// </summary>
     public int GetPageCount()
     {
@@ -801,7 +801,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Disposes the four panes, then the tab, then the panel. The IsDisposed checks let it run more
     /// than once without disposing a control twice. The tab has no such check.
     /// </summary>
-    public void Dispose2()
+    public void DisposeControls()
     {
         if ((this.editorControl.GetFirstEditor() != null) && !this.editorControl.GetFirstEditor().IsDisposed)
         {

@@ -165,7 +165,7 @@ internal sealed class EditorTab3 : IDocumentTab
         // SetText.
         SetText(File.ReadAllText(FilenameNC, Encoding.GetEncoding(1252)));
     }
-    public void SaveFile2(String FilenameNC)
+    public void SaveFile(String FilenameNC)
     {
         // After saving, the unsaved-changes flag is cleared through SetUnsavedChanges(false).
         _editorNC.SaveFiles(FilenameNC);
@@ -489,7 +489,7 @@ internal sealed class EditorTab3 : IDocumentTab
         return true;
     }
 
-    public void Dispose2()
+    public void DisposeControls()
     {
         _editorNC.Dispose();
     }

@@ -208,7 +208,7 @@ internal sealed class EditorTab4 : IDocumentTab
         SetUnsavedChanges(false);
         }
 
-    public void SaveFile2(string fileName)
+    public void SaveFile(string fileName)
         {
         File.WriteAllText(fileName, GetText(), Encoding.GetEncoding(1252));
         SetUnsavedChanges(false);
@@ -619,7 +619,7 @@ internal sealed class EditorTab4 : IDocumentTab
     /// <summary>
     /// Clean Up the editors and controls of the tab
     /// </summary>
-    public void Dispose2()
+    public void DisposeControls()
         {
         if (this.editor.GetFirstEditor() != null && !this.editor.GetFirstEditor().IsDisposed)
             this.editor.GetFirstEditor().Dispose();

@@ -445,7 +445,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         this.editor = value;
     }
-    public void SaveFile2(string filename)
+    public void SaveFile(string filename)
     {
         if (this.editor != null)
         {
@@ -611,7 +611,7 @@ internal sealed class EditorTab5 : IDocumentTab
         {
             return ((TextEditorControlBase)this.editor).Encoding;
         }
-        // With no editor, code page 1252 is reported, matching what SaveFile2 writes.
+        // With no editor, code page 1252 is reported, matching what SaveFile writes.
         return Encoding.GetEncoding(1252);
     }
     [SpecialName]
@@ -671,7 +671,7 @@ internal sealed class EditorTab5 : IDocumentTab
     public void SetDiffEditor(TextEditorControl value)
     {
     }
-    public void Dispose2()
+    public void DisposeControls()
     {
         // Handlers are unhooked before Dispose, so no event reaches this tab during teardown. The
         // IsDisposed check lets a second call skip the editor safely.

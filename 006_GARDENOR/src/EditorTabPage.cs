@@ -189,7 +189,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		SetUnsavedChanges(false);
 	}
 
-	public void SaveFile2(string path)
+	public void SaveFile(string path)
 	{
 		// Written with the same Windows-1252 code page used by OpenFile, so a round trip keeps the
 		// same byte mapping.
@@ -288,7 +288,7 @@ internal sealed class EditorTabPage : IDocumentTab
 
 	public void SetUnsavedChanges( bool value )
 	{
-		// Resets the panes' change baseline with the given flag; OpenFile and SaveFile2 both call
+		// Resets the panes' change baseline with the given flag; OpenFile and SaveFile both call
 		// this with false.
 		editors.ResetBaseline(value);
 	}
@@ -608,7 +608,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		;
 	}
 
-	public void Dispose2()
+	public void DisposeControls()
 	{
 		// Each pane is disposed only once and skipped if already disposed, so calling this twice
 		// does not dispose a pane again.

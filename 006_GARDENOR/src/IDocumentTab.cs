@@ -36,7 +36,7 @@ public interface IDocumentTab
 
 	 void OpenFile(string p0);
 
-	 void SaveFile2(string p0);
+	 void SaveFile(string p0);
 
 	void BeginUndoGroup();
 
@@ -156,7 +156,7 @@ public interface IDocumentTab
 	/// </summary>
 	bool Undo();
 
-	void Dispose2();
+	void DisposeControls();
 
 	 void SetLinkedTab(IDocumentTab p0);
 

@@ -251,9 +251,9 @@ public sealed partial class MainForm : Office2007RibbonForm
           tag.Description = fo.SelectedMachine;
           this.activeTab.Text = Path.GetFileName(fo.Filename);
           this.tooltipManager.SetSuperTooltip((IComponent) this.activeTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, clsFunctions.MakeToolTip(fo.Filename), (Image) null, (Image) null, (eTooltipColor) 17));
-          document.SaveFile2(fo.Filename);
+          document.SaveFile(fo.Filename);
           document.SetUnsavedChanges(false);
-          // The timestamp is read after SaveFile2, so it holds the write time of the file just
+          // The timestamp is read after SaveFile, so it holds the write time of the file just
           // saved. Later comparisons against the file on disk start from this value.
           tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
           // The tag is stored back because it may be the new object made above.

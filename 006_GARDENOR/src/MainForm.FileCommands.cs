@@ -123,7 +123,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				// Disposal runs from the inside out: document, then panel, then tab item. After
 				// this, neither the tab nor its panel may be used.
 				if (textEditor != null) {
-					textEditor.Dispose2();
+					textEditor.DisposeControls();
 					textEditor = null;
 				}
 				tabp.Dispose();
@@ -372,7 +372,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 
 					// The file is written before the tag and caption are updated, so a failed
 					// write leaves the tab showing the old name.
-					doc.SaveFile2(newFile);
+					doc.SaveFile(newFile);
 					at.IsChanged = true;
 					at.FilePath = newFile;
 					at.Description = ProfileCombo.Text;
@@ -462,7 +462,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						((EditorTab2) doc).SetThirdFilePath(newCalibDTCFile);
 						// All three paths are stored on the document before this call, because an
 						// empty argument makes the document save to its own stored paths.
-						doc.SaveFile2(string.Empty);
+						doc.SaveFile(string.Empty);
 
 						activeTab.Text = StringResources.GetResourceString(-753118582) + Path.GetFileName(newFile) + StringResources.GetResourceString(-753118634) + Path.GetFileName(newDefaultDTCFile) + StringResources.GetResourceString(-753118622) + Path.GetFileName(newCalibDTCFile);
 
@@ -554,7 +554,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 						((EditorTab3) doc).SetFooterText(footerFile);
 						((EditorTab3) doc).SetSourceName(sourceNameFile);
 						((EditorTab3) doc).SetSourcePath(sourcePathFile);
-						doc.SaveFile2(string.Empty);
+						doc.SaveFile(string.Empty);
 
 						// The caption names only the header and footer files, which matches
 						// fileCount 2.
@@ -627,7 +627,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					if (view != null && view.HasChanges()) {
 						view.SaveChanges();
 					}
-					filedoc.SaveFile2(at.FilePath);
+					filedoc.SaveFile(at.FilePath);
 					filedoc.SetUnsavedChanges(false);
 					// The stored time is refreshed from disk after the write, so later change
 					// checks compare against this save.

@@ -474,7 +474,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void EndUndoGroup() {
     }
 
-    public void SaveFile2(string filename) {
+    public void SaveFile(string filename) {
     }
 
     public string GetText() {
@@ -515,7 +515,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
         mzDraw.Refresh();
     }
 
-    public void Dispose2() {
+    public void DisposeControls() {
         if (mzDraw != null && !mzDraw.IsDisposed)
             mzDraw.Dispose();
         if (tbEditor != null)

@@ -178,7 +178,7 @@ sealed class TextEditorTab : IDocumentTab {
         this.SetText(System.IO.File.ReadAllText(path, System.Text.Encoding.GetEncoding(1252)));
     }
 
-    public void SaveFile2(string path) {
+    public void SaveFile(string path) {
         // The combined text of both editors is written in code page 1252. Characters outside that
         // code page are replaced by the encoder's fallback, so they do not survive a round trip.
         System.IO.File.WriteAllText(path, this.GetText(), System.Text.Encoding.GetEncoding(1252));
@@ -550,7 +550,7 @@ sealed class TextEditorTab : IDocumentTab {
             return this.GetEditor().Encoding;
         }
 
-        // Falls back to code page 1252 when no editor is active, matching OpenFile and SaveFile2.
+        // Falls back to code page 1252 when no editor is active, matching OpenFile and SaveFile.
         return System.Text.Encoding.GetEncoding(1252);
     }
 
@@ -564,7 +564,7 @@ sealed class TextEditorTab : IDocumentTab {
         return true;
     }
 
-    public void Dispose2() {
+    public void DisposeControls() {
         // The editor must not be used after this call. The tab item and panel are left in the tab
         // control.
         editor.Dispose();

@@ -179,7 +179,7 @@ public class TabsTests
             string[] right = Lines(((string)Call(tab, "GetStatusText")).Replace(S(-753094808), "\n"));
             Assert.Equal(Array.IndexOf(right, "BLK2"), Array.IndexOf(left, "BLK2"));
             Assert.Equal(Array.IndexOf(right, "BLK1"), Array.IndexOf(left, "BLK1"));
-            tab.SaveFile2(string.Empty);
+            tab.SaveFile(string.Empty);
             Assert.Equal((string)Call(tab, "GetDocumentText"), File.ReadAllText(Path.Combine(dir, "prog.nc")));
             Assert.Equal((string)Call(tab, "GetStatusText"), File.ReadAllText(Path.Combine(dir, "prog.sub")));
             // Converting gives one plain tab per side.
@@ -225,7 +225,7 @@ public class TabsTests
             Assert.Equal(Path.Combine(dir, "set.dat"), Call(r.Document, "GetThirdFilePath"));
             IDocumentTab session = r.Document;
             session.GetPreviewEditor().Document.Insert(0, "P0 = 1\n");
-            session.SaveFile2(string.Empty);
+            session.SaveFile(string.Empty);
             Assert.StartsWith("P0 = 1\nP1 = 5", File.ReadAllText(Path.Combine(dir, "set.dat")).Replace("\r\n", "\n"));
             Assert.Contains("N20 M30", File.ReadAllText(Path.Combine(dir, "set.nc")));
             // Convert: one plain editor tab per file replaces the session.
