@@ -494,40 +494,40 @@ sealed class EditorTab : IDocumentTab
 	{
 	}
 	
-	// The tab has one editor: it is the active one, and there is no split, preview or diff editor.
-	public TextEditorControl GetActiveEditor()
+	// The tab has one editor: it is the first one, and there is no second, third or fourth editor.
+	public TextEditorControl GetFirstEditor()
 	{
 		return textEditorControl1_Main;
 	}
 	
-	public void SetActiveEditor(TextEditorControl value)
+	public void SetFirstEditor(TextEditorControl value)
 	{
 	}
 	
-	public TextEditorControl GetSplitEditor()
-	{
-		return null;
-	}
-	
-	public void SetSplitEditor(TextEditorControl value)
-	{
-	}
-	
-	public TextEditorControl GetPreviewEditor()
+	public TextEditorControl GetSecondEditor()
 	{
 		return null;
 	}
 	
-	public void SetPreviewEditor(TextEditorControl value)
+	public void SetSecondEditor(TextEditorControl value)
 	{
 	}
 	
-	public TextEditorControl GetDiffEditor()
+	public TextEditorControl GetThirdEditor()
 	{
 		return null;
 	}
 	
-	public void SetDiffEditor(TextEditorControl value)
+	public void SetThirdEditor(TextEditorControl value)
+	{
+	}
+	
+	public TextEditorControl GetFourthEditor()
+	{
+		return null;
+	}
+	
+	public void SetFourthEditor(TextEditorControl value)
 	{
 	}
 	

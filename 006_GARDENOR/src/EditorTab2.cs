@@ -221,24 +221,24 @@ internal sealed class EditorTab2 : IDocumentTab
         }
         // Pane n is written only when GetPageCount() is above n-1. With 2 visible panes, only path
         // and str2 are written, and each written pane needs a usable path.
-        System.IO.File.WriteAllText(path, this.GetActiveEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+        System.IO.File.WriteAllText(path, this.GetFirstEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         if (this.GetPageCount() > 1)
         {
-            System.IO.File.WriteAllText(str2, this.GetSplitEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(str2, this.GetSecondEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         if (this.GetPageCount() > 2)
         {
-            System.IO.File.WriteAllText(str3, this.GetPreviewEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(str3, this.GetThirdEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         if (this.GetPageCount() > 3)
         {
-            System.IO.File.WriteAllText(str4, this.GetDiffEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(str4, this.GetFourthEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         // All four dirty flags are cleared, including panes that were not written.
-        this.GetActiveEditor().IsDirty = false;
-        this.GetSplitEditor().IsDirty = false;
-        this.GetPreviewEditor().IsDirty = false;
-        this.GetDiffEditor().IsDirty = false;
+        this.GetFirstEditor().IsDirty = false;
+        this.GetSecondEditor().IsDirty = false;
+        this.GetThirdEditor().IsDirty = false;
+        this.GetFourthEditor().IsDirty = false;
         // The paths are stored only after every write has finished. If a write throws, the
         // previous paths are kept.
         this.SetFirstFilePath(path);
@@ -761,39 +761,39 @@ internal sealed class EditorTab2 : IDocumentTab
         return true;
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetActiveEditor()
+    public ICSharpCode.TextEditor.TextEditorControl GetFirstEditor()
     {
         return this.editorControl.GetFirstEditor();
     }
 
-    public void SetActiveEditor(ICSharpCode.TextEditor.TextEditorControl value)
+    public void SetFirstEditor(ICSharpCode.TextEditor.TextEditorControl value)
     {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetSplitEditor()
+    public ICSharpCode.TextEditor.TextEditorControl GetSecondEditor()
     {
         return this.editorControl.GetSecondEditor();
     }
 
-    public void SetSplitEditor(ICSharpCode.TextEditor.TextEditorControl value)
+    public void SetSecondEditor(ICSharpCode.TextEditor.TextEditorControl value)
     {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetPreviewEditor()
+    public ICSharpCode.TextEditor.TextEditorControl GetThirdEditor()
     {
         return this.editorControl.GetThirdEditor();
     }
 
-    public void SetPreviewEditor(ICSharpCode.TextEditor.TextEditorControl value)
+    public void SetThirdEditor(ICSharpCode.TextEditor.TextEditorControl value)
     {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetDiffEditor()
+    public ICSharpCode.TextEditor.TextEditorControl GetFourthEditor()
     {
         return this.editorControl.GetFourthEditor();
     }
 
-    public void SetDiffEditor(ICSharpCode.TextEditor.TextEditorControl value)
+    public void SetFourthEditor(ICSharpCode.TextEditor.TextEditorControl value)
     {
     }
 

@@ -342,35 +342,35 @@ internal sealed class EditorTab3 : IDocumentTab
     public void SetEditor(TextEditorControl value)
     {
     }
-    public TextEditorControl GetActiveEditor()
+    public TextEditorControl GetFirstEditor()
     {
         return _editorNC.GetLeftEditor();
     }
-    public void SetActiveEditor(TextEditorControl value)
+    public void SetFirstEditor(TextEditorControl value)
     {
     }
-    public TextEditorControl GetSplitEditor()
+    public TextEditorControl GetSecondEditor()
     {
         return _editorNC.GetRightEditor();
     }
-    public void SetSplitEditor(TextEditorControl value)
+    public void SetSecondEditor(TextEditorControl value)
     {
     }
     /// <summary>
-    /// This tab has no preview or diff editor, so both getters return null.
+    /// This tab has no third or fourth editor, so both getters return null.
     /// </summary>
-    public TextEditorControl GetPreviewEditor()
+    public TextEditorControl GetThirdEditor()
     {
         return null;
     }
-    public void SetPreviewEditor(TextEditorControl value)
+    public void SetThirdEditor(TextEditorControl value)
     {
     }
-    public TextEditorControl GetDiffEditor()
+    public TextEditorControl GetFourthEditor()
     {
         return null;
     }
-    public void SetDiffEditor(TextEditorControl value)
+    public void SetFourthEditor(TextEditorControl value)
     {
     }
 

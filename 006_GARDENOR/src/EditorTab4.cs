@@ -576,42 +576,42 @@ internal sealed class EditorTab4 : IDocumentTab
 
     #region DocumentPart
     /// <summary>
-    /// Maps the tab's editor roles to the merge view's panes 1 to 4 in order. The setters do
-    /// nothing because the panes belong to the merge view.
+    /// Returns the merge view's panes 1 to 4 in order. The setters do nothing because the panes
+    /// belong to the merge view.
     /// </summary>
-    public TextEditorControl GetActiveEditor()
+    public TextEditorControl GetFirstEditor()
         {
         return this.editor.GetFirstEditor();
         }
 
-    public void SetActiveEditor(TextEditorControl value)
+    public void SetFirstEditor(TextEditorControl value)
         {
         }
 
-    public TextEditorControl GetSplitEditor()
+    public TextEditorControl GetSecondEditor()
         {
         return this.editor.GetSecondEditor();
         }
 
-    public void SetSplitEditor(TextEditorControl value)
+    public void SetSecondEditor(TextEditorControl value)
         {
         }
 
-    public TextEditorControl GetPreviewEditor()
+    public TextEditorControl GetThirdEditor()
         {
         return this.editor.GetThirdEditor();
         }
 
-    public void SetPreviewEditor(TextEditorControl value)
+    public void SetThirdEditor(TextEditorControl value)
         {
         }
 
-    public TextEditorControl GetDiffEditor()
+    public TextEditorControl GetFourthEditor()
         {
         return this.editor.GetFourthEditor();
         }
 
-    public void SetDiffEditor(TextEditorControl value)
+    public void SetFourthEditor(TextEditorControl value)
         {
         }
     #endregion

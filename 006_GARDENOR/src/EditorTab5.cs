@@ -634,41 +634,41 @@ internal sealed class EditorTab5 : IDocumentTab
         return false;
     }
     [SpecialName]
-    public TextEditorControl GetActiveEditor()
+    public TextEditorControl GetFirstEditor()
     {
         return this.editor;
     }
     [SpecialName]
-    public void SetActiveEditor(TextEditorControl value)
+    public void SetFirstEditor(TextEditorControl value)
     {
     }
     [SpecialName]
-    public TextEditorControl GetSplitEditor()
+    public TextEditorControl GetSecondEditor()
     {
-        // No split, preview or diff editor exists. These getters always return null and the
+        // No second, third or fourth editor exists. These getters always return null and the
         // setters ignore the value.
         return null;
     }
     [SpecialName]
-    public void SetSplitEditor(TextEditorControl value)
+    public void SetSecondEditor(TextEditorControl value)
     {
     }
     [SpecialName]
-    public TextEditorControl GetPreviewEditor()
-    {
-        return null;
-    }
-    [SpecialName]
-    public void SetPreviewEditor(TextEditorControl value)
-    {
-    }
-    [SpecialName]
-    public TextEditorControl GetDiffEditor()
+    public TextEditorControl GetThirdEditor()
     {
         return null;
     }
     [SpecialName]
-    public void SetDiffEditor(TextEditorControl value)
+    public void SetThirdEditor(TextEditorControl value)
+    {
+    }
+    [SpecialName]
+    public TextEditorControl GetFourthEditor()
+    {
+        return null;
+    }
+    [SpecialName]
+    public void SetFourthEditor(TextEditorControl value)
     {
     }
     public void DisposeControls()

@@ -566,44 +566,44 @@ internal sealed class EditorTabPage : IDocumentTab
 		return true;
 	}
 
-	public ICSharpCode.TextEditor.TextEditorControl GetActiveEditor()
+	public ICSharpCode.TextEditor.TextEditorControl GetFirstEditor()
 	{
 		// The four pane getters map to the first through fourth pane; their setters ignore the
 		// argument.
 		return editors.GetFirstEditor();
 	}
 
-	public void SetActiveEditor(ICSharpCode.TextEditor.TextEditorControl editor)
+	public void SetFirstEditor(ICSharpCode.TextEditor.TextEditorControl editor)
 	{
 		;
 	}
 
-	public ICSharpCode.TextEditor.TextEditorControl GetSplitEditor()
+	public ICSharpCode.TextEditor.TextEditorControl GetSecondEditor()
 	{
 		return editors.GetSecondEditor();
 	}
 
-	public void SetSplitEditor(ICSharpCode.TextEditor.TextEditorControl editor)
+	public void SetSecondEditor(ICSharpCode.TextEditor.TextEditorControl editor)
 	{
 		;
 	}
 
-	public ICSharpCode.TextEditor.TextEditorControl GetPreviewEditor()
+	public ICSharpCode.TextEditor.TextEditorControl GetThirdEditor()
 	{
 		return editors.GetThirdEditor();
 	}
 
-	public void SetPreviewEditor(ICSharpCode.TextEditor.TextEditorControl editor)
+	public void SetThirdEditor(ICSharpCode.TextEditor.TextEditorControl editor)
 	{
 		;
 	}
 
-	public ICSharpCode.TextEditor.TextEditorControl GetDiffEditor()
+	public ICSharpCode.TextEditor.TextEditorControl GetFourthEditor()
 	{
 		return editors.GetFourthEditor();
 	}
 
-	public void SetDiffEditor(ICSharpCode.TextEditor.TextEditorControl editor)
+	public void SetFourthEditor(ICSharpCode.TextEditor.TextEditorControl editor)
 	{
 		;
 	}

@@ -92,24 +92,24 @@ public interface IDocumentTab
 	 void SetEditor(TextEditorControl p0);
 
 	/// <summary>
-	/// The active editor is the one that edit commands act on. It can be any of the main, split,
-	/// preview or diff editors below.
+	/// The editors of the tab's panes, first to fourth; a tab with fewer panes returns null for the
+	/// rest. Edit commands act on GetEditor, the one that has focus.
 	/// </summary>
-	TextEditorControl GetActiveEditor();
+	TextEditorControl GetFirstEditor();
 
-	void SetActiveEditor(TextEditorControl p0);
+	void SetFirstEditor(TextEditorControl p0);
 
-	TextEditorControl GetSplitEditor();
+	TextEditorControl GetSecondEditor();
 
-	void SetSplitEditor(TextEditorControl p0);
+	void SetSecondEditor(TextEditorControl p0);
 
-	TextEditorControl GetPreviewEditor();
+	TextEditorControl GetThirdEditor();
 
-	 void SetPreviewEditor(TextEditorControl p0);
+	 void SetThirdEditor(TextEditorControl p0);
 
-	TextEditorControl GetDiffEditor();
+	TextEditorControl GetFourthEditor();
 
-	void SetDiffEditor(TextEditorControl p0);
+	void SetFourthEditor(TextEditorControl p0);
 
 	 TabItem GetTab();
 

@@ -424,8 +424,8 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 }
                 diffDocument.RefreshLayout();
                 diffDocument.SetUnsavedChanges(false);
-                this.ApplyEditorSettings(diffDocument.GetActiveEditor(), tag);
-                this.ApplyEditorSettings(diffDocument.GetSplitEditor(), tag);
+                this.ApplyEditorSettings(diffDocument.GetFirstEditor(), tag);
+                this.ApplyEditorSettings(diffDocument.GetSecondEditor(), tag);
                 // The old tab is removed after the new one is set up, so a failure while building
                 // the comparison leaves the original tab in place.
                 tabControl.Tabs.Remove(this.GetTabItem(oldDocument));

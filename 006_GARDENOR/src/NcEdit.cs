@@ -347,32 +347,32 @@ internal sealed partial class MazFileTab : IDocumentTab {
         tcFiles = value;
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetActiveEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetFirstEditor() {
         return null;
     }
 
-    public void SetActiveEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetFirstEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetSplitEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetSecondEditor() {
         return null;
     }
 
-    public void SetSplitEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetSecondEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetPreviewEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetThirdEditor() {
         return null;
     }
 
-    public void SetPreviewEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetThirdEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetDiffEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetFourthEditor() {
         return null;
     }
 
-    public void SetDiffEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetFourthEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
     #endregion
 

@@ -344,34 +344,34 @@ sealed class TextEditorTab : IDocumentTab {
     public void SetEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetActiveEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetFirstEditor() {
         // Always the left editor, whichever side has focus.
         return editor.GetLeftEditor();
     }
 
-    public void SetActiveEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetFirstEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetSplitEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetSecondEditor() {
         // Always the right editor.
         return editor.GetRightEditor();
     }
 
-    public void SetSplitEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetSecondEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetPreviewEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetThirdEditor() {
         return null;
     }
 
-    public void SetPreviewEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetThirdEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public ICSharpCode.TextEditor.TextEditorControl GetDiffEditor() {
+    public ICSharpCode.TextEditor.TextEditorControl GetFourthEditor() {
         return null;
     }
 
-    public void SetDiffEditor(ICSharpCode.TextEditor.TextEditorControl value) {
+    public void SetFourthEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
     // the actual tab item

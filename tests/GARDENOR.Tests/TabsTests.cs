@@ -224,7 +224,7 @@ public class TabsTests
             Assert.Equal("P1 = 5\nP2 = 7\n", ((string)Call(r.Document, "GetStatus")).Replace("\r\n", "\n"));
             Assert.Equal(Path.Combine(dir, "set.dat"), Call(r.Document, "GetThirdFilePath"));
             IDocumentTab session = r.Document;
-            session.GetPreviewEditor().Document.Insert(0, "P0 = 1\n");
+            session.GetThirdEditor().Document.Insert(0, "P0 = 1\n");
             session.SaveFile(string.Empty);
             Assert.StartsWith("P0 = 1\nP1 = 5", File.ReadAllText(Path.Combine(dir, "set.dat")).Replace("\r\n", "\n"));
             Assert.Contains("N20 M30", File.ReadAllText(Path.Combine(dir, "set.nc")));
@@ -252,15 +252,15 @@ public class TabsTests
             IDocumentTab tab = r.Document;
             Assert.Equal("EditorTab4", tab.GetType().Name);
             Assert.Equal(3, Call(tab, "GetRevision"));
-            Assert.Contains("B1", tab.GetSplitEditor().Text);
-            tab.GetSplitEditor().Document.Insert(0, "B0\r\n");
+            Assert.Contains("B1", tab.GetSecondEditor().Text);
+            tab.GetSecondEditor().Document.Insert(0, "B0\r\n");
             string saved = tab.GetText();
             Assert.Contains("#ACTIVETEXTHASHH1", saved);
             // Loading what was saved, hash line included, keeps the panes and the hash.
             tab.SetText(saved);
             tab.SetText(tab.GetText());
-            Assert.Contains("B0", tab.GetSplitEditor().Text);
-            Assert.Contains("C1", tab.GetPreviewEditor().Text);
+            Assert.Contains("B0", tab.GetSecondEditor().Text);
+            Assert.Contains("C1", tab.GetThirdEditor().Text);
             Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetText());
             Assert.Equal(3, Call(tab, "GetRevision"));
         });
@@ -277,14 +277,14 @@ public class TabsTests
             r.Call("ConvertActiveDocument", r.Form, EventArgs.Empty);
             Assert.Equal(1, r.Tabs.Tabs.Count);
             Assert.Equal("EditorTabPage", r.Document.GetType().Name);
-            Assert.Contains("B1", r.Document.GetSplitEditor().Text);
+            Assert.Contains("B1", r.Document.GetSecondEditor().Text);
             r.Call("ConvertTabDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab5", r.Document.GetType().Name);
             Assert.Contains("#ACTIVETEXTHASHH1", r.Document.GetText());
             r.Call("ConvertToAlternateDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab4", r.Document.GetType().Name);
             Assert.Equal(3, Call(r.Document, "GetRevision"));
-            Assert.Contains("C1", r.Document.GetPreviewEditor().Text);
+            Assert.Contains("C1", r.Document.GetThirdEditor().Text);
             // Reopening as a comparison tab keeps the file the tab stands for.
             r.Call("ReopenDocument", r.Form, EventArgs.Empty);
             Assert.Equal("EditorTab3", r.Document.GetType().Name);
