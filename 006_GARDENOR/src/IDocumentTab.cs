@@ -15,7 +15,7 @@ public interface IDocumentTab
 	/// Returns an IDocumentTab rather than void, so callers use the returned instance as the open
 	/// tab.
 	/// </summary>
-	IDocumentTab Open(string p0, string p1, DevComponents.DotNetBar.TabControl p2, System.Windows.Forms.ContextMenuStrip p3, string p4, GARDENOR.cSettings p5);
+	IDocumentTab Open(string title, string text, DevComponents.DotNetBar.TabControl tabControl, System.Windows.Forms.ContextMenuStrip contextMenu, string profile, GARDENOR.cSettings settings);
 	void ToggleSplit();
 
 	void SplitVertically();
@@ -34,9 +34,9 @@ public interface IDocumentTab
 
 	void RefreshView();
 
-	 void OpenFile(string p0);
+	 void OpenFile(string fileName);
 
-	 void SaveFile(string p0);
+	 void SaveFile(string fileName);
 
 	void BeginUndoGroup();
 
@@ -48,48 +48,48 @@ public interface IDocumentTab
 
 	System.Text.Encoding GetEncoding();
 
-	 void SetEncoding(System.Text.Encoding p0);
+	 void SetEncoding(System.Text.Encoding encoding);
 
 	bool GetShowSpaces();
 
-	 void SetShowSpaces(bool p0);
+	 void SetShowSpaces(bool value);
 
 	bool GetShowLineNumbers();
 
-	 void SetShowLineNumbers(bool p0);
+	 void SetShowLineNumbers(bool value);
 
 	 bool GetShowTabs();
 
-	 void SetShowTabs(bool p0);
+	 void SetShowTabs(bool value);
 
 	 bool GetShowEolMarkers();
 
-	 void SetShowEolMarkers(bool p0);
+	 void SetShowEolMarkers(bool value);
 
 	 bool GetShowBackgroundLines();
 
-	 void SetShowBackgroundLines(bool p0);
+	 void SetShowBackgroundLines(bool value);
 
 	 bool HasUnsavedChanges();
 
-	 void SetUnsavedChanges(bool p0);
+	 void SetUnsavedChanges(bool value);
 
 	 bool GetIsReadOnly();
 
-	 void SetIsReadOnly(bool p0);
+	 void SetIsReadOnly(bool value);
 
 	 string GetText();
 
 
-	 void SetText(string p0);
+	 void SetText(string text);
 
 	PrintDocument GetPrintDocument();
 
-	 void SetPrintDocument(PrintDocument p0);
+	 void SetPrintDocument(PrintDocument printDocument);
 
 	 TextEditorControl GetEditor();
 
-	 void SetEditor(TextEditorControl p0);
+	 void SetEditor(TextEditorControl editor);
 
 	/// <summary>
 	/// The editors of the tab's panes, first to fourth; a tab with fewer panes returns null for the
@@ -97,59 +97,59 @@ public interface IDocumentTab
 	/// </summary>
 	TextEditorControl GetFirstEditor();
 
-	void SetFirstEditor(TextEditorControl p0);
+	void SetFirstEditor(TextEditorControl editor);
 
 	TextEditorControl GetSecondEditor();
 
-	void SetSecondEditor(TextEditorControl p0);
+	void SetSecondEditor(TextEditorControl editor);
 
 	TextEditorControl GetThirdEditor();
 
-	 void SetThirdEditor(TextEditorControl p0);
+	 void SetThirdEditor(TextEditorControl editor);
 
 	TextEditorControl GetFourthEditor();
 
-	void SetFourthEditor(TextEditorControl p0);
+	void SetFourthEditor(TextEditorControl editor);
 
 	 TabItem GetTab();
 
-	 void SetTab(TabItem p0);
+	 void SetTab(TabItem tab);
 
 	 TabControlPanel GetTabPanel();
 
-	void SetTabPanel(TabControlPanel p0);
+	void SetTabPanel(TabControlPanel panel);
 
 	DevComponents.DotNetBar.TabControl GetTabControl();
 
-	void SetTabControl(DevComponents.DotNetBar.TabControl p0);
+	void SetTabControl(DevComponents.DotNetBar.TabControl tabControl);
 
 	/// <summary>
 	/// Each Add call has a matching Remove. Remove must receive the same delegate instance that was
 	/// added, or the handler stays attached.
 	/// </summary>
-	void AddColorLineHandler(ColorLineHandler p0);
+	void AddColorLineHandler(ColorLineHandler handler);
 
-	 void RemoveColorLineHandler(ColorLineHandler p0);
+	 void RemoveColorLineHandler(ColorLineHandler handler);
 
-	void AddDrawWordHandler(DrawWordHandler p0);
+	void AddDrawWordHandler(DrawWordHandler handler);
 
-	 void RemoveDrawWordHandler(DrawWordHandler p0);
+	 void RemoveDrawWordHandler(DrawWordHandler handler);
 
-	void AddClickHandler(EventHandler p0);
+	void AddClickHandler(EventHandler handler);
 
-	void RemoveClickHandler(EventHandler p0);
+	void RemoveClickHandler(EventHandler handler);
 
-	void AddMouseClickHandler(MouseEventHandler p0);
+	void AddMouseClickHandler(MouseEventHandler handler);
 
-	void RemoveMouseClickHandler(MouseEventHandler p0);
+	void RemoveMouseClickHandler(MouseEventHandler handler);
 
-	 void AddActivatedHandler(EventHandler p0);
+	 void AddActivatedHandler(EventHandler handler);
 
-	 void RemoveActivatedHandler(EventHandler p0);
+	 void RemoveActivatedHandler(EventHandler handler);
 
-	 void AddModifiedChangedHandler(EventHandler p0);
+	 void AddModifiedChangedHandler(EventHandler handler);
 
-	 void RemoveModifiedChangedHandler(EventHandler p0);
+	 void RemoveModifiedChangedHandler(EventHandler handler);
 
 	/// <summary>
 	/// This is a separate member from CanUndo. Keep both if the interface changes.
@@ -158,19 +158,19 @@ public interface IDocumentTab
 
 	void DisposeControls();
 
-	 void SetLinkedTab(IDocumentTab p0);
+	 void SetLinkedTab(IDocumentTab other);
 
 	/// <summary>
 	/// Takes over the text and options of another tab (moving a tab between panes).
 	/// </summary>
-	void CopyStateFrom(IDocumentTab p0);
+	void CopyStateFrom(IDocumentTab other);
 
 	/// <summary>
 	/// True when the document is not saved without an attached data view.
 	/// </summary>
 	bool NeedsDataView();
 
-	void SetIndentOption(bool p0);
+	void SetIndentOption(bool smartIndent);
 
 	 void InsertSharedEntry();
 
