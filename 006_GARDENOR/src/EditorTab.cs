@@ -417,7 +417,7 @@ sealed class EditorTab : IDocumentTab
 	{
 	}
 	
-	public void SetLinkedTab(IDocumentTab other)
+	public void CopyOptionsFrom(IDocumentTab other)
 	{
 		SyncWith(other);
 	}

@@ -611,14 +611,14 @@ internal sealed class EditorTab3 : IDocumentTab
     {
     }
 
-    public void SetLinkedTab(IDocumentTab other)
+    public void CopyOptionsFrom(IDocumentTab other)
     {
         DocumentTabs.CopyOptions(this, other);
     }
 
     public void CopyStateFrom(IDocumentTab other)
     {
-        this.SetLinkedTab(other);
+        this.CopyOptionsFrom(other);
     }
 
     public bool NeedsDataView()

@@ -652,14 +652,14 @@ internal sealed class EditorTab4 : IDocumentTab
     {
     }
 
-    public void SetLinkedTab(IDocumentTab other)
+    public void CopyOptionsFrom(IDocumentTab other)
     {
         DocumentTabs.CopyOptions(this, other);
     }
 
     public void CopyStateFrom(IDocumentTab other)
     {
-        this.SetLinkedTab(other);
+        this.CopyOptionsFrom(other);
     }
 
     public bool NeedsDataView()

@@ -711,7 +711,7 @@ internal sealed class EditorTab5 : IDocumentTab
         ((Control)this.editor).Cursor = ((Control)aOrgWindow.GetEditor()).Cursor;
         ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.HasUnsavedChanges();
     }
-    public void SetLinkedTab(IDocumentTab aOrgWindow)
+    public void CopyOptionsFrom(IDocumentTab aOrgWindow)
     {
         this.CopySettingsFrom(aOrgWindow);
     }

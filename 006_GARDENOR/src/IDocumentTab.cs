@@ -158,7 +158,7 @@ public interface IDocumentTab
 
 	void DisposeControls();
 
-	 void SetLinkedTab(IDocumentTab other);
+	 void CopyOptionsFrom(IDocumentTab other);
 
 	/// <summary>
 	/// Takes over the text and options of another tab (moving a tab between panes).

@@ -494,7 +494,7 @@ internal sealed partial class MazFileTab : IDocumentTab {
     public void SetEditor(ICSharpCode.TextEditor.TextEditorControl value) {
     }
 
-    public void SetLinkedTab(IDocumentTab other) {
+    public void CopyOptionsFrom(IDocumentTab other) {
     }
 
     public void CopyStateFrom(IDocumentTab other) {

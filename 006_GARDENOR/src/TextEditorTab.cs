@@ -570,12 +570,12 @@ sealed class TextEditorTab : IDocumentTab {
         editor.Dispose();
     }
 
-    public void SetLinkedTab(IDocumentTab other) {
+    public void CopyOptionsFrom(IDocumentTab other) {
         DocumentTabs.CopyOptions(this, other);
     }
 
     public void CopyStateFrom(IDocumentTab other) {
-        this.SetLinkedTab(other);
+        this.CopyOptionsFrom(other);
     }
 
     public bool NeedsDataView() {
