@@ -734,14 +734,6 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         this.SetSmartIndent(value);
     }
-    /// <summary>
-    /// MainForm stores this setting with WrapLinesCheck, whose state it reads back through
-    /// GetShowBackgroundLines, so it sets the same property.
-    /// </summary>
-    public void SetAutoSave(bool value)
-    {
-        this.SetShowBackgroundLines(value);
-    }
     public void InsertSharedEntry()
     {
     }

@@ -356,8 +356,8 @@ public sealed partial class MainForm : Office2007RibbonForm
   }
 
   /// <summary>
-  /// The tab kind carries the fullest setup. It is the only one here that sets auto save and
-  /// refreshes menu state, and it does not go through ApplyDocumentSettings.
+  /// The tab kind carries the fullest setup. It is the only one here that sets background lines
+  /// and refreshes menu state, and it does not go through ApplyDocumentSettings.
   /// </summary>
   private EditorTab5 CreateDocumentTab(
     string filename,
@@ -371,7 +371,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     o.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    o.SetAutoSave(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false));
+    o.SetShowBackgroundLines(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false));
     o.AddClickHandler(new EventHandler(this.OnDocumentClosed));
     o.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     o.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
