@@ -95,7 +95,7 @@ internal sealed class EditorTabPage : IDocumentTab
 		filePath = path;
 	}
 
-	internal void ClearEditor( )
+	internal void AlignAllPanes( )
 	{
 		if (editors != null)
 		{
