@@ -296,19 +296,19 @@ internal sealed class EditorTab3 : IDocumentTab
         if (_editorNC != null)
             _editorNC.SetRightText(value);
     }
-    public String GetHeaderText()
+    public String GetLeftFilePath()
     {
         return _editorNC.LeftFilePath;
     }
-    public void SetHeaderText(String value)
+    public void SetLeftFilePath(String value)
     {
         _editorNC.LeftFilePath = value;
     }
-    public String GetFooterText()
+    public String GetRightFilePath()
     {
         return _editorNC.RightFilePath;
     }
-    public void SetFooterText(String value)
+    public void SetRightFilePath(String value)
     {
         _editorNC.RightFilePath = value;
     }
@@ -510,35 +510,35 @@ internal sealed class EditorTab3 : IDocumentTab
     {
         _editorNC.Mode = value;
     }
-    public String GetCaption()
+    public String GetLeftErrorPattern()
     {
         return _editorNC.LeftErrorPattern;
     }
-    public void SetCaption(String value)
+    public void SetLeftErrorPattern(String value)
     {
         _editorNC.LeftErrorPattern = value;
     }
-    public String GetLabel()
+    public String GetRightErrorPattern()
     {
         return _editorNC.RightErrorPattern;
     }
-    public void SetLabel(String value)
+    public void SetRightErrorPattern(String value)
     {
         _editorNC.RightErrorPattern = value;
     }
-    public String GetPrefix()
+    public String GetLeftInsertTemplate()
     {
         return _editorNC.LeftInsertTemplate;
     }
-    public void SetPrefix(String value)
+    public void SetLeftInsertTemplate(String value)
     {
         _editorNC.LeftInsertTemplate = value;
     }
-    public String GetSuffix()
+    public String GetRightInsertTemplate()
     {
         return _editorNC.RightInsertTemplate;
     }
-    public void SetSuffix(String value)
+    public void SetRightInsertTemplate(String value)
     {
         _editorNC.RightInsertTemplate = value;
     }
@@ -550,43 +550,43 @@ internal sealed class EditorTab3 : IDocumentTab
     {
         _editorNC.MatchPatterns = value;
     }
-    public List<string[]> GetFileGroups()
+    public List<string[]> GetTokenPatternPairs()
     {
         return _editorNC.TokenPatternPairs;
     }
-    public void SetFileGroups(List<string[]> value)
+    public void SetTokenPatternPairs(List<string[]> value)
     {
         _editorNC.TokenPatternPairs = value;
     }
-    public String GetFilter()
+    public String GetHighlightPattern()
     {
         return _editorNC.HighlightPattern;
     }
-    public void SetFilter(String value)
+    public void SetHighlightPattern(String value)
     {
         _editorNC.HighlightPattern = value;
     }
-    public String GetDefaultExtension()
+    public String GetLeftSectionPattern()
     {
         return _editorNC.LeftSectionPattern;
     }
-    public void SetDefaultExtension(String value)
+    public void SetLeftSectionPattern(String value)
     {
         _editorNC.LeftSectionPattern = value;
     }
-    public String GetEncodingName()
+    public String GetRightSectionPattern()
     {
         return _editorNC.RightSectionPattern;
     }
-    public void SetEncodingName(String value)
+    public void SetRightSectionPattern(String value)
     {
         _editorNC.RightSectionPattern = value;
     }
-    public String GetStartupPath()
+    public String GetCommonSectionPattern()
     {
         return _editorNC.CommonSectionPattern;
     }
-    public void SetStartupPath(String value)
+    public void SetCommonSectionPattern(String value)
     {
         _editorNC.CommonSectionPattern = value;
     }

@@ -228,10 +228,10 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     if (diffDocument.GetOption() == DiffControl.DiffMode.LIBRARY)
                     {
                         MainForm.DocumentTag libraryTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
-                        IDocumentTab newDocument5 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetHeaderText()), this.documentTabs);
+                        IDocumentTab newDocument5 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
                         newDocument5.SetText(diffDocument.GetText());
                         newDocument5.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
-                        libraryTag.FilePath = diffDocument.GetHeaderText();
+                        libraryTag.FilePath = diffDocument.GetLeftFilePath();
                         libraryTag.IsChanged = true;
                         libraryTag.Description = this.ProfileCombo.Text;
                         libraryTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(libraryTag.FilePath);
@@ -247,20 +247,20 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     if (diffDocument.GetOption() == DiffControl.DiffMode.MULTIMODE || diffDocument.GetOption() == DiffControl.DiffMode.TWOMODE)
                     {
                         MainForm.DocumentTag modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
-                        IDocumentTab newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetHeaderText()), this.documentTabs);
+                        IDocumentTab newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
                         newDocument6.SetText(diffDocument.GetDocumentText());
                         newDocument6.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
-                        modeTag.FilePath = diffDocument.GetHeaderText();
+                        modeTag.FilePath = diffDocument.GetLeftFilePath();
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
                         modeTag.Document = newDocument6;
                         tabControl2.SelectedTab.Tag = modeTag;
-                        newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetFooterText()), this.documentTabs);
+                        newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetRightFilePath()), this.documentTabs);
                         newDocument6.SetText(diffDocument.GetStatusText());
                         newDocument6.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
                         modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
-                        modeTag.FilePath = diffDocument.GetFooterText();
+                        modeTag.FilePath = diffDocument.GetRightFilePath();
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
@@ -401,10 +401,10 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     diffDocument.SetOption(DiffControl.DiffMode.LIBRARY);
                     diffDocument.SetNote(config.Path);
                     diffDocument.SetRecentFiles(new List<string>());
-                    diffDocument.SetHeaderText(tag.FilePath);
-                    diffDocument.SetDefaultExtension(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
-                    diffDocument.SetEncodingName(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
-                    diffDocument.SetStartupPath(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
+                    diffDocument.SetLeftFilePath(tag.FilePath);
+                    diffDocument.SetLeftSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
+                    diffDocument.SetRightSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
+                    diffDocument.SetCommonSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
                     int num2 = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
                     int num3 = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
                     // Recent files are built from a template by substituting each index from the
@@ -417,7 +417,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         text2 = text2.Replace(StringResources.GetResourceString(-753123047), i.ToString());
                         diffDocument.GetRecentFiles().Add(text2);
                     }
-                    diffDocument.SetFilter(config.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+                    diffDocument.SetHighlightPattern(config.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
                     // Loads the whole file from disk, so this can throw if the path no longer
                     // exists.
                     diffDocument.SetText(System.IO.File.ReadAllText(tag.FilePath));

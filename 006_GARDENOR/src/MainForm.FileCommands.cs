@@ -484,8 +484,8 @@ public sealed partial class MainForm : Office2007RibbonForm
 				// fileCount is fixed at 2, so only the header and footer are extended and joined.
 				// The ">2" and ">3" branches do not run.
 				int fileCount = 2;
-				string headerExt = Path.GetExtension(((EditorTab3) doc).GetHeaderText());
-				string footerExt = Path.GetExtension(((EditorTab3) doc).GetFooterText());
+				string headerExt = Path.GetExtension(((EditorTab3) doc).GetLeftFilePath());
+				string footerExt = Path.GetExtension(((EditorTab3) doc).GetRightFilePath());
 				string sourceNameExt = Path.GetExtension(((EditorTab3) doc).GetSourceName());
 				string sourcePathExt = Path.GetExtension(((EditorTab3) doc).GetSourcePath());
 				if (((EditorTab3) doc).GetOption() == DiffControl.DiffMode.TwoWay || ((EditorTab3) doc).GetOption() == DiffControl.DiffMode.ThreeWay || ((EditorTab3) doc).GetOption() == DiffControl.DiffMode.Merge) {
@@ -503,8 +503,8 @@ public sealed partial class MainForm : Office2007RibbonForm
 					if (fileCount > 3) {
 						exportDlg.SetSourceName(sourcePathExt);
 					}
-					exportDlg.SetBasePath(((EditorTab3) doc).GetHeaderText());
-					exportDlg.SetTextPath(((EditorTab3) doc).GetFooterText());
+					exportDlg.SetBasePath(((EditorTab3) doc).GetLeftFilePath());
+					exportDlg.SetTextPath(((EditorTab3) doc).GetRightFilePath());
 					exportDlg.SetDataPath(((EditorTab3) doc).GetSourceName());
 					exportDlg.SetImagePath(((EditorTab3) doc).GetSourcePath());
 					if (exportDlg.ShowDialog() == DialogResult.OK) {
@@ -550,8 +550,8 @@ public sealed partial class MainForm : Office2007RibbonForm
 								return string.Empty;
 							}
 						}
-						((EditorTab3) doc).SetHeaderText(headerFile);
-						((EditorTab3) doc).SetFooterText(footerFile);
+						((EditorTab3) doc).SetLeftFilePath(headerFile);
+						((EditorTab3) doc).SetRightFilePath(footerFile);
 						((EditorTab3) doc).SetSourceName(sourceNameFile);
 						((EditorTab3) doc).SetSourcePath(sourcePathFile);
 						doc.SaveFile(string.Empty);

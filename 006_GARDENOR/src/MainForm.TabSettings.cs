@@ -654,8 +654,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 else if (document is EditorTab3)
                 {
                     EditorTab3 editorTab = (EditorTab3)document;
-                    toolTipText = StringResources.GetResourceString(-753118582) + editorTab.GetHeaderText();
-                    toolTipText = toolTipText + StringResources.GetResourceString(-753118732) + editorTab.GetFooterText();
+                    toolTipText = StringResources.GetResourceString(-753118582) + editorTab.GetLeftFilePath();
+                    toolTipText = toolTipText + StringResources.GetResourceString(-753118732) + editorTab.GetRightFilePath();
                 }
 
                 // Attached to this.activeTab, so it depends on OpenDocument having updated the

@@ -242,23 +242,23 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			if ((OpenMode == 1)) {
 				tmp.SetOption(DiffControl.DiffMode.G1);
 				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetHeaderText(FilePath);
-				tmp.SetFooterText(FilePath2);
-				tmp.SetCaption(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetLabel(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetLeftFilePath(FilePath);
+				tmp.SetRightFilePath(FilePath2);
+				tmp.SetLeftErrorPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetRightErrorPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
 				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			} else if ((OpenMode == 2)) {
 				tmp.SetOption(DiffControl.DiffMode.G2);
 				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetHeaderText(FilePath);
-				tmp.SetFooterText(FilePath2);
-				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetLeftFilePath(FilePath);
+				tmp.SetRightFilePath(FilePath2);
+				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				// Block numbers run from start to end inclusive here; with the defaults 0 and -1
 				// the loop does not run at all.
 				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
@@ -279,18 +279,18 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 					}
 				}
 				// The filter is set a second time after the list is built.
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
 				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			} else if ((OpenMode == 3)) {
 				tmp.SetOption(DiffControl.DiffMode.G3);
 				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetHeaderText(FilePath);
-				tmp.SetDefaultExtension(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
-				tmp.SetEncodingName(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
-				tmp.SetStartupPath(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
-				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetLeftFilePath(FilePath);
+				tmp.SetLeftSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
+				tmp.SetRightSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
+				tmp.SetCommonSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
+				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
 				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
 				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
 				// In modes 3 and 4 the end bound is exclusive, unlike mode 2: start 3 and end 5
@@ -300,16 +300,16 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 					tmple = tmple.Replace(StringResources.GetResourceString(-753123047), i.ToString());
 					tmp.GetRecentFiles().Add(tmple);
 				}
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				tmp.SetText(System.IO.File.ReadAllText(FilePath));
 			} else if ((OpenMode == 4)) {
 				tmp.SetOption(DiffControl.DiffMode.G4);
 				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetHeaderText(FilePath);
-				tmp.SetFooterText(FilePath2);
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetPrefix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetSuffix(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				tmp.SetLeftFilePath(FilePath);
+				tmp.SetRightFilePath(FilePath2);
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
 				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104555), 0);
 				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104543), -1);
 				for (int i = cBlockStart; (i < cBlockEnd); i++) {
@@ -322,9 +322,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 						tmpl2
 					};
 					// Each group is a pair of templates expanded with the same block number.
-					tmp.GetFileGroups().Add(tmps);
+					tmp.GetTokenPatternPairs().Add(tmps);
 				}
-				tmp.SetFilter(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
 				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			}
