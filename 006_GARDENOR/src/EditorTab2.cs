@@ -86,12 +86,12 @@ internal sealed class EditorTab2 : IDocumentTab
     {
     }
 
-    public int GetEditorIndex()
+    public int GetDisplayMode()
     {
         return this.editorControl.GetMode();
     }
 
-    public void SetEditorIndex(int value)
+    public void SetDisplayMode(int value)
     {
         this.editorControl.SetMode(value);
     }
@@ -219,18 +219,18 @@ internal sealed class EditorTab2 : IDocumentTab
             str3 = this.GetThirdFilePath();
             str4 = this.GetFourthFilePath();
         }
-        // Pane n is written only when GetPageCount() is above n-1. With 2 visible panes, only path
+        // Pane n is written only when GetPaneCount() is above n-1. With 2 visible panes, only path
         // and str2 are written, and each written pane needs a usable path.
         System.IO.File.WriteAllText(path, this.GetFirstEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
-        if (this.GetPageCount() > 1)
+        if (this.GetPaneCount() > 1)
         {
             System.IO.File.WriteAllText(str2, this.GetSecondEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
-        if (this.GetPageCount() > 2)
+        if (this.GetPaneCount() > 2)
         {
             System.IO.File.WriteAllText(str3, this.GetThirdEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
-        if (this.GetPageCount() > 3)
+        if (this.GetPaneCount() > 3)
         {
             System.IO.File.WriteAllText(str4, this.GetFourthEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
@@ -484,7 +484,7 @@ internal sealed class EditorTab2 : IDocumentTab
     /// Returns -1 when there is no control, so callers can tell that apart from zero visible panes.
     /// SaveFile then writes only the first file.
     /// </summary>
-    public int GetPageCount()
+    public int GetPaneCount()
     {
         if (this.editorControl != null)
         {
@@ -493,7 +493,7 @@ internal sealed class EditorTab2 : IDocumentTab
         return -1;
     }
 
-    public void SetPageCount(int value)
+    public void SetPaneCount(int value)
     {
         if (this.editorControl != null)
         {

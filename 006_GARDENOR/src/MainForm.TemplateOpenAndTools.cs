@@ -134,8 +134,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
 				// Mode 5 and mode 6 build the same three-file session and differ only in editor
 				// index (2 here, 1 in mode 6) and in mode 6 also setting status and note texts.
-				editCon.SetEditorIndex(2);
-				editCon.SetPageCount(3);
+				editCon.SetDisplayMode(2);
+				editCon.SetPaneCount(3);
 				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
 				tpl.FilePath = FilePath;
 				tpl.IsChanged = true;
@@ -180,8 +180,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				return null;
 			}
 			EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
-			editCon.SetEditorIndex(1);
-			editCon.SetPageCount(3);
+			editCon.SetDisplayMode(1);
+			editCon.SetPaneCount(3);
 			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
 			tpl.FilePath = FilePath;
 			tpl.IsChanged = true;
