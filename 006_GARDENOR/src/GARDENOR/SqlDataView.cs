@@ -277,9 +277,9 @@ namespace GARDENOR
 
             switch (typ)
             {
-                case 1: lvDatei.Items.Add((ListViewItem)itm.Clone()); break;
-                case 2: lvSiteline.Items.Add((ListViewItem)itm.Clone()); break;
-                case 3: lvSteckdose.Items.Add((ListViewItem)itm.Clone()); break;
+                case (int)ipath.doc: lvDatei.Items.Add((ListViewItem)itm.Clone()); break;
+                case (int)ipath.pic: lvSiteline.Items.Add((ListViewItem)itm.Clone()); break;
+                case (int)ipath.drawings: lvSteckdose.Items.Add((ListViewItem)itm.Clone()); break;
             }
 		}
 
@@ -296,9 +296,9 @@ namespace GARDENOR
 
                 switch (typ)
                 {
-                    case 1: lvDatei.Items.Add((ListViewItem)item.Clone()); break;
-                    case 2: lvSiteline.Items.Add((ListViewItem)item.Clone()); break;
-                    case 3: lvSteckdose.Items.Add((ListViewItem)item.Clone()); break;
+                    case (int)ipath.doc: lvDatei.Items.Add((ListViewItem)item.Clone()); break;
+                    case (int)ipath.pic: lvSiteline.Items.Add((ListViewItem)item.Clone()); break;
+                    case (int)ipath.drawings: lvSteckdose.Items.Add((ListViewItem)item.Clone()); break;
                 }
             }
 
@@ -437,7 +437,7 @@ namespace GARDENOR
 						MessageBox.Show(ex.Message,"NcEdit",MessageBoxButtons.OK,MessageBoxIcon.Exclamation);
 						return ;
 					}
-				case 0:
+				case (int)ipath.root:
 					switch (geb_LinkTyp)
 				    {
 						case 0:
@@ -470,7 +470,7 @@ namespace GARDENOR
 							return ;
 					}
 					break;
-				case 1:
+				case (int)ipath.doc:
 					switch (datei_LinkTyp)
 					{
 						case 0:
@@ -503,7 +503,7 @@ namespace GARDENOR
 							return ;
 					}
 					break;
-				case 2:
+				case (int)ipath.pic:
 					switch (siteLines_LinkTyp)
 					{
 						case 0:
@@ -546,7 +546,7 @@ namespace GARDENOR
 							return ;
 					}
 					break;
-				case 3:
+				case (int)ipath.drawings:
 					switch (steckdose_LinkTyp)
 					{
 						case 0:
