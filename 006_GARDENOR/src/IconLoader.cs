@@ -11,7 +11,7 @@ public sealed partial class IconLoader {
         NativeFileInfo SHFI = default(NativeFileInfo);
         UInt32 flags = 272;
         if (open) flags += 32768;
-        if (id == IconSize.Small) flags += 1;
+        if (id == IconSize.Small) flags += (uint)IconSize.SHGFI_SMALLICON;
         ShellNative.SHGetFileInfo(pth, 128, ref SHFI, (uint)System.Runtime.InteropServices.Marshal.SizeOf(SHFI), flags);
         // The icon is cloned before the handle is released, so the returned Icon keeps its own
         // copy after the native handle is freed.
@@ -24,7 +24,7 @@ public sealed partial class IconLoader {
     {
         uint flags = 272;
         if (size == IconVariant.Open) flags += 2;
-        if (id == IconSize.Small) flags += 1;
+        if (id == IconSize.Small) flags += (uint)IconSize.SHGFI_SMALLICON;
         NativeFileInfo SHFI = new NativeFileInfo();
         // Only the system directory path is queried here, so the icon returned is that of a folder
         // and never that of a particular file.
