@@ -35,7 +35,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             ProfileDeleteButton, ProfileImportButton, SnippetDeleteButton, ProfileCopyButton, ShowToolbarButton, SelectAllButton,
             ZoomInButton, ZoomOutButton, ZoomMenuButton, ZoomResetButton, FindButton, SqlExplainButton,
             BulletButton, NumberingButton, ExportPdfButton, ExportHtmlButton, ExportTextButton, highlightItem,
-            foldingItem, WrapLinesCheck, AboutButton, SqlExecuteButton
+            foldingItem, backgroundLinesCheck, AboutButton, SqlExecuteButton
         };
         foreach (ButtonItem item in documentItems)
         {

@@ -526,7 +526,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
 
         }
 
-        private void RefreshActiveDocument2(object sender, EventArgs e)
+        private void OnInsertSharedEntryClicked(object sender, EventArgs e)
         {
             this.activeDocument.InsertSharedEntry();
         }

@@ -372,7 +372,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     o.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
     o.SetShowBackgroundLines(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false));
-    o.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    o.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     o.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     o.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     o.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -407,7 +407,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     o.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     o.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    o.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    o.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     o.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     o.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     o.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -451,7 +451,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -488,7 +488,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -525,7 +525,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -562,7 +562,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -599,7 +599,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));
@@ -636,7 +636,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     new_view_type.SetShowSpaces(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetSmartIndent(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118926), false));
     new_view_type.SetShowLineNumbers(this.settings.ReadBool(StringResources.GetResourceString(-753137866), StringResources.GetResourceString(-753118907), false));
-    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClosed));
+    new_view_type.AddClickHandler(new EventHandler(this.OnDocumentClicked));
     new_view_type.AddMouseClickHandler(new MouseEventHandler(this.OnDocumentMouseClick));
     new_view_type.AddDrawWordHandler(new ICSharpCode.TextEditor.TextView.DrawWordHandler(this.OnFormatColor));
     new_view_type.AddColorLineHandler(new ICSharpCode.TextEditor.TextView.ColorLineHandler(this.ColorizeLine));

@@ -60,7 +60,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     }
 
     /// <summary>Raised by a document on a click in its editor or a caret move.</summary>
-    private void OnDocumentClosed(object sender, EventArgs e)
+    private void OnDocumentClicked(object sender, EventArgs e)
     {
         IDocumentTab document = sender as IDocumentTab;
         if (document != null && document.GetTabControl() != null)
@@ -93,7 +93,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         SqlExecuteButton.Checked = FindDataView(tab) != null;
     }
 
-    /// <summary>SplitVertically, beside ToggleSplit (RefreshActiveDocument).</summary>
+    /// <summary>SplitVertically, beside ToggleSplit (OnToggleSplitClicked).</summary>
     private void OnExportPdfClicked(object sender, EventArgs e)
     {
         if (activeDocument == null || activeTab == null)
@@ -101,7 +101,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         activeDocument.SplitVertically();
     }
 
-    /// <summary>Unsplit, beside ToggleSplit (RefreshActiveDocument).</summary>
+    /// <summary>Unsplit, beside ToggleSplit (OnToggleSplitClicked).</summary>
     private void OnExportTextClicked(object sender, EventArgs e)
     {
         if (activeDocument == null || activeTab == null)

@@ -681,7 +681,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			}
 		}
 
-		private void OnSelectAllClicked(object sender, EventArgs e)
+		private void OnDeleteSelectionClicked(object sender, EventArgs e)
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
@@ -690,7 +690,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			}
 		}
 
-		private void OnDeleteClicked(object sender, EventArgs e)
+		private void OnSelectAllClicked(object sender, EventArgs e)
 		{
 			if (activeDocument == null || activeTab == null) return;
 			if (activeTab.Tag != null) {
@@ -746,7 +746,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 			if(activeDocument == null || activeTab == null)return;
 
 			if (activeTab.Tag != null) {
-				activeDocument.SetShowEolMarkers(wordWrapItem.Checked);
+				activeDocument.SetShowEolMarkers(eolMarkersItem.Checked);
 			}
 		}
 

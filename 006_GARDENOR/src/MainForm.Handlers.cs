@@ -453,7 +453,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             return;
         }
 
-        activeDocument.SetShowLineNumbers(WrapLinesCheck.Checked);
+        activeDocument.SetShowLineNumbers(backgroundLinesCheck.Checked);
         activeDocument.RefreshView();
     }
 

@@ -687,7 +687,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
     private void UpdateMenuState() {
         if(this.documentTabs.Tabs.Count == 0 || this.activeDocument == null) {
             this.StatusBarCheck.Enabled = false;
-            this.wordWrapItem.Enabled = false;
+            this.eolMarkersItem.Enabled = false;
             this.lineNumbersItem.Enabled = false;
             this.ProfileExportButton.Enabled = false;
             this.ProfileResetButton.Enabled = false;
@@ -706,10 +706,10 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
 
         this.StatusBarCheck.Enabled = true;
-        this.wordWrapItem.Enabled = true;
+        this.eolMarkersItem.Enabled = true;
         this.lineNumbersItem.Enabled = true;
         this.StatusBarCheck.Checked = this.activeDocument.GetShowSpaces();
-        this.wordWrapItem.Checked = this.activeDocument.GetShowEolMarkers();
+        this.eolMarkersItem.Checked = this.activeDocument.GetShowEolMarkers();
         this.lineNumbersItem.Checked = this.activeDocument.GetShowLineNumbers();
         this.ProfileExportButton.Enabled = true;
         this.ProfileResetButton.Enabled = true;
@@ -735,7 +735,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             this.foldingItem.Enabled = false;
         }
 
-        this.WrapLinesCheck.Checked = this.activeDocument.GetShowBackgroundLines();
+        this.backgroundLinesCheck.Checked = this.activeDocument.GetShowBackgroundLines();
         this.CommentButton.Enabled = true;
 
         DevComponents.DotNetBar.TabControl visualTabControl = this.GetTabControl(this.activeDocument);

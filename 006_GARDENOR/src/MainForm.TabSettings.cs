@@ -384,7 +384,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// <summary>
     /// 활성 문서 활성화
     /// </summary>
-    private void RefreshActiveDocument(object sender, EventArgs e)
+    private void OnToggleSplitClicked(object sender, EventArgs e)
     {
         // Both the document and its tab must be set before the document is activated.
         if (this.activeDocument == null || this.activeTab == null)

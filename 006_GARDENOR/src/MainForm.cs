@@ -128,7 +128,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     private RibbonBar PrintRibbonBar;
     private ButtonItem ShowToolbarButton;
     private ButtonItem highlightItem;
-    private CheckBoxItem wordWrapItem;
+    private CheckBoxItem eolMarkersItem;
     private ButtonItem PrintPreviewButton;
     private CheckBoxItem lineNumbersItem;
     private ComboBoxItem ProfileCombo;
@@ -174,7 +174,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     private ButtonItem ExportTextButton;
     private RibbonBar EncodingRibbonBar;
     private ComboBoxItem EncodingCombo;
-    private ButtonItem WrapLinesCheck;
+    private ButtonItem backgroundLinesCheck;
     private ButtonItem UppercaseButton;
     private ButtonItem LowercaseButton;
     private ButtonItem TrimSpacesButton;
@@ -395,7 +395,7 @@ public sealed partial class MainForm : Office2007RibbonForm
             highlightItem.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136789), true);
             foldingItem.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136753), true);
 
-            WrapLinesCheck.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false);
+            backgroundLinesCheck.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136646), false);
             LineNumbersCheck.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753130369), true);
             WordWrapCheck.Checked = settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753130365), true);
 

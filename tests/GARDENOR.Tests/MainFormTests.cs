@@ -266,7 +266,7 @@ public class MainFormTests
             r.Drop(path);
             bool lineNumbers = r.Editor.ShowLineNumbers, eol = r.Editor.ShowEOLMarkers, spaces = r.Editor.ShowSpaces;
             r.Click("lineNumbersItem");
-            r.Click("wordWrapItem");
+            r.Click("eolMarkersItem");
             r.Click("StatusBarCheck");
             Assert.NotEqual(lineNumbers, r.Editor.ShowLineNumbers);
             Assert.NotEqual(eol, r.Editor.ShowEOLMarkers);
