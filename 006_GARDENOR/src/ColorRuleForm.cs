@@ -266,7 +266,7 @@ public sealed class ColorRuleForm : Form {
 		editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104750), variableColor);
 		editor.Document.HighlightingStrategy.SetColorFor(StringResources.GetResourceString(-753104714), variableColor);
 		// The font name and size come from settings, with a size of 12 when the key is missing.
-		editor.Font = new Font(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)), (float)this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103442), 12));
+		editor.Font = new Font(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103478), StringResources.GetResourceString(-753103461)), this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103442), 12));
 		editor.Refresh();
 	}
 

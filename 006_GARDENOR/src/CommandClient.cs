@@ -295,7 +295,7 @@ internal sealed class CommandClient {
         }
         string body = text;
         foreach (char character in body) {
-            int code = (int)(character);
+            int code = character;
             // Character codes are added as plain integers and only the low 4 bits are kept below,
             // so the result is always between 0 and 15.
             sum += code;

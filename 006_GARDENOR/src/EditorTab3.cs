@@ -464,7 +464,7 @@ internal sealed class EditorTab3 : IDocumentTab
     {
         if (GetEditor() != null)
         {
-            return ((TextEditorControlBase)GetEditor()).Encoding;
+            return GetEditor().Encoding;
         }
         else
         {
@@ -477,7 +477,7 @@ internal sealed class EditorTab3 : IDocumentTab
     /// </summary>
     public void SetEncoding(Encoding value)
     {
-        ((TextEditorControlBase)GetEditor()).Encoding = value;
+        GetEditor().Encoding = value;
     }
 
     /// <summary>

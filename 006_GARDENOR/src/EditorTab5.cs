@@ -28,64 +28,64 @@ internal sealed class EditorTab5 : IDocumentTab
         this.tabPanel = new TabControlPanel();
         this.tabItem = new TabItem();
         this.editor = new TextEditorControl();
-        ((Control)this.editor).Dock = DockStyle.Fill;
-        ((TextEditorControlBase)this.editor).IsIconBarVisible = true;
-        ((TextEditorControlBase)this.editor).IsReadOnly = false;
-        ((TextEditorControlBase)this.editor).IsDirty = false;
-        ((TextEditorControlBase)this.editor).LineViewerStyle = LineViewerStyle.FullRow;
-        ((Control)this.editor).Location = new System.Drawing.Point(1, 1);
-        ((Control)this.editor).Name = global::StringResources.GetResourceString(-753092967) + Environment.TickCount.ToString();
-        ((TextEditorControlBase)this.editor).ShowHRuler = false;
-        ((Control)this.editor).Size = new System.Drawing.Size(831, 250);
-        ((Control)this.editor).TabIndex = 0;
-        ((Control)this.editor).Text = Text;
-        ((Control)this.editor.ActiveTextAreaControl).Click += new EventHandler(this.OnEditorClicked);
-        ((Control)this.editor.ActiveTextAreaControl).MouseDown += new MouseEventHandler(this.OnEditorMouseDown);
-        ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.TextView.DrawWord += new TextView.DrawWordHandler(this.OnDrawWord);
-        ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.TextView.ColorLine += new TextView.ColorLineHandler(this.OnColorLine);
-        ((TextEditorControlBase)this.editor).ActiveTextAreaControl.Caret.PositionChanged += new EventHandler(this.OnEditorClicked);
-        ((Control)this.editor).ContextMenuStrip = ContextMenu;
-        ((ScrollableControl)((TextEditorControlBase)this.editor).ActiveTextAreaControl).VerticalScroll.Visible = false;
+        editor.Dock = DockStyle.Fill;
+        editor.IsIconBarVisible = true;
+        editor.IsReadOnly = false;
+        editor.IsDirty = false;
+        editor.LineViewerStyle = LineViewerStyle.FullRow;
+        editor.Location = new System.Drawing.Point(1, 1);
+        editor.Name = global::StringResources.GetResourceString(-753092967) + Environment.TickCount.ToString();
+        editor.ShowHRuler = false;
+        editor.Size = new System.Drawing.Size(831, 250);
+        editor.TabIndex = 0;
+        editor.Text = Text;
+        editor.ActiveTextAreaControl.Click += new EventHandler(this.OnEditorClicked);
+        editor.ActiveTextAreaControl.MouseDown += new MouseEventHandler(this.OnEditorMouseDown);
+        editor.ActiveTextAreaControl.TextArea.TextView.DrawWord += new TextView.DrawWordHandler(this.OnDrawWord);
+        editor.ActiveTextAreaControl.TextArea.TextView.ColorLine += new TextView.ColorLineHandler(this.OnColorLine);
+        editor.ActiveTextAreaControl.Caret.PositionChanged += new EventHandler(this.OnEditorClicked);
+        editor.ContextMenuStrip = ContextMenu;
+        editor.ActiveTextAreaControl.VerticalScroll.Visible = false;
         // Colour settings for the highlighter come from a separate file built from the application
         // path, CurrentDir and a resource name. The remaining colours and the font come from the
         // Settings argument.
         cSettings highlightSettings = new cSettings(global::AppPaths.GetDataPath() + CurrentDir + global::StringResources.GetResourceString(-753103138));
         highlightSettings.ReadString(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753092959), global::StringResources.GetResourceString(-753092943));
-        ((TextEditorControlBase)this.editor).BeginUpdate();
+        editor.BeginUpdate();
         // A new highlighter per tab. Its colours are set below through SetColorFor, so they do not
         // leak into other tabs.
         global::IniHighlighter highlighter = new global::IniHighlighter(string.Empty);
         // Settings hold colours as OLE integers (0x00BBGGRR). A missing key gives 0, which is
         // black.
         highlighter.SetTextColor(System.Drawing.ColorTranslator.FromOle(highlightSettings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753092915), 0)));
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy = highlighter;
+        editor.Document.HighlightingStrategy = highlighter;
         // The fallback 16777215 is 0xFFFFFF, which is white in either byte order. The same
         // background key is read again for most of the colour pairs below.
         HighlightColor highlightColor = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103637), 0)), System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103617), 16777215)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103982), highlightColor);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104823), highlightColor);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103613), highlightColor);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103982), highlightColor);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104823), highlightColor);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103613), highlightColor);
         HighlightColor highlightColor2 = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103598), 8421504)), System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103617), 16777215)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104774), highlightColor2);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104755), highlightColor2);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104774), highlightColor2);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104755), highlightColor2);
         // Foreground and background come from the same key, so text in this colour is drawn on a
         // matching background.
         HighlightColor highlightColor3 = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103598), 8421504)), System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103598), 8421504)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104787), highlightColor3);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104787), highlightColor3);
         HighlightColor highlightColor4 = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103577), 12615680)), System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103617), 16777215)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103552), highlightColor4);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753103552), highlightColor4);
         // Only a foreground colour is given here, so the highlight keeps the default background.
         HighlightColor highlightColor5 = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103530), 12632256)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104857), highlightColor5);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104857), highlightColor5);
         HighlightColor highlightColor6 = new HighlightColor(System.Drawing.ColorTranslator.FromOle(Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103493), 64)), false, false);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104731), highlightColor6);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104750), highlightColor6);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104714), highlightColor6);
-        ((Control)this.editor).Font = new System.Drawing.Font(Settings.ReadString(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103478), global::StringResources.GetResourceString(-753103461)), Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103442), 12));
-        ((TextEditorControlBase)this.editor).Document.FoldingManager.FoldingStrategy = null;
-        ((TextEditorControlBase)this.editor).Document.FoldingManager.UpdateFoldings(null);
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy.MarkTokens(((TextEditorControlBase)this.editor).Document);
-        ((TextEditorControlBase)this.editor).EndUpdate();
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104731), highlightColor6);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104750), highlightColor6);
+        editor.Document.HighlightingStrategy.SetColorFor(global::StringResources.GetResourceString(-753104714), highlightColor6);
+        editor.Font = new System.Drawing.Font(Settings.ReadString(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103478), global::StringResources.GetResourceString(-753103461)), Settings.ReadInteger(global::StringResources.GetResourceString(-753104491), global::StringResources.GetResourceString(-753103442), 12));
+        editor.Document.FoldingManager.FoldingStrategy = null;
+        editor.Document.FoldingManager.UpdateFoldings(null);
+        editor.Document.HighlightingStrategy.MarkTokens(editor.Document);
+        editor.EndUpdate();
         global::System.Console.WriteLine(global::StringResources.GetResourceString(-753092898));
         ((Control)this.editor).Refresh();
         ((Control)this.tabPanel).Controls.Add(this.editor);
@@ -105,9 +105,9 @@ internal sealed class EditorTab5 : IDocumentTab
         // panel.
         this.tabPanel.TabItem = this.tabItem;
         this.tabItem.AttachedControl = this.tabPanel;
-        ((BaseItem)this.tabItem).Name = string.Empty;
+        tabItem.Name = string.Empty;
         this.tabItem.Text = TabText;
-        ((Control)TabControl).Show();
+        TabControl.Show();
         // The tab is added, the layout recalculated, and then the tab selected. Selecting it
         // before it is added would have no tab to select.
         TabControl.Tabs.Add(this.tabItem);
@@ -137,21 +137,21 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         // Throws if Open has not run, because there is no null check here, unlike the other
         // members.
-        return ((TextEditorControlBase)this.editor).ActiveTextAreaControl.Document;
+        return editor.ActiveTextAreaControl.Document;
     }
     [SpecialName]
     public bool GetShowSpaces()
     {
         // Reads ShowSpaces. CopySettingsFrom copies this value into ShowSpaces, so the pairing
         // must stay symmetric.
-        return this.editor != null && ((TextEditorControlBase)this.editor).ShowSpaces;
+        return this.editor != null && editor.ShowSpaces;
     }
     [SpecialName]
     public void SetShowSpaces(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ShowSpaces = value;
+            editor.ShowSpaces = value;
         }
     }
     [SpecialName]
@@ -159,28 +159,28 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         // Reads ShowLineNumbers. CopySettingsFrom feeds this getter into ShowLineNumbers on the
         // new tab.
-        return this.editor != null && ((TextEditorControlBase)this.editor).ShowLineNumbers;
+        return this.editor != null && editor.ShowLineNumbers;
     }
     [SpecialName]
     public void SetShowLineNumbers(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ShowLineNumbers = value;
+            editor.ShowLineNumbers = value;
         }
     }
     [SpecialName]
     public bool GetShowTabs()
     {
         // Reads ShowTabs. CopySettingsFrom feeds this getter into ShowTabs on the new tab.
-        return this.editor != null && ((TextEditorControlBase)this.editor).ShowTabs;
+        return this.editor != null && editor.ShowTabs;
     }
     [SpecialName]
     public void SetShowTabs(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ShowTabs = value;
+            editor.ShowTabs = value;
         }
     }
     [SpecialName]
@@ -305,41 +305,41 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.AutoClearSelection = false;
+            editor.ActiveTextAreaControl.TextArea.AutoClearSelection = false;
             // Start and end of the whole document. The end comes from converting TextLength to a
             // line and column, so for "ab\ncd" it is line 1, column 2.
             TextLocation textLocation = new TextLocation(0, 0);
-            TextLocation textLocation2 = ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.Document.OffsetToPosition(((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.Document.TextLength);
+            TextLocation textLocation2 = editor.ActiveTextAreaControl.TextArea.Document.OffsetToPosition(editor.ActiveTextAreaControl.TextArea.Document.TextLength);
             // If the whole document is already selected, from (0,0) to the end position, the
             // method returns early and leaves the caret and selection as they are.
-            if (((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SelectionManager.HasSomethingSelected && ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == textLocation && ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].EndPosition == textLocation2)
+            if (editor.ActiveTextAreaControl.TextArea.SelectionManager.HasSomethingSelected && editor.ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == textLocation && editor.ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].EndPosition == textLocation2)
             {
                 return;
             }
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.Caret.Position = ((TextEditorControlBase)this.GetEditor()).ActiveTextAreaControl.TextArea.SelectionManager.NextValidPosition(textLocation2.Y);
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(textLocation, textLocation2);
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.SetDesiredColumn();
+            editor.ActiveTextAreaControl.TextArea.Caret.Position = this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.NextValidPosition(textLocation2.Y);
+            editor.ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(textLocation, textLocation2);
+            editor.ActiveTextAreaControl.TextArea.SetDesiredColumn();
         }
     }
     public void Cut()
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
+            editor.ActiveTextAreaControl.TextArea.ClipboardHandler.Cut(null, null);
         }
     }
     public void Copy()
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
+            editor.ActiveTextAreaControl.TextArea.ClipboardHandler.Copy(null, null);
         }
     }
     public void Paste()
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
+            editor.ActiveTextAreaControl.TextArea.ClipboardHandler.Paste(null, null);
         }
     }
     [SpecialName]
@@ -347,42 +347,42 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         // Reads IsDirty. CopySettingsFrom restores IsDirty from this getter, so a copied tab keeps
         // the original's dirty state.
-        return this.editor != null && ((TextEditorControlBase)this.editor).IsDirty;
+        return this.editor != null && editor.IsDirty;
     }
     [SpecialName]
     public void SetUnsavedChanges(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).IsDirty = value;
+            editor.IsDirty = value;
         }
     }
     public void OpenFile(string filename)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).LoadFile(filename, false, true);
+            editor.LoadFile(filename, false, true);
         }
     }
     public void RefreshView()
     {
         if (this.editor != null)
         {
-            ((Control)this.editor).Refresh();
+            editor.Refresh();
         }
     }
     [SpecialName]
     public bool GetShowEolMarkers()
     {
         // Reads ShowEOLMarkers, which CopySettingsFrom copies through this getter.
-        return this.editor != null && ((TextEditorControlBase)this.editor).ShowEOLMarkers;
+        return this.editor != null && editor.ShowEOLMarkers;
     }
     [SpecialName]
     public void SetShowEolMarkers(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ShowEOLMarkers = value;
+            editor.ShowEOLMarkers = value;
         }
     }
     [SpecialName]
@@ -400,7 +400,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            return ((Control)this.editor).Text;
+            return editor.Text;
         }
         return string.Empty;
     }
@@ -409,7 +409,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((Control)this.editor).Text = value;
+            editor.Text = value;
         }
     }
     public void BeginUndoGroup()
@@ -449,8 +449,8 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).Encoding = System.Text.Encoding.GetEncoding(1252);
-            ((TextEditorControlBase)this.editor).SaveFile(filename);
+            editor.Encoding = System.Text.Encoding.GetEncoding(1252);
+            editor.SaveFile(filename);
         }
     }
     [SpecialName]
@@ -481,21 +481,21 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((Control)this.editor).Focus();
+            editor.Focus();
         }
     }
     [SpecialName]
     public bool GetShowBackgroundLines()
     {
         // Reads ShowBackgroundLines, which CopySettingsFrom copies through this getter.
-        return this.editor != null && ((TextEditorControlBase)this.editor).ShowBackgroundLines;
+        return this.editor != null && editor.ShowBackgroundLines;
     }
     [SpecialName]
     public void SetShowBackgroundLines(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ShowBackgroundLines = value;
+            editor.ShowBackgroundLines = value;
         }
     }
     [SpecialName]
@@ -509,14 +509,14 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         // With no editor this returns true, unlike the other flag getters, which return false
         // without one.
-        return this.editor == null || ((TextEditorControlBase)this.editor).IsReadOnly;
+        return this.editor == null || editor.IsReadOnly;
     }
     [SpecialName]
     public void SetIsReadOnly(bool value)
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).IsReadOnly = value;
+            editor.IsReadOnly = value;
         }
     }
     [SpecialName]
@@ -601,7 +601,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
+            editor.ActiveTextAreaControl.TextArea.ClipboardHandler.Delete(null, null);
         }
     }
     [SpecialName]
@@ -609,7 +609,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            return ((TextEditorControlBase)this.editor).Encoding;
+            return editor.Encoding;
         }
         // With no editor, code page 1252 is reported, matching what SaveFile writes.
         return Encoding.GetEncoding(1252);
@@ -619,7 +619,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).Encoding = value;
+            editor.Encoding = value;
         }
     }
     public bool Undo()
@@ -675,14 +675,14 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         // Handlers are unhooked before Dispose, so no event reaches this tab during teardown. The
         // IsDisposed check lets a second call skip the editor safely.
-        if (this.editor != null && !((Control)this.editor).IsDisposed)
+        if (this.editor != null && !editor.IsDisposed)
         {
-            ((Control)this.editor.ActiveTextAreaControl).Click -= new EventHandler(this.OnEditorClicked);
-            ((Control)this.editor.ActiveTextAreaControl).MouseDown -= new MouseEventHandler(this.OnEditorMouseDown);
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.TextView.DrawWord -= new TextView.DrawWordHandler(this.OnDrawWord);
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.TextArea.TextView.ColorLine -= new TextView.ColorLineHandler(this.OnColorLine);
-            ((TextEditorControlBase)this.editor).ActiveTextAreaControl.Caret.PositionChanged -= new EventHandler(this.OnEditorClicked);
-            ((TextEditorControlBase)this.editor).Document.HighlightingStrategy = null;
+            editor.ActiveTextAreaControl.Click -= new EventHandler(this.OnEditorClicked);
+            editor.ActiveTextAreaControl.MouseDown -= new MouseEventHandler(this.OnEditorMouseDown);
+            editor.ActiveTextAreaControl.TextArea.TextView.DrawWord -= new TextView.DrawWordHandler(this.OnDrawWord);
+            editor.ActiveTextAreaControl.TextArea.TextView.ColorLine -= new TextView.ColorLineHandler(this.OnColorLine);
+            editor.ActiveTextAreaControl.Caret.PositionChanged -= new EventHandler(this.OnEditorClicked);
+            editor.Document.HighlightingStrategy = null;
             this.editor.Dispose();
         }
         if (this.tabItem != null)
@@ -690,7 +690,7 @@ internal sealed class EditorTab5 : IDocumentTab
             // The tab item is disposed on every call, with no disposed check.
             this.tabItem.Dispose();
         }
-        if (this.tabPanel != null && !((Control)this.tabPanel).IsDisposed)
+        if (this.tabPanel != null && !tabPanel.IsDisposed)
         {
             this.tabPanel.Dispose();
         }
@@ -701,15 +701,15 @@ internal sealed class EditorTab5 : IDocumentTab
     /// </summary>
     public void CopySettingsFrom(IDocumentTab aOrgWindow)
     {
-        ((Control)this.editor).Text = aOrgWindow.GetText();
-        ((TextEditorControlBase)this.editor).ShowBackgroundLines = aOrgWindow.GetShowBackgroundLines();
-        ((TextEditorControlBase)this.editor).ShowEOLMarkers = aOrgWindow.GetShowEolMarkers();
-        ((TextEditorControlBase)this.editor).ShowSpaces = aOrgWindow.GetShowSpaces();
-        ((TextEditorControlBase)this.editor).ShowTabs = aOrgWindow.GetShowTabs();
-        ((TextEditorControlBase)this.editor).ShowLineNumbers = aOrgWindow.GetShowLineNumbers();
-        ((TextEditorControlBase)this.editor).Document.HighlightingStrategy = ((TextEditorControlBase)aOrgWindow.GetEditor()).Document.HighlightingStrategy;
-        ((Control)this.editor).Cursor = ((Control)aOrgWindow.GetEditor()).Cursor;
-        ((TextEditorControlBase)this.editor).IsDirty = aOrgWindow.HasUnsavedChanges();
+        editor.Text = aOrgWindow.GetText();
+        editor.ShowBackgroundLines = aOrgWindow.GetShowBackgroundLines();
+        editor.ShowEOLMarkers = aOrgWindow.GetShowEolMarkers();
+        editor.ShowSpaces = aOrgWindow.GetShowSpaces();
+        editor.ShowTabs = aOrgWindow.GetShowTabs();
+        editor.ShowLineNumbers = aOrgWindow.GetShowLineNumbers();
+        editor.Document.HighlightingStrategy = aOrgWindow.GetEditor().Document.HighlightingStrategy;
+        editor.Cursor = aOrgWindow.GetEditor().Cursor;
+        editor.IsDirty = aOrgWindow.HasUnsavedChanges();
     }
     public void CopyOptionsFrom(IDocumentTab aOrgWindow)
     {
@@ -727,7 +727,7 @@ internal sealed class EditorTab5 : IDocumentTab
     {
         if (this.editor != null)
         {
-            ((TextEditorControlBase)this.editor).IndentStyle = value ? IndentStyle.Smart : IndentStyle.Auto;
+            editor.IndentStyle = value ? IndentStyle.Smart : IndentStyle.Auto;
         }
     }
     public void SetIndentOption(bool value)

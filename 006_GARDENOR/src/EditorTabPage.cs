@@ -376,7 +376,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			ColorLineHandler combined = (ColorLineHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<ColorLineHandler>(
 					ref this.colorLineHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveColorLineHandler( ColorLineHandler handler )
@@ -391,7 +391,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			ColorLineHandler combined = (ColorLineHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<ColorLineHandler>(
 					ref this.colorLineHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void AddDrawWordHandler( DrawWordHandler handler )
@@ -404,7 +404,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			DrawWordHandler combined = (DrawWordHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<DrawWordHandler>(
 					ref this.drawWordHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveDrawWordHandler( DrawWordHandler handler )
@@ -417,7 +417,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			DrawWordHandler combined = (DrawWordHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<DrawWordHandler>(
 					ref this.drawWordHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void AddClickHandler( EventHandler handler )
@@ -430,7 +430,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref this.clickHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveClickHandler( EventHandler handler )
@@ -443,7 +443,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref this.clickHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void AddMouseClickHandler( MouseEventHandler handler )
@@ -456,7 +456,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			MouseEventHandler combined = (MouseEventHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<MouseEventHandler>(
 					ref mouseClickHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveMouseClickHandler( MouseEventHandler handler )
@@ -469,7 +469,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			MouseEventHandler combined = (MouseEventHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<MouseEventHandler>(
 					ref mouseClickHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void AddActivatedHandler( EventHandler handler )
@@ -482,7 +482,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref activatedHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveActivatedHandler( EventHandler handler )
@@ -495,7 +495,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref activatedHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void AddModifiedChangedHandler( EventHandler handler )
@@ -508,7 +508,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Combine(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref modifiedChangedHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 	public void RemoveModifiedChangedHandler( EventHandler handler )
@@ -521,7 +521,7 @@ internal sealed class EditorTabPage : IDocumentTab
 			EventHandler combined = (EventHandler)Delegate.Remove(previous, handler);
 			current = System.Threading.Interlocked.CompareExchange<EventHandler>(
 					ref modifiedChangedHandlers, combined, previous);
-		} while((object)current != (object)previous);
+		} while(current != (object)previous);
 	}
 
 

@@ -47,12 +47,12 @@ public sealed class IniHighlighter : IHighlightingStrategy, IHighlightingStrateg
 
             // Each entry's colours are read from resource strings, except where a System.Drawing
             // colour is given directly.
-            environmentColors[StringResources.GetResourceString(-753103982)] = (HighlightColor)new HighlightBackground(StringResources.GetResourceString(-753103968), StringResources.GetResourceString(-753103949), false, false);
+            environmentColors[StringResources.GetResourceString(-753103982)] = new HighlightBackground(StringResources.GetResourceString(-753103968), StringResources.GetResourceString(-753103949), false, false);
             environmentColors[StringResources.GetResourceString(-753103922)] = new HighlightColor(StringResources.GetResourceString(-753103906), StringResources.GetResourceString(-753103902), false, false);
             environmentColors[StringResources.GetResourceString(-753103886)] = new HighlightColor(StringResources.GetResourceString(-753104895), StringResources.GetResourceString(-753103949), false, false);
             environmentColors[StringResources.GetResourceString(-753104878)] = new HighlightColor(Color.Red, false, false);
             environmentColors[StringResources.GetResourceString(-753104857)] = new HighlightColor(Color.Yellow, false, false);
-            environmentColors[StringResources.GetResourceString(-753104823)] = (HighlightColor)new HighlightBackground(StringResources.GetResourceString(-753104805), StringResources.GetResourceString(-753103949), false, false);
+            environmentColors[StringResources.GetResourceString(-753104823)] = new HighlightBackground(StringResources.GetResourceString(-753104805), StringResources.GetResourceString(-753103949), false, false);
             environmentColors[StringResources.GetResourceString(-753104787)] = new HighlightColor(Color.FromArgb(128, 128, 128), Color.Black, false, false);
             environmentColors[StringResources.GetResourceString(-753104774)] = new HighlightColor(Color.FromArgb(128, 128, 128), Color.White, false, false);
             environmentColors[StringResources.GetResourceString(-753104755)] = new HighlightColor(Color.Black, false, false);

@@ -43,7 +43,7 @@ public sealed class InputDialog : System.Windows.Forms.Form
 
         // ShowDialog blocks until Push_Click or Cancel_Click sets DialogResult and closes the
         // form.
-        if ((bool)(this.ShowDialog() == DialogResult.OK))
+        if (this.ShowDialog() == DialogResult.OK)
             return this.Filter.Text;
         return null;
         }

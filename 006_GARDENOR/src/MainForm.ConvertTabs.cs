@@ -64,7 +64,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 strategy.LoadPatterns(Application.StartupPath + StringResources.GetResourceString(-753116580) + this.ProfileName + StringResources.GetResourceString(-753103392));
                 this.activeDocument.GetEditor().Document.FoldingManager.FoldingStrategy = strategy;
                 // Passing null makes the folding manager recompute folds for the whole document.
-                this.activeDocument.GetEditor().Document.FoldingManager.UpdateFoldings((string)null, null);
+                this.activeDocument.GetEditor().Document.FoldingManager.UpdateFoldings(null, null);
                 this.activeDocument.RefreshView();
             }
         }

@@ -170,8 +170,8 @@ public sealed partial class MainForm : Office2007RibbonForm
     {
       // Every exception ends here as an error box and is not rethrown. The translated text gets
       // the exception message added, and string.Empty fills any placeholder in it.
-      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, (object) string.Empty);
-      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), (object) string.Empty);
+      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, string.Empty);
+      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), string.Empty);
       MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
     }
   }
@@ -216,8 +216,8 @@ public sealed partial class MainForm : Office2007RibbonForm
     }
     catch (Exception ex)
     {
-      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, (object) string.Empty);
-      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), (object) string.Empty);
+      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, string.Empty);
+      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), string.Empty);
       MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
     }
   }
@@ -250,25 +250,25 @@ public sealed partial class MainForm : Office2007RibbonForm
           tag.FilePath = fo.Filename;
           tag.Description = fo.SelectedMachine;
           this.activeTab.Text = Path.GetFileName(fo.Filename);
-          this.tooltipManager.SetSuperTooltip((IComponent) this.activeTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, clsFunctions.MakeToolTip(fo.Filename), (Image) null, (Image) null, (eTooltipColor) 17));
+          this.tooltipManager.SetSuperTooltip(activeTab, new SuperTooltipInfo(StringResources.GetResourceString(-753119147), string.Empty, clsFunctions.MakeToolTip(fo.Filename), null, null, (eTooltipColor) 17));
           document.SaveFile(fo.Filename);
           document.SetUnsavedChanges(false);
           // The timestamp is read after SaveFile, so it holds the write time of the file just
           // saved. Later comparisons against the file on disk start from this value.
           tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
           // The tag is stored back because it may be the new object made above.
-          this.activeTab.Tag = (object) tag;
+          this.activeTab.Tag = tag;
           return fo.Filename;
         }
-        string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753118957)), (object) string.Empty);
-        string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753091945)), (object) string.Empty);
+        string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753118957)), string.Empty);
+        string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753091945)), string.Empty);
         MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
       }
     }
     catch (Exception ex)
     {
-      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, (object) string.Empty);
-      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), (object) string.Empty);
+      string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753093310)) + ex.Message, string.Empty);
+      string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753093277)), string.Empty);
       MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
     }
     return string.Empty;
@@ -314,7 +314,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     TabItem tabItem = new TabItem();
     ctlMazFileView ctlMazFileView = new ctlMazFileView();
     ctlMazFileView.Dock = DockStyle.Fill;
-    tabControlPanel.Controls.Add((Control) ctlMazFileView);
+    tabControlPanel.Controls.Add(ctlMazFileView);
     tabControlPanel.Dock = DockStyle.Fill;
     tabControlPanel.Location = new Point(0, 26);
     // TickCount makes the panel name differ between tabs made at different times.
@@ -329,7 +329,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     tabControlPanel.Style.GradientAngle = 90;
     tabControlPanel.TabIndex = 1;
     tabControlPanel.TabItem = tabItem;
-    tabItem.AttachedControl = (Control) tabControlPanel;
+    tabItem.AttachedControl = tabControlPanel;
     tabItem.Name = string.Empty;
     tabItem.Text = filename;
     // Tabs in the control with this name report clicks as main-tab selections. Every other control
@@ -345,7 +345,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     // A zero timestamp and an empty FilePath mark a document that has never been saved or loaded
     // from disk.
     documentState.CreatedAt = new DateTime(0L);
-    tabItem.Tag = (object) documentState;
+    tabItem.Tag = documentState;
     // The control is shown before the tab is added, then the layout is recalculated before
     // selecting, so the new tab is laid out and becomes current.
     has_ref_tabcontrol.Show();
@@ -387,7 +387,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.CreatedAt = new DateTime(0L);
     // The tag links back to the editor, so code that starts from a tab can reach its document.
     documentState.Document = o;
-    o.GetTab().Tag = (object) documentState;
+    o.GetTab().Tag = documentState;
     // Registration comes last, after the tag is in place.
     this.RegisterDocument(o);
     this.UpdateMenuState();
@@ -421,7 +421,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = o;
-    o.GetTab().Tag = (object) documentState;
+    o.GetTab().Tag = documentState;
     this.RegisterDocument(o);
     return o;
   }
@@ -465,7 +465,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;
@@ -502,7 +502,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;
@@ -539,7 +539,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;
@@ -576,7 +576,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;
@@ -613,7 +613,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;
@@ -650,7 +650,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     documentState.Description = this.ProfileCombo.Text;
     documentState.CreatedAt = new DateTime(0L);
     documentState.Document = new_view_type;
-    new_view_type.GetTab().Tag = (object) documentState;
+    new_view_type.GetTab().Tag = documentState;
     this.ApplyDocumentSettings(new_view_type);
     this.RegisterDocument(new_view_type);
     return new_view_type;

@@ -41,7 +41,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					TextEditorControl ctb = textEditor.GetEditor();
 					// noasking only skips the editor's own dirty check. Pending data view changes
 					// still bring up the prompt.
-					if (((TextEditorControlBase)ctb).IsDirty && (noasking == false) || (sv != null && sv.HasChanges() == true)) {
+					if (ctb.IsDirty && (noasking == false) || (sv != null && sv.HasChanges() == true)) {
 						string msg = string.Format(language.GetText(StringResources.GetResourceString(-753116193)), GetTabFilePath(tab));
 						string title = string.Format(language.GetText(StringResources.GetResourceString(-753117161)), string.Empty);
 						DialogResult dr = MessageBox.Show(msg, title, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);
@@ -134,11 +134,11 @@ public sealed partial class MainForm : Office2007RibbonForm
 				// Layout upkeep runs only for interactive closes. A close with noasking leaves the
 				// tab strips as they are.
 				if (noasking == false) {
-					if (((System.Collections.CollectionBase)secondaryTabs.Tabs).Count == 0) {
+					if (secondaryTabs.Tabs.Count == 0) {
 						// An empty secondary strip is collapsed to zero width, and focus goes back
 						// to the main strip.
 						secondaryTabs.Width = 0;
-						if (((System.Collections.CollectionBase)documentTabs.Tabs).Count > 0) {
+						if (documentTabs.Tabs.Count > 0) {
 							documentTabs.Focus();
 							activeTab = documentTabs.SelectedTab;
 							activeDocument = GetDocumentFromTab(activeTab);
@@ -147,17 +147,17 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// If the main strip is empty but the secondary strip still has tabs, its
 					// selected tab is moved over so the main strip is never left empty beside a
 					// filled one.
-					if (((System.Collections.CollectionBase)documentTabs.Tabs).Count == 0 && ((System.Collections.CollectionBase)secondaryTabs.Tabs).Count > 0) {
+					if (documentTabs.Tabs.Count == 0 && secondaryTabs.Tabs.Count > 0) {
 						secondaryTabs.Focus();
 						activeTab = secondaryTabs.SelectedTab;
 						activeDocument = GetDocumentFromTab(activeTab);
 						MoveTabToLeft(null, null);
 					}
-					if (((System.Collections.CollectionBase)documentTabs.Tabs).Count == 0) {
+					if (documentTabs.Tabs.Count == 0) {
 						documentTabs.Hide();
 						refreshTimer.Enabled = false;
 					}
-					if (((System.Collections.CollectionBase)tc.Tabs).Count > 0) {
+					if (tc.Tabs.Count > 0) {
 						DisplaySQLButtons(tc.SelectedTab);
 					}
 				}
@@ -709,7 +709,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				findForm.Show(this);
 				// The selected text is passed in after Show. This assumes the active document
 				// exposes a TextEditorControlBase editor.
-				findForm.SetSearchText(((TextEditorControlBase) activeDocument.GetEditor()).ActiveTextAreaControl.SelectionManager.SelectedText);
+				findForm.SetSearchText(activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SelectedText);
 				return;
 			}
 			if (findForm.IsDisposed == true) {
@@ -725,10 +725,10 @@ public sealed partial class MainForm : Office2007RibbonForm
 			// search text updated.
 			if(findForm.Visible == false) {
 				findForm.Show(this);
-				findForm.SetSearchText(((TextEditorControlBase) activeDocument.GetEditor()).ActiveTextAreaControl.SelectionManager.SelectedText);
+				findForm.SetSearchText(activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SelectedText);
 				return;
 			}
-			findForm.SetSearchText(((TextEditorControlBase) activeDocument.GetEditor()).ActiveTextAreaControl.SelectionManager.SelectedText);
+			findForm.SetSearchText(activeDocument.GetEditor().ActiveTextAreaControl.SelectionManager.SelectedText);
 		}
 
 		private void OnRibbonExpandChanged(object sender, EventArgs e)

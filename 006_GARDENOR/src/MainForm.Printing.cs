@@ -134,7 +134,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     float fMaxHeightVal = e.Graphics.MeasureString(StringResources.GetResourceString(-753093541), f).Width;
     float fMaxWidthVal = e.Graphics.MeasureString(sdv.GetBasePath(), f).Width;
 
-    e.Graphics.DrawString(StringResources.GetResourceString(-753106679), f4, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+    e.Graphics.DrawString(StringResources.GetResourceString(-753106679), f4, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     iLinesOnThisPage += Convert.ToInt32(fMaxHeightName);
 
     int j = 0;
@@ -143,15 +143,15 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       Convert.ToInt32(e.Graphics.MeasureString(s, f).Height);
       iLinesOnThisPage += Convert.ToInt32(fMaxHeightName);
       Centeredtxt.Alignment = StringAlignment.Near;
-      e.Graphics.DrawString(s, f2, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+      e.Graphics.DrawString(s, f2, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
       // This relies on GetFieldValues() having at least as many entries as FieldValues, matched by
       // index. A shorter list throws when j passes its end.
-      e.Graphics.DrawString(sdv.GetFieldValues()[j], f, System.Drawing.Brushes.Black, e.MarginBounds.Left + fMaxWidthName + fMaxHeightVal * 2, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+      e.Graphics.DrawString(sdv.GetFieldValues()[j], f, System.Drawing.Brushes.Black, e.MarginBounds.Left + fMaxWidthName + fMaxHeightVal * 2, e.MarginBounds.Top + iLinesOnThisPage);
       j++;
     }
     iLinesOnThisPage += Convert.ToInt32(fMaxHeightName * 2);
 
-    e.Graphics.DrawString(StringResources.GetResourceString(-753120222), f4, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+    e.Graphics.DrawString(StringResources.GetResourceString(-753120222), f4, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     // The height is reset and measured again for each section, so memo and link rows are spaced by
     // their own tallest line. The width carries over from the field block and is not used after
     // it.
@@ -167,11 +167,11 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     foreach (string s in sdv.GetMemoLines())
     {
       iLinesOnThisPage += Convert.ToInt32(fMaxHeightName);
-      e.Graphics.DrawString(s, f2, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+      e.Graphics.DrawString(s, f2, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     }
 
     iLinesOnThisPage += Convert.ToInt32(fMaxHeightName * 2);
-    e.Graphics.DrawString(StringResources.GetResourceString(-753126012), f4, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+    e.Graphics.DrawString(StringResources.GetResourceString(-753126012), f4, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     fMaxHeightName = 0;
     foreach (string s in sdv.GetLinkKeys())
     {
@@ -191,7 +191,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       sLine = sLine.Replace(StringResources.GetResourceString(-753120161), StringResources.GetResourceString(-753120145));
 
       iLinesOnThisPage += Convert.ToInt32(fMaxHeightName);
-      e.Graphics.DrawString(sLine, f, Brushes.Black, (float)e.MarginBounds.Left, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+      e.Graphics.DrawString(sLine, f, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     }
     AppPaths.printDefaultFooter(e, SelectionStart, SelectionLength, true);
     // This advances the page counter for the data page, just as PrintEditorText does for each text
@@ -299,11 +299,11 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                   if (bItalic)
                     f_a = f3;
               }
-              e.Graphics.DrawString(s, f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, (float)(e.MarginBounds.Top + iLinesOnThisPage));
-              e.Graphics.DrawString(sr, f_a, Brushes.Black, e.MarginBounds.Left + iHorizOffset + fsize, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+              e.Graphics.DrawString(s, f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, e.MarginBounds.Top + iLinesOnThisPage);
+              e.Graphics.DrawString(sr, f_a, Brushes.Black, e.MarginBounds.Left + iHorizOffset + fsize, e.MarginBounds.Top + iLinesOnThisPage);
             }
             else
-              e.Graphics.DrawString(lines[count], f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+              e.Graphics.DrawString(lines[count], f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, e.MarginBounds.Top + iLinesOnThisPage);
         }
       }
       else
@@ -326,11 +326,11 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                 if (bItalic)
                   f_a = f3;
             }
-            e.Graphics.DrawString(s, f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, (float)(e.MarginBounds.Top + iLinesOnThisPage));
-            e.Graphics.DrawString(sr, f_a, Brushes.Black, e.MarginBounds.Left + iHorizOffset + fsize, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+            e.Graphics.DrawString(s, f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, e.MarginBounds.Top + iLinesOnThisPage);
+            e.Graphics.DrawString(sr, f_a, Brushes.Black, e.MarginBounds.Left + iHorizOffset + fsize, e.MarginBounds.Top + iLinesOnThisPage);
           }
           else
-            e.Graphics.DrawString(lines[count], f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, (float)(e.MarginBounds.Top + iLinesOnThisPage));
+            e.Graphics.DrawString(lines[count], f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, e.MarginBounds.Top + iLinesOnThisPage);
       }
     }
     // This draws the footer for the real pass, with page N of SelectionLength.

@@ -43,7 +43,7 @@ public static class CrcCalculator {
         // form.
         if (inputReflected) {
             for (int i = start; i < start + length; i++) {
-                value = lookupTable[(value ^ (uint)data[i]) & 0xff] ^ (value >> 8);
+                value = lookupTable[(value ^ data[i]) & 0xff] ^ (value >> 8);
                 value &= mask;
             }
         } else {
@@ -54,7 +54,7 @@ public static class CrcCalculator {
             for (int i = start; i < start + length; i++) {
                 // Unreflected form: the left shift pushes bits above the width, and the mask on
                 // the next line drops them.
-                value = lookupTable[(value >> Width_8 ^ (uint)data[i]) & 0xff] ^ (value << 8);
+                value = lookupTable[(value >> Width_8 ^ data[i]) & 0xff] ^ (value << 8);
                 value &= mask;
             }
         }

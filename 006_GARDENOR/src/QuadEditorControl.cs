@@ -279,7 +279,7 @@ public sealed partial class QuadEditorControl : UserControl
 
     public TextEditorControl GetFirstEditor()
     {
-        return (TextEditorControl)teEdit;
+        return teEdit;
     }
     public void SetFirstEditor(TextEditorControl value)
     {
@@ -287,7 +287,7 @@ public sealed partial class QuadEditorControl : UserControl
 
     public TextEditorControl GetSecondEditor()
     {
-        return (TextEditorControl)teNormal;
+        return teNormal;
     }
     public void SetSecondEditor(TextEditorControl value)
     {
@@ -295,7 +295,7 @@ public sealed partial class QuadEditorControl : UserControl
 
     public TextEditorControl GetThirdEditor()
     {
-        return (TextEditorControl)teComplete;
+        return teComplete;
     }
     public void SetThirdEditor(TextEditorControl value)
     {
@@ -303,7 +303,7 @@ public sealed partial class QuadEditorControl : UserControl
 
     public TextEditorControl GetFourthEditor()
     {
-        return (TextEditorControl)teHot;
+        return teHot;
     }
     public void SetFourthEditor(TextEditorControl value)
     {

@@ -885,7 +885,7 @@ public class SerialTransferForm : Form
 					}
 					else
 					{
-						bytesPerSecond = (double)position / totalSeconds;
+						bytesPerSecond = position / totalSeconds;
 					}
 					int secondsLeft;
 					if (bytesPerSecond == 0.0)
@@ -894,7 +894,7 @@ public class SerialTransferForm : Form
 					}
 					else
 					{
-						secondsLeft = (int)((double)(data.Length - position) / bytesPerSecond);
+						secondsLeft = (int)((data.Length - position) / bytesPerSecond);
 					}
 					if (updateCount > 10)
 					{

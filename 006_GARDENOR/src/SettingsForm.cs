@@ -282,7 +282,7 @@ public sealed partial class SettingsForm : Office2007Form {
         // the default name. The language is read from the first settings file, before any switch
         // below.
         language.LanguageFile = Application.StartupPath + StringResources.GetResourceString(-753104483) + settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753104478), StringResources.GetResourceString(-753104461)) + StringResources.GetResourceString(-753104447);
-        language.Translate((Form) this);
+        language.Translate(this);
         // When this flag is set, settings are reopened from the folder returned by AppPaths.GetAlternateDataPath
         // under the same file name. Only fields read after this point use the second file. The
         // language chosen above is not read again.

@@ -621,7 +621,7 @@ namespace GARDENOR
 				if (files!=null)
 				{
 					// Only the first dropped file is linked; the others are ignored.
-					string filename = ((string)(files.GetValue(0)).ToString());
+					string filename = (files.GetValue(0)).ToString();
 					LinkFile(filename);
 				}
 			}
