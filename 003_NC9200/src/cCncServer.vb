@@ -49,7 +49,7 @@ Public Class cCncServer
     End Structure
 
 
-    Private sLanguage As String = "" 'issue4
+    Private sLanguage As String = ""
 
     Public Class FileCheckType
         Public file As String
@@ -343,7 +343,7 @@ Public Class cCncServer
             ' The message is "STR2", a tab, the MAC, STX, "SR=" with the address, LF and then
             ' Chr(26). It is broadcast to port 17079, so the MAC is the only field that names the
             ' unit.
-            s = "STR2" & vbTab & Settings.MAC & Chr(2)
+            s = "STR2" & vbTab & Settings.MAC & STX
             s = s & "SR=" & value & vbLf
             s = s & Chr(26)
 
@@ -780,12 +780,10 @@ Public Class cCncServer
 
     Private Sub LogTransfer(ByVal iMaskin As Integer, ByVal sType As String, ByVal sFilename As String)
 
-        ' Issue 7
         ' Skapa den stora loggfilen
 
         Dim s As String
 
-        ' Issue4 - Case 3562
         If sLanguage = "" Then
             ' The timestamp uses Swedish formatting when no language is set and US formatting
             ' otherwise.
@@ -1422,7 +1420,7 @@ Public Class cCncServer
                 Settings.sSent = 0
 
             Case INFO
-                'Personlig add 200513 issue 14 Start
+                'Personlig add 200513 Start
                 SetStatus(sData)
 
                 ' Only lines that contain a colon are kept in sInfo. STARTUP clears it.
