@@ -392,34 +392,34 @@ Public Class CncControl
 
     Private Sub ListSock_Data(ByVal sData As String) Handles ListenSock.Received
         Dim BWInd As Integer
-        Dim Ok As Boolean = False
+        Dim bAllBusy As Boolean = False
 
-        Ok = True
+        bAllBusy = True
         ' Takes the first idle worker. If none is idle the pool is scanned once more and then the
         ' datagram is dropped, so packets arriving while all 16 workers are busy are lost.
         For i As Integer = 1 To 16
             If Not bw(i).IsBusy Then
-                Ok = False
+                bAllBusy = False
                 BWInd = i
                 Exit For
             End If
         Next
-        While Ok
+        While bAllBusy
             For i As Integer = 1 To 16
                 If Not bw(i).IsBusy Then
-                    Ok = False
+                    bAllBusy = False
                     BWInd = i
                     Exit For
                 End If
             Next
-            If Ok Then Exit Sub
+            If bAllBusy Then Exit Sub
         End While
-        Dim obj(2) As String
-        obj(0) = sData
-        obj(1) = ListenSock.RemoteHost
+        Dim sArgs(2) As String
+        sArgs(0) = sData
+        sArgs(1) = ListenSock.RemoteHost
         ' Parse runs on a worker thread, so every event it raises (OnStatus, OnUpdateIcon,
         ' OnSignalsChange and the rest) reaches handlers off the UI thread.
-        bw(BWInd).RunWorkerAsync(obj)
+        bw(BWInd).RunWorkerAsync(sArgs)
     End Sub
 
     Private Sub ListSock_Err(ByRef Client As cUDPSock.cUDP, ByVal s As String) Handles ListenSock.Err
@@ -427,8 +427,8 @@ Public Class CncControl
         WriteLogFile("Exceptions", s)
     End Sub
 
-    Private Sub AddWarning(v1 As Integer, v2 As String)
-        Console.WriteLine(v1.ToString & " " & v2)
+    Private Sub AddWarning(v1 As Integer, sTxt As String)
+        Console.WriteLine(v1.ToString & " " & sTxt)
     End Sub
 
     Private Sub ForwardFunc(ByVal iMaskin As Integer, ByVal sFunc As String, ByVal sData As String, ByVal iPcntr As Integer)
@@ -453,8 +453,8 @@ Public Class CncControl
         Threading.Thread.CurrentThread.CurrentCulture = ci
         Threading.Thread.CurrentThread.CurrentUICulture = ci
 
-        Dim obj() As String = CType(e.Argument, String())
-        Parse(obj(0), obj(1))
+        Dim sArgs() As String = CType(e.Argument, String())
+        Parse(sArgs(0), sArgs(1))
     End Sub
     Private Sub Parse(sData As String, sIp As String)
         Dim I As Integer
@@ -465,7 +465,7 @@ Public Class CncControl
         Dim MNum As Integer
         Dim MGrupp As Integer
         Dim sFunc As String
-        Dim sSruff As String
+        Dim sPayload As String
         Dim sPcntr As String
         Dim iPcntr As Integer
         Dim ichk As Integer
@@ -498,8 +498,8 @@ Public Class CncControl
             ' 20-character packet that is positions 11 to 18 (8 characters); position 19 is read
             ' into sSigns and 20 is the checksum. A packet shorter than 12 characters gives Mid a
             ' negative length, which throws and ends in the parsing-error status.
-            sSruff = Mid(sData, I, (Len(sData) - I) - 1)
-            I += Len(sSruff) - 1
+            sPayload = Mid(sData, I, (Len(sData) - I) - 1)
+            I += Len(sPayload) - 1
             I += 1
             sSigns = Mid(sData, I, 1)
             I += 1
@@ -536,17 +536,17 @@ Public Class CncControl
                             Case ERRORCODE
                                 UpdateIcon(MNum, icExcl)
                             Case SIGNALS
-                                ParseSignals(MNum, sSruff)
+                                ParseSignals(MNum, sPayload)
                             Case STARTUP
                                 RaiseEvent OnStartup(0)
                             Case DATASENT
                                 ' Payload "0" means sending has started, "!" means the unit waits
                                 ' for XON, anything else is the number of characters sent.
-                                If sSruff <> "0" Then
-                                    If sSruff = STARTUP Then
+                                If sPayload <> "0" Then
+                                    If sPayload = STARTUP Then
                                         Status(MNum, Language.GetText("InfoWaitSend", "Väntar på XON från maskin..."))
                                     Else
-                                        Status(MNum, String.Format(Language.GetText("InfoSending", "Sänder: {0} tecken."), sSruff))
+                                        Status(MNum, String.Format(Language.GetText("InfoSending", "Sänder: {0} tecken."), sPayload))
                                     End If
                                 Else
                                     Status(MNum, Language.GetText("InfoSendToCnc", "Sänder till maskin..."))
@@ -569,7 +569,7 @@ Public Class CncControl
                         End Select
                         ' Every packet that passes the checks is forwarded, including function
                         ' codes not listed above.
-                        ForwardFunc(MNum, sFunc, sSruff, iPcntr)
+                        ForwardFunc(MNum, sFunc, sPayload, iPcntr)
                     Else
                         Status(MNum, Language.GetText("ErrorChecksum", "Fel chksum"))
                     End If

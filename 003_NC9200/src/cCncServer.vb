@@ -60,11 +60,11 @@ Public Class cCncServer
         ''' "A.NC 0F A1".
         ''' </summary>
         Public Overrides Function ToString() As String
-            Dim b As String = file
+            Dim sText As String = file
             For Each d In Chksum
-                b = b & " " & d.ToString("X2")
+                sText = sText & " " & d.ToString("X2")
             Next
-            Return b
+            Return sText
         End Function
     End Class
 
@@ -955,11 +955,9 @@ Public Class cCncServer
 
     Private Sub TCPFast_DataArrival(ByVal msg As String) Handles TCPFast.Receive
 
-        Dim m As String = msg
-
         Select Case iAction
             Case Actions.Recieving
-                InBuf &= m
+                InBuf &= msg
 
                 UpdateIcon(icRec)
                 SetStatus(String.Format(CLanguage.GetText("ReceiveFile", "Tar emot {0}... ({1} tecken)", saTexts), sNamedFile, Len(InBuf)))
@@ -1015,7 +1013,7 @@ Public Class cCncServer
 
         Dim iSum As Integer
         Dim iError As Integer
-        Dim b As Integer
+        Dim iPos As Integer
         Dim k As Integer
         Dim sCode As String
         Dim ilen As Integer
@@ -1025,56 +1023,52 @@ Public Class cCncServer
         Dim i As Integer
         Dim iLoop As Integer
         Dim s As String
-        Dim m As String
         Dim iEOLPos As Integer
         Dim bRecEOT As Boolean = False
-
-
-        m = msg
 
 
         ' Any TCP message counts as contact for CheckKontakt, even an empty one.
         dLastKt = Now
 
-        If Len(m) = 0 Then Exit Sub
+        If Len(msg) = 0 Then Exit Sub
 
         Do
 
             Try
-                b = 1
+                iPos = 1
                 ' Packet layout, 1-based: "@CNC" at 1-4, length byte at 5, packet number at 6, two
                 ' single bytes at 7 and 8, code at 9, one byte at 10, payload from 11, then ETX
                 ' and a final checksum byte. The length byte counts the whole packet, so the
                 ' payload is the length minus 12.
-                Call Mid(m, b, Len(HEADER))    ' Header
-                b = Len(HEADER)
-                sCode = Mid(m, b, 1)
-                b = b + 1
-                ilen = Asc8(Mid(m, b, 1)) ' Längd
-                b = b + 1
-                iPack = Asc8(Mid(m, b, 1)) ' Pakettnr
-                b = b + 1
-                k = Asc8(Mid(m, b, 1))    ' Data check?
-                b = b + 1
-                iSum = Asc8(Mid(m, b, 1))
-                b = b + 1
+                Call Mid(msg, iPos, Len(HEADER))    ' Header
+                iPos = Len(HEADER)
+                sCode = Mid(msg, iPos, 1)
+                iPos = iPos + 1
+                ilen = Asc8(Mid(msg, iPos, 1)) ' Längd
+                iPos = iPos + 1
+                iPack = Asc8(Mid(msg, iPos, 1)) ' Pakettnr
+                iPos = iPos + 1
+                k = Asc8(Mid(msg, iPos, 1))    ' Data check?
+                iPos = iPos + 1
+                iSum = Asc8(Mid(msg, iPos, 1))
+                iPos = iPos + 1
 
-                sCode = Mid(m, b, 1)       ' Kod
-                b = b + 1
+                sCode = Mid(msg, iPos, 1)       ' Kod
+                iPos = iPos + 1
 
-                Call Mid(m, b, 1) ' ACK
-                b = b + 1
+                Call Mid(msg, iPos, 1) ' ACK
+                iPos = iPos + 1
                 ' Example: a length byte of 20 gives an 8-character payload at 11-18, ETX at 19
                 ' and the checksum at 20. A length below 11 makes the Mid length negative, which
                 ' throws and lands in the Catch below.
-                sTcpData = Mid(m, b, (ilen - b) - 1)
-                b = b + Len(sTcpData) - 1   ' Slut
-                b = b + 1
-                Call Mid(m, b, 1)  ' ETX
-                b = b + 1
-                iChkSum = Asc8(Mid(m, b, 1)) ' Checksumma
+                sTcpData = Mid(msg, iPos, (ilen - iPos) - 1)
+                iPos = iPos + Len(sTcpData) - 1   ' Slut
+                iPos = iPos + 1
+                Call Mid(msg, iPos, 1)  ' ETX
+                iPos = iPos + 1
+                iChkSum = Asc8(Mid(msg, iPos, 1)) ' Checksumma
 
-                Console.WriteLine("TCP-pack-len:" & b.ToString)
+                Console.WriteLine("TCP-pack-len:" & iPos.ToString)
 
             Catch ex As Exception
                 ' FEL I TCPPaketet
@@ -1114,10 +1108,10 @@ Public Class cCncServer
             ' A packet is used only if it starts with the header and its parsed end matches the
             ' length byte. Otherwise it is skipped without a message, but the sequence counter
             ' above has already moved on.
-            If Mid(m, 1, Len(HEADER)) = HEADER AndAlso b = ilen Then
+            If Mid(msg, 1, Len(HEADER)) = HEADER AndAlso iPos = ilen Then
 
                 ' The checksum byte covers every character before it, header included.
-                If Chksum(Left(m, ilen - 1)) = iChkSum Then
+                If Chksum(Left(msg, ilen - 1)) = iChkSum Then
                     Select Case iAction
                         Case Actions.Recieving
 
@@ -1223,7 +1217,7 @@ Public Class cCncServer
                                                 ' front. Example: 450 characters make blocks of 200,
                                                 ' 200 and 50.
                                                 s = Left(OutBuf, 200)  'S = 200 första tecknen i OutBuf (är suddad)
-                                                Dim s2 As String = s
+                                                Dim sBlock As String = s
                                                 OutBuf = Mid(OutBuf, Len(s) + 1, Len(OutBuf)) 'Jag tror här tas ett paket per gång som är 200 tecken långt bort och sparas i S (suddad)
                                                 k = s.Length
                                                 ' All three prefix values stay within 0-255: k is at
@@ -1256,7 +1250,7 @@ Public Class cCncServer
 
                                                 ' OnSendData gets the block without its three prefix
                                                 ' bytes.
-                                                RaiseEvent OnSendData(s2)
+                                                RaiseEvent OnSendData(sBlock)
 
                                             End If
 
@@ -1301,9 +1295,9 @@ Public Class cCncServer
 
             ' Step past this packet's checksum byte to the next packet in the same message. Fewer
             ' than four remaining characters end the loop.
-            m = Mid(m, b + 1, Len(m))
+            msg = Mid(msg, iPos + 1, Len(msg))
 
-        Loop Until Len(m) < Len(HEADER)
+        Loop Until Len(msg) < Len(HEADER)
 
 
         Select Case iAction
@@ -1345,7 +1339,7 @@ Public Class cCncServer
         'uppdaterar dLastKt när den tar emot något från C.exe.
 
         Dim s As String
-        Dim b As Integer
+        Dim iLoop As Integer
         Dim i As Integer
         Dim k As Integer
 
@@ -1521,18 +1515,18 @@ Public Class cCncServer
 
             Case HARDWAREOPTIONS
 
-                Dim sO As String
+                Dim sOptions As String
 
                 ' The first character selects the option group, and only group "1" is handled.
                 ' Example: "16" sets the options to 6.
-                sO = Mid(sData, 2, Len(sData))
+                sOptions = Mid(sData, 2, Len(sData))
                 s = Left(sData, 1)
 
                 Select Case s
                     Case "1"
 
-                        If IsNumeric(sO) Then
-                            Stats.iOptions = CInt(sO)
+                        If IsNumeric(sOptions) Then
+                            Stats.iOptions = CInt(sOptions)
                         End If
 
                 End Select
@@ -1755,7 +1749,7 @@ Public Class cCncServer
 
                     bTcpAck = True
 
-                    For b = 1 To i
+                    For iLoop = 1 To i
 
                         ' Rows are paced 25 ms apart, so this handler blocks for the count × 25
                         ' ms. For example, 40 rows take 1 s.
@@ -1809,7 +1803,7 @@ Public Class cCncServer
 
                         bTcpAck = True
 
-                        For b = 1 To k
+                        For iLoop = 1 To k
                             If OutBuf.Length > 0 Then
                                 s = Left(OutBuf, 200) 'S = 200 första tecknen i OutBuf (är suddad)
                                 OutBuf = Mid(OutBuf, Len(s) + 1, Len(OutBuf))
@@ -1885,17 +1879,17 @@ Public Class cCncServer
     ''' </summary>
     Private Function Chksum(ByVal s As String) As Integer
         'Beräknar checksumma
-        Dim l As Integer
+        Dim iSum As Integer
         Dim i As Integer
 
-        l = 0
+        iSum = 0
 
         For i = 1 To Len(s)
-            l = (l + Asc8(Mid(s, i, 1))) And 255
+            iSum = (iSum + Asc8(Mid(s, i, 1))) And 255
 
         Next
 
-        Chksum = l
+        Chksum = iSum
 
     End Function
 
