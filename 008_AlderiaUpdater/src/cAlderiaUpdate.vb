@@ -180,12 +180,12 @@ Public Class CAlderiaUpdate
     ''' returns False. A send failure raises UploadError and returns False.
     ''' </summary>
     Public Function UploadApplication(ByVal sFilename As String, Optional ByVal sIp As String = "255.255.255.255") As Boolean
-        Dim AWrite As Integer
+        Dim bytesRead As Integer
         Dim BuffS As String
         Dim UploadString As String
         Dim bufferArray(127) As Byte
         Dim retries As Integer
-        Dim i As Integer
+        Dim startTick As Integer
         Dim pos As Integer
         Dim resends As Integer
 
@@ -194,12 +194,12 @@ Public Class CAlderiaUpdate
         RequestQuery()
 
         ' Warten auf Antwort 
-        i = System.Environment.TickCount
+        startTick = System.Environment.TickCount
         ' SendUDP_Received clears "Qu" when any reply arrives. The loop gives up after 5000 ms of
         ' TickCount.
         While Command = "Qu"
             System.Threading.Thread.Sleep(10)
-            If System.Environment.TickCount > i + 5000 Then
+            If System.Environment.TickCount > startTick + 5000 Then
                 MsgBox(frmMain.ImportantStrings(30), vbCritical, "")
                 Exit Function
             End If
@@ -209,7 +209,7 @@ Public Class CAlderiaUpdate
         Do
             ' The loop ends once a read returns fewer than 128 bytes, so a file whose length is a
             ' multiple of 128 ends with one more block that reads 0 bytes.
-            AWrite = FileStream.Read(bufferArray, 0, 128)
+            bytesRead = FileStream.Read(bufferArray, 0, 128)
             ' Progress advances by 128 per block, not by the bytes read. A 300-byte file reports
             ' 128, 256 and 384.
             pos = pos + 128
@@ -228,12 +228,12 @@ RETRYSEND:
             SendUDP.RemotePort = 903
             SendUDP.RemoteHost = sIp
             SendUDP.Send(UploadString)
-            i = System.Environment.TickCount
+            startTick = System.Environment.TickCount
 
 
             While Command = frmMain.ImportantStrings(43)
                 System.Threading.Thread.Sleep(1)
-                If System.Environment.TickCount > i + 5000 Then
+                If System.Environment.TickCount > startTick + 5000 Then
                     retries = retries + 1
                     resends = resends + 1
                     ' Each block is sent at most four times, 5 s apart. The resends count runs
@@ -249,7 +249,7 @@ RETRYSEND:
             End While
             If Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Then Exit Do
             RaiseEvent UploadProgress(pos)
-        Loop Until AWrite <> 128
+        Loop Until bytesRead <> 128
         FileStream.Close()
         ' Value 40 is set locally when retries run out. Values 28 and 54 are set by the receive
         ' handler from the reply letter. Any of the three ends the session with a reboot only, and
@@ -287,12 +287,12 @@ RETRYSEND:
     End Function
 
     Public Function UploadFirmware(ByVal sFilename As String, Optional ByVal sIp As String = "255.255.255.255") As Boolean
-        Dim AWrite As Integer
+        Dim bytesRead As Integer
         Dim BuffS As String
         Dim payload() As Byte
         Dim bufferArray(127) As Byte
         Dim retries As Integer
-        Dim i As Integer
+        Dim startTick As Integer
         Dim pos As Integer
         Dim w As Integer
         Dim resends As Integer
@@ -311,10 +311,10 @@ RETRYDHCP:
         RequestQueryF()
 
         ' Warten auf Antwort 
-        i = System.Environment.TickCount
+        startTick = System.Environment.TickCount
         While Command = "Qa"
             System.Threading.Thread.Sleep(10)
-            If System.Environment.TickCount > i + 5000 Then
+            If System.Environment.TickCount > startTick + 5000 Then
                 If triesRemain > 0 Then
                     TargetIp = "255.255.255.255"
                     GoTo RETRYDHCP
@@ -329,7 +329,7 @@ RETRYDHCP:
         actSendSequence = 0
         pos = 0
         Do
-            AWrite = FileStream.Read(bufferArray, 0, 128)
+            bytesRead = FileStream.Read(bufferArray, 0, 128)
             pos = pos + 128
             BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray)
             retries = 0
@@ -362,10 +362,10 @@ RETRYSEND:
             SendUDP.RemoteHost = TargetIp
             SendUDP.RemotePort = 903
             SendUDP.Send(payload)
-            i = System.Environment.TickCount
+            startTick = System.Environment.TickCount
             While Command = frmMain.ImportantStrings(43)
                 System.Threading.Thread.Sleep(1)
-                If System.Environment.TickCount > i + 5000 Then
+                If System.Environment.TickCount > startTick + 5000 Then
                     retries = retries + 1
                     resends = resends + 1
                     If retries <= 3 Then
@@ -382,7 +382,7 @@ RETRYSEND:
                 End If
             End While
             RaiseEvent UploadProgress(pos)
-        Loop Until Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Or AWrite < 128
+        Loop Until Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Or bytesRead < 128
 EXITFUNCTION:
         FileStream.Close()
         If Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Then
@@ -402,12 +402,12 @@ EXITFUNCTION:
     End Function
 
     Public Function UploadFirmwareNC9300(ByVal sFilename As String, Optional ByVal sIp As String = "255.255.255.255") As Boolean
-        Dim AWrite As Integer
+        Dim bytesRead As Integer
         Dim BuffS As String
         Dim UploadString As String
         Dim bufferArray(128) As Byte
         Dim retries As Integer
-        Dim i As Integer
+        Dim startTick As Integer
         Dim pos As Integer
         Dim resends As Integer
         Dim triesRemain As Integer = 11
@@ -427,10 +427,10 @@ RETRYDHCP:
         RequestQueryF()
 
         ' Warten auf Antwort 
-        i = System.Environment.TickCount
+        startTick = System.Environment.TickCount
         While Command = "Qa"
             System.Threading.Thread.Sleep(10)
-            If System.Environment.TickCount > i + 5000 Then
+            If System.Environment.TickCount > startTick + 5000 Then
                 RaiseEvent UploadTry(10 - triesRemain, frmMain.ImportantStrings(37))
                 If triesRemain > 0 Then
                     GoTo RETRYDHCP
@@ -443,11 +443,11 @@ RETRYDHCP:
         actSendSequence = 0
         pos = 0
         Do
-            AWrite = FileStream.Read(bufferArray, 0, 128)
+            bytesRead = FileStream.Read(bufferArray, 0, 128)
             pos = pos + 128
             ' Only the bytes actually read are encoded, so the final block is shorter than 128
             ' when the file length is not a multiple of 128.
-            BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray, 0, AWrite)
+            BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray, 0, bytesRead)
             retries = 0
 
 
@@ -460,9 +460,9 @@ RETRYSEND:
             SendUDP.RemoteHost = sIp
             SendUDP.RemotePort = 903
             SendUDP.Send(UploadString)
-            i = System.Environment.TickCount
+            startTick = System.Environment.TickCount
             While Command = frmMain.ImportantStrings(43)
-                If System.Environment.TickCount > i + 5000 Then
+                If System.Environment.TickCount > startTick + 5000 Then
                     retries = retries + 1
                     resends = resends + 1
                     If retries > 3 Then
@@ -479,7 +479,7 @@ RETRYSEND:
                 End If
             End While
             RaiseEvent UploadProgress(pos)
-        Loop Until Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Or AWrite <> 128
+        Loop Until Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Or bytesRead <> 128
         FileStream.Close()
         If Command = frmMain.ImportantStrings(28) Or Command = frmMain.ImportantStrings(40) Or Command = frmMain.ImportantStrings(54) Then
 
@@ -542,29 +542,26 @@ RETRYSEND:
     ''' A reply is split at the first " and the first *. For x"y*Zrest this gives the field "y", the
     ''' letter "Z" and the remainder "rest". A reply missing either marker is ignored.
     ''' </summary>
-    Private Sub SendUDP_Received(ByVal v As String) Handles SendUDP.Received
-        Dim s1 As Integer
-        Dim s2 As Integer
+    Private Sub SendUDP_Received(ByVal sData As String) Handles SendUDP.Received
+        Dim iQuotePos As Integer
+        Dim iStarPos As Integer
+        Dim info As String
         Dim mac As String
-        Dim ip As String
         Dim reply As String
-        s1 = InStr(v, """", CompareMethod.Binary)
-        s2 = InStr(v, "*", CompareMethod.Binary)
-        If s1 = 0 Or s2 = 0 Then
+        iQuotePos = InStr(sData, """", CompareMethod.Binary)
+        iStarPos = InStr(sData, "*", CompareMethod.Binary)
+        If iQuotePos = 0 Or iStarPos = 0 Then
         Else
-            ip = Mid(v, s1 + 1, s2 - s1 - 1)
-            reply = Mid(v, s2 + 1, 1)
-            mac = Mid(v, s2 + 2, Len(v))
-            Console.WriteLine(frmMain.ImportantStrings(23) + reply + frmMain.ImportantStrings(24) + mac)
-            If mac.StartsWith(".") Then
-                mac = mac
-            End If
+            mac = Mid(sData, iQuotePos + 1, iStarPos - iQuotePos - 1)
+            reply = Mid(sData, iStarPos + 1, 1)
+            info = Mid(sData, iStarPos + 2, Len(sData))
+            Console.WriteLine(frmMain.ImportantStrings(23) + reply + frmMain.ImportantStrings(24) + info)
             ' Every waiting state except "TS" is cleared by a single reply. "TS" stays set so
             ' every answer to a broadcast search is added to UnitList.
             Select Case Command
                 Case "XF"
                     Command = String.Empty
-                    RaiseEvent XInfoArrival(ip, SendUDP.RemoteHost, mac)
+                    RaiseEvent XInfoArrival(mac, SendUDP.RemoteHost, info)
                 Case "Qu"
                     Command = String.Empty
                 Case "Qa"
@@ -572,10 +569,10 @@ RETRYSEND:
                 Case frmMain.ImportantStrings(43)
                     Command = String.Empty
                 Case "TS"
-                    UnitList.Add(ip)
+                    UnitList.Add(mac)
             End Select
             If reply = frmMain.ImportantStrings(17) Then
-                RaiseEvent AnswerArrival(ip, SendUDP.RemoteHost, mac)
+                RaiseEvent AnswerArrival(mac, SendUDP.RemoteHost, info)
             End If
             ' This runs after the Select, so these letters replace the cleared state and end an
             ' upload loop as a failure.
@@ -597,14 +594,12 @@ RETRYSEND:
     ''' Only the low 16 bits are used, high byte first, so 258 (&amp;H0102) gives Chr(1) &amp;
     ''' Chr(2).
     ''' </summary>
-    Public Function IntToStr(ByVal v As Integer) As String
-        Dim temp As String
-        Dim bight As Integer
-        Dim bight1 As Integer
-        temp = Hex(v)
-        bight1 = v And &HFF
-        bight = (v And &HFF00) >> 8
-        IntToStr = Chr(bight) + Chr(bight1)
+    Public Function IntToStr(ByVal value As Integer) As String
+        Dim iHigh As Integer
+        Dim iLow As Integer
+        iLow = value And &HFF
+        iHigh = (value And &HFF00) >> 8
+        IntToStr = Chr(iHigh) + Chr(iLow)
 
     End Function
 
