@@ -188,7 +188,7 @@ Public Class ScriptInterpreter
     Private Function GetToken(ByRef sLine As String) As String
         Dim sToken As String = ""
         Dim sChar As String
-        Dim Open1 As Integer = 0
+        Dim iDepth As Integer = 0
         Dim InString As Boolean = False
 
         If TokenPos > sLine.Length Then
@@ -205,7 +205,7 @@ Public Class ScriptInterpreter
                     If InString Then
                         sToken &= sChar : TokenPos = iChar + 1
                     Else
-                        Select Case Open1
+                        Select Case iDepth
                             Case 0 ' If we arent in parenthesis this is a delimiter
                                 ' return valid tokens:
                                 If sToken <> "" Then TokenPos = iChar : Return sToken
@@ -214,7 +214,7 @@ Public Class ScriptInterpreter
                 ' Outside parentheses each of = < > & comes back as a one-character token, so "<="
                 ' arrives as two tokens.
                 Case "=", "<", ">", "&" ' Handle all operators
-                    If InString OrElse Open1 > 0 Then
+                    If InString OrElse iDepth > 0 Then
                         sToken &= sChar : TokenPos = iChar + 1
                     Else
                         If sToken = "" Then
@@ -237,13 +237,13 @@ Public Class ScriptInterpreter
                     End If
                 Case "(" ' Handle parenthesis for arguments
                     If Not InString Then
-                        Open1 += 1 : sToken &= sChar : TokenPos = iChar
+                        iDepth += 1 : sToken &= sChar : TokenPos = iChar
                     Else
                         sToken &= sChar : TokenPos = iChar + 1
                     End If
                 Case ")"
                     If Not InString Then
-                        Open1 -= 1 : sToken &= sChar : TokenPos = iChar
+                        iDepth -= 1 : sToken &= sChar : TokenPos = iChar
                     Else
                         sToken &= sChar : TokenPos = iChar + 1
                     End If
@@ -510,11 +510,11 @@ Public Class ScriptInterpreter
     Function HandleExpressions(ByRef sExpression As String) As String
         Dim sToken As String = ""
         Dim sChar As Char
-        Dim sOperators As String
-        Dim iOpen1 As Integer = 0
+        Dim sPrevChar As String
+        Dim iOpenPos As Integer = 0
         Dim iStartOpen As Integer = 0
         Dim iEndOpen As Integer = 0
-        Dim open1 As Integer = 0
+        Dim iDepth As Integer = 0
         Dim InString As Boolean = False
 
         If sExpression Is Nothing Then
@@ -535,23 +535,23 @@ Public Class ScriptInterpreter
                     sToken &= sChar
                 Case "("c
                     If Not InString Then
-                        If iOpen1 = 0 Then iOpen1 = iChar
-                        open1 += 1
+                        If iOpenPos = 0 Then iOpenPos = iChar
+                        iDepth += 1
                         sToken &= sChar
                     Else
                         sToken &= sChar
                     End If
                 Case ")"c
                     If Not InString Then
-                        open1 -= 1
+                        iDepth -= 1
                         sToken &= sChar
                         iEndOpen = iChar
 
-                        If open1 = 0 Then
+                        If iDepth = 0 Then
                             ' Parametern med parenteserna
-                            Dim sParam As String = sExpression.Substring(iOpen1, iEndOpen - iOpen1 - 1)
+                            Dim sParam As String = sExpression.Substring(iOpenPos, iEndOpen - iOpenPos - 1)
                             ' Ta bort parametern inklusive parenteserna
-                            sExpression = sExpression.Remove(iOpen1, iEndOpen - iOpen1 - 1)
+                            sExpression = sExpression.Remove(iOpenPos, iEndOpen - iOpenPos - 1)
 
                             ' Each comma-separated argument is reduced recursively before the call
                             ' is made.
@@ -561,38 +561,38 @@ Public Class ScriptInterpreter
                             Next
                             sParam = Join(arrParams, ",")
 
-                            sExpression = sExpression.Insert(iOpen1, sParam)
+                            sExpression = sExpression.Insert(iOpenPos, sParam)
 
-                            Dim sToken1 As String = ""
+                            Dim sFuncName As String = ""
                             ' Leta bakåt efter operator
-                            For it As Integer = iOpen1 To 1 Step -1
-                                sOperators = Mid(sExpression, it, 1)
-                                Select Case sOperators
+                            For it As Integer = iOpenPos To 1 Step -1
+                                sPrevChar = Mid(sExpression, it, 1)
+                                Select Case sPrevChar
                                     Case "+", "-", "*", "/", "=", "<", ">", "&" : Exit For
                                 End Select
                                 iStartOpen = it
-                                sToken1 = Mid(sExpression, it, iOpen1 - it)
+                                sFuncName = Mid(sExpression, it, iOpenPos - it)
                             Next
 
                             Dim sFuncResult As String
-                            If sToken1 <> "" Then
+                            If sFuncName <> "" Then
                                 ' An empty name means plain grouping, so the reduced inner text
                                 ' replaces the group, e.g. "(1+2)*3" becomes "3.000000000*3".
-                                sFuncResult = CheckAndHandleFunctions(Mid(sExpression, iStartOpen, iOpen1 - iStartOpen + 1 + Len(sParam) + 1))
+                                sFuncResult = CheckAndHandleFunctions(Mid(sExpression, iStartOpen, iOpenPos - iStartOpen + 1 + Len(sParam) + 1))
                             Else
                                 sFuncResult = sParam
                             End If
 
                             ' Removes name, "(", arguments and ")" at 0-based index iStartOpen-1.
                             ' For "SIN(0.5)+1" that is Remove(0, 3+1+3+1) = "SIN(0.5)".
-                            sExpression = sExpression.Remove(iStartOpen - 1, iOpen1 - iStartOpen + 1 + Len(sParam) + 1)
+                            sExpression = sExpression.Remove(iStartOpen - 1, iOpenPos - iStartOpen + 1 + Len(sParam) + 1)
                             sExpression = sExpression.Insert(iStartOpen - 1, sFuncResult)
-                            iOpen1 = 0
+                            iOpenPos = 0
                             ' The text has changed length, so scanning restarts from the first
                             ' character.
                             iChar = 1
                             sToken = ""
-                            open1 = 0
+                            iDepth = 0
                             Continue While
                         End If
                     Else
@@ -935,7 +935,6 @@ ThisLine:
                         ' The body runs to the first line whose first token is exactly "LOOP"
                         ' (case-sensitive), so DO blocks do not nest.
                         Case "DO"
-                            Dim tempLine As Integer = LineNum
                             Dim sDoCode As String = ""
                             Dim sDoToken As String = ""
                             Do
@@ -946,14 +945,14 @@ ThisLine:
                                 sDoCode &= sLine & vbCrLf
                             Loop Until sDoToken = "LOOP"
 
-                            Dim temp As Integer = LineNum
+                            Dim iResumeLine As Integer = LineNum
                             BreakFlag = False
                             ' The body repeats until EXIT DO or END runs inside it, or an error stops it.
                             Do
                                 Tolka(sDoCode)
                             Loop Until BreakFlag OrElse bErr
 
-                            LineNum = temp
+                            LineNum = iResumeLine
 
                         Case "DUMPVARS"
                             Dim sVars As String = ""
@@ -1001,7 +1000,6 @@ ThisLine:
                                 sStep = HandleExpressions(GetToken(sLine))
                             End If
 
-                            Dim tempLine As Integer = LineNum
                             Dim sForCode As String = ""
                             Dim sForToken As String = ""
 
@@ -1016,7 +1014,7 @@ ThisLine:
                                 sForCode &= sLine & vbCrLf
                             Loop Until sForToken = "NEXT"
 
-                            Dim temp As Integer = LineNum
+                            Dim iResumeLine As Integer = LineNum
                             BreakFlag = False
 
                             'Loopa olika varianter
@@ -1029,7 +1027,7 @@ ThisLine:
                                 Tolka(sForCode)
                                 If BreakFlag Then Exit For
                             Next
-                            LineNum = temp
+                            LineNum = iResumeLine
 
                         Case "GOTO"
                             Dim label As String = GetToken(sLine)
@@ -1097,16 +1095,11 @@ ThisLine:
 
                         ' Lines up to END SUB are skipped, not run.
                         Case "SUB"
-                            Dim tempLine As Integer = LineNum
 
                             Do
                                 sLine = GetLine(sLines)
                                 TokenPos = 1
                             Loop Until GetToken(sLine).ToUpper = "END" AndAlso GetToken(sLine).ToUpper = "SUB"
-
-                            Dim temp As Integer = LineNum
-
-                            LineNum = temp
 
                         ' Height is set to the lowest control bottom plus 40.
                         Case "FORM.SHOW"
@@ -1330,8 +1323,7 @@ ThisLine:
     End Function
 
     Private Function GetFuncParams(ByVal sFunc As String) As String()
-        Dim Open1 As Integer = InStr(sFunc, "(")
-        Dim Close1 As Integer = InStr(sFunc, ")")
+        Dim iOpenPos As Integer = InStr(sFunc, "(")
         Dim charNr As Integer = 0
         Dim arrParams() As String
         Dim inString As Boolean = False
@@ -1341,7 +1333,7 @@ ThisLine:
 
         ' Splits on commas outside quotes, e.g. F(a,"x,y") gives a and "x,y". The outer
         ' parentheses are dropped.
-        For iChar As Integer = Open1 To sFunc.Length
+        For iChar As Integer = iOpenPos To sFunc.Length
             Dim sChar As String = Mid(sFunc, iChar, 1)
             Select Case sChar
                 Case """"
