@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Text
-Imports cLanguage.clsLanguage
 
 Partial Public Class clsMazak
 

@@ -1,5 +1,3 @@
-Imports cLanguage.ModuleMain
-
 Partial Public Class clsMazak
   Public Enum cMazFileFormats
     Mazatrol = 1

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports cLanguage
 Imports System.Text
 
 Partial Public Class clsMazak

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports cLanguage.clsLanguage
 
 Partial Public Class clsMazak
 

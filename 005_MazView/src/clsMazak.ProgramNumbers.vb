@@ -1,5 +1,4 @@
 Option Explicit On
-Imports cLanguage
 
 Partial Public Class clsMazak
 
