@@ -68,12 +68,12 @@ Partial Public Class clsMazak
                     ' Data.Length \ 50 is the block count in hex, so 3000 bytes gives 60, Hex
                     ' "3C", widened by LZ to four characters. 58 - Buf.Length must not be
                     ' negative, and Data must hold at least 33 bytes for Data(32).
-                    Dim tx As String = Chr(2) & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Buf.Length), 2) & Buf & New String("0", 58 - Buf.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & Chr(3)
-                    MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                    Dim tx As String = STX & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Buf.Length), 2) & Buf & New String("0", 58 - Buf.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & ETX
+                    MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                 Case 1
                     StartBlock = 5
-                    Dim tx As String = Chr(2) & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Buf.Length), 2) & Buf & New String("0", 58 - Buf.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & Chr(3)
-                    MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                    Dim tx As String = STX & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Buf.Length), 2) & Buf & New String("0", 58 - Buf.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & ETX
+                    MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                 Case 2
                     Dim Buf1 As String = System.IO.Path.GetFileNameWithoutExtension(sInfile)
                     StartBlock = 4
@@ -81,8 +81,8 @@ Partial Public Class clsMazak
                     ' A non-numeric name becomes "00000000" so the CInt call below yields 0
                     ' instead of throwing.
                     If Not IsNumeric(Buf1) Then Buf1 = "00000000"
-                    Dim tx As String = Chr(2) & "110001" & "00000000" & LZ(Hex(CInt(Buf1)), 8) & New String("0", 102) & "2301" & Chr(3)
-                    MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                    Dim tx As String = STX & "110001" & "00000000" & LZ(Hex(CInt(Buf1)), 8) & New String("0", 102) & "2301" & ETX
+                    MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                 Case 4, 5
                     Dim Buf1 As String = System.IO.Path.GetFileNameWithoutExtension(sInfile)
                     StartBlock = 0
@@ -97,35 +97,35 @@ Partial Public Class clsMazak
                     Dim tStr As String = "0032"
                     Select Case iType
                         Case 4
-                            Dim tx As String = Chr(2) & "312100000001" & New String("0", 116) & Chr(3)
-                            MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                            Dim tx As String = STX & "312100000001" & New String("0", 116) & ETX
+                            MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                         Case 5
-                            Dim tx As String = Chr(2) & "311500000001" & New String("0", 116) & Chr(3)
-                            MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                            Dim tx As String = STX & "311500000001" & New String("0", 116) & ETX
+                            MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                     End Select
 
                     ' The program number gets four hex digits here, unlike eight for type 2.
-                    Dim tx1 As String = Chr(2) & "3000" & LZ(Hex(CInt(Buf1)), 4) & New String("0", 120) & Chr(3)
-                    MyArrayList.Add(tx1 & AddCheckSum(tx1) & Chr(4))
+                    Dim tx1 As String = STX & "3000" & LZ(Hex(CInt(Buf1)), 4) & New String("0", 120) & ETX
+                    MyArrayList.Add(tx1 & AddCheckSum(tx1) & EOT)
 
-                    Dim tx2 As String = Chr(2) & "32" & New String("0", 126) & Chr(3)
-                    MyArrayList.Add(tx2 & AddCheckSum(tx2) & Chr(4))
+                    Dim tx2 As String = STX & "32" & New String("0", 126) & ETX
+                    MyArrayList.Add(tx2 & AddCheckSum(tx2) & EOT)
 
                     ' The form feed separates the preamble records from the program header record.
                     MyArrayList.Add(ControlChars.FormFeed)
                     Select Case iType
                         Case 4
-                            Dim tx As String = Chr(2) & "110001" & sBlocks & tStr & LZ(Hex(CInt(Buf1)), 4) & "0000" & sComment & New String("0", 58) & "2101" & Chr(3)
-                            MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                            Dim tx As String = STX & "110001" & sBlocks & tStr & LZ(Hex(CInt(Buf1)), 4) & "0000" & sComment & New String("0", 58) & "2101" & ETX
+                            MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                         Case 5
-                            Dim tx As String = Chr(2) & "110001" & sBlocks & tStr & LZ(Hex(CInt(Buf1)), 4) & "0000" & sComment & New String("0", 58) & "1501" & Chr(3)
-                            MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                            Dim tx As String = STX & "110001" & sBlocks & tStr & LZ(Hex(CInt(Buf1)), 4) & "0000" & sComment & New String("0", 58) & "1501" & ETX
+                            MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
                     End Select
                 Case 3
                     StartBlock = 0
                     StartLine = 48
-                    Dim tx As String = Chr(2) & "110001" & New String("0", 118) & "2500" & Chr(3)
-                    MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                    Dim tx As String = STX & "110001" & New String("0", 118) & "2500" & ETX
+                    MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
             End Select
 
 
@@ -163,12 +163,12 @@ Partial Public Class clsMazak
                     Array.Copy(Data, (i * 60) + StartLine, tmpData, 0, 60)
                     ' "3C" is 60 in hex, the byte count of this record; the sequence number is
                     ' four hex digits starting at 0.
-                    Dim Buffer As String = Chr(2) & "10" & LZ(Hex(iProgNmr), 4) & "3C"
+                    Dim Buffer As String = STX & "10" & LZ(Hex(iProgNmr), 4) & "3C"
                     For j As Integer = 0 To 59
                         Buffer &= LZ(Hex(tmpData(j)), 2)
                     Next
-                    Buffer &= Chr(3)
-                    MyArrayList.Add(Buffer & AddCheckSum(Buffer) & Chr(4))
+                    Buffer &= ETX
+                    MyArrayList.Add(Buffer & AddCheckSum(Buffer) & EOT)
                     iProgNmr += 1
 
                 Catch ex As Exception
@@ -177,9 +177,9 @@ Partial Public Class clsMazak
             Next
 
             ' The closing records carry fixed checksums instead of AddCheckSum.
-            MyArrayList.Add(Chr(2) & "120000" & New String("0", 122) & Chr(3) & "03" & Chr(4))
+            MyArrayList.Add(STX & "120000" & New String("0", 122) & ETX & "03" & EOT)
             MyArrayList.Add(ControlChars.FormFeed)
-            MyArrayList.Add(Chr(2) & "200000" & New String("0", 122) & Chr(3) & "02" & Chr(4))
+            MyArrayList.Add(STX & "200000" & New String("0", 122) & ETX & "02" & EOT)
 
             ' Records are joined with CRLF and the file ends with one more CRLF.
             Dim s As String = Join(MyArrayList.ToArray, ControlChars.CrLf) & ControlChars.CrLf
@@ -248,31 +248,31 @@ Partial Public Class clsMazak
         Select Case iType
             Case 0
                 StartBlock = 5
-                Dim tx As String = Chr(2) & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Name.Length), 2) & Name & New String("0", 58 - Name.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & Chr(3)
-                MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                Dim tx As String = STX & "110001" & LZ(Hex(Data.Length \ 50), 4) & "0032" & LZ(Hex(Number), 8) & LZ(Hex(Machine), 4) & LZ(Hex(Name.Length), 2) & Name & New String("0", 58 - Name.Length) & "10000500100100000000000000000000000000" & LZ(Hex(Data(32)), 2) & "01" & ETX
+                MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
             Case 1
                 StartBlock = 4
-                Dim tx As String = Chr(2) & "110001" & New String("0", 118) & "2301" & Chr(3)
-                MyArrayList.Add(tx & AddCheckSum(tx) & Chr(4))
+                Dim tx As String = STX & "110001" & New String("0", 118) & "2301" & ETX
+                MyArrayList.Add(tx & AddCheckSum(tx) & EOT)
         End Select
 
         ' There is no Try here, so a copy error ends the method before the file is written.
         For i As Integer = StartBlock To (Data.Length \ 60) - 1
             Dim tmpData(60) As Byte
             Array.Copy(Data, i * 60, tmpData, 0, 60)
-            Dim Buffer As String = Chr(2) & "10" & LZ(Hex(iProgNmr), 4) & "3C"
+            Dim Buffer As String = STX & "10" & LZ(Hex(iProgNmr), 4) & "3C"
             For j As Integer = 0 To 59
                 Buffer &= LZ(Hex(tmpData(j)), 2)
             Next
-            Buffer &= Chr(3)
-            MyArrayList.Add(Buffer & AddCheckSum(Buffer) & Chr(4))
+            Buffer &= ETX
+            MyArrayList.Add(Buffer & AddCheckSum(Buffer) & EOT)
             iProgNmr += 1
 
         Next
 
-        MyArrayList.Add(Chr(2) & "120000" & New String("0", 122) & Chr(3) & "03" & Chr(4))
+        MyArrayList.Add(STX & "120000" & New String("0", 122) & ETX & "03" & EOT)
         MyArrayList.Add(ControlChars.FormFeed)
-        MyArrayList.Add(Chr(2) & "200000" & New String("0", 122) & Chr(3) & "02" & Chr(4))
+        MyArrayList.Add(STX & "200000" & New String("0", 122) & ETX & "02" & EOT)
 
         Dim s As String = Join(MyArrayList.ToArray, ControlChars.CrLf) & ControlChars.CrLf
         System.IO.File.WriteAllText(sOutFile, s)
@@ -301,10 +301,10 @@ Partial Public Class clsMazak
 
             ' A file on a single line is split at each EOT, which is then added back. The empty
             ' piece after the last EOT does not start with STX and is dropped below.
-            If myLines.Length = 1 AndAlso myLines(0).IndexOf(Chr(4) & Chr(2)) > 0 Then
-                myLines = myLines(0).Split(Chr(4))
+            If myLines.Length = 1 AndAlso myLines(0).IndexOf(EOT & STX) > 0 Then
+                myLines = myLines(0).Split(EOT)
                 For i As Integer = 0 To myLines.Length - 1
-                    myLines(i) &= Chr(4)
+                    myLines(i) &= EOT
                 Next
             End If
 
@@ -313,17 +313,17 @@ Partial Public Class clsMazak
 
             TapeMarkFound = False
             For Each sLine As String In myLines
-                If Left(sLine, 1) = Chr(2) Then
+                If Left(sLine, 1) = STX Then
                     ' A "110" record starts a new program; the first one needs no form feed
                     ' because one already follows the comment line.
-                    If Left(sLine, 4) = (Chr(2) & "110") Then
+                    If Left(sLine, 4) = (STX & "110") Then
                         If TapeMarkFound Then
                             MyArrayList.Add(ControlChars.FormFeed)
                         End If
                     End If
 
                     ' The "200000" closing record always gets its own section.
-                    If Left(sLine, 7) = (Chr(2) & "200000") Then
+                    If Left(sLine, 7) = (STX & "200000") Then
                         MyArrayList.Add(ControlChars.FormFeed)
                     End If
                     MyArrayList.Add(sLine)
@@ -358,10 +358,10 @@ Partial Public Class clsMazak
                 If sLine.Length = 128 Then
                     ' A form feed always follows a "120000" record.
                     If Left(sLine, 6) = "120000" Then
-                        MyArrayList.Add(Chr(2) & sLine & Chr(3) & AddCheckSum(sLine) & Chr(4))
+                        MyArrayList.Add(STX & sLine & ETX & AddCheckSum(sLine) & EOT)
                         MyArrayList.Add(ControlChars.FormFeed)
                     Else
-                        MyArrayList.Add(Chr(2) & sLine & Chr(3) & AddCheckSum(sLine) & Chr(4))
+                        MyArrayList.Add(STX & sLine & ETX & AddCheckSum(sLine) & EOT)
                     End If
                 End If
             Next sLine
@@ -390,12 +390,12 @@ Partial Public Class clsMazak
 
             For Each sLine As String In myLines
                 ' A leading Chr(22) marks a new section; it is removed before the length check.
-                If Left(sLine, 1) = Chr(22) Then
+                If Left(sLine, 1) = SYN Then
                     MyArrayList.Add(ControlChars.FormFeed)
                     sLine = Mid(sLine, 2, sLine.Length)
                 End If
                 If sLine.Length = 128 Then
-                    MyArrayList.Add(Chr(2) & sLine & Chr(3) & AddCheckSum(sLine) & Chr(4))
+                    MyArrayList.Add(STX & sLine & ETX & AddCheckSum(sLine) & EOT)
                 End If
             Next sLine
 
@@ -421,8 +421,8 @@ Partial Public Class clsMazak
                 ' 131-character lines already hold their checksum; every "_" in the line becomes
                 ' ETX.
                 If sLine.Length = 131 Then
-                    sLine = Replace(sLine, "_", Chr(3))
-                    MyArrayList.Add(Chr(2) & sLine & Chr(4))
+                    sLine = Replace(sLine, "_", ETX)
+                    MyArrayList.Add(STX & sLine & EOT)
                 End If
             Next sLine
 
@@ -461,7 +461,7 @@ Partial Public Class clsMazak
                         sLine = Mid(sLine, 10, sLine.Length)
                     End If
                     If Left(sLine, 1) <> ControlChars.NullChar Then
-                        MyArrayList.Add(Chr(2) & Left(sLine, 128) & Chr(3) & AddCheckSum(Left(sLine, 128)) & Chr(4))
+                        MyArrayList.Add(STX & Left(sLine, 128) & ETX & AddCheckSum(Left(sLine, 128)) & EOT)
                         sLine = Mid(sLine, (128 + 1), sLine.Length)
                     End If
                 Loop
@@ -495,9 +495,9 @@ Partial Public Class clsMazak
                 ' span.
                 Do While sLine.Length > 10
                     Dim iPos As Integer = InStr(sLine, "p8A10")
-                    Dim iPosSTX As Integer = InStr(sLine, Chr(2))
-                    Dim iPosETX As Integer = InStr(sLine, Chr(3))
-                    Dim iPosEOT As Integer = InStr(sLine, Chr(4))
+                    Dim iPosSTX As Integer = InStr(sLine, STX)
+                    Dim iPosETX As Integer = InStr(sLine, ETX)
+                    Dim iPosEOT As Integer = InStr(sLine, EOT)
                     If iPosSTX > 0 And iPosETX > 0 And iPosEOT > 0 Then
                         Dim t As String
                         ' When "p8A10" comes before the STX, a form feed is written in place of

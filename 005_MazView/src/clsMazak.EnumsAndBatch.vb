@@ -55,10 +55,10 @@ Partial Public Class clsMazak
 
     For Each sLine As String In sLines
       If sLine.Length >= 10 Then
-        If Left(sLine, 4) = Chr(2) & "200" Then
+        If Left(sLine, 4) = STX & "200" Then
           bActive = False
         End If
-        If Left(sLine, 4) = Chr(2) & "120" Or Left(sLine, 3) = Chr(2) & "81" Then
+        If Left(sLine, 4) = STX & "120" Or Left(sLine, 3) = STX & "81" Then
           If bData.Length > 0 Then
             Dim iNewSize As Integer
             Select Case MazType
@@ -80,9 +80,9 @@ Partial Public Class clsMazak
           End If
           bActive = False
         End If
-        If Left(sLine, 1) <> "(" And Left(sLine, 1) <> Chr(12) Then
+        If Left(sLine, 1) <> "(" And Left(sLine, 1) <> vbFormFeed Then
           ' For T1, the "81" line itself is activated before the read, so its own bytes are taken.
-          If MazType = cMazTypes.T1 And (Left(sLine, 3) = Chr(2) & "81" Or Left(sLine, 1) = Chr(2) And Mid(sLine, 66, 2) = "81") Then
+          If MazType = cMazTypes.T1 And (Left(sLine, 3) = STX & "81" Or Left(sLine, 1) = STX And Mid(sLine, 66, 2) = "81") Then
             bActive = True
           End If
           If bActive Then
@@ -112,7 +112,7 @@ Partial Public Class clsMazak
         ' This runs after the data step, so a 110 header line is never read as data and only the
         ' lines after it are. For a non-T1 "81" line, the code pads at 61, reads nothing, then
         ' activates here.
-        If Left(sLine, 4) = Chr(2) & "110" Or (Left(sLine, 3) = Chr(2) & "81" Or Left(sLine, 1) = Chr(2) And Mid(sLine, 66, 2) = "81") Then
+        If Left(sLine, 4) = STX & "110" Or (Left(sLine, 3) = STX & "81" Or Left(sLine, 1) = STX And Mid(sLine, 66, 2) = "81") Then
           bActive = True
         End If
       End If

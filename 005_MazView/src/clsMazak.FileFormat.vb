@@ -54,7 +54,7 @@ Partial Public Class clsMazak
 
             ' Try to figure out what the filetype is
             Dim c0 As Integer
-            c0 = InStr(sFirstBlock, Chr(0))
+            c0 = InStr(sFirstBlock, NUL)
 
             If Mid$(sFirstBlock, 1, 6) = "§§§§§§" Then
                 Return cMazFormat.XNET
@@ -72,9 +72,9 @@ Partial Public Class clsMazak
                 ElseIf InStr(sFirstBlock, "TAPE_MARK") > 0 Then
                     ' CIMCOEdit 5.50 does some extra formatting of the code
                     Return cMazFormat.CIMCO_NEW
-                ElseIf InStr(sFirstBlock, Chr(22)) > 0 Then
+                ElseIf InStr(sFirstBlock, SYN) > 0 Then
                     Return cMazFormat.CIMCO_2
-                ElseIf InStr(sFirstBlock, Chr(2)) = 0 And InStr(sFirstBlock, Chr(3)) = 0 _
+                ElseIf InStr(sFirstBlock, STX) = 0 And InStr(sFirstBlock, ETX) = 0 _
                 AndAlso sFirstRow.Length > 0 Then
                     ' if none of those return, maybe it is a 128 byte block code
                     If sFirstRow(0).Length = 128 Then
@@ -87,7 +87,7 @@ Partial Public Class clsMazak
                 End If
 
                 ' Facit 1060
-                If Left(sFirstBlock, 2) = Chr(30) & Chr(2) Then
+                If Left(sFirstBlock, 2) = RS & STX Then
                     ' The Facit check is reached only for data that StringIsMazakData accepted and
                     ' no branch above returned for.
                     Return cMazFormat.FACIT1060
@@ -102,9 +102,9 @@ Partial Public Class clsMazak
 
             ' This must stay before the STELLA_OLD test. When a file with this marker also holds
             ' Chr(3), it would otherwise be classed as STELLA_OLD.
-            If InStr(sFirstBlock, Chr(4) & "p08" & Chr(2)) > 0 Then
+            If InStr(sFirstBlock, EOT & "p08" & STX) > 0 Then
                 Return cMazFormat.STELLA_OLD_T1
-            ElseIf InStr(sFirstBlock, Chr(2)) > 0 AndAlso InStr(sFirstBlock, Chr(3)) > 0 AndAlso InStr(sFirstBlock, Chr(4)) > 0 Then
+            ElseIf InStr(sFirstBlock, STX) > 0 AndAlso InStr(sFirstBlock, ETX) > 0 AndAlso InStr(sFirstBlock, EOT) > 0 Then
                 Return cMazFormat.STELLA_OLD
             ElseIf InStr(sFirstBlock, "TAPE_MARK") > 0 Then
                 ' "TAPE_MARK" data that StringIsMazakData accepted was already returned as
@@ -112,7 +112,7 @@ Partial Public Class clsMazak
                 Return cMazFormat.MAZAK_CMT
             ElseIf InStr(sFirstBlock, "xxxxxxxxxxxxxxxx") > 0 Then
                 Return cMazFormat.LYDDEKKER
-            ElseIf InStr(sFirstBlock, Chr(3)) > 0 AndAlso InStr(sFirstBlock, Chr(4)) > 0 AndAlso InStr(sFirstBlock, Chr(2)) = 0 Then
+            ElseIf InStr(sFirstBlock, ETX) > 0 AndAlso InStr(sFirstBlock, EOT) > 0 AndAlso InStr(sFirstBlock, STX) = 0 Then
                 Return cMazFormat.LYDDEKKER_OLD
             ElseIf CheckBelow128(sFirstBlock) Then
                 Return cMazFormat.EIA
@@ -145,7 +145,7 @@ Partial Public Class clsMazak
                 sRow = Right(sRow, 132)
                 ' Left of 3 chars equals the one-char Chr(26) only when the row is exactly
                 ' Chr(26), so only a bare end-of-file row stops the loop.
-                If Left(sRow, 3) = Chr(26) Then
+                If Left(sRow, 3) = SUB_ Then
                     Exit For
                 ElseIf Left(sRow, 3) = "110" Then
                     ' A form feed was already written after the header, so the first row never
@@ -157,7 +157,7 @@ Partial Public Class clsMazak
                 If Left(sRow, 6) = "200000" Then
                     sArray.Add(ControlChars.FormFeed)
                 End If
-                sArray.Add(Chr(2) & sRow)
+                sArray.Add(STX & sRow)
                 bSkipFormFeed = True
             Next
 
@@ -180,7 +180,7 @@ Partial Public Class clsMazak
             ' Chr(4). Each row therefore keeps its own trailing Chr(4), which is why only Chr(2)
             ' is prefixed below.
             sBuf = Replace(sBuf, ControlChars.Lf, "")
-            sBuf = Replace(sBuf, Chr(4), Chr(4) & ControlChars.Lf)
+            sBuf = Replace(sBuf, EOT, EOT & ControlChars.Lf)
 
             sRows.AddRange(Split(sBuf, ControlChars.Lf))
             sArray.Add("(Konverterat program LDKR)[]")
@@ -199,7 +199,7 @@ Partial Public Class clsMazak
                         sArray.Add(ControlChars.FormFeed)
                     End If
 
-                    sArray.Add(Chr(2) & sRow)
+                    sArray.Add(STX & sRow)
                 End If
                 ' This is set even for empty rows, so any row before the first "110" row lets that
                 ' row get its own form feed.
@@ -247,7 +247,7 @@ Partial Public Class clsMazak
                         sArray.Add(ControlChars.FormFeed)
                     End If
 
-                    sArray.Add(Chr(2) & sRow & Chr(4))
+                    sArray.Add(STX & sRow & EOT)
                     bSkipFormFeed = True
                 End If
             Next
@@ -332,7 +332,7 @@ Partial Public Class clsMazak
 
     Public Shared Function MazakFormatType(sData As String, Optional cMazakType As cMazTypes = cMazTypes.Unknown) As cMazFileFormats
         ' Starting with a non-empty value makes the loop run at least once.
-        Dim sBlock As String = Chr(12)
+        Dim sBlock As String = vbFormFeed
         Dim sBlockStart As String = ""
         If cMazakType = cMazTypes.Unknown Then
             cMazakType = MachineType(sData)
@@ -347,15 +347,15 @@ Partial Public Class clsMazak
             Dim sbegin = Left(sBlock, 3)
             Select Case cMazakType
                 Case cMazTypes.T1
-                    If sbegin = Chr(2) & "81" Then
+                    If sbegin = STX & "81" Then
                         Return cMazFileFormats.Mazatrol
                     End If
                 Case cMazTypes.M2
-                    If sBlockStart = Chr(2) & "110001" Then
+                    If sBlockStart = STX & "110001" Then
                         Return cMazFileFormats.Mazatrol
-                    ElseIf sBlockStart = Chr(2) & "110002" Then
+                    ElseIf sBlockStart = STX & "110002" Then
                         Return cMazFileFormats.EIA
-                    ElseIf sBlockStart = Chr(2) & "110101" Then
+                    ElseIf sBlockStart = STX & "110101" Then
                         Return cMazFileFormats.Mazatrol
                     End If
                 Case cMazTypes.M1, cMazTypes.MPLUS, cMazTypes.M32, cMazTypes.T2, cMazTypes.T3 _
@@ -405,7 +405,7 @@ Partial Public Class clsMazak
     End Function
 
     Public Shared Function ExtractDataString(ByRef sData As String) As String
-        Dim sBlock As String = Chr(12)
+        Dim sBlock As String = vbFormFeed
         Dim ReturnData As String = ""
 
         ' Payloads of all blocks are concatenated in file order until an empty block is returned.

@@ -20,7 +20,7 @@ Partial Public Class clsMazak
         For Each sLine In sAll
             ' Record lines start with the STX character (Chr(2)). Mid is 1-based, so Mid(sLine, 2,
             ' 6) is the six-character code right after it.
-            If Left(sLine, 4) = Chr(2) & "110" Then
+            If Left(sLine, 4) = STX & "110" Then
                 sCode = Mid(sLine, 2, 6)
                 Select Case eMazakType
 

@@ -23,7 +23,7 @@ Partial Public Class clsMazak
 
 
         For Each line As String In lines
-            If Mid$(line, 1, 1) = Chr(2) Then
+            If Mid$(line, 1, 1) = STX Then
                 ' Lines still end in the carriage return left by splitting on vbLf. Taking at most
                 ' 128 characters keeps it out of btSub for a 133-character record, where btSub is
                 ' characters 126 to 129 of the line.
@@ -251,7 +251,7 @@ Partial Public Class clsMazak
         ' A first line starting with a form feed gets a new comment line inserted before it. A
         ' first line starting with "(" is replaced. Any other file is written back unchanged. An
         ' empty file throws here.
-        If Left(Trim(al(0).ToString), 1) = Chr(12) Then
+        If Left(Trim(al(0).ToString), 1) = vbFormFeed Then
             al.Insert(0, "(" & Comment & ")" & vbNewLine)
         Else
             If Left(Trim(al(0).ToString), 1) = "(" Then
@@ -288,7 +288,7 @@ Partial Public Class clsMazak
         ' Every line not starting with "(" or a form feed must be exactly 133 characters, line
         ' break not counted.
         For Each s In prog
-            If Left$(s, 1) <> "(" And Left$(s, 1) <> Chr(12) Then
+            If Left$(s, 1) <> "(" And Left$(s, 1) <> vbFormFeed Then
                 bLineLen = s.Length = 133
                 If Not bLineLen Then Return False
             End If
@@ -559,27 +559,27 @@ Partial Public Class clsMazak
             Dim al As New ArrayList
             Dim lines() As String = IO.File.ReadAllLines(sInfile)
             al.Add(sHeader)
-            al.Add(Chr(12))
+            al.Add(vbFormFeed)
             bStarted = False
             Dim sOut As String
             For Each sLine As String In lines
                 ' A leading Chr(30) is dropped, and only lines starting with Chr(2) are kept.
-                If Left(sLine, 1) = Chr(30) Then
+                If Left(sLine, 1) = RS Then
                     sLine = Mid(sLine, 2, sLine.Length)
                 End If
-                If Left(sLine, 1) = Chr(2) Then
-                    If Left(sLine, 4) = Chr(2) & "110" Then
+                If Left(sLine, 1) = STX Then
+                    If Left(sLine, 4) = STX & "110" Then
                         ' The header already ends in a form feed, so only 110 records after the
                         ' first kept record get one.
                         If bStarted Then
-                            al.Add(Chr(12))
+                            al.Add(vbFormFeed)
                         End If
                     End If
-                    If Left(sLine, 7) = Chr(2) & "200000" Then
-                        al.Add(Chr(12))
+                    If Left(sLine, 7) = STX & "200000" Then
+                        al.Add(vbFormFeed)
                     End If
                     ' Each record gets AddCheckSum's result and Chr(4) appended.
-                    al.Add(sLine & AddCheckSum(sLine) & Chr(4))
+                    al.Add(sLine & AddCheckSum(sLine) & EOT)
                     bStarted = True
                 End If
             Next

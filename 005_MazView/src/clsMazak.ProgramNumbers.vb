@@ -28,7 +28,7 @@ Partial Public Class clsMazak
         For Each line As String In FileData
 
             ' Lines starting with "(" or a form feed are skipped. All other lines are examined.
-            If Left(line, 1) <> "(" And Left(line, 1) <> Chr(12) Then
+            If Left(line, 1) <> "(" And Left(line, 1) <> vbFormFeed Then
                 If StartLine = "" Then StartLine = line
                 bReadNext = False
 
@@ -68,7 +68,7 @@ Partial Public Class clsMazak
 
                 ' Only records beginning with Chr(2) followed by "110" produce rows. All other
                 ' lines are ignored.
-                If Left(line, 4) = Chr(2) & "110" Or bReadNext = True Then
+                If Left(line, 4) = STX & "110" Or bReadNext = True Then
                     ' Starting at position 2 skips the Chr(2), so the six characters are the block
                     ' code. Codes can contain hex letters, as in "110C01".
                     strReply = Mid(line, 2, 6)
