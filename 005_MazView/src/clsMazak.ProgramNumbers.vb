@@ -13,7 +13,7 @@ Partial Public Class clsMazak
     Public Function GetProgramNumbers(ByVal sCheckFileName As String, ByVal eMazakType As cMazTypes, ByRef ProgramNumbers() As String, ByRef ProgramString() As String, ByRef Sizes() As String, ByRef Dates() As String) As Integer
         Dim iSize As Integer
         Dim iCurProg As Integer = 0
-        Dim strHex As String, str1 As String
+        Dim strHex As String, strHex2 As String
         Dim sProgramString As String = "", sProgNo As String = "", sDate As String = "", sSize As String = ""
         Dim bReadNext As Boolean = False
         Dim strReply As String
@@ -39,15 +39,15 @@ Partial Public Class clsMazak
                 If eMazakType = cMazTypes.T1 Then
                     For i As Integer = 0 To 15
                         strHex = Mid(line, i * 4 + 2, 2)
-                        str1 = Mid(line, i * 4 + 2 + 2, 2)
-                        If strHex <> "00" Or str1 <> "00" Then
+                        strHex2 = Mid(line, i * 4 + 2 + 2, 2)
+                        If strHex <> "00" Or strHex2 <> "00" Then
                             sProgNo = CStr(i + 1)
                             sProgramString = String.Format(_language.GetText("Program", "Program {0}"), "")
                             sDate = "*"
                             Try
                                 ' The size is end minus start. For example, start "0A" and end
                                 ' "1E" give 30 - 10 = 20.
-                                sSize = CStr(CInt("&H" & str1) - CInt("&H" & strHex))
+                                sSize = CStr(CInt("&H" & strHex2) - CInt("&H" & strHex))
                                 ReDim Preserve ProgramNumbers(iCurProg)
                                 ReDim Preserve ProgramString(iCurProg)
                                 ReDim Preserve Dates(iCurProg)
@@ -76,7 +76,7 @@ Partial Public Class clsMazak
                         Case cMazTypes.T2, cMazTypes.T3
                             Select Case strReply
                                 Case "110001", "110005", "110009"
-                                    str1 = Mid(line, 10, 2)
+                                    strHex2 = Mid(line, 10, 2)
                                     strHex = Mid(line, 12, 2)
                                     ' The two bytes are stored low byte first, so they are swapped
                                     ' before conversion. For example, "D2" at 10 and "04" at 12
@@ -84,13 +84,13 @@ Partial Public Class clsMazak
                                     ' keep only their last four digits. Str puts a leading space
                                     ' before positive numbers, which Trim removes. Val returns 0
                                     ' for non-hex text instead of throwing.
-                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & str1))), 4)
+                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & strHex2))), 4)
                                     sProgramString = RkHex2Text(Mid(line, 64, 22))
-                                    str1 = Mid(line, 18, 2)
+                                    strHex2 = Mid(line, 18, 2)
                                     strHex = Mid(line, 20, 2)
                                     ' CInt throws on non-hex text. Nothing here catches it, so one
                                     ' malformed record ends the whole listing with an exception.
-                                    sSize = CStr(CInt("&H" & strHex & str1))
+                                    sSize = CStr(CInt("&H" & strHex & strHex2))
                                 Case "110200", "110300", "110400"
                                     sProgramString = _language.GetText("ToolData", "Verktygsdata") 'Get Tool data
                                     ' Data blocks have no program number. "0000" keeps the number
@@ -117,14 +117,14 @@ Partial Public Class clsMazak
                         Case cMazTypes.T4
                             Select Case strReply
                                 Case "110081", "110083"
-                                    str1 = Mid(line, 10, 2)
+                                    strHex2 = Mid(line, 10, 2)
                                     strHex = Mid(line, 12, 2)
                                     ' Same low-byte-first order as in T2/T3, but CInt throws on
                                     ' bad hex where Val would give 0.
-                                    sProgNo = Right("0000" & CStr(CInt("&H" & strHex & str1)), 4)
-                                    str1 = Mid(line, 30, 2)
+                                    sProgNo = Right("0000" & CStr(CInt("&H" & strHex & strHex2)), 4)
+                                    strHex2 = Mid(line, 30, 2)
                                     strHex = Mid(line, 32, 2)
-                                    sSize = CStr(CInt("&H" & strHex & str1))
+                                    sSize = CStr(CInt("&H" & strHex & strHex2))
                                     ' Nothing is added for this record. Number and size stay in
                                     ' the fields, and the next line that reaches the append block
                                     ' writes them together with its own name, normally a "110400"
@@ -159,20 +159,20 @@ Partial Public Class clsMazak
                             Select Case strReply
                                 Case "110001"
 
-                                    str1 = Mid(line, 16, 2)
+                                    strHex2 = Mid(line, 16, 2)
                                     strHex = Mid(line, 18, 2)
                                     ' Unlike T2/T3, the number sits at 16/18 and the size at 8/10,
                                     ' still low byte first.
-                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & str1))), 4)
-                                    str1 = Mid(line, 8, 2)
+                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & strHex2))), 4)
+                                    strHex2 = Mid(line, 8, 2)
                                     strHex = Mid(line, 10, 2)
-                                    sSize = Trim(CStr(CInt("&H" & strHex & str1)))
+                                    sSize = Trim(CStr(CInt("&H" & strHex & strHex2)))
                                     sProgramString = _language.GetText("DialogData", "Dialog")
 
                                 Case "110002"
-                                    str1 = Mid(line, 16, 2)
+                                    strHex2 = Mid(line, 16, 2)
                                     strHex = Mid(line, 18, 2)
-                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & str1))), 4)
+                                    sProgNo = Right("0000" & Trim(Str(Val("&H" & strHex & strHex2))), 4)
                                     ' EIA records set no size, so the Sizes entry stays empty.
                                     sProgramString = "EIA"
                                 Case "110101"

@@ -161,17 +161,12 @@ Partial Public Class clsMazak
     Public Shared Function AddCheckSum(ByVal NcBlock As String) As String
 
         Dim nr2 As Integer
-        Dim nr1 As Integer
-        Dim nr3 As Integer
-        Dim cSum As Integer
         Dim i As Integer
         Dim sRet As String
         Dim s As String
 
 
         nr2 = InStr(NcBlock, STX)
-        nr1 = InStr(NcBlock, ETX)
-        nr3 = InStr(NcBlock, EOT)
 
         ' Takes the 128 chars after the first STX, or from the start if there is none; fewer than
         ' 128 makes Asc fail on an empty Mid result, so a full block is a precondition.
@@ -192,10 +187,7 @@ Partial Public Class clsMazak
     Public Shared Function GetMazakBlock(ByRef txBuf As String) As String
 
         Dim nr2 As Integer
-        Dim nr1 As Integer
         Dim nr3 As Integer
-        Dim cSum As Integer
-        Dim i As Integer
         Dim sRet As String
 
 
