@@ -6,26 +6,8 @@ using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
-namespace Settings
-{
-}
-
 namespace SQLDir
 {
-    /// <summary>
-    /// Named by frmSQLDIR's "using static" lines; frmSQLDIR's own members hold the database code.
-    /// </summary>
-    public static class clsDB
-    {
-    }
-
-    /// <summary>
-    /// Named by frmSQLDIR's "using static" lines; frmSQLDIR's own members hold the file code.
-    /// </summary>
-    public static class clsFile
-    {
-    }
-
     public static class clsFunctions
     {
         /// <summary>

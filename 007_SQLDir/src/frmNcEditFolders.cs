@@ -7,7 +7,6 @@ using System.Data.SQLite;
 using System.ComponentModel;
 using Microsoft.Win32;
 using cIniFile;
-using Settings;
 
 namespace SQLDir
 {

@@ -17,8 +17,6 @@ using License;
 
 using GARDENOR;
 
-using static SQLDir.clsDB;
-using static SQLDir.clsFile;
 using static SQLDir.clsFunctions;
 
 namespace SQLDir

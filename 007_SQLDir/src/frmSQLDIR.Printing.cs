@@ -5,7 +5,6 @@ using System.Drawing.Printing;
 using System.Windows.Forms;
 using ExpTreeLib;
 using cIniFile;
-using Settings;
 using Microsoft.Win32;
 using DevComponents;
 using System.Data.SQLite;
