@@ -202,8 +202,7 @@ namespace SQLDir
         {
             get
             {
-                frmSQLDIR.Modes b = this._mode;
-                return b;
+                return this._mode;
             }
             set
             {
@@ -215,8 +214,7 @@ namespace SQLDir
         {
             get
             {
-                string b = this._filename;
-                return b;
+                return this._filename;
             }
             set
             {
@@ -228,8 +226,7 @@ namespace SQLDir
         {
             get
             {
-                string b = this._SelMachine;
-                return b;
+                return this._SelMachine;
             }
             set
             {
@@ -242,18 +239,7 @@ namespace SQLDir
             int myInt32 = 0;
             // int.TryParse with the current culture accepts a leading sign and surrounding spaces,
             // so " -42 " is numeric, while "12.5" and "99999999999" (beyond Int32) are not.
-            bool flag = int.TryParse(num, out myInt32);
-            bool flag1;
-            if (flag)
-            {
-                flag1 = true;
-            }
-            else
-            {
-                flag1 = false;
-            }
-            bool flag2 = flag1;
-            return flag2;
+            return int.TryParse(num, out myInt32);
         }
 
         private void HandleVersions(string sFileName)
@@ -327,20 +313,17 @@ namespace SQLDir
                 // Both edges are inclusive, so a point exactly on Right or Bottom counts as on
                 // screen. On a screen spanning 0..1920, X = 1920 passes. Only this one point is
                 // tested, not the whole window.
-                bool flag = (point.X < screen.Bounds.Left || point.X > screen.Bounds.Right || point.Y < screen.Bounds.Top ? false : point.Y <= screen.Bounds.Bottom);
-                bool flag1 = flag;
-                if (!flag1)
+                bool onScreen = (point.X < screen.Bounds.Left || point.X > screen.Bounds.Right || point.Y < screen.Bounds.Top ? false : point.Y <= screen.Bounds.Bottom);
+                if (!onScreen)
                 {
                     i++;
                 }
                 else
                 {
-                    bool flag2 = true;
-                    return flag2;
+                    return true;
                 }
             }
-            bool flag3 = false;
-            return flag3;
+            return false;
         }
 
         public frmSQLDIR()
@@ -364,8 +347,7 @@ namespace SQLDir
             this.Settings = new GARDENOR.cSettings(NcEditPath() + "ncedit32.ini");
             // This value is replaced by DBPath() every time OpenDB runs.
             this.dbpath = NcEditPath() + "ncprogram.sqlite";
-            bool flag = this.Settings.ReadBool("Settings", "UserSettings", false);
-            if (flag)
+            if (this.Settings.ReadBool("Settings", "UserSettings", false))
             {
                 this.Settings = new cSettings(NcEditUserPath() + "ncedit32.ini");
             }
@@ -410,29 +392,25 @@ namespace SQLDir
         public static string DBPath()
         {
             cSettings cSetting = new cSettings(NcEditPath() + "ncedit32.ini");
-            bool flag = cSetting.ReadBool("Settings", "UserSettings", false);
-            if (flag)
+            if (cSetting.ReadBool("Settings", "UserSettings", false))
             {
                 cSetting = new cSettings(NcEditUserPath() + "ncedit32.ini");
             }
             // Without a DBPath entry, the database is expected in the common NcEdit folder.
-            string str = cSetting.ReadString("Database", "DBPath", NcEditPath());
-            string str1 = string.Concat(frmSQLDIR.BSlash(str), "ncprogram.sqlite");
-            return str1;
+            string dbFolder = cSetting.ReadString("Database", "DBPath", NcEditPath());
+            return string.Concat(frmSQLDIR.BSlash(dbFolder), "ncprogram.sqlite");
         }
 
         public static string CommonRootPath()
         {
             cSettings cSetting = new cSettings(NcEditPath() + "ncedit32.ini");
-            bool flag = cSetting.ReadBool("Settings", "UserSettings", false);
-            if (flag)
+            if (cSetting.ReadBool("Settings", "UserSettings", false))
             {
                 cSetting = new cSettings(NcEditUserPath() + "ncedit32.ini");
             }
             // Without a CommonRootPath entry, C:\ncprog is used.
-            string str = cSetting.ReadString("Database", "CommonRootPath", "C:\\ncprog");
-            string str1 = frmSQLDIR.NoBSlash(str);
-            return str1;
+            string rootPath = cSetting.ReadString("Database", "CommonRootPath", "C:\\ncprog");
+            return frmSQLDIR.NoBSlash(rootPath);
         }
 
         private void UpdateFileList()
@@ -443,12 +421,11 @@ namespace SQLDir
         private bool OpenDB()
         {
             this.dbpath = frmSQLDIR.DBPath();
-            bool flag;
             // An open connection object is reused as it is. dbpath is re-read above on every
             // call, but a connection already open keeps the path it was built with.
             if (this.sqlite_conn != null && this.sqlite_conn.State == ConnectionState.Open)
             {
-                flag = true;
+                return true;
             }
             else
             {
@@ -460,23 +437,18 @@ namespace SQLDir
                 catch (Exception)
                 {
                     MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
-                    {
-                        // Dropped, so a later call does not take the unopened connection for a
-                        // working one.
-                        this.sqlite_conn = null;
-                        flag = false;
-                        return flag;
-                    }
+                    // Dropped, so a later call does not take the unopened connection for a
+                    // working one.
+                    this.sqlite_conn = null;
+                    return false;
                 }
-                flag = true;
+                return true;
             }
-            return flag;
         }
 
         private void CloseDB()
         {
-            bool flag = this.sqlite_conn != null;
-            if (flag)
+            if (this.sqlite_conn != null)
             {
                 this.sqlite_conn.Close();
             }
@@ -488,15 +460,12 @@ namespace SQLDir
         /// </summary>
         private string[] DBReadFieldNames()
         {
-            string[] strArrays;
-            List<string> strs;
             SQLiteCommand sQLiteCommand;
             SQLiteDataReader sQLiteDataReader;
 
-            bool flag = !this.OpenDB();
-            if (!flag)
+            if (this.OpenDB())
             {
-                strs = new List<string>();
+                List<string> names = new List<string>();
                 sQLiteCommand = this.sqlite_conn.CreateCommand();
                 // The number after FieldName is compared as a number, so with 13 names the order
                 // read back is FieldName1, FieldName2 … FieldName13.
@@ -504,19 +473,16 @@ namespace SQLDir
                 sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
                 while (sQLiteDataReader.Read())
                 {
-                    string @string = sQLiteDataReader.GetString(0);
-                    strs.Add(@string);
+                    names.Add(sQLiteDataReader.GetString(0));
                 }
 
                 sQLiteDataReader.Close();
-                strArrays = strs.ToArray();
+                return names.ToArray();
             }
             else
             {
-                strArrays = null;
+                return null;
             }
-
-            return strArrays;
         }
 
         /// <summary>
@@ -524,9 +490,7 @@ namespace SQLDir
         /// </summary>
         public static int DBGetRowCount(string Tabell)
         {
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -548,8 +512,7 @@ namespace SQLDir
             SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
             while (sQLiteDataReader.Read())
             {
-                int @int = sQLiteDataReader.GetInt32(0);
-                num = @int;
+                num = sQLiteDataReader.GetInt32(0);
             }
             sQLiteDataReader.Close();
             sQLiteConnection.Close();
@@ -562,10 +525,7 @@ namespace SQLDir
         /// </summary>
         public static string[] DBGetFieldNames()
         {
-            string[] strArrays;
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -573,31 +533,25 @@ namespace SQLDir
             catch (Exception)
             {
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
-                strArrays = null;
-                return strArrays;
+                return null;
             }
-            List<string> strs = new List<string>();
+            List<string> names = new List<string>();
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
             // The same numeric ordering applies here: FieldName2 sorts before FieldName10.
             sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
             SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
             while (sQLiteDataReader.Read())
             {
-                string @string = sQLiteDataReader.GetString(0);
-                strs.Add(@string);
+                names.Add(sQLiteDataReader.GetString(0));
             }
             sQLiteDataReader.Close();
             sQLiteConnection.Close();
-            strArrays = strs.ToArray();
-            return strArrays;
+            return names.ToArray();
         }
 
         public static bool DBGetVar(string name)
         {
-            bool flag;
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -605,12 +559,9 @@ namespace SQLDir
             catch (Exception)
             {
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
-                {
-                    flag = false;
-                    return flag;
-                }
+                return false;
             }
-            string str1 = "";
+            string value = "";
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
             sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var=@var";
             // A null name is sent as an empty string instead of a NULL parameter.
@@ -618,22 +569,18 @@ namespace SQLDir
             SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
             while (sQLiteDataReader.Read())
             {
-                string @string = sQLiteDataReader.GetString(0);
-                str1 = @string;
+                value = sQLiteDataReader.GetString(0);
             }
             sQLiteDataReader.Close();
             sQLiteConnection.Close();
             // Only the exact text "1" counts as true. A missing variable, any other value, or a
             // database that cannot be opened all give false.
-            flag = str1 == "1";
-            return flag;
+            return value == "1";
         }
 
         public void DBSetVar(string var, string value)
         {
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -643,7 +590,6 @@ namespace SQLDir
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            List<string> strs = new List<string>();
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
             // Deleting before inserting keeps at most one row per Var. Without it, repeated saves
             // would pile up rows, and DBGetVar would keep whichever row its reader returns last.
@@ -662,9 +608,7 @@ namespace SQLDir
         public static void DBUpdateFieldNames(string[] fields)
         {
 
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -674,7 +618,6 @@ namespace SQLDir
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            List<string> strs = new List<string>();
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
             // All FieldName rows are removed before the new ones are written, so names left over
             // from a longer list do not survive. The fields array must not be null, because its
@@ -682,13 +625,12 @@ namespace SQLDir
             sQLiteCommand.CommandText = "DELETE FROM Settings WHERE Var LIKE \"FieldName%\"";
             sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
             int num = 1;
-            string[] strArrays = fields;
-            for (int i = 0; i < strArrays.Length; i++)
+            for (int i = 0; i < fields.Length; i++)
             {
-                string str1 = strArrays[i];
+                string field = fields[i];
                 // Storing stops at the first null or empty entry. { "A", "", "C" } stores only
                 // FieldName1 = A, and C is dropped.
-                if (string.IsNullOrEmpty(str1))
+                if (string.IsNullOrEmpty(field))
                 {
                     break;
                 }
@@ -697,7 +639,7 @@ namespace SQLDir
                 // Keys are numbered from 1 with no zero padding: FieldName1, FieldName2 …
                 // FieldName13.
                 sQLiteCommand.Parameters.AddWithValue("@var", "FieldName" + num.ToString());
-                sQLiteCommand.Parameters.AddWithValue("@value", str1);
+                sQLiteCommand.Parameters.AddWithValue("@value", field);
                 sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
                 num++;
             }
@@ -711,12 +653,10 @@ namespace SQLDir
         /// </summary>
         public static string Compress()
         {
-            string str;
+            string result;
             try
             {
-                string str1 = frmSQLDIR.DBPath();
-
-                SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str1, ";Version=3;"));
+                SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
                 try
                 {
                     sQLiteConnection.Open();
@@ -724,22 +664,20 @@ namespace SQLDir
                 catch (Exception)
                 {
                     MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
-                    str = null;
-                    return str;
+                    return null;
                 }
-                List<string> strs = new List<string>();
                 SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
                 // VACUUM rebuilds the whole database file to reclaim free pages.
                 sQLiteCommand.CommandText = "VACUUM;";
                 sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
                 sQLiteConnection.Close();
-                str = "OK";
+                result = "OK";
             }
             catch (Exception exception1)
             {
-                str = exception1.Message;
+                result = exception1.Message;
             }
-            return str;
+            return result;
         }
 
         /// <summary>
@@ -748,10 +686,7 @@ namespace SQLDir
         /// </summary>
         public static string Integrity()
         {
-            string empty;
-            string str = frmSQLDIR.DBPath();
-
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", str, ";Version=3;"));
+            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
                 sQLiteConnection.Open();
@@ -759,10 +694,9 @@ namespace SQLDir
             catch (Exception)
             {
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
-                empty = null;
-                return empty;
+                return null;
             }
-            string str1 = "";
+            string lastRow = "";
             SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
             // integrity_check gives one row reading "ok" for a sound database, or one row per
             // problem found. Only the last row read is kept.
@@ -770,13 +704,11 @@ namespace SQLDir
             SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
             while (sQLiteDataReader.Read())
             {
-                string @string = sQLiteDataReader.GetString(0);
-                str1 = @string;
+                lastRow = sQLiteDataReader.GetString(0);
             }
             sQLiteDataReader.Close();
             sQLiteConnection.Close();
-            empty = str1;
-            return empty;
+            return lastRow;
         }
     }
 }
