@@ -29,7 +29,7 @@ namespace SQLDir
             this.panel4 = new System.Windows.Forms.Panel();
             this.panel5 = new System.Windows.Forms.Panel();
             this.panel7 = new System.Windows.Forms.Panel();
-            this.btnQuit = new System.Windows.Forms.Panel();
+            this.pnlClose = new System.Windows.Forms.Panel();
             this.pnlDialog = new System.Windows.Forms.Panel();
             this.pnlApp = new System.Windows.Forms.Panel();
             this.pnlFilename = new System.Windows.Forms.Panel();
@@ -52,9 +52,9 @@ namespace SQLDir
             this.btnSelect = new DevComponents.DotNetBar.ButtonX();
             this.btnCancel = new DevComponents.DotNetBar.ButtonX();
             this.btnEditFile = new DevComponents.DotNetBar.ButtonX();
-            this.buttonX1 = new DevComponents.DotNetBar.ButtonX();
+            this.btnClose = new DevComponents.DotNetBar.ButtonX();
             this.toolStrip1 = new System.Windows.Forms.ToolStrip();
-            this.toolStripButton2 = new System.Windows.Forms.ToolStripButton();
+            this.btnUp = new System.Windows.Forms.ToolStripButton();
             this.toolStripSeparator3 = new System.Windows.Forms.ToolStripSeparator();
             this.tsddbMachines = new System.Windows.Forms.ToolStripDropDownButton();
             this.maskin1ToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -79,7 +79,7 @@ namespace SQLDir
             this.btnSettings = new System.Windows.Forms.ToolStripButton();
             this.toolStripSeparator7 = new System.Windows.Forms.ToolStripSeparator();
             this.btnPreview = new System.Windows.Forms.ToolStripButton();
-            this.toolStripButton1 = new System.Windows.Forms.ToolStripSeparator();
+            this.toolStripSeparator12 = new System.Windows.Forms.ToolStripSeparator();
             this.ribbonClientPanel1 = new DevComponents.DotNetBar.Ribbon.RibbonClientPanel();
             this.rbMachine = new DevComponents.DotNetBar.RibbonBar();
             this.itemContainer3 = new DevComponents.DotNetBar.ItemContainer();
@@ -277,9 +277,9 @@ namespace SQLDir
             //
             // toolStrip1
             //
-            this.toolStripButton2.Name = "toolStripButton2";
-            this.toolStripButton2.Text = "Upp";
-            this.toolStripButton2.Click += new System.EventHandler(this.toolStripButton2_Click);
+            this.btnUp.Name = "btnUp";
+            this.btnUp.Text = "Upp";
+            this.btnUp.Click += new System.EventHandler(this.btnUp_Click);
             this.maskin1ToolStripMenuItem.Name = "maskin1ToolStripMenuItem";
             this.maskin1ToolStripMenuItem.Text = "Maskin1";
             this.tsddbMachines.Name = "tsddbMachines";
@@ -337,12 +337,12 @@ namespace SQLDir
             this.toolStrip1.Dock = System.Windows.Forms.DockStyle.Top;
             this.toolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden;
             this.toolStrip1.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
-                this.toolStripButton2, this.toolStripSeparator3, this.tsddbMachines, this.toolStripSeparator1,
+                this.btnUp, this.toolStripSeparator3, this.tsddbMachines, this.toolStripSeparator1,
                 this.btnRefresh, this.toolStripSeparator2, this.toolStripLabel1, this.btnSearch,
                 this.toolStripSeparator4, this.btnNCProg, this.btnDoc, this.btnImg, this.btnDrawings,
                 this.toolStripSeparator5, this.btnEdit, this.btnRename, this.btnDelete, this.btnNewDoc,
                 this.btnLink, this.toolStripSeparator6, this.btnFolders, this.btnSettings,
-                this.toolStripSeparator7, this.btnPreview, this.toolStripButton1 });
+                this.toolStripSeparator7, this.btnPreview, this.toolStripSeparator12 });
             //
             // tvFolders
             //
@@ -529,11 +529,11 @@ namespace SQLDir
             // pnlApp: the buttons of the plain catalogue
             //
             SetButton(this.btnEditFile, "btnEditFile", "Öppna fil", new System.EventHandler(this.btnEditFile_Click));
-            SetButton(this.buttonX1, "buttonX1", "Stäng", new System.EventHandler(this.buttonX1_Click));
-            this.btnQuit.Name = "btnQuit";
-            this.btnQuit.Dock = System.Windows.Forms.DockStyle.Right;
-            this.btnQuit.Width = 90;
-            this.btnQuit.Controls.Add(this.buttonX1);
+            SetButton(this.btnClose, "btnClose", "Stäng", new System.EventHandler(this.btnClose_Click));
+            this.pnlClose.Name = "pnlClose";
+            this.pnlClose.Dock = System.Windows.Forms.DockStyle.Right;
+            this.pnlClose.Width = 90;
+            this.pnlClose.Controls.Add(this.btnClose);
             this.panel7.Name = "panel7";
             this.panel7.Dock = System.Windows.Forms.DockStyle.Right;
             this.panel7.Width = 90;
@@ -542,7 +542,7 @@ namespace SQLDir
             this.pnlApp.Dock = System.Windows.Forms.DockStyle.Bottom;
             this.pnlApp.Height = 36;
             this.pnlApp.Controls.Add(this.panel7);
-            this.pnlApp.Controls.Add(this.btnQuit);
+            this.pnlApp.Controls.Add(this.pnlClose);
             //
             // panel3: the file list and what belongs to it
             //

@@ -212,7 +212,7 @@ namespace SQLDir
 			LoadSettings();
 		}
 		
-		void buttonX1_Click(object sender, System.EventArgs e)
+		void btnClose_Click(object sender, System.EventArgs e)
 		{
 			this.Close();
 		}

@@ -598,7 +598,7 @@ namespace SQLDir
       UpdateFileList(txtSearch.Text);
     }
 
-    private void toolStripButton2_Click(object sender, EventArgs e)
+    private void btnUp_Click(object sender, EventArgs e)
     {
       DirectoryInfo p = Directory.GetParent(tvFolders.SelectPath);
       if (p != null)

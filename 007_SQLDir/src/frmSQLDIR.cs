@@ -61,7 +61,7 @@ namespace SQLDir
         private System.Windows.Forms.Panel panel2;
         private DevComponents.DotNetBar.StyleManager styleManager1;
         private System.Windows.Forms.ToolStrip toolStrip1;
-        private System.Windows.Forms.ToolStripButton toolStripButton2;
+        private System.Windows.Forms.ToolStripButton btnUp;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator3;
         private System.Windows.Forms.ToolStripDropDownButton tsddbMachines;
         private System.Windows.Forms.ToolStripMenuItem maskin1ToolStripMenuItem;
@@ -86,8 +86,8 @@ namespace SQLDir
         private System.Windows.Forms.Panel pnlApp;
         private System.Windows.Forms.Panel panel7;
         private DevComponents.DotNetBar.ButtonX btnEditFile;
-        private System.Windows.Forms.Panel btnQuit;
-        private DevComponents.DotNetBar.ButtonX buttonX1;
+        private System.Windows.Forms.Panel pnlClose;
+        private DevComponents.DotNetBar.ButtonX btnClose;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator6;
         private System.Windows.Forms.ToolStripSeparator toolStripSeparator5;
         private DevComponents.AdvTree.AdvTree lvFileView;
@@ -146,7 +146,7 @@ namespace SQLDir
         private DevComponents.DotNetBar.ButtonX btnSend;
         private System.Windows.Forms.TextBox txtPreview;
         private System.Windows.Forms.ToolStripButton btnPreview;
-        private System.Windows.Forms.ToolStripSeparator toolStripButton1;
+        private System.Windows.Forms.ToolStripSeparator toolStripSeparator12;
         private DevComponents.DotNetBar.Ribbon.RibbonClientPanel ribbonClientPanel1;
         private DevComponents.DotNetBar.RibbonBar rbSearch;
         private DevComponents.DotNetBar.ItemContainer itemContainer6;
