@@ -40,7 +40,7 @@ namespace SQLDir
 			// image, 3 drawing. Each type's mode comes from the ini file: 0 runs the configured
 			// program with the file as argument, 1 opens the file through the shell "open" verb.
 			switch (imagenumber) {
-				case 0: // ncprg
+				case (int)Typ.Nc: // ncprg
 					switch (NcEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -81,7 +81,7 @@ namespace SQLDir
 						}
 					}
 					break;
-				case 1: // documentation
+				case (int)Typ.Doc: // documentation
 					switch (DocEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -113,7 +113,7 @@ namespace SQLDir
 						}
 					}
 					break;
-				case 2: //images
+				case (int)Typ.Pic: //images
 					switch (PicEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -155,7 +155,7 @@ namespace SQLDir
 						}
 					}
 					break;
-				case 3: // drawings
+				case (int)Typ.Drawing: // drawings
 					switch (DrawingsEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -390,7 +390,7 @@ namespace SQLDir
 			int DrawingsEdit = ini.GetInteger("Database", "DrawingsEdit", 1); //1=use shell
 			
 			switch (imagenumber) {
-				case 0: // ncprg
+				case (int)Typ.Nc: // ncprg
 					if (this.lvFileView.SelectedNode != null) {
 						Filename = ((ExtraInfo)this.lvFileView.SelectedNode.Tag).RealFilename;
 					} else {
@@ -406,7 +406,7 @@ namespace SQLDir
 						this.DialogResult = DialogResult.OK;
 					}
 					break;
-				case 1: // documentation
+				case (int)Typ.Doc: // documentation
 					switch (DocEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -438,7 +438,7 @@ namespace SQLDir
 						}
 					}
 					break;
-				case 2: //images
+				case (int)Typ.Pic: //images
 					switch (PicEdit) {
 						case 0: {
 							myprocess = new Process();
@@ -478,7 +478,7 @@ namespace SQLDir
 						}
 					}
 					break;
-				case 3: // drawings
+				case (int)Typ.Drawing: // drawings
 					switch (DrawingsEdit) {
 						case 0: {
 							myprocess = new Process();

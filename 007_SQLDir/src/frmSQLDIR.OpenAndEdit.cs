@@ -314,7 +314,7 @@ namespace SQLDir
       }
       switch (image)
       {
-        case 0: // Icon för CNC-Program
+        case (int)Typ.Nc: // Icon för CNC-Program
           if (!File.Exists(Filename))
           {
             MessageBox.Show("Filen finns inte", "Öppna");
@@ -327,7 +327,7 @@ namespace SQLDir
             DialogResult = DialogResult.OK;
           }
           break;
-        case 1: // Doc-dokument
+        case (int)Typ.Doc: // Doc-dokument
           switch (docedit)
           {
             case 0: // Egna
@@ -362,7 +362,7 @@ namespace SQLDir
               break;
           }
           break;
-        case 2: // Picture-dokument
+        case (int)Typ.Pic: // Picture-dokument
           switch (picedit)
           {
             case 0: // Egna
@@ -405,7 +405,7 @@ namespace SQLDir
           }
           break;
           
-        case 3: // Muligen DocRad dokument
+        case (int)Typ.Drawing: // Muligen DocRad dokument
           switch (drawingsedit)
           {
             case 0: // Egna

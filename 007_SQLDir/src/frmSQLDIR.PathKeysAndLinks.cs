@@ -329,22 +329,22 @@ namespace SQLDir
 						// path with no known prefix is treated as absolute, and its icon type
 						// comes from its extension.
 						if (_docs!=null && file.StartsWith("$doc$")) {
-							typ = 1;
+							typ = (int)Typ.Doc;
 							prefix = "";
 							linkfn = file.Replace("$doc$", _docs);
 							filenametruncated = TruncPath(linkfn, _docs);
 						} else if (_pics!=null && file.StartsWith("$pic$")) {
-							typ = 2;
+							typ = (int)Typ.Pic;
 							prefix = "";
 							linkfn = file.Replace("$pic$", _pics);
 							filenametruncated = TruncPath(linkfn, _pics);
 						} else if (_drawings != null && file.StartsWith("$drawing$")) {
-							typ = 3;
+							typ = (int)Typ.Drawing;
 							prefix = "";
 							linkfn = file.Replace("$drawing$", _drawings);
 							filenametruncated = TruncPath(linkfn, _drawings);
 						} else if (file.StartsWith("$root$")) {
-							typ = 0;
+							typ = (int)Typ.Nc;
 							prefix = "";
 							linkfn = file.Replace("$root$", commonRoot);
 							filenametruncated = TruncPath(linkfn, commonRoot);
