@@ -25,7 +25,6 @@ namespace SQLDir
             file = FilenameToConst(file, machine);
             if (!OpenDB()) return false;
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.Parameters.AddWithValue("@file", file);
@@ -35,18 +34,18 @@ namespace SQLDir
             else
                 sql_cmd.CommandText = "SELECT path FROM NcData WHERE path =@file AND Machine=@machine";
             // Now the SQLiteCommand object can give us a DataReader-Object:
-            bool res2;
+            bool rowExists;
             // Only the existence of a row matters here, so HasRows is enough and no columns are
             // read.
             SQLiteDataReader sql_reader = sql_cmd.ExecuteReader(CommandBehavior.Default);
             if (sql_reader.HasRows)
-                res2 = true;
+                rowExists = true;
             else
-                res2 = false;
+                rowExists = false;
             // The reader must be closed before the same command runs the UPDATE or INSERT below.
             sql_reader.Close();
 
-            if (res2)
+            if (rowExists)
             {
                 // The @file and @machine parameters added above stay on the command and are reused
                 // by the WHERE clause or the VALUES list.
@@ -128,7 +127,6 @@ namespace SQLDir
                 return false;
             }
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.Parameters.AddWithValue("@file", file);
@@ -138,15 +136,15 @@ namespace SQLDir
             else
                 sql_cmd.CommandText = "SELECT path FROM NcData WHERE path =@file AND Machine=@machine";
             // Now the SQLiteCommand object can give us a DataReader-Object:
-            bool res2;
+            bool rowExists;
             SQLiteDataReader sql_reader = sql_cmd.ExecuteReader(CommandBehavior.Default);
             if (sql_reader.HasRows)
-                res2 = true;
+                rowExists = true;
             else
-                res2 = false;
+                rowExists = false;
             sql_reader.Close();
 
-            if (res2)
+            if (rowExists)
             {
                 sql_cmd.CommandText = "UPDATE NcData SET ";
                 int field = 0;
@@ -234,8 +232,8 @@ namespace SQLDir
                     // The loop starts at 1 so the id column is never returned.
                     if (sql_reader.IsDBNull(i))
                         continue;
-                    string res2 = sql_reader.GetString(i);
-                    res.Add(res2);
+                    string value = sql_reader.GetString(i);
+                    res.Add(value);
                 }
             }
             else
@@ -247,7 +245,7 @@ namespace SQLDir
             sql_reader.Close();
 
 
-            return res.ToArray(); ;
+            return res.ToArray();
         }
 
 
@@ -272,7 +270,6 @@ namespace SQLDir
                 return;
             }
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.Parameters.AddWithValue("@file", file);
@@ -321,7 +318,6 @@ namespace SQLDir
                 return;
             }
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.Parameters.AddWithValue("@file", file);
@@ -357,10 +353,9 @@ namespace SQLDir
             string docfolder = clsCfgFile.GetString("CNCProgPath", "DocFolder", "");
             string picfolder = clsCfgFile.GetString("CNCProgPath", "PicFolder", "");
             string drawfolder = clsCfgFile.GetString("CNCProgPath", "DrawingsFolder", "");
-            string toolfolder = CommonRootPath();
+            string rootfolder = CommonRootPath();
             int key = 0;
             string tag = "";
-            string parameter = "";
             // A folder missing from the cfg (empty) is skipped. The key, tag and
             // rewritten path set in each branch do not leave the method; only the bool is
             // returned.
@@ -382,11 +377,11 @@ namespace SQLDir
                 tag = "";
                 file = file.ToLower().Replace(drawfolder.ToLower(), "$drawing$");
             }
-            else if (!string.IsNullOrEmpty(toolfolder) && file.ToLower().StartsWith(toolfolder.ToLower()))
+            else if (!string.IsNullOrEmpty(rootfolder) && file.ToLower().StartsWith(rootfolder.ToLower()))
             {
                 key = 0;
                 tag = "";
-                file = file.ToLower().Replace(toolfolder.ToLower(), "$root$");
+                file = file.ToLower().Replace(rootfolder.ToLower(), "$root$");
             }
             else return false;
 
@@ -414,7 +409,6 @@ namespace SQLDir
                 return;
             }
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.Parameters.AddWithValue("@file", file);
@@ -483,12 +477,12 @@ namespace SQLDir
                 // The SQLiteDataReader allows us to run through the result lines:
                 for (int i = 1; i < sql_reader.FieldCount; ++i)
                 {
-                    string res2 = "";
+                    string value = "";
                     if (!sql_reader.IsDBNull(i))
                     {
-                        res2 = sql_reader.GetString(i);
+                        value = sql_reader.GetString(i);
                     }
-                    res.Add(res2);
+                    res.Add(value);
                 }
             }
             else
@@ -518,12 +512,12 @@ namespace SQLDir
                     // The SQLiteDataReader allows us to run through the result lines:
                     for (int i = 1; i < sql_reader.FieldCount; ++i)
                     {
-                        string res2 = "";
+                        string value = "";
                         if (!sql_reader.IsDBNull(i))
                         {
-                            res2 = sql_reader.GetString(i);
+                            value = sql_reader.GetString(i);
                         }
-                        res.Add(res2);
+                        res.Add(value);
                     }
                 }
             }
@@ -531,7 +525,7 @@ namespace SQLDir
             sql_reader.Close();
 
 
-            return res.ToArray(); ;
+            return res.ToArray();
         }
 
         /// <summary>
@@ -569,10 +563,7 @@ namespace SQLDir
             if (!OpenDB())
                 return false;
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
-            sql_cmd = sqlite_conn.CreateCommand();
-
             sql_cmd = sqlite_conn.CreateCommand();
 
             sql_cmd.CommandText = "BEGIN TRANSACTION; \r\n" + line + "END TRANSACTION;";
@@ -592,10 +583,7 @@ namespace SQLDir
             if (!OpenDB())
                 return false;
 
-            List<string> res = new List<string>();
             SQLiteCommand sql_cmd;
-            sql_cmd = sqlite_conn.CreateCommand();
-
             sql_cmd = sqlite_conn.CreateCommand();
             sql_cmd.CommandText = "INSERT INTO NcData (path, machine, Field1, size, date) " +
                 " VALUES (@file, @machine, @desc, @size, @date)";
@@ -663,12 +651,12 @@ namespace SQLDir
                 // The SQLiteDataReader allows us to run through the result lines:
                 for (int i = 1; i < sql_reader.FieldCount; ++i)
                 {
-                    string res2 = "";
+                    string value = "";
                     if (!sql_reader.IsDBNull(i))
                     {
-                        res2 = sql_reader.GetString(i);
+                        value = sql_reader.GetString(i);
                     }
-                    res.Add(res2);
+                    res.Add(value);
                 }
             }
             else
@@ -691,12 +679,12 @@ namespace SQLDir
                     // The SQLiteDataReader allows us to run through the result lines:
                     for (int i = 1; i < sql_reader.FieldCount; ++i)
                     {
-                        string res2 = "";
+                        string value = "";
                         if (!sql_reader.IsDBNull(i))
                         {
-                            res2 = sql_reader.GetString(i);
+                            value = sql_reader.GetString(i);
                         }
-                        res.Add(res2);
+                        res.Add(value);
                     }
                 }
             }
@@ -705,7 +693,7 @@ namespace SQLDir
 
             sqlite_conn.Close();
 
-            return res.ToArray(); ;
+            return res.ToArray();
         }
 
 
@@ -759,12 +747,12 @@ namespace SQLDir
                 // The SQLiteDataReader allows us to run through the result lines:
                 for (int i = 1; i < sql_reader.FieldCount; ++i)
                 {
-                    string res2 = "";
+                    string value = "";
                     if (!sql_reader.IsDBNull(i))
                     {
-                        res2 = sql_reader.GetString(i);
+                        value = sql_reader.GetString(i);
                     }
-                    res.Add(res2);
+                    res.Add(value);
                 }
             }
 
@@ -772,7 +760,7 @@ namespace SQLDir
 
             sqlite_conn.Close();
 
-            return res.ToArray(); ;
+            return res.ToArray();
         }
     }
 }

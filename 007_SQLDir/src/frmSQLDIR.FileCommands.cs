@@ -359,10 +359,10 @@ namespace SQLDir
 			}
 
 			_filename = filename;
-			string f2 = EditFields(_filename, this.cmbMachines.Text, "", true);
+			string newFilename = EditFields(_filename, this.cmbMachines.Text, "", true);
 			// A null result from EditFields means the user backed out, so the dialog stays open.
-			if (f2 != null) {
-				_filename = f2;
+			if (newFilename != null) {
+				_filename = newFilename;
 				this.DialogResult = DialogResult.OK;
 				this.Close();
 			}
@@ -593,7 +593,6 @@ namespace SQLDir
 			if (!OpenDB()) { return false; }
 			SQLiteCommand cmd;
 			cmd = sqlite_conn.CreateCommand();
-			cmd = sqlite_conn.CreateCommand();
 			// The id is an int, so concatenating it into the SQL cannot inject text.
 			cmd.CommandText = "DELETE FROM NcData WHERE id=" + id;
 			cmd.ExecuteNonQuery();
@@ -686,7 +685,7 @@ namespace SQLDir
 			if (System.Windows.Forms.Clipboard.ContainsFileDropList()) {
 				IDataObject dataObj = System.Windows.Forms.Clipboard.GetDataObject();
 				
-				string firstName = "";
+				string lastPasted = "";
 				
 				if (dataObj.GetDataPresent("FileDrop")) {
 					int i;
@@ -714,7 +713,7 @@ namespace SQLDir
 							String[] dropfile = (String[])dataObj.GetData(DataFormats.FileDrop);
 							List<string[]> dropfields = (List<string[]>)dataObj.GetData("NcDoc");
 							for (i = 0; i < dropfile.Length; i++) {
-								firstName = dropfile[i];
+								lastPasted = dropfile[i];
 								string[] fields = null;
 								if (dropfields != null) {
 									// Assumes the "NcDoc" list is parallel to the file drop list;
@@ -732,14 +731,14 @@ namespace SQLDir
 											// still runs for that file.
 											Microsoft.VisualBasic.FileIO.FileSystem.CopyFile(dropfile[i], path + Path.GetFileName(dropfile[i]), Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing);
 											if (fields != null) {
-												DBUpdateFieldDataEx(path + Path.GetFileName(dropfile[i]), (string)this.SelectedMachine, fields);
+												DBUpdateFieldDataEx(path + Path.GetFileName(dropfile[i]), this.SelectedMachine, fields);
 											}
 											
 											break;
 										case eFileOp.Move:
 											Microsoft.VisualBasic.FileIO.FileSystem.MoveFile(dropfile[i], path + Path.GetFileName(dropfile[i]), Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UICancelOption.DoNothing);
 											if (fields != null) {
-												DBUpdateFieldDataEx(path + Path.GetFileName(dropfile[i]), (string)this.SelectedMachine, fields);
+												DBUpdateFieldDataEx(path + Path.GetFileName(dropfile[i]), this.SelectedMachine, fields);
 											}
 											break;
 									}
@@ -751,11 +750,11 @@ namespace SQLDir
 					}
 					
 					// After a copy the list is refreshed and positioned on the last pasted file,
-					// since firstName is overwritten on every iteration; after a move it is
+					// since lastPasted is overwritten on every iteration; after a move it is
 					// refreshed without a selection.
 					switch (FileOpAction) {
 						case eFileOp.Copy:
-							UpdateFileList("", Path.GetFileName(firstName));
+							UpdateFileList("", Path.GetFileName(lastPasted));
 							break;
 						case eFileOp.Move:
 							UpdateFileList();
@@ -775,8 +774,7 @@ namespace SQLDir
 			// Split always returns at least one element, so removing index 0 never throws, even on
 			// an empty string.
 			fields.RemoveAt(0);
-			string[] f = fields.ToArray();
-			return f;
+			return fields.ToArray();
 		}
 	}
 }

@@ -106,7 +106,7 @@ namespace SQLDir
 
       // Each row becomes a 14-element array: id, path, field1..field10, size and date, all as
       // strings; callers index into it by this position.
-      string[] file = new string[0];
+      string[] row = new string[0];
 
       while (reader.Read())
       {
@@ -226,7 +226,7 @@ namespace SQLDir
           date = new DateTime(0);
         }
 
-        file = new string[]
+        row = new string[]
         {
           id.ToString(),
           path_db,
@@ -244,7 +244,7 @@ namespace SQLDir
           date.ToString()
         };
 
-        filelist.Add(file);
+        filelist.Add(row);
       }
 
       // The reader is closed before the connection; on an exception during reading neither is
@@ -409,12 +409,12 @@ namespace SQLDir
           switch (drawingsedit)
           {
             case 0: // Egna
-              Process ncp0 = new Process();
-              ncp0.StartInfo.FileName = drawingspath;
-              ncp0.StartInfo.Arguments = "\"" + Filename + "\"";
+              Process drawing0 = new Process();
+              drawing0.StartInfo.FileName = drawingspath;
+              drawing0.StartInfo.Arguments = "\"" + Filename + "\"";
               try
               {
-                ncp0.Start();
+                drawing0.Start();
               }
               catch (Exception ex)
               {
@@ -422,14 +422,14 @@ namespace SQLDir
               }
               break;
             case 1: // Associerat program
-              Process ncp1 = new Process();
-              ncp1.StartInfo.UseShellExecute = true;
-              ncp1.StartInfo.FileName = Filename;
-              ncp1.StartInfo.Arguments = "";
-              ncp1.StartInfo.Verb = "open";
+              Process drawing1 = new Process();
+              drawing1.StartInfo.UseShellExecute = true;
+              drawing1.StartInfo.FileName = Filename;
+              drawing1.StartInfo.Arguments = "";
+              drawing1.StartInfo.Verb = "open";
               try
               {
-                ncp1.Start();
+                drawing1.Start();
               }
               catch (Exception ex)
               {
@@ -684,13 +684,10 @@ namespace SQLDir
     {
       if (lvFileView.SelectedNode != null)
       {
-        string path = "";
-        string pathnorm = "";
+        string desc = "";
         string filename = ((ExtraInfo) lvFileView.SelectedNode.Tag).RealFilename;
         // The DB calls below turn the name into its stored key themselves (FilenameToConst), so
         // the key keeps the path's case and $root$ is the common root, as everywhere else.
-
-        string filenamenorm = TruncPath(filename, pathnorm);
 
         frmEdit ed = new frmEdit();
         for (int n = 0; n < this.Fields.Length; n++)
@@ -701,17 +698,17 @@ namespace SQLDir
           }
         }
         FileInfo f = new FileInfo(filename);
-        string[] fd = DBGetFieldDataWithAdd(filename, cmbMachines.Text.ToString(), SameRoot, path, f.Length,
+        string[] fd = DBGetFieldDataWithAdd(filename, cmbMachines.Text.ToString(), SameRoot, desc, f.Length,
           TimeZone.CurrentTimeZone.ToLocalTime(f.LastWriteTime));
         // The first element of the field data is dropped so the remaining entries line up with
         // field 1 onward in the edit form.
         fd = RemoveArrayIndex0(fd);
 
-        int n2 = 0;
+        int fieldIndex = 0;
         foreach (string d in fd)
         {
-          ed.Data(n2 + 1, d);
-          n2 = n2 + 1;
+          ed.Data(fieldIndex + 1, d);
+          fieldIndex = fieldIndex + 1;
         }
 
         ed.Filename = filename;
@@ -845,29 +842,29 @@ namespace SQLDir
 
       fd = RemoveArrayIndex0(fd);
 
-      int n2 = 0;
+      int fieldIndex = 0;
       foreach (string d in fd)
       {
-        ed.Data(n2 + 1, d);
-        n2 = n2 + 1;
+        ed.Data(fieldIndex + 1, d);
+        fieldIndex = fieldIndex + 1;
       }
 
-      string filenameonly = Path.GetDirectoryName(orgfilename) + "\\";
+      string folder = Path.GetDirectoryName(orgfilename) + "\\";
 
 
       DialogResult dresult = ed.ShowDialog();
       if (dresult == DialogResult.OK)
       {
-        n2 = 0;
+        fieldIndex = 0;
         foreach (string d in fd)
         {
           // The edited values are written back into the same array, so only as many fields as the
           // database returned are saved.
-          fd[n2] = ed.Data(n2 + 1);
-          n2 = n2 + 1;
+          fd[fieldIndex] = ed.Data(fieldIndex + 1);
+          fieldIndex = fieldIndex + 1;
         }
         DBUpdateFieldData(orgfilename, machine, SameRoot, fd);
-        return filenameonly + ed.Filename;
+        return folder + ed.Filename;
       }
       return null;
     }
