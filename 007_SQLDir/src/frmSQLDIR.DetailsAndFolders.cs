@@ -87,7 +87,7 @@ namespace SQLDir
                     int count = 0;
 
                     PanelVisibility(pnlWait, true);
-                    int i = 0;
+                    int imageIndex = 0;
 
                     StringBuilder sb = new StringBuilder();
                     List<DevComponents.AdvTree.Node> lstAddNodes = new List<DevComponents.AdvTree.Node>();
@@ -106,12 +106,10 @@ namespace SQLDir
                         if (count % 100 == 0)
                             LabelText(lblFiler, string.Format("Fil {0} av {1}", count, lstFilesToProcess.Count));
 
-                        string filename = "";
-                        filename = FilenameToConst(file, cmbMachines.Text);
+                        string filename = FilenameToConst(file, cmbMachines.Text);
 
-                        string fn = System.IO.Path.GetFileName(file);
+                        string fn = System.IO.Path.GetFileNameWithoutExtension(file);
                         string ext = System.IO.Path.GetExtension(file);
-                        fn = System.IO.Path.GetFileNameWithoutExtension(file);                        
 
                         FileInfo fi = new FileInfo(file);
 
@@ -136,8 +134,8 @@ namespace SQLDir
                             node.Cells.Add(new Cell(TimeZone.CurrentTimeZone.ToLocalTime(fi.LastWriteTime).ToString()));
                             
                             node.Cells.Add(new Cell(ext));
-                            node.ImageIndex = i;
-                            node.Tag = new ExtraInfo(file, i);
+                            node.ImageIndex = imageIndex;
+                            node.Tag = new ExtraInfo(file, imageIndex);
 
                             if (Quit == true) 
                             { 

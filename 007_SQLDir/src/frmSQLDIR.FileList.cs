@@ -168,8 +168,6 @@ namespace SQLDir
 			
 			SQLiteCommand sql_cmd;
 			sql_cmd = sqlite_conn.CreateCommand();
-				
-			sql_cmd = sqlite_conn.CreateCommand();
 			// The id is an int, so putting it straight into the SQL text cannot add extra
 			// statements.
 			sql_cmd.CommandText = "UPDATE NcData SET path=@path" + " WHERE id=" + id.ToString();
@@ -277,8 +275,6 @@ namespace SQLDir
 			
 			SQLiteCommand sql_cmd;
 			sql_cmd = sqlite_conn.CreateCommand();
-				
-			sql_cmd = sqlite_conn.CreateCommand();
 			// Only exact matches are renamed. Links below a renamed folder are not changed by
 			// this.
 			sql_cmd.CommandText = "UPDATE Links SET file=@newPath" + " WHERE file=@oldPath";
@@ -301,8 +297,6 @@ namespace SQLDir
 			
 			
 			SQLiteCommand sql_cmd;
-			sql_cmd = sqlite_conn.CreateCommand();
-				
 			sql_cmd = sqlite_conn.CreateCommand();
 			sql_cmd.CommandText = "INSERT INTO Links (id, file) "
 				+ " VALUES (@id, @file)";
@@ -381,8 +375,7 @@ namespace SQLDir
 			while(sql_reader.Read())
 			{
 				// "file"
-				string file2 = sql_reader.GetString(0);
-				Files.Add(file2);
+				Files.Add(sql_reader.GetString(0));
 			}
 			
 			sql_reader.Close();
@@ -487,7 +480,7 @@ namespace SQLDir
 				List<AdvTree.Node> nodes = new List<AdvTree.Node>();
 				List<string[]> entries = DBGetFilesInFolderSizeDate(mypath, cmbMachines.Text.ToString(), SameRoot, pattern);
 				
-				int i = 0;
+				int imageIndex = 0;
 				// A null result means the database could not be opened. The method returns here
 				// without calling EndUpdate and without starting the workers.
 				if(entries == null) return;
@@ -505,8 +498,8 @@ namespace SQLDir
 					
 					
 
-					node.ImageIndex = i;
-					node.Tag = new ExtraInfo(file, i);
+					node.ImageIndex = imageIndex;
+					node.Tag = new ExtraInfo(file, imageIndex);
 					
 					string strId = entry[0];
 					((ExtraInfo)node.Tag).Id = Convert.ToInt32(strId);
@@ -696,8 +689,7 @@ namespace SQLDir
 		private static List<string[]> DBGetFilesInFolderSizeDate(string path, string machine, bool sameroot)
 		{
 			// The empty pattern is passed on to the four-argument overload.
-			List<string[]> RetVal = DBGetFilesInFolderSizeDate(path, machine, sameroot, "");
-			return RetVal;
+			return DBGetFilesInFolderSizeDate(path, machine, sameroot, "");
 		}
     }
 }

@@ -152,8 +152,7 @@ namespace SQLDir
 		public static string FilenameToId(string filename, string machine, bool sameroot) {
 			string dbpath = DBPath();
 			filename = FilenameToConst(filename, machine);
-			string Id = "";
-			int i = -1;
+			int id = -1;
 			var dbcon = new SQLiteConnection("Data Source=" + dbpath + ";Version=3;");
 			try {
 				dbcon.Open();
@@ -175,13 +174,13 @@ namespace SQLDir
 
 			SQLiteDataReader cmdReader = cmd.ExecuteReader();
 			if (cmdReader.Read()) {
-				i = cmdReader.GetInt32(0);
+				id = cmdReader.GetInt32(0);
 			}
 			cmdReader.Close();
 
 			dbcon.Close();
 
-			return i.ToString();
+			return id.ToString();
 		}
 
 		public static bool ShowLinkForm(string RealFilename, string machine) {
@@ -192,7 +191,6 @@ namespace SQLDir
 			string pics = ini.GetString("CNCProgPath", "PicFolder", "");
 			string drawings = ini.GetString("CNCProgPath", "DrawingsFolder", "");
 
-			string root = CommonRoot;
 			frmLink fLink = new frmLink(RealFilename, docs, pics, drawings);
 
 			if (fLink.ShowDialog() == DialogResult.OK) {
@@ -213,7 +211,6 @@ namespace SQLDir
 			string fn = NcEditPath() + machine + ".cfg";
 			var ini = new cIniFile.clsIniFile(fn);
 			string CommonRoot = CommonRootPath();
-			string mach = machine;
 			string docs = ini.GetString("CNCProgPath", "DocFolder", "");
 			string pics = ini.GetString("CNCProgPath", "PicFolder", "");
 			string drawings = ini.GetString("CNCProgPath", "DrawingsFolder", "");
@@ -249,7 +246,6 @@ namespace SQLDir
 			}
 
 			SQLiteCommand cmd = dbcon.CreateCommand();
-			cmd = dbcon.CreateCommand();
 			cmd.CommandText = "INSERT INTO Links (id, file)  VALUES (@id, @file)";
 			// If the file has no NcData row, Id is "-1", and the link is still inserted under that
 			// id.
@@ -265,8 +261,7 @@ namespace SQLDir
 		}
 
 		private void lvFileView_MouseDoubleClick(object sender, MouseEventArgs e) {
-			bool b = _mode == Modes.Open;
-			if (b) {
+			if (_mode == Modes.Open) {
 				btnOK_Click(sender, null);
 			} else if (_mode == Modes.Save) {
 				return; 
@@ -280,7 +275,7 @@ namespace SQLDir
 		/// unchanged.
 		/// </summary>
 		private static string EscRegex(string s) {
-			string temp = "";
+			string escaped = "";
 
 			foreach (char c in s) {
 				switch(c) {
@@ -295,15 +290,15 @@ namespace SQLDir
 					case '\\':
 					case '^':
 					case '.':
-						temp = temp + "\\" + c;
+						escaped = escaped + "\\" + c;
 						break;
 
 					default:
-						temp = temp + c;
+						escaped = escaped + c;
 						break;
 				}
 			}
-			return temp;
+			return escaped;
 		}
 
 		private void bwLinks_DoWork(object sender, DoWorkEventArgs e) {
@@ -356,40 +351,37 @@ namespace SQLDir
 						}
 						
 						string title = Path.GetFileNameWithoutExtension(file);
-						string typ_string = Path.GetExtension(file);
+						string extension = Path.GetExtension(file);
 
 						var myNode = new Node();
 						myNode.Tag = new ExtraInfo(linkfn, typ);
 						myNode.ImageIndex = typ;
 						myNode.Text = title;
 
-						Cell myCell = new Cell();
-
-						System.IO.FileInfo fi1a = new System.IO.FileInfo(linkfn);
+						System.IO.FileInfo linkInfo = new System.IO.FileInfo(linkfn);
 						// Links whose target file is missing are skipped silently, with no node.
-						if (fi1a.Exists) {
+						if (linkInfo.Exists) {
 							// DBGetFieldDataWithAdd is given the stored, prefixed name, not the
 							// expanded path. Field 0 is the database id; the rest become columns.
 							// Size, date and extension are always the last three cells, and
 							// ProcessLinks relies on that order.
-							string[] fields = DBGetFieldDataWithAdd(file, cmbMachines.Text.ToString(), SameRoot, prefix, fi1a.Length, TimeZone.CurrentTimeZone.ToLocalTime(fi1a.LastWriteTime));						
+							string[] fields = DBGetFieldDataWithAdd(file, cmbMachines.Text.ToString(), SameRoot, prefix, linkInfo.Length, TimeZone.CurrentTimeZone.ToLocalTime(linkInfo.LastWriteTime));						
 
 							bool FirstField = true;
 							((ExtraInfo)myNode.Tag).Id = Convert.ToInt32(fields[0]);
 							foreach (string field in fields) {
-								bool firstfield = FirstField;
-								if (firstfield) {
+								if (FirstField) {
 									FirstField = false;
 								} else {
 									myNode.Cells.Add(new Cell(field));
 								}
 							}
 
-							myNode.Cells.Add(new Cell(fi1a.Length.ToString("0")));
-							myNode.Cells.Add(new Cell(TimeZone.CurrentTimeZone.ToLocalTime(fi1a.LastWriteTime).ToString()));
+							myNode.Cells.Add(new Cell(linkInfo.Length.ToString("0")));
+							myNode.Cells.Add(new Cell(TimeZone.CurrentTimeZone.ToLocalTime(linkInfo.LastWriteTime).ToString()));
 
 
-							myNode.Cells.Add(new Cell(typ_string));
+							myNode.Cells.Add(new Cell(extension));
 							_ParentNode.Nodes.Add(myNode);
 						}
 					}
@@ -436,7 +428,7 @@ namespace SQLDir
 					ext = ".";
 				}
 				if (ext.StartsWith(".")) {
-					ext = ext;
+					// An extension that already starts with the dot is kept as it is.
 				} else if (ext.StartsWith("*") && ext.Length > 1) {
 					ext = ext.Substring(1);
 				} else {
@@ -567,9 +559,7 @@ namespace SQLDir
 			bool first = true;
 			foreach (string filepath in files) {
 				var ini = new GARDENOR.cSettings(filepath);
-				bool bShow = false;
-
-				bShow = true;
+				bool bShow = true;
 
 				if (bShow) {
 					string machine = Path.GetFileNameWithoutExtension(filepath);
@@ -622,14 +612,14 @@ namespace SQLDir
 						NodeNo++;
 						if (e.Cancel) return;
 
-						System.IO.FileInfo fi1a = new System.IO.FileInfo(((ExtraInfo)_ParentNode.Tag).RealFilename);
-						if (fi1a.Exists) {
+						System.IO.FileInfo fileInfo = new System.IO.FileInfo(((ExtraInfo)_ParentNode.Tag).RealFilename);
+						if (fileInfo.Exists) {
 							// This relies on size and date being the third and second cells from
 							// the end, as the cell order above sets them.
-							_ParentNode.Cells[_ParentNode.Cells.Count - 3].Text = fi1a.Length.ToString("0");
-							_ParentNode.Cells[_ParentNode.Cells.Count - 2].Text = TimeZone.CurrentTimeZone.ToLocalTime(fi1a.LastWriteTime).ToString();
+							_ParentNode.Cells[_ParentNode.Cells.Count - 3].Text = fileInfo.Length.ToString("0");
+							_ParentNode.Cells[_ParentNode.Cells.Count - 2].Text = TimeZone.CurrentTimeZone.ToLocalTime(fileInfo.LastWriteTime).ToString();
 						}
-						fi1a = null;
+						fileInfo = null;
 					}
 				} catch (Exception) {
 				}

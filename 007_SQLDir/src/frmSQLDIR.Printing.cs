@@ -66,10 +66,10 @@ namespace SQLDir
 				{
 					fmt.Alignment = System.Drawing.StringAlignment.Far;
 					int iColCount = lvFileView.Nodes[i].Cells.Count;
-					float iWidth5 = e.Graphics.MeasureString("00 000 000",_printFont).Width;
+					float sizeColWidth = e.Graphics.MeasureString("00 000 000",_printFont).Width;
 					// The date column width follows this row's parsed date, so it may differ from
 					// row to row. A cell that does not parse as a date throws here.
-					float iWidth1 = e.Graphics.MeasureString(DateTime.Parse(lvFileView.Nodes[i].Cells[iColCount-2].Text).ToShortDateString(), _printFont).Width;
+					float dateColWidth = e.Graphics.MeasureString(DateTime.Parse(lvFileView.Nodes[i].Cells[iColCount-2].Text).ToShortDateString(), _printFont).Width;
 					float iWidth = e.Graphics.MeasureString(lvFileView.Nodes[i].Cells[1].Text, _printFont).Width;
 					float iXpos;
 					float iXposEnd;
@@ -83,16 +83,16 @@ namespace SQLDir
 					e.Graphics.DrawRectangle(System.Drawing.Pens.Black,e.MarginBounds.Left , e.MarginBounds.Top + yPos - 2, e.MarginBounds.Width, iItemHeight);
 					e.Graphics.DrawString(lvFileView.Nodes[i].Text, _printFont, System.Drawing.Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + yPos);
 					iXpos = e.MarginBounds.Right;
-					iXpos = iXpos - iWidth5;
+					iXpos = iXpos - sizeColWidth;
 					fmt.Alignment = System.Drawing.StringAlignment.Far;
-					e.Graphics.DrawRectangle(System.Drawing.Pens.Black, iXpos , e.MarginBounds.Top + yPos - 2, iWidth5, iItemHeight);
+					e.Graphics.DrawRectangle(System.Drawing.Pens.Black, iXpos , e.MarginBounds.Top + yPos - 2, sizeColWidth, iItemHeight);
 					// The size cell is right aligned in a box as wide as "00 000 000" at the right
 					// margin.
-					e.Graphics.DrawString(lvFileView.Nodes[i].Cells[iColCount-3].Text , _printFont, System.Drawing.Brushes.Black, new RectangleF(iXpos , e.MarginBounds.Top + yPos, iWidth5, iItemHeight), fmt);
-					iXpos = iXpos - iWidth1;
+					e.Graphics.DrawString(lvFileView.Nodes[i].Cells[iColCount-3].Text , _printFont, System.Drawing.Brushes.Black, new RectangleF(iXpos , e.MarginBounds.Top + yPos, sizeColWidth, iItemHeight), fmt);
+					iXpos = iXpos - dateColWidth;
 					fmt.Alignment = System.Drawing.StringAlignment.Near;
-					e.Graphics.DrawRectangle(System.Drawing.Pens.Black, iXpos , e.MarginBounds.Top + yPos - 2, iWidth5 + iWidth1, iItemHeight);
-					e.Graphics.DrawString(DateTime.Parse(lvFileView.Nodes[i].Cells[iColCount-2].Text).ToShortDateString(), _printFont, System.Drawing.Brushes.Black, new RectangleF(iXpos , e.MarginBounds.Top + yPos, iWidth1 + iWidth5, iItemHeight), fmt);
+					e.Graphics.DrawRectangle(System.Drawing.Pens.Black, iXpos , e.MarginBounds.Top + yPos - 2, sizeColWidth + dateColWidth, iItemHeight);
+					e.Graphics.DrawString(DateTime.Parse(lvFileView.Nodes[i].Cells[iColCount-2].Text).ToShortDateString(), _printFont, System.Drawing.Brushes.Black, new RectangleF(iXpos , e.MarginBounds.Top + yPos, dateColWidth + sizeColWidth, iItemHeight), fmt);
 					iXposEnd = iXpos;
 					// The description starts halfway between the left margin and the date column
 					// and is cut with an ellipsis when it does not fit.
