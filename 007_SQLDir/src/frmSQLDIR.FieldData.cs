@@ -354,33 +354,22 @@ namespace SQLDir
             string picfolder = clsCfgFile.GetString("CNCProgPath", "PicFolder", "");
             string drawfolder = clsCfgFile.GetString("CNCProgPath", "DrawingsFolder", "");
             string rootfolder = CommonRootPath();
-            int key = 0;
-            string tag = "";
-            // A folder missing from the cfg (empty) is skipped. The key, tag and
-            // rewritten path set in each branch do not leave the method; only the bool is
-            // returned.
+            // A folder missing from the cfg (empty) is skipped. The rewritten path set in each
+            // branch does not leave the method; only the bool is returned.
             if (!string.IsNullOrEmpty(docfolder) && file.ToLower().StartsWith(docfolder.ToLower()))
             {
-                key = 1;
-                tag = "";
                 file = file.ToLower().Replace(docfolder.ToLower(), "$doc$");
             }
             else if (!string.IsNullOrEmpty(picfolder) && file.ToLower().StartsWith(picfolder.ToLower()))
             {
-                key = 2;
-                tag = "";
                 file = file.ToLower().Replace(picfolder.ToLower(), "$pic$");
             }
             else if (!string.IsNullOrEmpty(drawfolder) && file.ToLower().StartsWith(drawfolder.ToLower()))
             {
-                key = 2;
-                tag = "";
                 file = file.ToLower().Replace(drawfolder.ToLower(), "$drawing$");
             }
             else if (!string.IsNullOrEmpty(rootfolder) && file.ToLower().StartsWith(rootfolder.ToLower()))
             {
-                key = 0;
-                tag = "";
                 file = file.ToLower().Replace(rootfolder.ToLower(), "$root$");
             }
             else return false;

@@ -196,7 +196,6 @@ namespace SQLDir
 			if (fLink.ShowDialog() == DialogResult.OK) {
 				bool SameRoot = DBGetVar("SameRoot");
 				string LinkFile = fLink.LinkFile;
-				string Prefix = fLink.Prefix;
 				string Id = FilenameToId(RealFilename, machine, SameRoot);
 				// The database id is read again inside AddLinkToFile, so the id fetched above is
 				// not passed on.
@@ -226,8 +225,6 @@ namespace SQLDir
 				return;
 			}
 
-			string prefix = "";
-
 			// A file in the folders is stored under its key (FilenameToConst), in its own case.
 			// When the user accepts a file outside the folders, it is stored as a full path
 			// without a prefix.
@@ -235,7 +232,6 @@ namespace SQLDir
 				|| (pics != "" && file.ToLower().StartsWith(pics.ToLower()))
 				|| (drawings != "" && file.ToLower().StartsWith(drawings.ToLower()))
 				|| (root != "" && file.ToLower().StartsWith(root.ToLower()))) {
-				prefix = "";
 				file = FilenameToConst(file, machine);
 			} else {
 				var result = MessageBox.Show("Filen ligger utanför inställda dokumentmappar. Vill du länka den ändå?", "Varning", MessageBoxButtons.YesNo, MessageBoxIcon.Warning);

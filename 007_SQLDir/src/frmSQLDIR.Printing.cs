@@ -30,11 +30,9 @@ namespace SQLDir
 			int iFooterHeight = this.PrintPageFooter(e,true);
 
 			float yPos = iHeaderHeight;
-			int LinesPerPage;
 			Boolean bShade;
 			RectangleF Rct;
 			SizeF Siz;
-			Boolean bDrawFooter = false;
 			
 			Rct = new RectangleF(e.MarginBounds.Left,e.MarginBounds.Top + iHeaderHeight,e.MarginBounds.Width,e.MarginBounds.Height - iHeaderHeight - iFooterHeight);
 			Siz = new SizeF(e.MarginBounds.Width,(e.MarginBounds.Height - _printFont.GetHeight(e.Graphics) - iHeaderHeight - iFooterHeight));

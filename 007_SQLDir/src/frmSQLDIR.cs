@@ -244,8 +244,6 @@ namespace SQLDir
 
         private void HandleVersions(string sFileName)
         {
-            int ver_minor = 0;
-            int ver_major = 0;
         }
 
         public static string NcEditPath()
@@ -673,9 +671,9 @@ namespace SQLDir
                 sQLiteConnection.Close();
                 result = "OK";
             }
-            catch (Exception exception1)
+            catch (Exception ex)
             {
-                result = exception1.Message;
+                result = ex.Message;
             }
             return result;
         }
