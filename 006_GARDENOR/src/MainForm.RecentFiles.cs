@@ -503,7 +503,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
     }
 
-    private void OpenRecentEntry(object que, EventArgs ew)
+    private void OpenRecentEntry(object sender, EventArgs e)
     {
         // The wait cursor is reset to Default at the end on every path that returns normally. If
         // an exception is thrown, the cursor is not reset.
@@ -511,9 +511,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
         int usagemethod = settings.ReadInteger("APPLICATION", "DEEPCOUNT", 1);
 
-        ButtonItem recentItem = (ButtonItem)que;
-        DocumentTag r1 = (DocumentTag)recentItem.Tag;
-        string s2 = r1.Description;
+        ButtonItem recentItem = (ButtonItem)sender;
+        DocumentTag entry = (DocumentTag)recentItem.Tag;
+        string profile = entry.Description;
         // For mode 2 the item Name is resolved back to a database directory path. For other modes
         // the Name must be an existing file, and the stored FileName is what gets opened.
         if (usagemethod == 2)
@@ -521,30 +521,30 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             string GDBDIRName = DbDir.clsFunctions.FindGDBDirPath(recentItem.Name);
             if (File.Exists(GDBDIRName))
             {
-                OpenWithTab(GDBDIRName, Path.GetFileName(DbDir.clsFunctions.GDBDIRNametoName(GDBDIRName)), s2, null, null);
+                OpenWithTab(GDBDIRName, Path.GetFileName(DbDir.clsFunctions.GDBDIRNametoName(GDBDIRName)), profile, null, null);
             }
             else
             {
-                string t1 = string.Format(language.GetText(StringResources.GetResourceString(-753116344)), recentItem.Name);
-                string t2 = string.Format(language.GetText(StringResources.GetResourceString(-753097200)), string.Empty);
-                DialogResult result = System.Windows.Forms.MessageBox.Show(t1, t2, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                string message = string.Format(language.GetText(StringResources.GetResourceString(-753116344)), recentItem.Name);
+                string title = string.Format(language.GetText(StringResources.GetResourceString(-753097200)), string.Empty);
+                DialogResult result = System.Windows.Forms.MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
         else if (File.Exists(recentItem.Name))
         {
             // Entries saved without a FileName fall back to FilePath, so OpenDocument always
             // receives a path.
-            if (string.IsNullOrEmpty(r1.FileName))
+            if (string.IsNullOrEmpty(entry.FileName))
             {
-                r1.FileName = r1.FilePath;
+                entry.FileName = entry.FilePath;
             }
-            OpenDocument(r1.FileName, r1.Title, r1.Comment, r1.Author, string.Empty, s2, null, null);
+            OpenDocument(entry.FileName, entry.Title, entry.Comment, entry.Author, string.Empty, profile, null, null);
         }
         else
         {
-            string t1 = string.Format(language.GetText(StringResources.GetResourceString(-753116344)), recentItem.Name);
-            string t2 = string.Format(language.GetText(StringResources.GetResourceString(-753097200)), string.Empty);
-            DialogResult result = System.Windows.Forms.MessageBox.Show(t1, t2, MessageBoxButtons.OK, MessageBoxIcon.Error);
+            string message = string.Format(language.GetText(StringResources.GetResourceString(-753116344)), recentItem.Name);
+            string title = string.Format(language.GetText(StringResources.GetResourceString(-753097200)), string.Empty);
+            DialogResult result = System.Windows.Forms.MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         this.Cursor = Cursors.Default;
@@ -556,18 +556,18 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     }
 
     /// <summary>
-    /// Opens the document with no title, comment or author. by is passed as the display name, and
-    /// Nex as the description.
+    /// Opens the document with no title, comment or author. tabTitle is passed as the display
+    /// name, and profile as the description.
     /// </summary>
-    public IDocumentTab OpenWithTab(string PEx, string by, string Nex, DevComponents.DotNetBar.TabControl TX, IDocumentTab OX)
+    public IDocumentTab OpenWithTab(string filePath, string tabTitle, string profile, DevComponents.DotNetBar.TabControl tabControl, IDocumentTab templateTab)
     {
         // Mazak programs (any recognised format but plain ISO code) take the viewer's open path.
-        MazView.clsMazak.cMazFormat format = MazView.clsMazak.CheckFileFormat(PEx);
+        MazView.clsMazak.cMazFormat format = MazView.clsMazak.CheckFileFormat(filePath);
         if (format != MazView.clsMazak.cMazFormat.C_FORMAT_UNKNOWN && format != MazView.clsMazak.cMazFormat.EIA)
         {
-            return OpenFileAsDocument(PEx, by, Nex, TX, null);
+            return OpenFileAsDocument(filePath, tabTitle, profile, tabControl, null);
         }
-        return OpenDocument(PEx, null, null, null, by, Nex, TX, OX);
+        return OpenDocument(filePath, null, null, null, tabTitle, profile, tabControl, templateTab);
     }
 
 
