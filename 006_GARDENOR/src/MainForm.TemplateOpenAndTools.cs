@@ -14,47 +14,47 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 	/// needs three files, and any other value opens one or two files in an indexed tab. Every path
 	/// returns the created editor, or null when a required path is missing.
 	/// </summary>
-	private IDocumentTab OpenDocument(string MyEditType, string FilePath, string FilePath2, string FilePath3, object tp1, object tp2, object tp3, object tp4)
+	private IDocumentTab OpenDocument(string templatePath, string FilePath, string FilePath2, string FilePath3, object replacedTab1, object replacedTab2, object replacedTab3, object replacedTab4)
 	{
-		GARDENOR.cSettings MTSDUI = new GARDENOR.cSettings(MyEditType);
+		GARDENOR.cSettings template = new GARDENOR.cSettings(templatePath);
 		// This read discards its result; only the open-mode read below drives the branching.
-		MTSDUI.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753089964), 4);
-		int OpenMode = MTSDUI.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
-		string EncMode = ProfileCombo.Text;
+		template.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753089964), 4);
+		int OpenMode = template.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
+		string profile = ProfileCombo.Text;
 		DevComponents.DotNetBar.TabControl tabStrip = documentTabs;
-		DocumentTag tpl;
+		DocumentTag tag;
 		// Modes 10 and 20 mark both the tag and the editor as changed, then focus the editor.
 		if ((OpenMode == 10)) {
 			if ((FilePath == null)) {
 				return null;
 			}
 			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
-			EditorTabPage frmTextEditor = CreateUntitledListedTab(tabTitle, tabStrip);
+			EditorTabPage alignedTabPage = CreateUntitledListedTab(tabTitle, tabStrip);
 			// The Create*Tab helpers leave the new tab selected, so SelectedTab.Tag is read here
 			// as the tag of the new page; selecting another tab in between would overwrite the
 			// wrong tag.
-			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-			tpl.FilePath = FilePath;
-			tpl.IsChanged = true;
-			tpl.Description = EncMode;
+			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tag.FilePath = FilePath;
+			tag.IsChanged = true;
+			tag.Description = profile;
 			// GetLastWriteTimeUtc runs before ReadAllText, so a file that vanished is not reported
 			// here but by the read on the next line.
-			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			frmTextEditor.SetText(System.IO.File.ReadAllText(FilePath));
-			frmTextEditor.SetFilePath(FilePath);
-			frmTextEditor.SetUnsavedChanges(true);
-			tpl.Document = frmTextEditor;
-			documentTabs.SelectedTab.Tag = tpl;
+			tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+			alignedTabPage.SetText(System.IO.File.ReadAllText(FilePath));
+			alignedTabPage.SetFilePath(FilePath);
+			alignedTabPage.SetUnsavedChanges(true);
+			tag.Document = alignedTabPage;
+			documentTabs.SelectedTab.Tag = tag;
 			documentTabs.Refresh();
 			secondaryTabs.Refresh();
-			activeDocument = frmTextEditor;
+			activeDocument = alignedTabPage;
 			activeTab = documentTabs.SelectedTab;
-			frmTextEditor.FocusEditor();
+			alignedTabPage.FocusEditor();
 			documentTabs.Refresh();
 			UpdateMenuState();
 			RefreshCommandStates();
 			UpdateTabSpecificItems();
-			return frmTextEditor;
+			return alignedTabPage;
 		}
 		if ((OpenMode == 20)) {
 			if ((FilePath == null)) {
@@ -62,16 +62,16 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			}
 			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
 			EditorTab4 frmRichEditor = CreateUntitledGroupedTab(tabTitle, tabStrip);
-			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-			tpl.FilePath = FilePath;
-			tpl.IsChanged = true;
-			tpl.Description = EncMode;
-			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
+			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tag.FilePath = FilePath;
+			tag.IsChanged = true;
+			tag.Description = profile;
+			tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
 			frmRichEditor.SetText(System.IO.File.ReadAllText(FilePath));
 			frmRichEditor.SetTitle(FilePath);
 			frmRichEditor.SetUnsavedChanges(true);
-			tpl.Document = frmRichEditor;
-			documentTabs.SelectedTab.Tag = tpl;
+			tag.Document = frmRichEditor;
+			documentTabs.SelectedTab.Tag = tag;
 			documentTabs.Refresh();
 			secondaryTabs.Refresh();
 			activeDocument = frmRichEditor;
@@ -89,44 +89,44 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			// present.
 			if (((FilePath != null) && ((FilePath2 == null) && (FilePath3 == null)))) {
 				string tabTitle = System.IO.Path.GetFileName(FilePath);
-				EditorTab5 frmTextEditor = CreateUntitledDocumentTab(tabTitle, tabStrip);
+				EditorTab5 editorTab = CreateUntitledDocumentTab(tabTitle, tabStrip);
 				// Code page 1252 is fixed for this editor, independent of the profile selected in
 				// ProfileCombo.
-				frmTextEditor.SetEncoding(System.Text.Encoding.GetEncoding(1252));
-				frmTextEditor.OpenFile(FilePath);
-				frmTextEditor.SetUnsavedChanges(false);
+				editorTab.SetEncoding(System.Text.Encoding.GetEncoding(1252));
+				editorTab.OpenFile(FilePath);
+				editorTab.SetUnsavedChanges(false);
 				LoadColorSlots();
 				if ((highlightItem.Checked)) {
 					// Highlighting and folding both load the same profile-named file under the
 					// startup folder, so both depend on ProfileName being set.
-					frmTextEditor.GetDocument().HighlightingStrategy = new IniHighlighter((Application.StartupPath + StringResources.GetResourceString(-753116580) + ProfileName + StringResources.GetResourceString(-753103392)));
+					editorTab.GetDocument().HighlightingStrategy = new IniHighlighter((Application.StartupPath + StringResources.GetResourceString(-753116580) + ProfileName + StringResources.GetResourceString(-753103392)));
 				}
 				if ((foldingItem.Checked)) {
 					IniFoldingStrategy fs = new IniFoldingStrategy();
 					fs.LoadPatterns((Application.StartupPath + StringResources.GetResourceString(-753116580) + ProfileName + StringResources.GetResourceString(-753103392)));
-					frmTextEditor.GetDocument().FoldingManager.FoldingStrategy = fs;
+					editorTab.GetDocument().FoldingManager.FoldingStrategy = fs;
 					// UpdateFoldings is called right after the strategy changes so the fold
 					// markers match the new strategy without waiting for an edit.
-					frmTextEditor.GetDocument().FoldingManager.UpdateFoldings(null, null);
+					editorTab.GetDocument().FoldingManager.UpdateFoldings(null, null);
 				} else {
-					frmTextEditor.GetDocument().FoldingManager.FoldingStrategy = null;
-					frmTextEditor.GetDocument().FoldingManager.UpdateFoldings(null);
+					editorTab.GetDocument().FoldingManager.FoldingStrategy = null;
+					editorTab.GetDocument().FoldingManager.UpdateFoldings(null);
 				}
-				frmTextEditor.SetUnsavedChanges(false);
-				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-				tpl.FilePath = FilePath;
-				tpl.FileName = FilePath;
-				tpl.Title = null;
-				tpl.Comment = null;
-				tpl.Author = null;
+				editorTab.SetUnsavedChanges(false);
+				tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+				tag.FilePath = FilePath;
+				tag.FileName = FilePath;
+				tag.Title = null;
+				tag.Comment = null;
+				tag.Author = null;
 				// Unlike the other modes, this path marks the tag unchanged and leaves tab refresh
 				// and menu updates to the caller.
-				tpl.IsChanged = false;
-				tpl.Description = ProfileCombo.Text;
-				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-				tpl.Document = frmTextEditor;
-				frmTextEditor.FocusEditor();
-				return frmTextEditor;
+				tag.IsChanged = false;
+				tag.Description = ProfileCombo.Text;
+				tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+				tag.Document = editorTab;
+				editorTab.FocusEditor();
+				return editorTab;
 			} else {
 				if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {
 					return null;
@@ -136,34 +136,34 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				// index (2 here, 1 in mode 6) and in mode 6 also setting status and note texts.
 				editCon.SetDisplayMode(2);
 				editCon.SetPaneCount(3);
-				tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-				tpl.FilePath = FilePath;
-				tpl.IsChanged = true;
-				tpl.Description = EncMode;
-				tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-				tpl.FileName = FilePath;
-				tpl.Title = FilePath2;
-				tpl.Comment = null;
-				tpl.Author = null;
+				tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+				tag.FilePath = FilePath;
+				tag.IsChanged = true;
+				tag.Description = profile;
+				tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+				tag.FileName = FilePath;
+				tag.Title = FilePath2;
+				tag.Comment = null;
+				tag.Author = null;
 				editCon.SetHeader(System.IO.File.ReadAllText(FilePath));
 				editCon.SetFirstFilePath(FilePath);
 				editCon.SetFooter(System.IO.File.ReadAllText(FilePath2));
 				editCon.SetSecondFilePath(FilePath2);
 				editCon.SetStatus(System.IO.File.ReadAllText(FilePath3));
 				editCon.SetThirdFilePath(FilePath3);
-				// The tp1..tp4 tabs passed in are removed only after the replacement tab is
-				// filled, so a failing file read leaves the originals open.
-				if (tp1 != null) {
-					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+				// The replacedTab1..replacedTab4 tabs passed in are removed only after the replacement
+				// tab is filled, so a failing file read leaves the originals open.
+				if (replacedTab1 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab1);
 				}
-				if (tp2 != null) {
-					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+				if (replacedTab2 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab2);
 				}
-				if (tp3 != null) {
-					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+				if (replacedTab3 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab3);
 				}
-				if (tp4 != null) {
-					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+				if (replacedTab4 != null) {
+					tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab4);
 				}
 				// ReloadEditor runs after all three texts and paths are set, so the view is built
 				// from the complete set.
@@ -182,34 +182,34 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
 			editCon.SetDisplayMode(1);
 			editCon.SetPaneCount(3);
-			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-			tpl.FilePath = FilePath;
-			tpl.IsChanged = true;
-			tpl.Description = EncMode;
-			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			tpl.FileName = FilePath;
-			tpl.Title = FilePath2;
-			tpl.Comment = null;
-			tpl.Author = null;
+			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tag.FilePath = FilePath;
+			tag.IsChanged = true;
+			tag.Description = profile;
+			tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+			tag.FileName = FilePath;
+			tag.Title = FilePath2;
+			tag.Comment = null;
+			tag.Author = null;
 			editCon.SetHeader(System.IO.File.ReadAllText(FilePath));
 			editCon.SetFirstFilePath(FilePath);
 			editCon.SetFooter(System.IO.File.ReadAllText(FilePath2));
 			editCon.SetSecondFilePath(FilePath2);
 			editCon.SetStatus(System.IO.File.ReadAllText(FilePath3));
 			editCon.SetThirdFilePath(FilePath3);
-			editCon.SetStatusText(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-			editCon.SetNoteText(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-			if (tp1 != null) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+			editCon.SetStatusText(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+			editCon.SetNoteText(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+			if (replacedTab1 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab1);
 			}
-			if (tp2 != null) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+			if (replacedTab2 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab2);
 			}
-			if (tp3 != null) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+			if (replacedTab3 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab3);
 			}
-			if (tp4 != null) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+			if (replacedTab4 != null) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab4);
 			}
 			editCon.ReloadEditor();
 			editCon.SetUnsavedChanges(false);
@@ -219,136 +219,136 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			UpdateTabSpecificItems();
 			return editCon;
 		} else {
-			EditorTab3 tmp = null;
+			EditorTab3 diffTab = null;
 			// With no second path the tab title uses only the first file name; the modes below
 			// that read FilePath2 (1, 2 and 4) then read a null path and throw.
 			if ((FilePath2 == null)) {
-				tmp = CreateUntitledIndexedTab(StringResources.GetResourceString(-753118270) + System.IO.Path.GetFileName(FilePath), tabStrip);
+				diffTab = CreateUntitledIndexedTab(StringResources.GetResourceString(-753118270) + System.IO.Path.GetFileName(FilePath), tabStrip);
 			} else {
-				tmp = CreateUntitledIndexedTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118634) + System.IO.Path.GetFileName(FilePath2)), tabStrip);
+				diffTab = CreateUntitledIndexedTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118634) + System.IO.Path.GetFileName(FilePath2)), tabStrip);
 			}
-			tpl = (DocumentTag)tabStrip.SelectedTab.Tag;
-			tpl.FilePath = FilePath;
-			tpl.IsChanged = true;
-			tpl.Description = EncMode;
-			tpl.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tpl.FilePath);
-			tpl.Document = tmp;
-			tpl.FileName = FilePath;
-			tpl.Title = FilePath2;
-			tpl.Comment = null;
-			tpl.Author = null;
+			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
+			tag.FilePath = FilePath;
+			tag.IsChanged = true;
+			tag.Description = profile;
+			tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
+			tag.Document = diffTab;
+			tag.FileName = FilePath;
+			tag.Title = FilePath2;
+			tag.Comment = null;
+			tag.Author = null;
 			// An open mode with no branch below still gets an indexed tab, but with no option,
 			// lists or text set.
 			if ((OpenMode == 1)) {
-				tmp.SetOption(DiffControl.DiffMode.G1);
-				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetLeftFilePath(FilePath);
-				tmp.SetRightFilePath(FilePath2);
-				tmp.SetLeftErrorPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetRightErrorPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
-				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+				diffTab.SetOption(DiffControl.DiffMode.G1);
+				diffTab.SetRecentFiles(new System.Collections.Generic.List<string>());
+				diffTab.SetLeftFilePath(FilePath);
+				diffTab.SetRightFilePath(FilePath2);
+				diffTab.SetLeftErrorPattern(template.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetRightErrorPattern(template.ReadString(StringResources.GetResourceString(-753122946), StringResources.GetResourceString(-753089972), string.Empty));
+				diffTab.SetLeftInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetRightInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				diffTab.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			} else if ((OpenMode == 2)) {
-				tmp.SetOption(DiffControl.DiffMode.G2);
-				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetLeftFilePath(FilePath);
-				tmp.SetRightFilePath(FilePath2);
-				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetOption(DiffControl.DiffMode.G2);
+				diffTab.SetRecentFiles(new System.Collections.Generic.List<string>());
+				diffTab.SetLeftFilePath(FilePath);
+				diffTab.SetRightFilePath(FilePath2);
+				diffTab.SetLeftInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetRightInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
 				// Block numbers run from start to end inclusive here; with the defaults 0 and -1
 				// the loop does not run at all.
-				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
-				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
+				int cBlockStart = template.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = template.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
 				for (int i = cBlockStart; (i <= (cBlockEnd + 0)); i++) {
-					string tmple = MTSDUI.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
+					string tmple = template.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
 					// Each iteration expands the same template with the block number, so start 3
 					// and end 5 add three entries numbered 3, 4 and 5.
 					tmple = tmple.Replace(StringResources.GetResourceString(-753122943), i.ToString());
-					tmp.GetRecentFiles().Add(tmple);
+					diffTab.GetRecentFiles().Add(tmple);
 				}
 				// Entries numbered 1 to 9 are appended after the block entries, skipping empty
 				// ones, so the list order is block entries first.
 				for (int i = 1; (i <= 9); i++) {
-					string tmpStr = MTSDUI.ReadString(StringResources.GetResourceString(-753122946), i.ToString(), string.Empty);
+					string tmpStr = template.ReadString(StringResources.GetResourceString(-753122946), i.ToString(), string.Empty);
 					if ((tmpStr != string.Empty)) {
-						tmp.GetRecentFiles().Add(tmpStr);
+						diffTab.GetRecentFiles().Add(tmpStr);
 					}
 				}
 				// The filter is set a second time after the list is built.
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
-				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				diffTab.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			} else if ((OpenMode == 3)) {
-				tmp.SetOption(DiffControl.DiffMode.G3);
-				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetLeftFilePath(FilePath);
-				tmp.SetLeftSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
-				tmp.SetRightSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
-				tmp.SetCommonSectionPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
-				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
-				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
+				diffTab.SetOption(DiffControl.DiffMode.G3);
+				diffTab.SetRecentFiles(new System.Collections.Generic.List<string>());
+				diffTab.SetLeftFilePath(FilePath);
+				diffTab.SetLeftSectionPattern(template.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
+				diffTab.SetRightSectionPattern(template.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
+				diffTab.SetCommonSectionPattern(template.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
+				diffTab.SetLeftInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetRightInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				int cBlockStart = template.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = template.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
 				// In modes 3 and 4 the end bound is exclusive, unlike mode 2: start 3 and end 5
 				// yield only 3 and 4.
 				for (int i = cBlockStart; (i < cBlockEnd); i++) {
-					string tmple = MTSDUI.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
+					string tmple = template.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
 					tmple = tmple.Replace(StringResources.GetResourceString(-753123047), i.ToString());
-					tmp.GetRecentFiles().Add(tmple);
+					diffTab.GetRecentFiles().Add(tmple);
 				}
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetText(System.IO.File.ReadAllText(FilePath));
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetText(System.IO.File.ReadAllText(FilePath));
 			} else if ((OpenMode == 4)) {
-				tmp.SetOption(DiffControl.DiffMode.G4);
-				tmp.SetRecentFiles(new System.Collections.Generic.List<string>());
-				tmp.SetLeftFilePath(FilePath);
-				tmp.SetRightFilePath(FilePath2);
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetLeftInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetRightInsertTemplate(MTSDUI.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
-				int cBlockStart = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104555), 0);
-				int cBlockEnd = MTSDUI.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104543), -1);
+				diffTab.SetOption(DiffControl.DiffMode.G4);
+				diffTab.SetRecentFiles(new System.Collections.Generic.List<string>());
+				diffTab.SetLeftFilePath(FilePath);
+				diffTab.SetRightFilePath(FilePath2);
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetLeftInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetRightInsertTemplate(template.ReadString(StringResources.GetResourceString(-753122966), StringResources.GetResourceString(-753089972), string.Empty));
+				int cBlockStart = template.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104555), 0);
+				int cBlockEnd = template.ReadInteger(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753104543), -1);
 				for (int i = cBlockStart; (i < cBlockEnd); i++) {
-					string tmpl1 = MTSDUI.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122884), string.Empty);
-					string tmpl2 = MTSDUI.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122869), string.Empty);
-					tmpl1 = tmpl1.Replace(StringResources.GetResourceString(-753122943), i.ToString());
-					tmpl2 = tmpl2.Replace(StringResources.GetResourceString(-753122943), i.ToString());
-					string[] tmps = {
-						tmpl1,
-						tmpl2
+					string firstPattern = template.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122884), string.Empty);
+					string secondPattern = template.ReadString(StringResources.GetResourceString(-753122914), StringResources.GetResourceString(-753122869), string.Empty);
+					firstPattern = firstPattern.Replace(StringResources.GetResourceString(-753122943), i.ToString());
+					secondPattern = secondPattern.Replace(StringResources.GetResourceString(-753122943), i.ToString());
+					string[] patternPair = {
+						firstPattern,
+						secondPattern
 					};
 					// Each group is a pair of templates expanded with the same block number.
-					tmp.GetTokenPatternPairs().Add(tmps);
+					diffTab.GetTokenPatternPairs().Add(patternPair);
 				}
-				tmp.SetHighlightPattern(MTSDUI.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
-				tmp.SetDocumentText(System.IO.File.ReadAllText(FilePath));
-				tmp.SetStatusText(System.IO.File.ReadAllText(FilePath2));
+				diffTab.SetHighlightPattern(template.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
+				diffTab.SetDocumentText(System.IO.File.ReadAllText(FilePath));
+				diffTab.SetStatusText(System.IO.File.ReadAllText(FilePath2));
 			}
 			// Layout is refreshed once after the mode-specific setup and before the old tabs are
 			// removed.
-			tmp.RefreshLayout();
-			tmp.SetUnsavedChanges(false);
-			if ((tp1 != null)) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp1);
+			diffTab.RefreshLayout();
+			diffTab.SetUnsavedChanges(false);
+			if ((replacedTab1 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab1);
 			}
-			if ((tp2 != null)) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp2);
+			if ((replacedTab2 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab2);
 			}
-			if ((tp3 != null)) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp3);
+			if ((replacedTab3 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab3);
 			}
-			if ((tp4 != null)) {
-				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)tp4);
+			if ((replacedTab4 != null)) {
+				tabStrip.Tabs.Remove((DevComponents.DotNetBar.TabItem)replacedTab4);
 			}
 			documentTabs.Refresh();
 			UpdateMenuState();
 			RefreshCommandStates();
 			UpdateTabSpecificItems();
-			return tmp;
+			return diffTab;
 		}
 	}
 	private void ShowFindDialog(object sender, System.EventArgs e)
