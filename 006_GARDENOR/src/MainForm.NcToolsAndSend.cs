@@ -135,8 +135,8 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // The split is always on ',', whatever separator the check above looked for. Empty items
         // between two commas are still wrapped.
         string[] array = value.Split(new char[] { ',' });
-        foreach(string text2 in array) {
-            text = text + StringResources.GetResourceString(-753097239) + text2 + StringResources.GetResourceString(-753097224);
+        foreach(string item in array) {
+            text = text + StringResources.GetResourceString(-753097239) + item + StringResources.GetResourceString(-753097224);
         }
         return text;
     }
@@ -263,15 +263,15 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // A non-zero count shows the problem message with that count filled in. Otherwise a
         // success message is shown. Both use the same title.
         if(this.errorCount > 0) {
-            string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
-            string text3 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117090)), string.Empty);
-            MessageBox.Show(text2, text3, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117090)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
         else {
-            string text4 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), string.Empty);
-            string text5 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117090)), string.Empty);
-            MessageBox.Show(text4, text5, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), string.Empty);
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117090)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
     }
@@ -307,17 +307,17 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
         this.EndProcessing();
         if(this.errorCount > 0) {
-            string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
-            string text3 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117042)), string.Empty);
-            MessageBox.Show(text2, text3, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117042)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
         else {
             // When errorCount is zero it is still passed to the success format string, where it
             // has no effect unless that text contains a placeholder.
-            string text4 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), this.errorCount.ToString());
-            string text5 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117042)), string.Empty);
-            MessageBox.Show(text4, text5, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), this.errorCount.ToString());
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117042)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
     }
@@ -353,15 +353,15 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
         this.EndProcessing();
         if(this.errorCount > 0) {
-            string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
-            string text3 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117038)), string.Empty);
-            MessageBox.Show(text2, text3, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117038)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
         else {
-            string text4 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), this.errorCount.ToString());
-            string text5 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117038)), string.Empty);
-            MessageBox.Show(text4, text5, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), this.errorCount.ToString());
+            string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753117038)), string.Empty);
+            MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             return;
         }
     }
@@ -390,14 +390,14 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // The refresh timer is stopped while a transfer dialog is open, so a refresh cannot fire
         // in the middle of it. It is turned back on at the end only if the setting allows it.
         this.refreshTimer.Enabled = false;
-        int num = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
+        int transferMode = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
         // fileNames must not be empty in any branch, because each one reads fileNames[0].
-        if(num == 0 || num == 1) {
+        if(transferMode == 0 || transferMode == 1) {
             // OpenSingleFile sends modes 2 to 6 back here, but modes 0 and 1 are handled in
             // OpenSingleFile itself, so the two methods cannot call each other in a loop.
             this.OpenSingleFile(machineSettings, fileNames[0], sourcePath);
         }
-        else if(num == 2) {
+        else if(transferMode == 2) {
             ListingBrowserForm browser = new ListingBrowserForm();
             browser.Settings = this.fileSettings;
             browser.SetPendingText(Path.GetFileName(fileNames[0]));
@@ -419,7 +419,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
                 transferDialog.ShowForOwner(this, TransferDialog2.DialogMode.Send);
             }
         }
-        else if(num == 3) {
+        else if(transferMode == 3) {
             PageSelectorForm selector = new PageSelectorForm();
             selector.documentSettings = this.fileSettings;
             selector.SetLastPath(Path.GetFileName(fileNames[0]));
@@ -440,7 +440,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
                 transferForm.ShowWithMode(this, FileTransferForm.TransferMode.Send);
             }
         }
-        else if(num == 4) {
+        else if(transferMode == 4) {
             string[] sourceFiles = fileNames;
             TransferDialog transferDialog = new TransferDialog();
             transferDialog.Settings = this.fileSettings;
@@ -455,7 +455,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             transferDialog.MessageLabel.Text = this.language.GetText(StringResources.GetResourceString(-753095055));
             transferDialog.ShowTransfer(this, TransferDialog.TransferMode.Send);
         }
-        else if(num == 6) {
+        else if(transferMode == 6) {
             NewFileDialog newFileDialog = new NewFileDialog() {
                 Settings = machineSettings
             };
@@ -480,8 +480,8 @@ public sealed partial class MainForm : Office2007RibbonForm {
     /// </summary>
     public void OpenSingleFile(cSettings machineSettings, string fileName, string sourcePath) {
         this.refreshTimer.Enabled = false;
-        int num = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
-        if(num == 0) {
+        int transferMode = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
+        if(transferMode == 0) {
             SerialTransferForm serialTransferForm = new SerialTransferForm() {
                 Settings = machineSettings,
                 Text = this.language.GetText(StringResources.GetResourceString(-753097843))
@@ -494,7 +494,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
             serialTransferForm.ShowTransferDialog(this, SerialTransferForm.TransferMode.Send);
         }
         else
-            if(num == 1) {
+            if(transferMode == 1) {
             // The profile file path is built the same way as in EditDisplayName.
             cIniFile.clsIniFile clsIniFile = new cIniFile.clsIniFile(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)) + StringResources.GetResourceString(-753132034));
             ProgressForm progressForm = new ProgressForm();
@@ -505,17 +505,17 @@ public sealed partial class MainForm : Office2007RibbonForm {
             progressForm.ConfigDirectory = this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519));
             progressForm.SourceFile = sourcePath;
             progressForm.DisplayName = fileName;
-            int num2 = this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1);
+            int openFileType = this.settings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1);
             // The GDB naming option is used only when the edition setting is 2. ProButton and
             // SqlRibbonBar in OpenOptionsDialog use the same test.
-            progressForm.UseGdbNames = num2 == 2;
+            progressForm.UseGdbNames = openFileType == 2;
             progressForm.Mode = ProgressForm.ViewMode.Send;
             // If no output directory is configured, an error is shown and the method returns
             // early, so the timer has to be restored here as well.
             if(string.IsNullOrEmpty(progressForm.OutputDirectory)) {
-                string text = string.Format(this.language.GetText(StringResources.GetResourceString(-753116996)), string.Empty);
-                string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753082888)), string.Empty);
-                MessageBox.Show(text, text2, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                string message = string.Format(this.language.GetText(StringResources.GetResourceString(-753116996)), string.Empty);
+                string title = string.Format(this.language.GetText(StringResources.GetResourceString(-753082888)), string.Empty);
+                MessageBox.Show(message, title, MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 if(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137561), true)) {
                     this.refreshTimer.Enabled = true;
                 }
@@ -523,16 +523,16 @@ public sealed partial class MainForm : Office2007RibbonForm {
             }
             progressForm.ShowDialog(this);
         }
-        else if(num == 2) {
+        else if(transferMode == 2) {
             this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
-        else if(num == 3) {
+        else if(transferMode == 3) {
             this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
-        else if(num == 4) {
+        else if(transferMode == 4) {
             this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
-        else if(num == 6) {
+        else if(transferMode == 6) {
             this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
 
