@@ -466,11 +466,11 @@ public sealed partial class MainForm : Office2007RibbonForm
 
 						activeTab.Text = StringResources.GetResourceString(-753118582) + Path.GetFileName(newFile) + StringResources.GetResourceString(-753118634) + Path.GetFileName(newDefaultDTCFile) + StringResources.GetResourceString(-753118622) + Path.GetFileName(newCalibDTCFile);
 
-						DocumentTag at1 = (DocumentTag)activeTab.Tag;
-						at1.FilePath = newFile;
-						at1.IsChanged = true;
-						at1.Description = ProfileCombo.Text;
-						at1.CreatedAt = File.GetLastWriteTimeUtc(at1.FilePath);
+						DocumentTag tag = (DocumentTag)activeTab.Tag;
+						tag.FilePath = newFile;
+						tag.IsChanged = true;
+						tag.Description = ProfileCombo.Text;
+						tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
 						// Returns the three paths joined by a separator, in the order main,
 						// default, calib.
 						return newFile + StringResources.GetResourceString(-753093203) + newDefaultDTCFile + StringResources.GetResourceString(-753093203) + newCalibDTCFile;
@@ -560,11 +560,11 @@ public sealed partial class MainForm : Office2007RibbonForm
 						// fileCount 2.
 						activeTab.Text = StringResources.GetResourceString(-753118582) + Path.GetFileName(headerFile) + StringResources.GetResourceString(-753118134) + Path.GetFileName(footerFile);
 
-						DocumentTag at2 = (DocumentTag)activeTab.Tag;
-						at2.FilePath = headerFile;
-						at2.IsChanged = true;
-						at2.Description = ProfileCombo.Text;
-						at2.CreatedAt = File.GetLastWriteTimeUtc(at2.FilePath);
+						DocumentTag tag = (DocumentTag)activeTab.Tag;
+						tag.FilePath = headerFile;
+						tag.IsChanged = true;
+						tag.Description = ProfileCombo.Text;
+						tag.CreatedAt = File.GetLastWriteTimeUtc(tag.FilePath);
 
 						string savedFiles = headerFile;
 						if (fileCount > 1) {

@@ -667,37 +667,37 @@ public sealed partial class MainForm : Office2007RibbonForm
 			}
 			if (dlg.ShowDialog() == DialogResult.OK)
 			{
-				IDocumentTab ths = OpenWithTab(dlg.FileName, string.Empty, ProfileCombo.Text, documentTabs, null);
-				ths.SetIsReadOnly(MatchesExcludedPattern(dlg.FileName));
+				IDocumentTab document = OpenWithTab(dlg.FileName, string.Empty, ProfileCombo.Text, documentTabs, null);
+				document.SetIsReadOnly(MatchesExcludedPattern(dlg.FileName));
 			}
 		}
 		else if (defOpenFileType == 1)
 		{
-			FileBrowserForm fofm = new FileBrowserForm();
-			fofm.SelectProfile(ProfileCombo.Text);
-			fofm.SetBrowseMode(FileBrowserForm.BrowseMode.GENPROG);
-			fofm.SetExtensionList(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
+			FileBrowserForm browser = new FileBrowserForm();
+			browser.SelectProfile(ProfileCombo.Text);
+			browser.SetBrowseMode(FileBrowserForm.BrowseMode.GENPROG);
+			browser.SetExtensionList(fileSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753089946)));
 			// The previous folder and selection are restored only when the profile has not changed
 			// since the last browse.
 			if (lastBrowsedProfile == ProfileCombo.Text)
 			{
-				fofm.SetPendingSelection(lastBrowsedName);
-				fofm.SetChosenPath(lastBrowsedFolder);
+				browser.SetPendingSelection(lastBrowsedName);
+				browser.SetChosenPath(lastBrowsedFolder);
 			}
 			lastBrowsedProfile = ProfileCombo.Text;
-			if (fofm.ShowDialog(this) == DialogResult.OK && fofm.GetSelectedPaths() != null)
+			if (browser.ShowDialog(this) == DialogResult.OK && browser.GetSelectedPaths() != null)
 			{
-				lastBrowsedFolder = fofm.GetChosenPath();
-				lastBrowsedName = fofm.GetPendingSelection();
+				lastBrowsedFolder = browser.GetChosenPath();
+				lastBrowsedName = browser.GetPendingSelection();
 				// Reloads fileSettings for the current profile before opening, because
 				// OpenDocument's helpers read this field.
 				fileSettings = new GARDENOR.cSettings(AppPaths.GetDataPath() + ProfileCombo.Text + StringResources.GetResourceString(-753103138));
-				foreach (string files in fofm.GetSelectedPaths())
+				foreach (string files in browser.GetSelectedPaths())
 				{
 					// The wait cursor is set again for each file, since opening can raise dialogs
 					// that change the cursor.
 					Cursor = Cursors.WaitCursor;
-					IDocumentTab newItem = OpenWithTab(files, string.Empty, fofm.GetSelectedProfile(), documentTabs, null);
+					IDocumentTab newItem = OpenWithTab(files, string.Empty, browser.GetSelectedProfile(), documentTabs, null);
 					if (newItem != null)
 					{
 						newItem.SetIsReadOnly(MatchesExcludedPattern(files));
@@ -705,7 +705,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				}
 				// The combo box follows the profile picked in the browser, after all files are
 				// open.
-				ProfileCombo.Text = fofm.GetSelectedProfile();
+				ProfileCombo.Text = browser.GetSelectedProfile();
 			}
 		}
 		else if (defOpenFileType == 2)
