@@ -17,8 +17,8 @@ using GARDENOR;
 using NC9200;
 
 public sealed partial class SettingsForm : Office2007Form {
-	private void SaveSettings(String as1) {
-		settings.Path = AppPaths.GetDataPath() + as1+StringResources.GetResourceString(-753103138 );
+	private void SaveSettings(String profileName) {
+		settings.Path = AppPaths.GetDataPath() + profileName+StringResources.GetResourceString(-753103138 );
 		settings.SaveSetting(StringResources.GetResourceString(-753074418 )	, ConnectionTypeCombo 	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753083336 )	, AuthModeCombo	, StringResources.GetResourceString(-753095009 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753074351)	, LayoutCombo 	, StringResources.GetResourceString(-753074351));
@@ -108,17 +108,17 @@ public sealed partial class SettingsForm : Office2007Form {
 		// Defaults to 1 when OptionOneRadio or no radio is checked; the checks run in order, so
 		// the last checked radio wins. This number is the one LoadProfileList compares against
 		// each file's stored value.
-		int zgs = 1;
+		int fileMode = 1;
 		if (OptionTwoRadio.Checked) {
-			zgs = 2;
+			fileMode = 2;
 		}
 		if (OptionThreeRadio.Checked) {
-			zgs = 3;
+			fileMode = 3;
 		}
 		if (OptionFourRadio.Checked) {
-			zgs = 4;
+			fileMode = 4;
 		}
-		settings.WriteInteger(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077697), zgs);
+		settings.WriteInteger(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077697), fileMode);
 		settings.SaveSetting(StringResources.GetResourceString(-753076146 )	, replaceText 	, StringResources.GetResourceString(-753076176 ));
 		settings.SaveSetting(StringResources.GetResourceString(-753076065)	, searchText 	, StringResources.GetResourceString(-753076176));
 		settings.SaveSetting(StringResources.GetResourceString(-753076022 )	, filterText 	, StringResources.GetResourceString(-753076176 ));
@@ -188,7 +188,7 @@ public sealed partial class SettingsForm : Office2007Form {
 			cnc.bDHCP = ShowPreviewCheck.Checked;
 
 			cnc.MaskinNum = StringResources.GetResourceString(-753092737);
-			cnc.UnitName = as1;
+			cnc.UnitName = profileName;
 			// The combo index is cast to System.IO.Ports.Parity (None=0, Odd=1, Even=2, Mark=3,
 			// Space=4) and then remapped to the adapter's own numbering, so Odd at index 1 becomes
 			// iParity 2 and Even at index 2 becomes 1; keep the combo items in Parity enum order
@@ -242,15 +242,15 @@ public sealed partial class SettingsForm : Office2007Form {
 	}
 
 
-	public static String ResolveLocalAddress(String as1) {
+	public static String ResolveLocalAddress(String address) {
 		IPHostEntry entry = Dns.GetHostEntry(Dns.GetHostName());
-		String[] sIp = as1.Split(new Char[] { '.' });
+		String[] sIp = address.Split(new Char[] { '.' });
     	foreach (IPAddress item in entry.AddressList){
 			if (item.AddressFamily == AddressFamily.InterNetwork) {
 				String[] sLocIp = item.ToString().Split(new Char[] { '.' });
 
 				// Both arrays need at least three parts so the index reads below cannot go out of
-				// range on a short or empty as1.
+				// range on a short or empty address.
 				if (sIp.Length >= 3 && sLocIp.Length >= 3
 					&& sIp[0] == sLocIp[0]
 					&& sIp[1] == sLocIp[1]
@@ -275,7 +275,7 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// control SaveSettings writes is loaded from the chosen profile's file, and the name becomes
 	/// what GetSelectedName returns.
 	/// </summary>
-	private void OnProfileChanged(Object obj, EventArgs ebj) {
+	private void OnProfileChanged(object sender, EventArgs e) {
 		if (ProfileCombo.SelectedIndex == -1) {
 			return;
 		}
@@ -390,7 +390,7 @@ public sealed partial class SettingsForm : Office2007Form {
 				OptionOneRadio.Checked = true; break;
 		}
 		// Rebuilt now that settings points at this profile, so its saved template is reselected.
-		LoadProfileList(obj, ebj);
+		LoadProfileList(sender, e);
 		SetSelectedName(name);
 		LayoutCombo.Enabled = true;
 		TabControl.Enabled = true;
@@ -404,13 +404,13 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void OnSaveClick(Object obj, EventArgs ebj) {
+	private void OnSaveClick(object sender, EventArgs e) {
 		SaveSettings(ProfileCombo.Text);
 		isDirty = false;
 		SaveButton.Enabled = false;
 	}
 
-	private void RefreshEnabledStates(Object obj, EventArgs ebj) {
+	private void RefreshEnabledStates(object sender, EventArgs e) {
 		if (AlignCombo.SelectedIndex == 2) {
 			labelTimeout.Enabled = false;
 			ColorModeCombo.Enabled = false;
@@ -455,9 +455,9 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// with an odd last character wrapped alone (for example five digits give three groups).
 	/// Lower-case hex counts as invalid here.
 	/// </summary>
-	private Boolean FormatHexText(TextBoxX tui) {
-		String s = tui.Text;
-		String syw = s;
+	private Boolean FormatHexText(TextBoxX textBox) {
+		String s = textBox.Text;
+		String formatted = s;
 		// IndexOf > 0 misses a bracket in the first position; a leading '<' then fails the
 		// character scan below instead, since '<' is not in the allowed set.
 		if (s.IndexOf('<') > 0 || s.IndexOf('>') > 0) {
@@ -492,15 +492,15 @@ public sealed partial class SettingsForm : Office2007Form {
 			// The separator string is removed before pairing, so pairs are taken from the joined
 			// digits rather than from the user's grouping.
 			s = s.Replace(StringResources.GetResourceString(-753093612 ), String.Empty);
-			syw = String.Empty;
+			formatted = String.Empty;
 			for (int i = 0; i < s.Length; i += 2 ) {
 				if (i + 1 > s.Length - 1) {
-					syw += StringResources.GetResourceString(-753097239 ) + s[i] + StringResources.GetResourceString(-753097224 );
+					formatted += StringResources.GetResourceString(-753097239 ) + s[i] + StringResources.GetResourceString(-753097224 );
 				} else {
-					syw += StringResources.GetResourceString(-753097239 ) + s[i] + s[i+1] + StringResources.GetResourceString(-753097224 );
+					formatted += StringResources.GetResourceString(-753097239 ) + s[i] + s[i+1] + StringResources.GetResourceString(-753097224 );
 				}
 			}
-			tui.Text = syw;
+			textBox.Text = formatted;
 			return true;
 		} else {
 			return false;
@@ -511,12 +511,12 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// reformatted, 2 means unbalanced '&lt;' and '&gt;', 3 means hex characters appear outside
 	/// brackets, 0 means acceptable as is.
 	/// </summary>
-	private Int32 CheckInputFormat(TextBoxX tui) {
-		if (FormatHexText(tui)) {
+	private Int32 CheckInputFormat(TextBoxX textBox) {
+		if (FormatHexText(textBox)) {
 			return 1;
 		}
-		String s = tui.Text;
-		int bool1 = 0;
+		String s = textBox.Text;
+		int bracketBalance = 0;
 		Boolean bs = false;
 		int anz = 0;
 		foreach (char c in s) {
@@ -525,11 +525,11 @@ public sealed partial class SettingsForm : Office2007Form {
 					// bs tracks whether we are inside a bracket; it is a flag, not a depth, so a
 					// nested '>' ends the inside state early while the counter still tracks
 					// balance.
-					bool1++;
+					bracketBalance++;
 					bs = true;
 					break;
 				case '>':
-					bool1--;
+					bracketBalance--;
 					bs = false;
 					break;
 				case 'A':
@@ -555,7 +555,7 @@ public sealed partial class SettingsForm : Office2007Form {
 			}
 		}
 		// Only the net count is checked, so "><" balances to zero and is not reported as an error.
-		if (bool1 != 0) {
+		if (bracketBalance != 0) {
 			return 2;
 		}
 		if (anz > 0) {
@@ -567,7 +567,7 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// An unsaved profile is offered for saving first under the name at lastSelectedIndex, which is
 	/// the profile that was being edited, not the newly chosen one.
 	/// </summary>
-	private void OnNewProfileClick(Object obj, EventArgs ebj) {
+	private void OnNewProfileClick(object sender, EventArgs e) {
 		if (isDirty) {
 			String str = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
 			String str2 = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
@@ -578,37 +578,37 @@ public sealed partial class SettingsForm : Office2007Form {
 			}
 		}
 
-		ProfileDialog2 aeVar = new ProfileDialog2(iniPath);
+		ProfileDialog2 profileDialog = new ProfileDialog2(iniPath);
 
-		if (aeVar.ShowDialog(this) == DialogResult.OK) {
-			String s = aeVar.GetProfileName();
+		if (profileDialog.ShowDialog(this) == DialogResult.OK) {
+			String s = profileDialog.GetProfileName();
 			// An empty name from the dialog creates nothing; otherwise the file is created from a
 			// template picked by GetTemplateIndex() values 0 to 7, with any other value keeping the default
 			// template.
 			if (s != String.Empty) {
 				String s2 = StringResources.GetResourceString(-753077492 );
-				if (aeVar.GetTemplateIndex() == 0) {
+				if (profileDialog.GetTemplateIndex() == 0) {
 					s2 = StringResources.GetResourceString(-753077476 );
 				} else {
-					if (aeVar.GetTemplateIndex() == 1) {
+					if (profileDialog.GetTemplateIndex() == 1) {
 						s2 = StringResources.GetResourceString(-753077447 );
 					} else {
-						if (aeVar.GetTemplateIndex() == 2) {
+						if (profileDialog.GetTemplateIndex() == 2) {
 							s2 = StringResources.GetResourceString(-753077438 );
 						} else {
-							if (aeVar.GetTemplateIndex() == 3) {
+							if (profileDialog.GetTemplateIndex() == 3) {
 								s2 = StringResources.GetResourceString(-753077393 );
 							} else {
-								if (aeVar.GetTemplateIndex() == 4) {
+								if (profileDialog.GetTemplateIndex() == 4) {
 									s2 = StringResources.GetResourceString(-753077368 );
 								} else {
-									if (aeVar.GetTemplateIndex() == 5) {
+									if (profileDialog.GetTemplateIndex() == 5) {
 										s2 = StringResources.GetResourceString(-753077325 );
 									} else {
-										if (aeVar.GetTemplateIndex() == 6) {
+										if (profileDialog.GetTemplateIndex() == 6) {
 											s2 = StringResources.GetResourceString(-753077284);
 										} else {
-											if (aeVar.GetTemplateIndex() == 7) {
+											if (profileDialog.GetTemplateIndex() == 7) {
 												s2 = StringResources.GetResourceString(-753077255 );
 											}
 										}
@@ -631,7 +631,7 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void OnBrowseHomeFolderClick(Object obj, EventArgs ebj) {
+	private void OnBrowseHomeFolderClick(object sender, EventArgs e) {
 		FolderBrowserDialog fbd = new FolderBrowserDialog();
 		fbd.SelectedPath = UserText.Text;
 		if (fbd.ShowDialog(this) == DialogResult.OK) {
@@ -640,7 +640,7 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void OnBrowseFilesFolderClick(Object obj, EventArgs ebj) {
+	private void OnBrowseFilesFolderClick(object sender, EventArgs e) {
 		FolderBrowserDialog fbd = new FolderBrowserDialog();
 		fbd.SelectedPath = ServerText.Text;
 		if (fbd.ShowDialog(this) == DialogResult.OK) {
@@ -654,8 +654,8 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// equals ConnectionTypeCombo's text is listed; the panel stays hidden if none matches or the
 	/// device list cannot be read.
 	/// </summary>
-	private void OnDeviceListKeyDown(Object obj, KeyEventArgs kxf) {
-		if (kxf.KeyCode == Keys.F12) {
+	private void OnDeviceListKeyDown(object sender, KeyEventArgs e) {
+		if (e.KeyCode == Keys.F12) {
 			if (listViewItems.Visible) {
 				generalPanel.Height = 105;
 				listViewItems.Visible = false;
@@ -727,12 +727,12 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void OnAboutClick(Object obj, EventArgs ebj) {
-		CharacterTableForm frmVar = new CharacterTableForm();
-		frmVar.ShowDialog(this);
+	private void OnAboutClick(object sender, EventArgs e) {
+		CharacterTableForm characterTable = new CharacterTableForm();
+		characterTable.ShowDialog(this);
 	}
 
-	private void OnBrowseDataFolderClick(Object obj, EventArgs ebj) {
+	private void OnBrowseDataFolderClick(object sender, EventArgs e) {
 		FolderBrowserDialog folderBrowserDialog = new FolderBrowserDialog();
 		folderBrowserDialog.SelectedPath = this.ProxyUserText.Text;
 		if (folderBrowserDialog.ShowDialog(this) == DialogResult.OK) {
@@ -741,8 +741,8 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void OnExpandedChanged(Object obj, ExpandedChangeEventArgs ECE) {
-		this.tabControlPanelAdvanced.ScrollControlIntoView((ExpandablePanel) obj);
+	private void OnExpandedChanged(object sender, ExpandedChangeEventArgs e) {
+		this.tabControlPanelAdvanced.ScrollControlIntoView((ExpandablePanel) sender);
 	}
 
 	/// <summary>
@@ -750,7 +750,7 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// encoding choice (case-insensitive) and whose mode number matches the checked radio; files
 	/// with a mode outside 1 to 4 are always kept.
 	/// </summary>
-	private void LoadProfileList(Object obj, EventArgs ebj) {
+	private void LoadProfileList(object sender, EventArgs e) {
 		this.comboLineEnding.Items.Clear();
 		String sType = String.Empty;
 		int index = this.comboEncoding.SelectedIndex;
@@ -786,8 +786,8 @@ public sealed partial class SettingsForm : Office2007Form {
 		foreach (string str in slsts) {
 			cSettings fileSettings = new cSettings(str);
 			if (fileSettings.ReadString(StringResources.GetResourceString(-753090037  ), StringResources.GetResourceString(-753090041  ), String.Empty).ToLower() == sType.ToLower()) {
-				int zgs = fileSettings.ReadInteger(StringResources.GetResourceString(-753090037 ), StringResources.GetResourceString(-753089964 ), 1);
-				switch (zgs) {
+				int fileMode = fileSettings.ReadInteger(StringResources.GetResourceString(-753090037 ), StringResources.GetResourceString(-753089964 ), 1);
+				switch (fileMode) {
 					case 1:
 						if (!OptionOneRadio.Checked) {
 							continue;
@@ -824,11 +824,11 @@ public sealed partial class SettingsForm : Office2007Form {
 				}
 			}
 		}
-		this.RefreshEnabledStates(obj, ebj);
+		this.RefreshEnabledStates(sender, e);
 	}
 
-	private void ValidateAddressBox(Object obj, EventArgs ebj) {
-		Int32 n = this.CheckInputFormat((TextBoxX) obj);
+	private void ValidateAddressBox(object sender, EventArgs e) {
+		Int32 n = this.CheckInputFormat((TextBoxX) sender);
 		if (n == 2) {
 			MessageBox.Show(language.GetText(StringResources.GetResourceString(-753078042 ), StringResources.GetResourceString(-753078003 )),
 				language.GetText(StringResources.GetResourceString(-753077900 ),StringResources.GetResourceString(-753077886 )), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -838,15 +838,15 @@ public sealed partial class SettingsForm : Office2007Form {
 		}
 	}
 
-	private void SelectModeOne(Object obj, EventArgs ebj) {
+	private void SelectModeOne(object sender, EventArgs e) {
 		this.OptionOneRadio.Checked = true;
 	}
 
-	private void SelectModeTwo(Object obj, EventArgs ebj) {
+	private void SelectModeTwo(object sender, EventArgs e) {
 		this.OptionTwoRadio.Checked = true;
 	}
 
-	private void SelectModeThree(Object obj, EventArgs ebj) {
+	private void SelectModeThree(object sender, EventArgs e) {
 		this.OptionThreeRadio.Checked = true;
 	}
 
@@ -854,10 +854,10 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// Cancel keeps focus in the box until the text parses as Int32; the red background marks the
 	/// failure.
 	/// </summary>
-	private void OnPortNumberValidating(Object obj, CancelEventArgs ebj) {
+	private void OnPortNumberValidating(object sender, CancelEventArgs e) {
 		int num;
-		ebj.Cancel = !int.TryParse(this.clientIdText.Text, out num);
-		if (ebj.Cancel) {
+		e.Cancel = !int.TryParse(this.clientIdText.Text, out num);
+		if (e.Cancel) {
 			this.clientIdText.BackColor = Color.Red;
 		} else {
 			this.clientIdText.BackColor = SystemColors.Window;
@@ -868,7 +868,7 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// Appends the resource suffix when it is missing so the stored text always ends with it; empty
 	/// text is left empty.
 	/// </summary>
-	private void OnSuffixValidating(Object obj, CancelEventArgs ebj) {
+	private void OnSuffixValidating(object sender, CancelEventArgs e) {
 		if (this.clientText.Text.Length > 0 && !this.clientText.Text.EndsWith(StringResources.GetResourceString(-753094989 ))) {
 			this.clientText.Text += StringResources.GetResourceString(-753094989 );
 		}
@@ -878,16 +878,16 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// Called with a fresh CancelEventArgs, so the result only recolours the box and never blocks
 	/// leaving the control.
 	/// </summary>
-	private void OnLeaveValidateAndRefresh(Object obj, EventArgs ebj) {
+	private void OnLeaveValidateAndRefresh(object sender, EventArgs e) {
 		this.OnPortNumberValidating(null, new CancelEventArgs());
-		this.RefreshEnabledStates(obj, ebj);
+		this.RefreshEnabledStates(sender, e);
 	}
 
-	private void OnPathPatternValidating(Object obj, CancelEventArgs ebj) {
+	private void OnPathPatternValidating(object sender, CancelEventArgs e) {
 		string input = this.paddingText.Text;
 		Regex regex = new Regex(StringResources.GetResourceString(-753076733 ));
 		if (!regex.Match(input).Success) {
-			ebj.Cancel = true;
+			e.Cancel = true;
 		}
 	}
 
@@ -895,7 +895,7 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// With DHCP on, the address, netmask and gateway boxes are disabled; their text is still saved
 	/// and sent.
 	/// </summary>
-	private void OnDhcpCheckedChanged(Object obj, EventArgs ebj) {
+	private void OnDhcpCheckedChanged(object sender, EventArgs e) {
 		if (this.ShowPreviewCheck.Checked) {
 			this.QuaternaryText.Enabled = false;
 			this.TertiaryText.Enabled = false;
