@@ -76,36 +76,36 @@ public sealed partial class ScriptInputForm : Form
 			match = Regex.Match(text2, "ED\\((\\d{1,5}),(.*?),(.*?),(.*?)\\)");
 			if (match.Success)
 			{
-				int num2 = Convert.ToInt16(match.Groups[1].Value);
+				int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
 				if (match.Groups[2].Value != string.Empty)
 				{
-					fieldLabels[num2] = new Label();
-					fieldLabels[num2].Parent = panelFields;
-					fieldLabels[num2].Location = new Point(50, num2 * 25 + 3 - 25);
-					fieldLabels[num2].Visible = true;
-					fieldLabels[num2].Text = match.Groups[2].Value;
-					fieldLabels[num2].TabStop = false;
-					fieldLabels[num2].TabIndex = num2;
-					fieldLabels[num2].AutoSize = true;
-					fieldTextBoxes[num2] = new TextBox();
-					fieldTextBoxes[num2].Parent = panelFields;
-					fieldTextBoxes[num2].Location = new Point(280, num2 * 25 + 3 - 25);
-					fieldTextBoxes[num2].Visible = true;
-					fieldTextBoxes[num2].Text = match.Groups[3].Value;
-					fieldTextBoxes[num2].Name = "TB" + num2.ToString();
-					fieldTextBoxes[num2].KeyUp += Field_KeyUp;
-					fieldTextBoxes[num2].KeyDown += Field_KeyDown;
-					fieldTextBoxes[num2].KeyPress += Field_KeyPress;
-					fieldTextBoxes[num2].TabIndex = 20 + num2;
-					fieldTextBoxes[num2].Tag = match.Groups[4].Value;
-					shortcutLabels[num2] = new Label();
-					shortcutLabels[num2].Parent = panelFields;
-					shortcutLabels[num2].Location = new Point(260, num2 * 25 + 3 - 25);
-					shortcutLabels[num2].Visible = true;
-					shortcutLabels[num2].Text = match.Groups[4].Value;
-					shortcutLabels[num2].TabStop = false;
-					shortcutLabels[num2].TabIndex = num2;
-					shortcutLabels[num2].AutoSize = true;
+					fieldLabels[fieldIndex] = new Label();
+					fieldLabels[fieldIndex].Parent = panelFields;
+					fieldLabels[fieldIndex].Location = new Point(50, fieldIndex * 25 + 3 - 25);
+					fieldLabels[fieldIndex].Visible = true;
+					fieldLabels[fieldIndex].Text = match.Groups[2].Value;
+					fieldLabels[fieldIndex].TabStop = false;
+					fieldLabels[fieldIndex].TabIndex = fieldIndex;
+					fieldLabels[fieldIndex].AutoSize = true;
+					fieldTextBoxes[fieldIndex] = new TextBox();
+					fieldTextBoxes[fieldIndex].Parent = panelFields;
+					fieldTextBoxes[fieldIndex].Location = new Point(280, fieldIndex * 25 + 3 - 25);
+					fieldTextBoxes[fieldIndex].Visible = true;
+					fieldTextBoxes[fieldIndex].Text = match.Groups[3].Value;
+					fieldTextBoxes[fieldIndex].Name = "TB" + fieldIndex.ToString();
+					fieldTextBoxes[fieldIndex].KeyUp += Field_KeyUp;
+					fieldTextBoxes[fieldIndex].KeyDown += Field_KeyDown;
+					fieldTextBoxes[fieldIndex].KeyPress += Field_KeyPress;
+					fieldTextBoxes[fieldIndex].TabIndex = 20 + fieldIndex;
+					fieldTextBoxes[fieldIndex].Tag = match.Groups[4].Value;
+					shortcutLabels[fieldIndex] = new Label();
+					shortcutLabels[fieldIndex].Parent = panelFields;
+					shortcutLabels[fieldIndex].Location = new Point(260, fieldIndex * 25 + 3 - 25);
+					shortcutLabels[fieldIndex].Visible = true;
+					shortcutLabels[fieldIndex].Text = match.Groups[4].Value;
+					shortcutLabels[fieldIndex].TabStop = false;
+					shortcutLabels[fieldIndex].TabIndex = fieldIndex;
+					shortcutLabels[fieldIndex].AutoSize = true;
 				}
 			}
 			else
@@ -113,27 +113,27 @@ public sealed partial class ScriptInputForm : Form
 				match = Regex.Match(text2, "E\\((\\d{1,5}),(.*?),(.*)\\)");
 				if (match.Success)
 				{
-					int num3 = Convert.ToInt16(match.Groups[1].Value);
+					int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
 					if (match.Groups[2].Value != string.Empty)
 					{
-						fieldLabels[num3] = new Label();
-						fieldLabels[num3].Parent = panelFields;
-						fieldLabels[num3].Location = new Point(50, num3 * 25 + 3 - 25);
-						fieldLabels[num3].Visible = true;
-						fieldLabels[num3].Text = match.Groups[2].Value;
-						fieldLabels[num3].TabStop = false;
-						fieldLabels[num3].TabIndex = num3;
-						fieldLabels[num3].AutoSize = true;
-						fieldTextBoxes[num3] = new TextBox();
-						fieldTextBoxes[num3].Parent = panelFields;
-						fieldTextBoxes[num3].Location = new Point(280, num3 * 25 + 3 - 25);
-						fieldTextBoxes[num3].Visible = true;
-						fieldTextBoxes[num3].Text = match.Groups[3].Value;
-						fieldTextBoxes[num3].Name = "TB" + num3.ToString();
-						fieldTextBoxes[num3].KeyUp += Field_KeyUp;
-						fieldTextBoxes[num3].KeyDown += Field_KeyDown;
-						fieldTextBoxes[num3].KeyPress += Field_KeyPress;
-						fieldTextBoxes[num3].TabIndex = 20 + num3;
+						fieldLabels[fieldIndex] = new Label();
+						fieldLabels[fieldIndex].Parent = panelFields;
+						fieldLabels[fieldIndex].Location = new Point(50, fieldIndex * 25 + 3 - 25);
+						fieldLabels[fieldIndex].Visible = true;
+						fieldLabels[fieldIndex].Text = match.Groups[2].Value;
+						fieldLabels[fieldIndex].TabStop = false;
+						fieldLabels[fieldIndex].TabIndex = fieldIndex;
+						fieldLabels[fieldIndex].AutoSize = true;
+						fieldTextBoxes[fieldIndex] = new TextBox();
+						fieldTextBoxes[fieldIndex].Parent = panelFields;
+						fieldTextBoxes[fieldIndex].Location = new Point(280, fieldIndex * 25 + 3 - 25);
+						fieldTextBoxes[fieldIndex].Visible = true;
+						fieldTextBoxes[fieldIndex].Text = match.Groups[3].Value;
+						fieldTextBoxes[fieldIndex].Name = "TB" + fieldIndex.ToString();
+						fieldTextBoxes[fieldIndex].KeyUp += Field_KeyUp;
+						fieldTextBoxes[fieldIndex].KeyDown += Field_KeyDown;
+						fieldTextBoxes[fieldIndex].KeyPress += Field_KeyPress;
+						fieldTextBoxes[fieldIndex].TabIndex = 20 + fieldIndex;
 					}
 				}
 				else
@@ -141,26 +141,26 @@ public sealed partial class ScriptInputForm : Form
 					match = Regex.Match(text2, "E\\((\\d{1,5}),(.*)\\)");
 					if (match.Success)
 					{
-						int num4 = Convert.ToInt16(match.Groups[1].Value);
+						int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
 						if (match.Groups[2].Value != string.Empty)
 						{
-							fieldLabels[num4] = new Label();
-							fieldLabels[num4].Parent = panelFields;
-							fieldLabels[num4].Location = new Point(50, num4 * 25 + 3 - 25);
-							fieldLabels[num4].Visible = true;
-							fieldLabels[num4].Text = match.Groups[2].Value;
-							fieldLabels[num4].TabStop = false;
-							fieldLabels[num4].TabIndex = num4;
-							fieldLabels[num4].AutoSize = true;
-							fieldTextBoxes[num4] = new TextBox();
-							fieldTextBoxes[num4].Parent = panelFields;
-							fieldTextBoxes[num4].Location = new Point(280, num4 * 25 + 3 - 25);
-							fieldTextBoxes[num4].Visible = true;
-							fieldTextBoxes[num4].Name = "TB" + num4.ToString();
-							fieldTextBoxes[num4].KeyUp += Field_KeyUp;
-							fieldTextBoxes[num4].KeyDown += Field_KeyDown;
-							fieldTextBoxes[num4].KeyPress += Field_KeyPress;
-							fieldTextBoxes[num4].TabIndex = 20 + num4;
+							fieldLabels[fieldIndex] = new Label();
+							fieldLabels[fieldIndex].Parent = panelFields;
+							fieldLabels[fieldIndex].Location = new Point(50, fieldIndex * 25 + 3 - 25);
+							fieldLabels[fieldIndex].Visible = true;
+							fieldLabels[fieldIndex].Text = match.Groups[2].Value;
+							fieldLabels[fieldIndex].TabStop = false;
+							fieldLabels[fieldIndex].TabIndex = fieldIndex;
+							fieldLabels[fieldIndex].AutoSize = true;
+							fieldTextBoxes[fieldIndex] = new TextBox();
+							fieldTextBoxes[fieldIndex].Parent = panelFields;
+							fieldTextBoxes[fieldIndex].Location = new Point(280, fieldIndex * 25 + 3 - 25);
+							fieldTextBoxes[fieldIndex].Visible = true;
+							fieldTextBoxes[fieldIndex].Name = "TB" + fieldIndex.ToString();
+							fieldTextBoxes[fieldIndex].KeyUp += Field_KeyUp;
+							fieldTextBoxes[fieldIndex].KeyDown += Field_KeyDown;
+							fieldTextBoxes[fieldIndex].KeyPress += Field_KeyPress;
+							fieldTextBoxes[fieldIndex].TabIndex = 20 + fieldIndex;
 						}
 					}
 				}
@@ -228,8 +228,8 @@ public sealed partial class ScriptInputForm : Form
 		int oFFSET_0 = 10;
 		int oFFSET_1 = 10;
 		int num = 0;
-		int num2 = 0;
-		int num3 = 0;
+		int lineNumber = 0;
+		int outputIndex = 0;
 		string dec = ".";
 		string[] array = new string[4]
 		{
@@ -252,26 +252,26 @@ public sealed partial class ScriptInputForm : Form
 			string name = string.Empty;
 			string value = string.Empty;
 			ztrim = false;
-			num2++;
+			lineNumber++;
 			string StrNorm = item;
 			if (StrNorm.IndexOf(">FEJ") != -1)
 			{
-				num3 = 0;
+				outputIndex = 0;
 				ztrim = false;
 			}
 			else if (StrNorm.IndexOf(">LAB1") != -1)
 			{
-				num3 = 1;
+				outputIndex = 1;
 				ztrim = false;
 			}
 			else if (StrNorm.IndexOf(">LAB2") != -1)
 			{
-				num3 = 2;
+				outputIndex = 2;
 				ztrim = false;
 			}
 			else if (StrNorm.IndexOf(">LAB3") != -1)
 			{
-				num3 = 3;
+				outputIndex = 3;
 				ztrim = false;
 			}
 			else
@@ -283,7 +283,7 @@ public sealed partial class ScriptInputForm : Form
 				}
 				if (!flag)
 				{
-					array[num3] += FormatLine(StrNorm, ztrim);
+					array[outputIndex] += FormatLine(StrNorm, ztrim);
 					continue;
 				}
 				if (StrNorm.IndexOf("#KI") != -1)
@@ -317,10 +317,10 @@ public sealed partial class ScriptInputForm : Form
 					dec = match.Groups[1].Value.ToString();
 					StrNorm = Regex.Replace(StrNorm, "DEC=(\\d{1,4})", string.Empty);
 				}
-				bool flag2 = true;
-				while (flag2)
+				bool changed = true;
+				while (changed)
 				{
-					flag2 = false;
+					changed = false;
 					StrNorm = StrNorm.Replace(",", ".");
 					StrNorm = StrNorm.Replace("$TIZED", "^2");
 					StrNorm = StrNorm.Replace("$HARMAD", "^3");
@@ -338,35 +338,35 @@ public sealed partial class ScriptInputForm : Form
 								value = value.Replace("[" + match.Groups[1].Value + "]", array2[index]);
 							}
 						}
-						double num4 = clsExpressionParser.ParseExpression(ref value, false);
+						double constantValue = clsExpressionParser.ParseExpression(ref value, false);
 						if (clsExpressionParser.ConstExists(ref name))
 						{
 							clsExpressionParser.RemoveConstant(ref name);
 						}
-						clsExpressionParser.AddConstant(ref name, ref num4);
+						clsExpressionParser.AddConstant(ref name, ref constantValue);
 						StrNorm = Regex.Replace(StrNorm, "C\\((E|ED)\\[(\\d{1,4})\\]=(.*)\\)", string.Empty, RegexOptions.IgnoreCase);
-						flag2 = true;
+						changed = true;
 					}
 					match = Regex.Match(StrNorm, "\\*(IF|IFNOT)\\((E|ED)\\[(\\d{1,5})\\](>|<|=|#)(.*?)\\*\\)(.*)$", RegexOptions.IgnoreCase);
 					if (match.Success)
 					{
-						int num5 = 0;
+						int comparison = 0;
 						if (match.Groups[4].Value == "=")
 						{
-							num5 = 1;
+							comparison = 1;
 						}
 						// Case 2 keeps the line when the field is greater, case 3 when it is smaller.
 						if (match.Groups[4].Value == ">")
 						{
-							num5 = 2;
+							comparison = 2;
 						}
 						if (match.Groups[4].Value == "<")
 						{
-							num5 = 3;
+							comparison = 3;
 						}
 						if (match.Groups[4].Value == "#")
 						{
-							num5 = 4;
+							comparison = 4;
 						}
 						name = match.Groups[3].Value;
 						value = match.Groups[5].Value;
@@ -374,40 +374,40 @@ public sealed partial class ScriptInputForm : Form
 						{
 							name = fieldTextBoxes[Convert.ToInt32(name)].Text;
 						}
-						double num6 = clsExpressionParser.ParseExpression(ref name, false);
-						bool flag3 = true;
-						switch (num5)
+						double fieldValue = clsExpressionParser.ParseExpression(ref name, false);
+						bool dropRest = true;
+						switch (comparison)
 						{
 						case 1:
-							if (num6 == Convert.ToDouble(value))
+							if (fieldValue == Convert.ToDouble(value))
 							{
-								flag3 = false;
+								dropRest = false;
 							}
 							break;
 						case 2:
-							if (num6 > Convert.ToDouble(value))
+							if (fieldValue > Convert.ToDouble(value))
 							{
-								flag3 = false;
+								dropRest = false;
 							}
 							break;
 						case 3:
-							if (num6 < Convert.ToDouble(value))
+							if (fieldValue < Convert.ToDouble(value))
 							{
-								flag3 = false;
+								dropRest = false;
 							}
 							break;
 						case 4:
-							if (num6 != Convert.ToDouble(value))
+							if (fieldValue != Convert.ToDouble(value))
 							{
-								flag3 = false;
+								dropRest = false;
 							}
 							break;
 						}
 						if (match.Groups[1].Value.ToUpper() == "IFNOT")
 						{
-							flag3 = !flag3;
+							dropRest = !dropRest;
 						}
-						if (flag3)
+						if (dropRest)
 						{
 							if (match.Index > 0)
 							{
@@ -419,7 +419,7 @@ public sealed partial class ScriptInputForm : Form
 						}
 						// A condition that holds drops only its marker; the text after it stays.
 						StrNorm = StrNorm.Replace(match.Groups[0].Value, match.Groups[6].Value);
-						flag2 = true;
+						changed = true;
 					}
 					match = Regex.Match(StrNorm, "¤(.*?)¤", RegexOptions.IgnoreCase);
 					if (!match.Success)
@@ -427,16 +427,16 @@ public sealed partial class ScriptInputForm : Form
 						continue;
 					}
 					string input2 = match.Groups[1].Value;
-					bool flag4 = false;
+					bool asInteger = false;
 					if (input2.StartsWith("#"))
 					{
-						flag4 = true;
+						asInteger = true;
 						input2 = input2.Substring(1);
 					}
 					for (match = Regex.Match(input2, "\\[(\\d{1,4})\\]"); match.Success; match = Regex.Match(input2, "\\[(\\d{1,4})\\]"))
 					{
-						int num7 = Convert.ToInt32(match.Groups[1].Value);
-						string text = "E" + num7.ToString();
+						int fieldIndex = Convert.ToInt32(match.Groups[1].Value);
+						string text = "E" + fieldIndex.ToString();
 						if (clsExpressionParser.ConstExists(ref text))
 						{
 							clsExpressionParser.RemoveConstant(ref text);
@@ -445,27 +445,27 @@ public sealed partial class ScriptInputForm : Form
 						NumberFormatInfo numberFormatInfo = new NumberFormatInfo();
 						numberFormatInfo.NumberDecimalSeparator = ".";
 						NumberStyles style = NumberStyles.Any;
-						if (double.TryParse(fieldTextBoxes[num7].Text, out value2))
+						if (double.TryParse(fieldTextBoxes[fieldIndex].Text, out value2))
 						{
 							clsExpressionParser.AddConstant(ref text, ref value2);
 							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
 						}
-						else if (double.TryParse(fieldTextBoxes[num7].Text, style, numberFormatInfo, out value2))
+						else if (double.TryParse(fieldTextBoxes[fieldIndex].Text, style, numberFormatInfo, out value2))
 						{
 							clsExpressionParser.AddConstant(ref text, ref value2);
 							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
 						}
 						else
 						{
-							MessageBox.Show("[" + match.Groups[1].Value + "] formázás hiba!" + num2, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							MessageBox.Show("[" + match.Groups[1].Value + "] formázás hiba!" + lineNumber, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 							input2 = input2.Replace("[" + match.Groups[1].Value + "]", string.Empty);
 						}
 					}
-					double num8 = clsExpressionParser.ParseExpression(ref input2, false);
+					double result = clsExpressionParser.ParseExpression(ref input2, false);
 					string text2;
-					if (flag4)
+					if (asInteger)
 					{
-						text2 = ((int)num8).ToString();
+						text2 = ((int)result).ToString();
 					}
 					else
 					{
@@ -476,18 +476,18 @@ public sealed partial class ScriptInputForm : Form
 						{
 							format += "0";
 						}
-						text2 = num8.ToString(format, numberFormatInfo2);
+						text2 = result.ToString(format, numberFormatInfo2);
 					}
 					Regex regex = new Regex("¤(.*?)¤");
 					StrNorm = regex.Replace(StrNorm, text2, 1);
-					flag2 = true;
+					changed = true;
 				}
 				while (StrNorm.IndexOf("#SORKOZ") != -1)
 				{
 					StrNorm = StrNorm.Replace("#SORKOZ", oFFSET_0.ToString());
 					oFFSET_0 += oFFSET_1;
 				}
-				array[num3] += FormatLine(StrNorm, ztrim);
+				array[outputIndex] += FormatLine(StrNorm, ztrim);
 			}
 		}
 		for (int k = 0; k < 4; k++)
@@ -503,12 +503,12 @@ public sealed partial class ScriptInputForm : Form
 				{
 					if (!string.IsNullOrEmpty(match.Groups[1].Value))
 					{
-						int num10 = Convert.ToInt32(match.Groups[1].Value);
-						if (num10 < fieldTextBoxes.Length)
+						int fieldIndex = Convert.ToInt32(match.Groups[1].Value);
+						if (fieldIndex < fieldTextBoxes.Length)
 						{
-							if (fieldTextBoxes[num10] != null)
+							if (fieldTextBoxes[fieldIndex] != null)
 							{
-								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", fieldTextBoxes[num10].Text);
+								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", fieldTextBoxes[fieldIndex].Text);
 							}
 							else
 							{
@@ -517,7 +517,7 @@ public sealed partial class ScriptInputForm : Form
 						}
 						else
 						{
-							MessageBox.Show("Hiba a [" + match.Groups[1].Value + "] indexnél!" + num2, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+							MessageBox.Show("Hiba a [" + match.Groups[1].Value + "] indexnél!" + lineNumber, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 							array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
 						}
 					}
