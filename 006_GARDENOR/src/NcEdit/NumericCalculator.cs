@@ -59,26 +59,26 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateCircularRatio(string hiz, string cap)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string speedText = ""; string diameterText = ""; string result = "";
 
             // Normalizing must happen before IsNumber, otherwise a separator the current culture
             // does not use would make a valid entry look invalid.
-            result1 = NormalizeDecimalSeparator(hiz); result2 = NormalizeDecimalSeparator(cap);
-            if (IsNumber(result1) && IsNumber(result2))
+            speedText = NormalizeDecimalSeparator(hiz); diameterText = NormalizeDecimalSeparator(cap);
+            if (IsNumber(speedText) && IsNumber(diameterText))
             {
                 // A zero diameter would divide by zero and give Infinity; the empty string is
                 // returned instead.
-                if (System.Convert.ToDouble(result2) != 0)
+                if (System.Convert.ToDouble(diameterText) != 0)
                 {
                     // Example: HIZ 200, CAP 50 gives 200 * 1000 / (π * 50) = 1273.240.
-                    double value = System.Convert.ToDouble(result1) * 1000 / (Math.PI * System.Convert.ToDouble(result2));
+                    double value = System.Convert.ToDouble(speedText) * 1000 / (Math.PI * System.Convert.ToDouble(diameterText));
 
-                    result3 = Math.Round(value, 3).ToString();
-                    result3 = ReplaceCommaWithDot(result3);
+                    result = Math.Round(value, 3).ToString();
+                    result = ReplaceCommaWithDot(result);
                 }
             }
 
-            return result3;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -86,20 +86,20 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateCircumferenceLength(string devir, string çap)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string revolutionsText = ""; string diameterText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(devir); result2 = NormalizeDecimalSeparator(çap);
-            if (IsNumber(result1) && IsNumber(result2))
+            revolutionsText = NormalizeDecimalSeparator(devir); diameterText = NormalizeDecimalSeparator(çap);
+            if (IsNumber(revolutionsText) && IsNumber(diameterText))
             {
                 // No zero check is needed here because nothing is divided by an input. Example:
                 // devir 1273.24, çap 50 gives 1273.24 * π * 50 / 1000 = 200.000.
-                double value = System.Convert.ToDouble(result1) * Math.PI * System.Convert.ToDouble(result2) / 1000;
+                double value = System.Convert.ToDouble(revolutionsText) * Math.PI * System.Convert.ToDouble(diameterText) / 1000;
 
-                result3 = Math.Round(value, 3).ToString();
-                result3 = ReplaceCommaWithDot(result3);
+                result = Math.Round(value, 3).ToString();
+                result = ReplaceCommaWithDot(result);
             }
 
-            return result3;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -107,19 +107,19 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string MultiplyThreeValues(string devir, string besleme, string faktör)
         {
-            string result1 = ""; string result2 = ""; string result3 = ""; string result4 = "";
+            string revolutionsText = ""; string feedText = ""; string factorText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(devir); result2 = NormalizeDecimalSeparator(besleme); result3 = NormalizeDecimalSeparator(faktör);
-            if (IsNumber(result1) && IsNumber(result2) && IsNumber(result3))
+            revolutionsText = NormalizeDecimalSeparator(devir); feedText = NormalizeDecimalSeparator(besleme); factorText = NormalizeDecimalSeparator(faktör);
+            if (IsNumber(revolutionsText) && IsNumber(feedText) && IsNumber(factorText))
             {
                 // Example: 1000 * 0.1 * 4 = 400.
-                double value = System.Convert.ToDouble(result1) * System.Convert.ToDouble(result2) * System.Convert.ToDouble(result3);
+                double value = System.Convert.ToDouble(revolutionsText) * System.Convert.ToDouble(feedText) * System.Convert.ToDouble(factorText);
 
-                result4 = Math.Round(value, 3).ToString();
-                result4 = ReplaceCommaWithDot(result4);
+                result = Math.Round(value, 3).ToString();
+                result = ReplaceCommaWithDot(result);
             }
 
-            return result4;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -127,20 +127,20 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string MultiplyTwoValues(string uzunluk, string takım)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string toolText = ""; string lengthText = ""; string result = "";
 
             // The arguments are read in the opposite order to the parameter list; since the result
             // is a plain product this has no effect on the value.
-            result1 = NormalizeDecimalSeparator(takım); result2 = NormalizeDecimalSeparator(uzunluk);
-            if (IsNumber(result1) && IsNumber(result2))
+            toolText = NormalizeDecimalSeparator(takım); lengthText = NormalizeDecimalSeparator(uzunluk);
+            if (IsNumber(toolText) && IsNumber(lengthText))
             {
-                double value = System.Convert.ToDouble(result1) * System.Convert.ToDouble(result2);
+                double value = System.Convert.ToDouble(toolText) * System.Convert.ToDouble(lengthText);
 
-                result3 = Math.Round(value, 3).ToString();
-                result3 = ReplaceCommaWithDot(result3);
+                result = Math.Round(value, 3).ToString();
+                result = ReplaceCommaWithDot(result);
             }
 
-            return result3;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -148,24 +148,24 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateScaledSquareRoot(string uzunluk, string devir, string beslem)
         {
-            string result1 = ""; string result2 = ""; string result3 = ""; string result4 = "";
+            string lengthText = ""; string revolutionsText = ""; string feedText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(uzunluk); result2 = NormalizeDecimalSeparator(devir); result3 = NormalizeDecimalSeparator(beslem);
-            if (IsNumber(result1) && IsNumber(result2) && IsNumber(result3))
+            lengthText = NormalizeDecimalSeparator(uzunluk); revolutionsText = NormalizeDecimalSeparator(devir); feedText = NormalizeDecimalSeparator(beslem);
+            if (IsNumber(lengthText) && IsNumber(revolutionsText) && IsNumber(feedText))
             {
                 // Only the divisor is checked. A negative ratio makes Math.Sqrt return NaN, which
                 // still reaches the output as text rather than as "".
-                if (System.Convert.ToDouble(result3) != 0)
+                if (System.Convert.ToDouble(feedText) != 0)
                 {
                     // Example: uzunluk 10, devir 400, beslem 100 gives 10 * sqrt(4) = 20.
-                    double value = System.Convert.ToDouble(result1) * Math.Sqrt(System.Convert.ToDouble(result2) / System.Convert.ToDouble(result3));
+                    double value = System.Convert.ToDouble(lengthText) * Math.Sqrt(System.Convert.ToDouble(revolutionsText) / System.Convert.ToDouble(feedText));
 
-                    result4 = Math.Round(value, 3).ToString();
-                    result4 = ReplaceCommaWithDot(result4);
+                    result = Math.Round(value, 3).ToString();
+                    result = ReplaceCommaWithDot(result);
                 }
             }
 
-            return result4;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -173,24 +173,24 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateInverseScaledSquareRoot(string uzunluk, string devir, string beslem)
         {
-            string result1 = ""; string result2 = ""; string result3 = ""; string result4 = "";
+            string lengthText = ""; string revolutionsText = ""; string feedText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(uzunluk); result2 = NormalizeDecimalSeparator(devir); result3 = NormalizeDecimalSeparator(beslem);
-            if (IsNumber(result1) && IsNumber(result2) && IsNumber(result3))
+            lengthText = NormalizeDecimalSeparator(uzunluk); revolutionsText = NormalizeDecimalSeparator(devir); feedText = NormalizeDecimalSeparator(beslem);
+            if (IsNumber(lengthText) && IsNumber(revolutionsText) && IsNumber(feedText))
             {
                 // Both values are checked even though only devir is the divisor here; a zero
                 // beslem therefore also returns "", although it would give sqrt(0) = 0.
-                if (System.Convert.ToDouble(result3) != 0 && System.Convert.ToDouble(result2) != 0)
+                if (System.Convert.ToDouble(feedText) != 0 && System.Convert.ToDouble(revolutionsText) != 0)
                 {
                     // Example: uzunluk 10, devir 100, beslem 400 gives 10 * sqrt(4) = 20.
-                    double value = System.Convert.ToDouble(result1) * Math.Sqrt(System.Convert.ToDouble(result3) / System.Convert.ToDouble(result2));
+                    double value = System.Convert.ToDouble(lengthText) * Math.Sqrt(System.Convert.ToDouble(feedText) / System.Convert.ToDouble(revolutionsText));
 
-                    result4 = Math.Round(value, 3).ToString();
-                    result4 = ReplaceCommaWithDot(result4);
+                    result = Math.Round(value, 3).ToString();
+                    result = ReplaceCommaWithDot(result);
                 }
             }
 
-            return result4;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -198,19 +198,19 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateCircumferenceValue(string tcddevir, string çap)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string tcdRevolutionsText = ""; string diameterText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(tcddevir); result2 = NormalizeDecimalSeparator(çap);
-            if (IsNumber(result1) && IsNumber(result2))
+            tcdRevolutionsText = NormalizeDecimalSeparator(tcddevir); diameterText = NormalizeDecimalSeparator(çap);
+            if (IsNumber(tcdRevolutionsText) && IsNumber(diameterText))
             {
                 // Same formula as CalculateCircumferenceLength, applied to the TCD speed.
-                double value = System.Convert.ToDouble(result1) * Math.PI * System.Convert.ToDouble(result2) / 1000;
+                double value = System.Convert.ToDouble(tcdRevolutionsText) * Math.PI * System.Convert.ToDouble(diameterText) / 1000;
 
-                result3 = Math.Round(value, 3).ToString();
-                result3 = ReplaceCommaWithDot(result3);
+                result = Math.Round(value, 3).ToString();
+                result = ReplaceCommaWithDot(result);
             }
 
-            return result3;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -218,22 +218,22 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateCircularRatioChecked(string tcdhiz, string çap)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string tcdSpeedText = ""; string diameterText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(tcdhiz); result2 = NormalizeDecimalSeparator(çap);
-            if (IsNumber(result1) && IsNumber(result2))
+            tcdSpeedText = NormalizeDecimalSeparator(tcdhiz); diameterText = NormalizeDecimalSeparator(çap);
+            if (IsNumber(tcdSpeedText) && IsNumber(diameterText))
             {
-                if (System.Convert.ToDouble(result2) != 0)
+                if (System.Convert.ToDouble(diameterText) != 0)
                 {
                     // Same formula and zero-divisor guard as CalculateCircularRatio.
-                    double value = System.Convert.ToDouble(result1) * 1000 / (Math.PI * System.Convert.ToDouble(result2));
+                    double value = System.Convert.ToDouble(tcdSpeedText) * 1000 / (Math.PI * System.Convert.ToDouble(diameterText));
 
-                    result3 = Math.Round(value, 3).ToString();
-                    result3 = ReplaceCommaWithDot(result3);
+                    result = Math.Round(value, 3).ToString();
+                    result = ReplaceCommaWithDot(result);
                 }
             }
 
-            return result3;
+            return result;
         }
 
         //------------------------------------------------------------------------------------
@@ -241,23 +241,23 @@ namespace NcEdit
         //------------------------------------------------------------------------------------
         public static string CalculateSquareScaledLoad(string tcdhiz, string tcd)
         {
-            string result1 = ""; string result2 = ""; string result3 = "";
+            string tcdSpeedText = ""; string tcdText = ""; string result = "";
 
-            result1 = NormalizeDecimalSeparator(tcdhiz); result2 = NormalizeDecimalSeparator(tcd);
-            if (IsNumber(result1) && IsNumber(result2))
+            tcdSpeedText = NormalizeDecimalSeparator(tcdhiz); tcdText = NormalizeDecimalSeparator(tcd);
+            if (IsNumber(tcdSpeedText) && IsNumber(tcdText))
             {
-                if (System.Convert.ToDouble(result2) != 0)
+                if (System.Convert.ToDouble(tcdText) != 0)
                 {
                     // The first input is squared, so its sign does not change the result. Example:
                     // TCDHIZ 2, TCD 10 gives 2 * 2 * 50 / 10 = 20.
-                    double value = System.Convert.ToDouble(result1) * System.Convert.ToDouble(result1) * 50 / System.Convert.ToDouble(result2);
+                    double value = System.Convert.ToDouble(tcdSpeedText) * System.Convert.ToDouble(tcdSpeedText) * 50 / System.Convert.ToDouble(tcdText);
 
-                    result3 = Math.Round(value, 3).ToString();
-                    result3 = ReplaceCommaWithDot(result3);
+                    result = Math.Round(value, 3).ToString();
+                    result = ReplaceCommaWithDot(result);
                 }
             }
 
-            return result3;
+            return result;
         }
         #endregion //Methods
         //=================================================================================
