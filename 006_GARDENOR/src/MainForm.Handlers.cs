@@ -410,8 +410,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     {
         try
         {
-            this.SelectionStart = 0;
-            this.CaretColumn = 0;
+            this.printPage = 0;
+            this.printLine = 0;
 
             if (activeDocument == null || activeTab == null)
             {

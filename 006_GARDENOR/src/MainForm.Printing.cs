@@ -57,29 +57,28 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
   // printing
   private void PrintDocumentPage(object sender, PrintPageEventArgs e)
   {
-    // SelectionStart doubles as the printed-page counter, so zero means this is the first
+    // printPage is the printed-page counter, so zero means this is the first
     // PrintPage call of the job. The first call runs the whole layout as a mock pass to count
     // pages, then resets the counters and prints for real.
-    if (SelectionStart == 0)
+    if (printPage == 0)
     {
       // we have not printed anything yet
       // first we need to figure out how 
       // how many pages we are going to print
       e.HasMorePages = true;
       // Each mock call lays out one sheet and sets HasMorePages. The loop ends when the mock pass
-      // reaches the last line, which leaves SelectionStart equal to the page total.
+      // reaches the last line, which leaves printPage equal to the page total.
       while (e.HasMorePages)
       {
         PrintEditorText(e, true);
       }
       // Now print the actual text
-      SelectionLength = SelectionStart;
+      printPageCount = printPage;
       e.HasMorePages = true;
       // The page counter and the line cursor are both reset so the real pass starts again at page
-      // one, line zero. CaretColumn is used here as the index of the next line to print, not as an
-      // editor column.
-      SelectionStart = 0;
-      CaretColumn = 0;
+      // one, line zero. printLine is the index of the next line to print.
+      printPage = 0;
+      printLine = 0;
       // When the active tab has a data view, its record sheet is printed first as its own page.
       // HasMorePages stays true, so the editor text follows on the next call.
       SqlDataView sdv = FindDataView(activeTab);
@@ -88,7 +87,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         PrintSqlData(sdv, e);
         // The data page is one more page than the mock pass counted, so the total is raised by one
         // to keep the footer's page count right.
-        SelectionLength++; // Label adds an extra page
+        printPageCount++; // Label adds an extra page
         return;
       }
     }
@@ -193,10 +192,10 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       iLinesOnThisPage += Convert.ToInt32(fMaxHeightName);
       e.Graphics.DrawString(sLine, f, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage);
     }
-    AppPaths.printDefaultFooter(e, SelectionStart, SelectionLength, true);
+    AppPaths.printDefaultFooter(e, printPage, printPageCount, true);
     // This advances the page counter for the data page, just as PrintEditorText does for each text
     // page.
-    SelectionStart++;
+    printPage++;
 
     // Always true, so a text page is always requested after the data page.
     e.HasMorePages = true;
@@ -222,7 +221,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     // The page counter is raised before the footer is built, so the footer shows this page's
     // number. The count starts at 1 on the first sheet.
-    SelectionStart++;
+    printPage++;
     int iLinesOnThisPage = 0;
 
     int iPageTopStartPos = AppPaths.printDefaultheader(e, ti.FilePath, 0, MockPrint);
@@ -230,7 +229,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     // This footer call only measures its height to reserve space; the final footer call below does
     // the drawing. The last argument is always true here, so neither pass draws at this point.
-    int iPageBottomStartPos = AppPaths.printDefaultFooter(e, SelectionStart, SelectionLength, true);
+    int iPageBottomStartPos = AppPaths.printDefaultFooter(e, printPage, printPageCount, true);
 
     System.Drawing.RectangleF rcPageAvail = new RectangleF(e.MarginBounds.Left, e.MarginBounds.Top + iLinesOnThisPage,
       e.MarginBounds.Width, e.MarginBounds.Height - iLinesOnThisPage - iPageBottomStartPos);
@@ -252,7 +251,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     // The part after the last '\n' is skipped only when it is empty, which is the case for text
     // that ends with a newline.
-    for (int count = CaretColumn; count < lines.Length - (lines[lines.Length - 1].Length == 0 ? 1 : 0); count++)
+    for (int count = printLine; count < lines.Length - (lines[lines.Length - 1].Length == 0 ? 1 : 0); count++)
     {
       int i = Convert.ToInt32(e.Graphics.MeasureString(lines[count], f).Height);
       iLinesOnThisPage += i;
@@ -264,7 +263,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         // sheet and is not drawn here.
         if (iCurrentLine == iLinesPerPage)
         {
-          CaretColumn = count;
+          printLine = count;
           e.HasMorePages = true;
           break; // page is printed here
         }
@@ -333,8 +332,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             e.Graphics.DrawString(lines[count], f, Brushes.Black, e.MarginBounds.Left + iHorizOffset, e.MarginBounds.Top + iLinesOnThisPage);
       }
     }
-    // This draws the footer for the real pass, with page N of SelectionLength.
-    AppPaths.printDefaultFooter(e, SelectionStart, SelectionLength, MockPrint);
+    // This draws the footer for the real pass, with page N of printPageCount.
+    AppPaths.printDefaultFooter(e, printPage, printPageCount, MockPrint);
     return;
   }
 

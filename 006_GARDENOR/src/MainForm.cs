@@ -44,9 +44,9 @@ public sealed partial class MainForm : Office2007RibbonForm
     private bool IsReadOnly;
     private int errorCount;
     private GARDENOR.cLanguage.CLanguage language;
-    private int SelectionStart;
-    private int SelectionLength;
-    private int CaretColumn;
+    private int printPage;
+    private int printPageCount;
+    private int printLine;
     private string replaceText = string.Empty;
     private string findPattern = string.Empty;
     private string lastBrowsedProfile;
