@@ -457,15 +457,15 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         {
             e.KeyChar = (char)(e.KeyChar - 32);
         }
-        // The comma-to-dot replacement applies only while IsReadOnly is set, and the flag is
+        // The comma-to-dot replacement applies only while decimalKeyPressed is set, and the flag is
         // cleared after one key.
-        if (IsReadOnly)
+        if (decimalKeyPressed)
         {
             if (e.KeyChar == ',' && settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753136894), false))
             {
                 e.KeyChar = '.';
             }
-            IsReadOnly = false;
+            decimalKeyPressed = false;
         }
         RefreshCommandStates();
     }

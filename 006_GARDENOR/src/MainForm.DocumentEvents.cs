@@ -118,16 +118,16 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// </summary>
     private void BeginProcessing(Form owner)
     {
-        ViewState = new SplashForm();
-        ViewState.Show(owner);
+        busyForm = new SplashForm();
+        busyForm.Show(owner);
     }
 
     private void EndProcessing()
     {
-        if (ViewState != null)
+        if (busyForm != null)
         {
-            ViewState.Close();
-            ViewState = null;
+            busyForm.Close();
+            busyForm = null;
         }
     }
 
@@ -230,7 +230,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// </summary>
     private void OnFormKeyDown(object sender, KeyEventArgs e)
     {
-        IsReadOnly = e.KeyCode == Keys.Decimal;
+        decimalKeyPressed = e.KeyCode == Keys.Decimal;
     }
 
     /// <summary>

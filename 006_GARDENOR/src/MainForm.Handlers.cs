@@ -625,7 +625,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 
     private void OnWorkProgress(object sender, ProgressChangedEventArgs e)
     {
-        ViewState.SetProgress(e.ProgressPercentage);
+        busyForm.SetProgress(e.ProgressPercentage);
     }
 
     /// <summary>

@@ -26,7 +26,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     /// from it, so it must run after LoadProfiles.
     /// </summary>
     private GARDENOR.cSettings fileSettings;
-    private SplashForm ViewState;
+    private SplashForm busyForm;
     private string lastDirectory = "";
     private Color AccentColor;
     private SearchDialog findForm;
@@ -41,7 +41,7 @@ public sealed partial class MainForm : Office2007RibbonForm
     private int ActiveTabIndex;
     private LineAction ReplaceMode;
     private bool IsDirty;
-    private bool IsReadOnly;
+    private bool decimalKeyPressed;
     private int errorCount;
     private GARDENOR.cLanguage.CLanguage language;
     private int printPage;
