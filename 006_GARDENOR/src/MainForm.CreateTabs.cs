@@ -124,7 +124,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 
   /// <summary>
   /// Opens a file chosen in the database directory dialog. OK opens it in a new main tab. Retry
-  /// sends the chosen file through OpenSingleFile with fileSettings instead. Any other result does
+  /// sends the chosen file through SendFile with fileSettings instead. Any other result does
   /// nothing.
   /// </summary>
   private void OpenDbDirFile()
@@ -163,7 +163,7 @@ public sealed partial class MainForm : Office2007RibbonForm
           this.EncodingCombo.Text = dialog.SelectedMachine;
         }
         string projFileName = dialog.Filename;
-        this.OpenSingleFile(this.fileSettings, Path.GetFileName(projFileName), projFileName);
+        this.SendFile(this.fileSettings, Path.GetFileName(projFileName), projFileName);
       }
     }
     catch (Exception ex)
@@ -211,7 +211,7 @@ public sealed partial class MainForm : Office2007RibbonForm
           this.EncodingCombo.Text = dialog.SelectedMachine;
         }
         string projFileName = dialog.Filename;
-        this.OpenSingleFile(this.fileSettings, Path.GetFileName(projFileName), projFileName);
+        this.SendFile(this.fileSettings, Path.GetFileName(projFileName), projFileName);
       }
     }
     catch (Exception ex)

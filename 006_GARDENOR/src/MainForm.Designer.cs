@@ -401,7 +401,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.CutButton.Name = StringResources.GetResourceString(-753108421);
         this.CutButton.SubItemsExpandWidth = 14;
         this.CutButton.Text = StringResources.GetResourceString(-753097843);
-        this.CutButton.Click += new EventHandler(this.RunOnTempCopy);
+        this.CutButton.Click += new EventHandler(this.SendActiveDocument);
         this.CopyButton.Image = (Image) manager.GetObject(StringResources.GetResourceString(-753108403));
         this.CopyButton.ImagePosition = eImagePosition.Top;
         this.CopyButton.Name = StringResources.GetResourceString(-753108398);
@@ -1401,7 +1401,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.NewWindowButton.Shortcuts.Add(eShortcut.F5);
         this.NewWindowButton.SubItemsExpandWidth = 14;
         this.NewWindowButton.Text = StringResources.GetResourceString(-753097843);
-        this.NewWindowButton.Click += new EventHandler(this.RunOnTempCopy);
+        this.NewWindowButton.Click += new EventHandler(this.SendActiveDocument);
         this.CloseWindowButton.Image = ImageResources.LoadBitmap034();
         this.CloseWindowButton.ImagePosition = eImagePosition.Top;
         this.CloseWindowButton.Name = StringResources.GetResourceString(-753112988);

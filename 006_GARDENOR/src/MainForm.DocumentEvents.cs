@@ -234,8 +234,8 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     }
 
     /// <summary>
-    /// Receives programs from the machine, the counterpart of RunOnTempCopy's send, by the
-    /// profile's transfer mode as OpenFileByMode sends: mode 0 over the serial line, 6 through the
+    /// Receives programs from the machine, the counterpart of SendActiveDocument's send, by the
+    /// profile's transfer mode as SendFilesByMode sends: mode 0 over the serial line, 6 through the
     /// NC9200 unit, 2 from the files picked on the FTP server, 4 from those picked on the device.
     /// A program lands in the profile's folder, the inbox that FileBrowserForm3 lists and moves
     /// from, under its name or the time it came. A profile without that folder opens it in a new tab.

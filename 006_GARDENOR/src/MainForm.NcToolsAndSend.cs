@@ -368,7 +368,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
     private void EditDisplayName(object sender, EventArgs e) {
         // The profile file path is the configured directory (or its default) with a fixed suffix
-        // appended. OpenSingleFile builds the same path for mode 1.
+        // appended. SendFile builds the same path for mode 1.
         SettingsForm settingsForm = new SettingsForm(this.ProfileCombo.Text, this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)) + StringResources.GetResourceString(-753132034));
         if(settingsForm.ShowDialog(this) == DialogResult.OK) {
             this.ProfileCombo.Text = settingsForm.GetSelectedName();
@@ -386,16 +386,16 @@ public sealed partial class MainForm : Office2007RibbonForm {
     /// first file name. Modes 2, 3 and 4 pass on the whole array. Mode 6 uses machineSettings. Mode
     /// 5 and any unknown mode do nothing.
     /// </summary>
-    public void OpenFileByMode(cSettings machineSettings, string[] fileNames, string sourcePath) {
+    public void SendFilesByMode(cSettings machineSettings, string[] fileNames, string sourcePath) {
         // The refresh timer is stopped while a transfer dialog is open, so a refresh cannot fire
         // in the middle of it. It is turned back on at the end only if the setting allows it.
         this.refreshTimer.Enabled = false;
         int transferMode = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
         // fileNames must not be empty in any branch, because each one reads fileNames[0].
         if(transferMode == 0 || transferMode == 1) {
-            // OpenSingleFile sends modes 2 to 6 back here, but modes 0 and 1 are handled in
-            // OpenSingleFile itself, so the two methods cannot call each other in a loop.
-            this.OpenSingleFile(machineSettings, fileNames[0], sourcePath);
+            // SendFile sends modes 2 to 6 back here, but modes 0 and 1 are handled in
+            // SendFile itself, so the two methods cannot call each other in a loop.
+            this.SendFile(machineSettings, fileNames[0], sourcePath);
         }
         else if(transferMode == 2) {
             ListingBrowserForm browser = new ListingBrowserForm();
@@ -475,10 +475,10 @@ public sealed partial class MainForm : Office2007RibbonForm {
     }
 
     /// <summary>
-    /// Modes 0 and 1 are handled here. Every other known mode is passed to OpenFileByMode wrapped
+    /// Modes 0 and 1 are handled here. Every other known mode is passed to SendFilesByMode wrapped
     /// as a one-item array.
     /// </summary>
-    public void OpenSingleFile(cSettings machineSettings, string fileName, string sourcePath) {
+    public void SendFile(cSettings machineSettings, string fileName, string sourcePath) {
         this.refreshTimer.Enabled = false;
         int transferMode = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
         if(transferMode == 0) {
@@ -524,16 +524,16 @@ public sealed partial class MainForm : Office2007RibbonForm {
             progressForm.ShowDialog(this);
         }
         else if(transferMode == 2) {
-            this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
+            this.SendFilesByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
         else if(transferMode == 3) {
-            this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
+            this.SendFilesByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
         else if(transferMode == 4) {
-            this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
+            this.SendFilesByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
         else if(transferMode == 6) {
-            this.OpenFileByMode(machineSettings, new string[] { fileName }, sourcePath);
+            this.SendFilesByMode(machineSettings, new string[] { fileName }, sourcePath);
         }
 
         if(this.settings.ReadBool(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137561), true)) {
@@ -541,7 +541,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
         }
     }
 
-    private void RunOnTempCopy(object sender, EventArgs e) {
+    private void SendActiveDocument(object sender, EventArgs e) {
         if(this.activeDocument == null || this.activeTab == null) {
             return;
         }
@@ -574,7 +574,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
             // The send dialogs are modal, so the transfer is finished before the temporary file is
             // deleted here.
-            this.OpenSingleFile(this.fileSettings, templateFileName, tempFileName);
+            this.SendFile(this.fileSettings, templateFileName, tempFileName);
             try {
                 File.Delete(tempFileName);
             }
@@ -584,7 +584,7 @@ public sealed partial class MainForm : Office2007RibbonForm {
         else if(this.activeTab != null) {
             DocumentTag documentTag2 = (DocumentTag)this.activeTab.Tag;
             // Here the saved file is sent directly from its own path on disk.
-            this.OpenSingleFile(this.fileSettings, Path.GetFileName(documentTag2.FilePath), documentTag2.FilePath);
+            this.SendFile(this.fileSettings, Path.GetFileName(documentTag2.FilePath), documentTag2.FilePath);
         }
     }
 

@@ -377,7 +377,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
       AppPaths.JoinFolderFiles(sTmpFile, String.Empty, cl.GetSelectedPath());
       if (File.Exists(sTmpFile))
       {
-        OpenSingleFile(fileSettings, Path.GetFileName(cl.GetSelectedPath()) + StringResources.GetResourceString(-753119935), sTmpFile);
+        SendFile(fileSettings, Path.GetFileName(cl.GetSelectedPath()) + StringResources.GetResourceString(-753119935), sTmpFile);
       }
     }
   }
