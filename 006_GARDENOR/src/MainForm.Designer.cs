@@ -407,7 +407,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.CopyButton.Name = StringResources.GetResourceString(-753108398);
         this.CopyButton.SubItemsExpandWidth = 14;
         this.CopyButton.Text = StringResources.GetResourceString(-753097938);
-        this.CopyButton.Click += new EventHandler(this.OnActionClicked);
+        this.CopyButton.Click += new EventHandler(this.ReceivePrograms);
         this.FormatRibbonBar.AutoOverflowEnabled = true;
         this.FormatRibbonBar.BackgroundMouseOverStyle.CornerType = eCornerType.Square;
         this.FormatRibbonBar.BackgroundStyle.CornerType = eCornerType.Square;
@@ -500,7 +500,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.FontSizeButton.SubItems.AddRange(new BaseItem[] { this.ProButton });
         this.FontSizeButton.SubItemsExpandWidth = 14;
         this.FontSizeButton.Text = StringResources.GetResourceString(-753106222);
-        this.FontSizeButton.Click += new EventHandler(this.OpenSelectedItem2);
+        this.FontSizeButton.Click += new EventHandler(this.CreateNewProgram);
         this.ProButton.Image = ImageResources.LoadBitmap063();
         this.ProButton.Name = StringResources.GetResourceString(-753108886);
         this.ProButton.Text = StringResources.GetResourceString(-753108879);
@@ -1327,7 +1327,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.UnsplitButton.Name = StringResources.GetResourceString(-753112247);
         this.UnsplitButton.SubItemsExpandWidth = 14;
         this.UnsplitButton.Text = StringResources.GetResourceString(-753112237);
-        this.UnsplitButton.Click += new EventHandler(this.ExportTempFile);
+        this.UnsplitButton.Click += new EventHandler(this.SendFolderAsOneFile);
         this.BuyButton.Image = (Image) manager.GetObject(StringResources.GetResourceString(-753112221));
         this.BuyButton.ImagePosition = eImagePosition.Top;
         this.BuyButton.Name = StringResources.GetResourceString(-753112179);
@@ -1408,7 +1408,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.CloseWindowButton.Shortcuts.Add(eShortcut.F8);
         this.CloseWindowButton.SubItemsExpandWidth = 14;
         this.CloseWindowButton.Text = StringResources.GetResourceString(-753097938);
-        this.CloseWindowButton.Click += new EventHandler(this.OnActionClicked);
+        this.CloseWindowButton.Click += new EventHandler(this.ReceivePrograms);
         this.SnippetPanel.ColorSchemeStyle = eDotNetBarStyle.Office2010;
         this.SnippetPanel.Controls.Add(this.ProjectRibbonBar);
         this.SnippetPanel.Dock = DockStyle.Fill;
@@ -1489,7 +1489,7 @@ public sealed partial class MainForm : Office2007RibbonForm
         this.NewButton.Name = StringResources.GetResourceString(-753112668);
         this.NewButton.SubItemsExpandWidth = 0x18;
         this.NewButton.Text = StringResources.GetResourceString(-753112653);
-        this.NewButton.Click += new EventHandler(this.OpenSelectedItem2);
+        this.NewButton.Click += new EventHandler(this.CreateNewProgram);
         this.OpenButton.ButtonStyle = eButtonStyle.ImageAndText;
         this.OpenButton.Image = (Image) manager.GetObject(StringResources.GetResourceString(-753112627));
         this.OpenButton.Name = StringResources.GetResourceString(-753112623);

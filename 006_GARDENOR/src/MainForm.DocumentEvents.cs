@@ -240,7 +240,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// A program lands in the profile's folder, the inbox that FileBrowserForm3 lists and moves
     /// from, under its name or the time it came. A profile without that folder opens it in a new tab.
     /// </summary>
-    private void OnActionClicked(object sender, EventArgs e)
+    private void ReceivePrograms(object sender, EventArgs e)
     {
         int mode = fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077684), 0);
         refreshTimer.Enabled = false;

@@ -351,7 +351,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     { Mode = frmDBDIR.Modes.Normal };
     f.ShowDialog(this);
   }
-  private void ExportTempFile(object sender, EventArgs e)
+  private void SendFolderAsOneFile(object sender, EventArgs e)
   {
     String sFilenm = fileSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753088280), StringResources.GetResourceString(-753105287));
     FolderPickerDialog cl = new FolderPickerDialog();

@@ -404,7 +404,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
     /// <summary>
     /// New File
     /// </summary>
-    private void OpenSelectedItem2(object sender, EventArgs e)
+    private void CreateNewProgram(object sender, EventArgs e)
     {
         // User type 2 creates the entry through the database directory dialog. Any other value,
         // including the default 1, uses the profile's template files.
