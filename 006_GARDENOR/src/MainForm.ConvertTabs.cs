@@ -278,8 +278,8 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         }
 
         /// <summary>
-        /// Converts an EditorTab5 document into a listed tab. Any other type returns before any tab
-        /// is touched.
+        /// Converts an EditorTab5 document into an aligned tab page. Any other type returns before
+        /// any tab is touched.
         /// </summary>
         private void ConvertActiveDocument(object sender, EventArgs e)
         {
@@ -292,7 +292,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 MainForm.DocumentTag tag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                 if (this.activeDocument is EditorTab5)
                 {
-                    newDocument = this.CreateUntitledListedTab(text, this.documentTabs);
+                    newDocument = this.CreateUntitledAlignedTabPage(text, this.documentTabs);
                 }
                 else
                     return;
@@ -390,7 +390,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 TabControl tabControl = this.documentTabs;
                 // The comparison tab is created before the tag is changed. The updated copy is then
                 // assigned to the new tab, which is the selected tab after creation.
-                diffDocument = this.CreateUntitledIndexedTab(StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(tag.FilePath) + StringResources.GetResourceString(-753123180), tabControl);
+                diffDocument = this.CreateUntitledDiffTab(StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(tag.FilePath) + StringResources.GetResourceString(-753123180), tabControl);
                 tag.IsChanged = true;
                 tag.Description = this.ProfileCombo.Text;
                 tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
@@ -552,7 +552,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         }
 
         /// <summary>
-        /// Same as ConvertActiveDocument, but the target is a grouped tab that keeps the original
+        /// Same as ConvertActiveDocument, but the target is an aligned tab that keeps the original
         /// tab text.
         /// </summary>
         private void ConvertToAlternateDocument(object sender, EventArgs e)
@@ -565,7 +565,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 MainForm.DocumentTag tag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                 if (this.activeDocument is EditorTab5)
                 {
-                    newDocument = this.CreateUntitledGroupedTab(text, this.documentTabs);
+                    newDocument = this.CreateUntitledAlignedTab(text, this.documentTabs);
                 }
                 else
                     return;

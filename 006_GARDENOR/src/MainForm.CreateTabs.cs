@@ -441,7 +441,7 @@ public sealed partial class MainForm : Office2007RibbonForm
   /// This kind and the ones that follow run ApplyDocumentSettings before RegisterDocument. The
   /// settings are therefore in place before the document is registered.
   /// </summary>
-  private EditorTabPage CreateListedTab(
+  private EditorTabPage CreateAlignedTabPage(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -471,14 +471,14 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private EditorTab4 CreateUntitledGroupedTab(
+  private EditorTab4 CreateUntitledAlignedTab(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateGroupedTab(filename, string.Empty, tab_ref_control);
+    return this.CreateAlignedTab(filename, string.Empty, tab_ref_control);
   }
 
-  private EditorTab4 CreateGroupedTab(
+  private EditorTab4 CreateAlignedTab(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -508,14 +508,14 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private EditorTab3 CreateUntitledIndexedTab(
+  private EditorTab3 CreateUntitledDiffTab(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateIndexedTab(filename, string.Empty, tab_ref_control);
+    return this.CreateDiffTab(filename, string.Empty, tab_ref_control);
   }
 
-  private EditorTab3 CreateIndexedTab(
+  private EditorTab3 CreateDiffTab(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -545,14 +545,14 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private EditorTabPage CreateUntitledListedTab(
+  private EditorTabPage CreateUntitledAlignedTabPage(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateListedTab(filename, string.Empty, tab_ref_control);
+    return this.CreateAlignedTabPage(filename, string.Empty, tab_ref_control);
   }
 
-  private EditorTab2 CreateSessionTab(
+  private EditorTab2 CreateQuadTab(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -582,14 +582,14 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private EditorTab2 CreateUntitledSessionTab(
+  private EditorTab2 CreateUntitledQuadTab(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateSessionTab(filename, string.Empty, tab_ref_control);
+    return this.CreateQuadTab(filename, string.Empty, tab_ref_control);
   }
 
-  private TextEditorTab CreateRecordTab(
+  private TextEditorTab CreateSideBySideTab(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -619,14 +619,14 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private TextEditorTab CreateUntitledRecordTab(
+  private TextEditorTab CreateUntitledSideBySideTab(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateRecordTab(filename, string.Empty, tab_ref_control);
+    return this.CreateSideBySideTab(filename, string.Empty, tab_ref_control);
   }
 
-  private MazFileTab CreateReportTab(
+  private MazFileTab CreateMazakTab(
     string filename,
     string tabName,
     TabControl tab_ref_control)
@@ -656,10 +656,10 @@ public sealed partial class MainForm : Office2007RibbonForm
     return new_view_type;
   }
 
-  private MazFileTab CreateUntitledReportTab(
+  private MazFileTab CreateUntitledMazakTab(
     string filename,
     TabControl tab_ref_control)
   {
-    return this.CreateReportTab(filename, string.Empty, tab_ref_control);
+    return this.CreateMazakTab(filename, string.Empty, tab_ref_control);
   }
 }

@@ -885,7 +885,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
         else if (activeDocument is EditorTabPage)
         {
-            ThisTextEditor = CreateUntitledListedTab(caption, documentTabs);
+            ThisTextEditor = CreateUntitledAlignedTabPage(caption, documentTabs);
         }
         else
         {

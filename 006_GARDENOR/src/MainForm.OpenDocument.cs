@@ -349,7 +349,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 					// holds this title, not the real path.
 					string listedTitle = StringResources.GetResourceString(-753118304) + Path.GetFileName(filePath);
 					EditorTabPage listedTab = null;
-					listedTab = CreateUntitledListedTab(listedTitle, tabControl);
+					listedTab = CreateUntitledAlignedTabPage(listedTitle, tabControl);
 					tag = (DocumentTag)tabControl.SelectedTab.Tag;
 					tag.FilePath = listedTitle;
 					tag.IsChanged = false;
@@ -370,7 +370,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				{
 					string groupedName = Path.GetFileName(filePath);
 					EditorTab4 groupedTab = null;
-					groupedTab = CreateUntitledGroupedTab(groupedName, tabControl);
+					groupedTab = CreateUntitledAlignedTab(groupedName, tabControl);
 					tag = (DocumentTag)tabControl.SelectedTab.Tag;
 					tag.FilePath = groupedName;
 					tag.IsChanged = false;
@@ -540,7 +540,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 				{
 					foreach (string tempFn in extractedFiles)
 					{
-						EditorTabPage ncDBGrid0 = CreateUntitledListedTab(tempFn, tabControl);
+						EditorTabPage ncDBGrid0 = CreateUntitledAlignedTabPage(tempFn, tabControl);
 						ncDBGrid0.OpenFile(Path.GetTempPath() + (tempFn));
 						ncDBGrid0.SetEncoding(Encoding.GetEncoding(1252));
 						ncDBGrid0.SetUnsavedChanges(true);
@@ -560,7 +560,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		{
 			if (isSimTag)
 			{
-				EditorTabPage ncDBGrid = CreateUntitledListedTab(tabTitle, tabControl);
+				EditorTabPage ncDBGrid = CreateUntitledAlignedTabPage(tabTitle, tabControl);
 				ncDBGrid.SetEncoding(Encoding.GetEncoding(1252));
 				ncDBGrid.OpenFile(filePath);
 				ncDBGrid.SetUnsavedChanges(false);
@@ -578,7 +578,7 @@ public sealed partial class MainForm : Office2007RibbonForm
 		// than PM. CheckFileFormat runs twice, so the file is inspected twice.
 		if (Launcher.IsLicenseValid && isSimTag && MazView.clsMazak.CheckFileFormat(filePath) != MazView.clsMazak.cMazFormat.C_FORMAT_UNKNOWN && MazView.clsMazak.CheckFileFormat(filePath) != MazView.clsMazak.cMazFormat.C_FORMAT_PM) {
 			//mazak cnc files
-			CreateUntitledReportTab(tabTitle, tabControl).OpenFile(filePath);
+			CreateUntitledMazakTab(tabTitle, tabControl).OpenFile(filePath);
 			DocumentTag openedTs = (DocumentTag)tabControl.SelectedTab.Tag;
 			openedTs.FilePath = filePath;
 			openedTs.IsChanged = true;

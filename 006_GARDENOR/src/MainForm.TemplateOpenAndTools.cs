@@ -9,9 +9,9 @@ using GARDENOR;
 public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonForm
 {
 	/// <summary>
-	/// Dispatches on the profile's integer open mode: 10 and 20 open one file in a listed or
-	/// grouped tab, 5 opens one file with highlighting or three files in a session tab, 6 always
-	/// needs three files, and any other value opens one or two files in an indexed tab. Every path
+	/// Dispatches on the profile's integer open mode: 10 and 20 open one file in an aligned tab
+	/// page or aligned tab, 5 opens one file with highlighting or three files in a quad tab, 6 always
+	/// needs three files, and any other value opens one or two files in a diff tab. Every path
 	/// returns the created editor, or null when a required path is missing.
 	/// </summary>
 	private IDocumentTab OpenDocument(string templatePath, string FilePath, string FilePath2, string FilePath3, object replacedTab1, object replacedTab2, object replacedTab3, object replacedTab4)
@@ -29,7 +29,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				return null;
 			}
 			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
-			EditorTabPage alignedTabPage = CreateUntitledListedTab(tabTitle, tabStrip);
+			EditorTabPage alignedTabPage = CreateUntitledAlignedTabPage(tabTitle, tabStrip);
 			// The Create*Tab helpers leave the new tab selected, so SelectedTab.Tag is read here
 			// as the tag of the new page; selecting another tab in between would overwrite the
 			// wrong tag.
@@ -61,7 +61,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				return null;
 			}
 			string tabTitle = StringResources.GetResourceString(-753118304) + System.IO.Path.GetFileName(FilePath);
-			EditorTab4 frmRichEditor = CreateUntitledGroupedTab(tabTitle, tabStrip);
+			EditorTab4 frmRichEditor = CreateUntitledAlignedTab(tabTitle, tabStrip);
 			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
 			tag.FilePath = FilePath;
 			tag.IsChanged = true;
@@ -131,7 +131,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 				if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {
 					return null;
 				}
-				EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
+				EditorTab2 editCon = CreateUntitledQuadTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
 				// Mode 5 and mode 6 build the same three-file session and differ only in editor
 				// index (2 here, 1 in mode 6) and in mode 6 also setting status and note texts.
 				editCon.SetDisplayMode(2);
@@ -179,7 +179,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			if (((FilePath == null) || ((FilePath2 == null) || (FilePath3 == null)))) {
 				return null;
 			}
-			EditorTab2 editCon = CreateUntitledSessionTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
+			EditorTab2 editCon = CreateUntitledQuadTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118134) + System.IO.Path.GetFileName(FilePath2) + StringResources.GetResourceString(-753122980) + System.IO.Path.GetFileName(FilePath3)), tabStrip);
 			editCon.SetDisplayMode(1);
 			editCon.SetPaneCount(3);
 			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
@@ -223,9 +223,9 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			// With no second path the tab title uses only the first file name; the modes below
 			// that read FilePath2 (1, 2 and 4) then read a null path and throw.
 			if ((FilePath2 == null)) {
-				diffTab = CreateUntitledIndexedTab(StringResources.GetResourceString(-753118270) + System.IO.Path.GetFileName(FilePath), tabStrip);
+				diffTab = CreateUntitledDiffTab(StringResources.GetResourceString(-753118270) + System.IO.Path.GetFileName(FilePath), tabStrip);
 			} else {
-				diffTab = CreateUntitledIndexedTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118634) + System.IO.Path.GetFileName(FilePath2)), tabStrip);
+				diffTab = CreateUntitledDiffTab((StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(FilePath) + StringResources.GetResourceString(-753118634) + System.IO.Path.GetFileName(FilePath2)), tabStrip);
 			}
 			tag = (DocumentTag)tabStrip.SelectedTab.Tag;
 			tag.FilePath = FilePath;
@@ -237,7 +237,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
 			tag.Title = FilePath2;
 			tag.Comment = null;
 			tag.Author = null;
-			// An open mode with no branch below still gets an indexed tab, but with no option,
+			// An open mode with no branch below still gets a diff tab, but with no option,
 			// lists or text set.
 			if ((OpenMode == 1)) {
 				diffTab.SetOption(DiffControl.DiffMode.G1);
