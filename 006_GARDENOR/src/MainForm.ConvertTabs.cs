@@ -106,7 +106,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeTab = this.documentTabs.SelectedTab;
                     // The copied content would otherwise mark the new tab as modified.
                     newDocument.FocusEditor();
-                    this.ActivateDocument(newDocument);
+                    this.RegisterDocument(newDocument);
                     return;
                 }
                 if (this.activeDocument is TextEditorTab)
@@ -125,7 +125,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeDocument = newDocument2;
                     this.activeTab = this.documentTabs.SelectedTab;
                     newDocument2.FocusEditor();
-                    this.ActivateDocument(newDocument2);
+                    this.RegisterDocument(newDocument2);
                     return;
                 }
                 // A multi-file document is split into one new tab per file. Two tabs are always
@@ -196,7 +196,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.documentTabs.Refresh();
                     this.secondaryTabs.Refresh();
                     newDocument3.FocusEditor();
-                    this.ActivateDocument(newDocument3);
+                    this.RegisterDocument(newDocument3);
                     return;
                 }
                 if (this.activeDocument is EditorTab4)
@@ -215,7 +215,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     this.activeDocument = newDocument4;
                     this.activeTab = this.documentTabs.SelectedTab;
                     newDocument4.FocusEditor();
-                    this.ActivateDocument(newDocument4);
+                    this.RegisterDocument(newDocument4);
                     return;
                 }
                 // Comparison documents in LIBRARY mode become one tab, and MULTIMODE or TWOMODE
@@ -238,7 +238,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         libraryTag.Document = newDocument5;
                         tabControl2.SelectedTab.Tag = libraryTag;
                         // In these branches the active document and active tab are not reassigned
-                        // and ActivateDocument is not called, unlike the other conversions.
+                        // and RegisterDocument is not called, unlike the other conversions.
                         this.documentTabs.Tabs.Remove(diffDocument.GetTab());
                         this.documentTabs.Refresh();
                         this.secondaryTabs.Refresh();
@@ -306,7 +306,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.activeDocument = newDocument;
                 this.activeTab = this.documentTabs.SelectedTab;
                 newDocument.FocusEditor();
-                this.ActivateDocument(newDocument);
+                this.RegisterDocument(newDocument);
                 this.UpdateMenuState();
                 this.RefreshCommandStates();
                 this.UpdateTabSpecificItems();
@@ -579,7 +579,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.activeDocument = newDocument;
                 this.activeTab = this.documentTabs.SelectedTab;
                 newDocument.FocusEditor();
-                this.ActivateDocument(newDocument);
+                this.RegisterDocument(newDocument);
                 this.UpdateMenuState();
                 this.RefreshCommandStates();
                 this.UpdateTabSpecificItems();

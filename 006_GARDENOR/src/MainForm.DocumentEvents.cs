@@ -49,16 +49,6 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         UpdateTabSpecificItems();
     }
 
-    private void AttachDocument(IDocumentTab document)
-    {
-        RegisterDocument(document);
-    }
-
-    private void ActivateDocument(IDocumentTab document)
-    {
-        RegisterDocument(document);
-    }
-
     /// <summary>Raised by a document on a click in its editor or a caret move.</summary>
     private void OnDocumentClicked(object sender, EventArgs e)
     {

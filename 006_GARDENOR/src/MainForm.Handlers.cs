@@ -860,7 +860,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         activeTab = secondaryTabs.SelectedTab;
 
         ThisTextEditor.FocusEditor();
-        AttachDocument(ThisTextEditor);
+        RegisterDocument(ThisTextEditor);
 
         activeTab.AttachedControl.Focus();
 
@@ -919,7 +919,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
         }
 
         ThisTextEditor.FocusEditor();
-        AttachDocument(ThisTextEditor);
+        RegisterDocument(ThisTextEditor);
 
         activeTab.AttachedControl.Focus();
 
