@@ -40,6 +40,7 @@ Public Class CncControl
 
     Public Sigs As TSignals
     Private OldSigs As TSignals
+    Private ReadOnly SigsLock As New Object
 
     Private WithEvents ListenSock As cUDPSock.cUDP = Nothing
     Private WithEvents CommandSock As cUDPSock.cUDP = Nothing
@@ -361,6 +362,7 @@ Public Class CncControl
         cnc.bDHCP = bDHCP
 
         cnc.Initiate()
+        PlingTimer.Change(5000, 5000)
 
         Return True
     End Function
@@ -555,7 +557,7 @@ Public Class CncControl
                             Case SENDCOMPLETE
                                 Status(MNum, Language.GetText("InfoSendDone", "Sändning klar."))
                             Case REBOOTING
-                                Status(MNum, Language.GetText("InfoSendDone", "Enheten startar om."))
+                                Status(MNum, Language.GetText("InfoRebooting", "Enheten startar om."))
                                 UpdateIcon(MNum, icWait)
                             Case INITREQDATA
                                 Status(MNum, Language.GetText("InfoSendInit", "Förbereder sändning..."))
@@ -604,6 +606,7 @@ Public Class CncControl
         If cnc IsNot Nothing Then
             cnc.Close()
         End If
+        PlingTimer.Change(System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
     End Sub
 
     Private Sub MaskinKontakt(ByVal iMaskin As Integer, ByVal bKontakt As Boolean)
@@ -679,22 +682,24 @@ Public Class CncControl
     ''' </summary>
     Private Sub ParseSignals(ByVal iNr As Integer, ByVal sData As String)
         Try
-            Sigs.RTS = Mid(sData, 1, 1)
-            Sigs.DTR = Mid(sData, 2, 1)
-            Sigs.RI = Mid(sData, 3, 1)
-            Sigs.DSR = Mid(sData, 4, 1)
-            Sigs.CTS = Mid(sData, 5, 1)
-            Sigs.CD = Mid(sData, 6, 1)
-            If sData.Length > 7 Then Sigs.S1 = Mid(sData, 8, 1)
-            If sData.Length > 8 Then Sigs.S2 = Mid(sData, 9, 1)
-            If sData.Length > 9 Then Sigs.S3 = Mid(sData, 10, 1)
-            If sData.Length > 10 Then Sigs.S4 = Mid(sData, 11, 1)
-            If sData.Length > 11 Then Sigs.B1 = Mid(sData, 12, 1)
-            If sData.Length > 12 Then Sigs.B2 = Mid(sData, 13, 1)
-            ' TSignals is a structure, so handlers receive a copy; Sigs itself is rewritten by
-            ' whichever worker parses the next packet.
-            RaiseEvent OnSignalsChange(Sigs)
-            OldSigs = Sigs
+            SyncLock SigsLock
+                Sigs.RTS = Mid(sData, 1, 1)
+                Sigs.DTR = Mid(sData, 2, 1)
+                Sigs.RI = Mid(sData, 3, 1)
+                Sigs.DSR = Mid(sData, 4, 1)
+                Sigs.CTS = Mid(sData, 5, 1)
+                Sigs.CD = Mid(sData, 6, 1)
+                If sData.Length > 7 Then Sigs.S1 = Mid(sData, 8, 1)
+                If sData.Length > 8 Then Sigs.S2 = Mid(sData, 9, 1)
+                If sData.Length > 9 Then Sigs.S3 = Mid(sData, 10, 1)
+                If sData.Length > 10 Then Sigs.S4 = Mid(sData, 11, 1)
+                If sData.Length > 11 Then Sigs.B1 = Mid(sData, 12, 1)
+                If sData.Length > 12 Then Sigs.B2 = Mid(sData, 13, 1)
+                ' TSignals is a structure, so handlers receive a copy; Sigs itself is rewritten by
+                ' whichever worker parses the next packet.
+                RaiseEvent OnSignalsChange(Sigs)
+                OldSigs = Sigs
+            End SyncLock
         Catch ex As Exception
         End Try
     End Sub
