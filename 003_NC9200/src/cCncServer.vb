@@ -181,6 +181,7 @@ Public Class cCncServer
     Private iLostKTCntr As Integer = 0
 
     Private dLastKt As Date = #1/1/1970#
+    Private oKtLock As New Object
 
 
     Private aFileList As String()
@@ -1028,7 +1029,9 @@ Public Class cCncServer
 
 
         ' Any TCP message counts as contact for CheckKontakt, even an empty one.
-        dLastKt = Now
+        SyncLock oKtLock
+            dLastKt = Now
+        End SyncLock
 
         If Len(msg) = 0 Then Exit Sub
 
@@ -1091,7 +1094,7 @@ Public Class cCncServer
 
             If igTCPPCntr <> iPack Then
 
-                UpdateLastAction(String.Format(CLanguage.GetText("ErrorTCPNumber", "Fel TCP-paketnummerföljd ({0} vs {1})", saTexts), iPack, igPCntr))
+                UpdateLastAction(String.Format(CLanguage.GetText("ErrorTCPNumber", "Fel TCP-paketnummerföljd ({0} vs {1})", saTexts), iPack, igTCPPCntr))
                 UpdateIcon(icExcl)
                 Abort()
                 Exit Sub
@@ -1345,13 +1348,15 @@ Public Class cCncServer
 
         ' 1970 is the no-contact marker set by CheckKontakt. The first command after it reports
         ' that contact is restored.
-        If dLastKt = #1/1/1970# Then
-            dLastKt = Now 'uppdaterar till mer realistiskt värde
-            SetStatus(String.Format(CLanguage.GetText("ReconnectedTime", "Upprättad kontakt  {0}", saTexts), Now.ToString))
-            AddWarning(String.Format(CLanguage.GetText("ReconnectedTime2", "Upprättad kontakt med enheten {0}", saTexts), Settings.Name))
-        Else
-            dLastKt = Now
-        End If
+        SyncLock oKtLock
+            If dLastKt = #1/1/1970# Then
+                dLastKt = Now 'uppdaterar till mer realistiskt värde
+                SetStatus(String.Format(CLanguage.GetText("ReconnectedTime", "Upprättad kontakt  {0}", saTexts), Now.ToString))
+                AddWarning(String.Format(CLanguage.GetText("ReconnectedTime2", "Upprättad kontakt med enheten {0}", saTexts), Settings.Name))
+            Else
+                dLastKt = Now
+            End If
+        End SyncLock
 
 
         ' A startup clears both counters, so the next UDP and TCP packets seed new sequences.
@@ -2133,7 +2138,7 @@ Public Class cCncServer
             .RemoteHost = Settings.IP
             .RemotePort = "17072"
             ' The folder name is framed by STX and ETX, followed by the counter.
-            .Send(GETACTIVEFOLDER & STX & folder & ETX & RemoteCntr())
+            .Send(SETACTIVEFOLDER & STX & folder & ETX & RemoteCntr())
         End With
 
     End Sub
@@ -2266,7 +2271,14 @@ Public Class cCncServer
         ' Contact is lost when no command or TCP data has arrived within iKt seconds. Example:
         ' with iKt 60 and last contact at 10:00:00, a tick after 10:01:00 reports the loss.
         ' Setting dLastKt back to 1970 makes the loss report only once.
-        If (dLastKt.AddSeconds(Settings.iKt)) < Now And dLastKt <> #1/1/1970# Then
+        Dim bLost As Boolean = False
+        SyncLock oKtLock
+            If (dLastKt.AddSeconds(Settings.iKt)) < Now And dLastKt <> #1/1/1970# Then
+                dLastKt = #1/1/1970#
+                bLost = True
+            End If
+        End SyncLock
+        If bLost Then
 
             'Hantera ingen kontakt
             UpdateIcon(icNoConn)
@@ -2274,7 +2286,6 @@ Public Class cCncServer
             SetStatus(String.Format(CLanguage.GetText("InfoLost", "Tappad kontakt {0}", saTexts), Settings.Name))
             AddWarning(String.Format(CLanguage.GetText("WarningLostContact", "Tappade kontakt med enheten {0}", saTexts), Settings.Name))
 
-            dLastKt = #1/1/1970#
             iLostKTCntr = 0 'Dålig att lägga till, tjänar inget till
             bHasKontakt = False
             Console.WriteLine("Ingen kontakt: " & (Settings.iMaskin))
