@@ -229,12 +229,15 @@ Partial Public Class clsMazak
 
                             sKommentar = "EIA"
 
-                            ' Only bOnlyProgNo is checked for this block code. With bOnlyFirst
-                            ' alone the "Program" label is returned, so "EIA" is never returned.
-                            If bOnlyProgNo Then
-                                Return sBlock
+                            ' bOnlyFirst is checked before bOnlyProgNo, as for block code 110001.
+                            If bOnlyFirst Then
+                                Return sKommentar
                             Else
-                                Return "Program " & sBlock
+                                If bOnlyProgNo Then
+                                    Return sBlock
+                                Else
+                                    Return "Program " & sBlock
+                                End If
                             End If
                         Case "110101"
                             sKommentar = _language.GetText("ToolData", "Verktygsdata")
