@@ -252,7 +252,7 @@ Partial Public Class clsMazak
         ' first line starting with "(" is replaced. Any other file is written back unchanged. An
         ' empty file throws here.
         If Left(Trim(al(0).ToString), 1) = vbFormFeed Then
-            al.Insert(0, "(" & Comment & ")" & vbNewLine)
+            al.Insert(0, "(" & Comment & ")")
         Else
             If Left(Trim(al(0).ToString), 1) = "(" Then
                 al(0) = "(" & Comment & ")"
@@ -263,6 +263,7 @@ Partial Public Class clsMazak
         If Prog IsNot Nothing Then
             IO.File.WriteAllLines(Filename, Prog, System.Text.Encoding.Default)
         End If
+        Return True
 
     End Function
     Public Function ValidFormat(Filename As String, MazType As cMazTypes) As Boolean
