@@ -460,7 +460,7 @@ Partial Public Class clsMazak
                         MyArrayList.Add(ControlChars.FormFeed)
                         sLine = Mid(sLine, 10, sLine.Length)
                     End If
-                    If Left(sLine, 1) <> ControlChars.NullChar Then
+                    If sLine.Length > 0 AndAlso Left(sLine, 1) <> ControlChars.NullChar Then
                         MyArrayList.Add(STX & Left(sLine, 128) & ETX & AddCheckSum(Left(sLine, 128)) & EOT)
                         sLine = Mid(sLine, (128 + 1), sLine.Length)
                     End If

@@ -57,16 +57,36 @@ Public Class MazakTests
     End Sub
 
     ''' <summary>
+    ''' Runs the work and closes each message box that it shows, so that a failed conversion fails
+    ''' the test instead of waiting; returns how many were closed.
+    ''' </summary>
+    Private Shared Function BoxesClosed(ByVal work As Action) As Integer
+        Dim n As Integer = 0
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.OfType(Of Form).ToList
+                                       n += 1
+                                       f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            work()
+        End Using
+        Return n
+    End Function
+
+    ''' <summary>
     ''' As the program's Mazak tab does it: convert to a temporary file, find the machine type
     ''' there, and show that file in ctlMazFileView.
     ''' </summary>
     <Theory>
     <InlineData("m32.maz")>
     <InlineData("cimco.txt")>
+    <InlineData("cimconew.txt")>
     Public Sub ConvertedAndShown(ByVal sName As String)
         Dim tmp As String = Path.GetTempFileName
         Try
-            Assert.True(clsMazak.ConvertMazakProg(Data(sName), tmp))
+            Assert.Equal(0, BoxesClosed(Sub() Assert.True(clsMazak.ConvertMazakProg(Data(sName), tmp))))
             Assert.Equal(F.STELLA_NEW, clsMazak.CheckFileFormat(tmp))
             Dim eType As clsMazak.cMazTypes = clsMazak.GetMachineType(tmp)
             Assert.Equal(clsMazak.cMazTypes.M32, eType)
