@@ -27,8 +27,10 @@ Partial Public Class clsMazak
                 Return cMazFormat.MATRIXTURN
             Case ".pbh"
                 Return cMazFormat.SMART
-            Case ".m64", ".m6m"
+            Case ".m64"
                 Return cMazFormat.M64BIN
+            Case ".m6m"
+                Return cMazFormat.M6MBIN
             Case ".m32"
                 Return cMazFormat.M32BIN
             Case ".tps"

@@ -24,7 +24,7 @@ Public Class MazakTests
     <InlineData(".pbd", "x", F.MATRIXMILL)>
     <InlineData(".pbf", "x", F.MATRIXTURN)>
     <InlineData(".pbh", "x", F.SMART)>
-    <InlineData(".m6m", "x", F.M64BIN)>
+    <InlineData(".m6m", "x", F.M6MBIN)>
     <InlineData(".m32", "x", F.M32BIN)>
     <InlineData(".tps", "x", F.T32BIN)>
     <InlineData(".maz", "{1}{0}{0}{0}", F.MATRIXMILLMAZ)>
