@@ -201,6 +201,7 @@ Partial Public Class clsMazak
         End If
       Next
       MsgBox("Konverteringen klar! (" & totalConverted.ToString & " konverterade filer).", MsgBoxStyle.Information)
+      BatchConvert = (totalError = 0)
     Else
       MsgBox("Felaktig sökväg. Kontrollera att du valt rätt mapp.", MsgBoxStyle.Critical)
     End If
@@ -245,7 +246,7 @@ Partial Public Class clsMazak
         iBad += 1
       ElseIf iChar >= 48 AndAlso iChar <= 57 Then
         iGood += 1
-      ElseIf iChar >= 65 AndAlso iChar <= 69 Then
+      ElseIf iChar >= 65 AndAlso iChar <= 70 Then
         iGood += 1
       ElseIf iChar >= 80 AndAlso iChar <= 90 Then
         iGood += 1
