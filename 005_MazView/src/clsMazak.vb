@@ -234,6 +234,7 @@ Partial Public Class clsMazak
         Dim SendOutput As Boolean = False
         Dim bLastLine As Boolean = False
         If Mid(txBuf, 1, 1) = "(" Then
+            If InStr(txBuf, vbLf) = 0 Then Return ""
             ' Starts at the line feed itself, which the next loop strips.
             txBuf = Mid(txBuf, InStr(txBuf, vbLf), Len(txBuf))
         End If
@@ -250,6 +251,7 @@ Partial Public Class clsMazak
             End If
             Dim nr2 As Integer = InStr(txBuf, STX)
             Dim nr3 As Integer = InStr(txBuf, EOT)
+            If nr2 = 0 Or nr3 < nr2 Then Exit While
             Dim sBlock As String = Mid(txBuf, nr2, nr3 - nr2 + 1)
 
             Select Case Mid(sBlock, 1, 7)
@@ -288,6 +290,7 @@ Partial Public Class clsMazak
         Dim SendOutput As Boolean = False
         Dim bLastLine As Boolean = False
         If Mid(txBuf, 1, 1) = "(" Then
+            If InStr(txBuf, vbLf) = 0 Then Return ""
             txBuf = Mid(txBuf, InStr(txBuf, vbLf), Len(txBuf))
         End If
         'Filter Filds.
@@ -304,6 +307,7 @@ Partial Public Class clsMazak
             End If
             Dim nr2 As Integer = InStr(txBuf, STX)
             Dim nr3 As Integer = InStr(txBuf, EOT)
+            If nr2 = 0 Or nr3 < nr2 Then Exit While
             Dim sBlock As String = Mid(txBuf, nr2, nr3 - nr2 + 1)
 
             Select Case Mid(sBlock, 1, 7)
@@ -341,6 +345,7 @@ Partial Public Class clsMazak
         Dim SendOutput As Boolean = False
         Dim LastLine As Boolean = False
         If Mid(txBuf, 1, 1) = "(" Then
+            If InStr(txBuf, vbLf) = 0 Then Return ""
             txBuf = Mid(txBuf, InStr(txBuf, vbLf), Len(txBuf))
         End If
         While Mid(txBuf, 1, 1) = vbLf Or Mid(txBuf, 1, 1) = vbFormFeed
@@ -360,6 +365,7 @@ Partial Public Class clsMazak
             Dim nr3 As Integer = InStr(txBuf, EOT)
             Dim sBlock As String
 
+            If nr2 = 0 Or nr3 < nr2 Then Exit While
             sBlock = Mid(txBuf, nr2, nr3 - nr2 + 1)
 
             Dim BlockID As String = Mid(sBlock, 1, 7)
@@ -511,16 +517,15 @@ Partial Public Class clsMazak
     Public Shared Function ReadText(ByVal Filename As String, Optional ByVal iMaxNum As Integer = 10000) As String
 
         Dim sr As New System.IO.StreamReader(Filename, System.Text.Encoding.Default)
-        ' The array holds iMaxNum + 1 chars, and any char not filled by ReadBlock stays Chr(0), so
-        ' the returned string is always iMaxNum + 1 long and a short file comes back padded with
-        ' NULs.
+        ' The array holds iMaxNum + 1 chars, but only the chars filled by ReadBlock are
+        ' returned, so a short file comes back without padding.
         Dim c_ar() As Char = New Char(iMaxNum) {}
         Dim t As New ArrayList
 
-        sr.ReadBlock(c_ar, 0, iMaxNum)
+        Dim iRead As Integer = sr.ReadBlock(c_ar, 0, iMaxNum)
         sr.Close()
         sr.Dispose()
-        Return New String(c_ar)
+        Return New String(c_ar, 0, iRead)
     End Function
 
 End Class
