@@ -28,7 +28,7 @@ Partial Public Class clsMazak
         Dim iLength As Integer
 
         'Kolla om det är kommentarsblock
-        If Left(sMazBlock, 4) = ChrW(&H2) & "110" Then
+        If Left(sMazBlock, 4) = STX & "110" Then
             'Plocka blockets typ
             Select Case eMazakType
                 Case cMazTypes.T1

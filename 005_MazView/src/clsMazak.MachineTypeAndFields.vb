@@ -295,7 +295,7 @@ Partial Public Class clsMazak
             End If
         Next
         ' The last line must start with Chr(2) & "20000". T1 programs pass without it.
-        bFooter = Left(prog(prog.Length - 1), 6) = ChrW(2) & "20000"
+        bFooter = Left(prog(prog.Length - 1), 6) = STX & "20000"
 
         If MazType = cMazTypes.T1 Then
             If Not bChksum Or Not bLineLen Then
