@@ -234,12 +234,12 @@ namespace SQLDir
             }
         }
 
-        private bool IsNumeric(string num)
+        private bool IsNumeric(string value)
         {
             int myInt32 = 0;
             // int.TryParse with the current culture accepts a leading sign and surrounding spaces,
             // so " -42 " is numeric, while "12.5" and "99999999999" (beyond Int32) are not.
-            return int.TryParse(num, out myInt32);
+            return int.TryParse(value, out myInt32);
         }
 
         private void HandleVersions(string sFileName)
@@ -389,25 +389,25 @@ namespace SQLDir
         /// </summary>
         public static string DBPath()
         {
-            cSettings cSetting = new cSettings(NcEditPath() + "ncedit32.ini");
-            if (cSetting.ReadBool("Settings", "UserSettings", false))
+            cSettings settings = new cSettings(NcEditPath() + "ncedit32.ini");
+            if (settings.ReadBool("Settings", "UserSettings", false))
             {
-                cSetting = new cSettings(NcEditUserPath() + "ncedit32.ini");
+                settings = new cSettings(NcEditUserPath() + "ncedit32.ini");
             }
             // Without a DBPath entry, the database is expected in the common NcEdit folder.
-            string dbFolder = cSetting.ReadString("Database", "DBPath", NcEditPath());
+            string dbFolder = settings.ReadString("Database", "DBPath", NcEditPath());
             return string.Concat(frmSQLDIR.BSlash(dbFolder), "ncprogram.sqlite");
         }
 
         public static string CommonRootPath()
         {
-            cSettings cSetting = new cSettings(NcEditPath() + "ncedit32.ini");
-            if (cSetting.ReadBool("Settings", "UserSettings", false))
+            cSettings settings = new cSettings(NcEditPath() + "ncedit32.ini");
+            if (settings.ReadBool("Settings", "UserSettings", false))
             {
-                cSetting = new cSettings(NcEditUserPath() + "ncedit32.ini");
+                settings = new cSettings(NcEditUserPath() + "ncedit32.ini");
             }
             // Without a CommonRootPath entry, C:\ncprog is used.
-            string rootPath = cSetting.ReadString("Database", "CommonRootPath", "C:\\ncprog");
+            string rootPath = settings.ReadString("Database", "CommonRootPath", "C:\\ncprog");
             return frmSQLDIR.NoBSlash(rootPath);
         }
 
@@ -458,23 +458,23 @@ namespace SQLDir
         /// </summary>
         private string[] DBReadFieldNames()
         {
-            SQLiteCommand sQLiteCommand;
-            SQLiteDataReader sQLiteDataReader;
+            SQLiteCommand command;
+            SQLiteDataReader reader;
 
             if (this.OpenDB())
             {
                 List<string> names = new List<string>();
-                sQLiteCommand = this.sqlite_conn.CreateCommand();
+                command = this.sqlite_conn.CreateCommand();
                 // The number after FieldName is compared as a number, so with 13 names the order
                 // read back is FieldName1, FieldName2 … FieldName13.
-                sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
-                sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
-                while (sQLiteDataReader.Read())
+                command.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
+                reader = command.ExecuteReader(CommandBehavior.Default);
+                while (reader.Read())
                 {
-                    names.Add(sQLiteDataReader.GetString(0));
+                    names.Add(reader.GetString(0));
                 }
 
-                sQLiteDataReader.Close();
+                reader.Close();
                 return names.ToArray();
             }
             else
@@ -488,10 +488,10 @@ namespace SQLDir
         /// </summary>
         public static int DBGetRowCount(string Tabell)
         {
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
@@ -500,21 +500,21 @@ namespace SQLDir
                 // table. The message box has already been shown to the user by then.
                 return 0;
             }
-            int num = 0;
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+            int nextId = 0;
+            SQLiteCommand command = connection.CreateCommand();
             // Despite the method name, this returns MAX(id)+1 rather than a row count. For ids
             // 0..4 it gives 5, for ids 1 and 7 it gives 8, and for an empty table MAX is NULL, so
             // COALESCE gives 0. Double quotes inside the table name are doubled so the name stays
             // one quoted identifier.
-            sQLiteCommand.CommandText = string.Concat("SELECT COALESCE(MAX(id)+1, 0) FROM \"", (Tabell ?? "").Replace("\"", "\"\""), "\"");
-            SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
-            while (sQLiteDataReader.Read())
+            command.CommandText = string.Concat("SELECT COALESCE(MAX(id)+1, 0) FROM \"", (Tabell ?? "").Replace("\"", "\"\""), "\"");
+            SQLiteDataReader reader = command.ExecuteReader(CommandBehavior.Default);
+            while (reader.Read())
             {
-                num = sQLiteDataReader.GetInt32(0);
+                nextId = reader.GetInt32(0);
             }
-            sQLiteDataReader.Close();
-            sQLiteConnection.Close();
-            return num;
+            reader.Close();
+            connection.Close();
+            return nextId;
         }
 
         /// <summary>
@@ -523,10 +523,10 @@ namespace SQLDir
         /// </summary>
         public static string[] DBGetFieldNames()
         {
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
@@ -534,25 +534,25 @@ namespace SQLDir
                 return null;
             }
             List<string> names = new List<string>();
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+            SQLiteCommand command = connection.CreateCommand();
             // The same numeric ordering applies here: FieldName2 sorts before FieldName10.
-            sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
-            SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
-            while (sQLiteDataReader.Read())
+            command.CommandText = "SELECT Value FROM Settings WHERE Var LIKE \"FieldName%\" ORDER BY CAST(SUBSTR(Var, 10) AS INTEGER)";
+            SQLiteDataReader reader = command.ExecuteReader(CommandBehavior.Default);
+            while (reader.Read())
             {
-                names.Add(sQLiteDataReader.GetString(0));
+                names.Add(reader.GetString(0));
             }
-            sQLiteDataReader.Close();
-            sQLiteConnection.Close();
+            reader.Close();
+            connection.Close();
             return names.ToArray();
         }
 
         public static bool DBGetVar(string name)
         {
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
@@ -560,17 +560,17 @@ namespace SQLDir
                 return false;
             }
             string value = "";
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
-            sQLiteCommand.CommandText = "SELECT Value FROM Settings WHERE Var=@var";
+            SQLiteCommand command = connection.CreateCommand();
+            command.CommandText = "SELECT Value FROM Settings WHERE Var=@var";
             // A null name is sent as an empty string instead of a NULL parameter.
-            sQLiteCommand.Parameters.AddWithValue("@var", name ?? "");
-            SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
-            while (sQLiteDataReader.Read())
+            command.Parameters.AddWithValue("@var", name ?? "");
+            SQLiteDataReader reader = command.ExecuteReader(CommandBehavior.Default);
+            while (reader.Read())
             {
-                value = sQLiteDataReader.GetString(0);
+                value = reader.GetString(0);
             }
-            sQLiteDataReader.Close();
-            sQLiteConnection.Close();
+            reader.Close();
+            connection.Close();
             // Only the exact text "1" counts as true. A missing variable, any other value, or a
             // database that cannot be opened all give false.
             return value == "1";
@@ -578,51 +578,51 @@ namespace SQLDir
 
         public void DBSetVar(string var, string value)
         {
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+            SQLiteCommand command = connection.CreateCommand();
             // Deleting before inserting keeps at most one row per Var. Without it, repeated saves
             // would pile up rows, and DBGetVar would keep whichever row its reader returns last.
-            sQLiteCommand.CommandText = "DELETE FROM Settings WHERE Var=@var";
-            sQLiteCommand.Parameters.AddWithValue("@var", var ?? "");
-            sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
-            sQLiteCommand = sQLiteConnection.CreateCommand();
+            command.CommandText = "DELETE FROM Settings WHERE Var=@var";
+            command.Parameters.AddWithValue("@var", var ?? "");
+            command.ExecuteNonQuery(CommandBehavior.Default);
+            command = connection.CreateCommand();
             // A null var or value is stored as an empty string.
-            sQLiteCommand.CommandText = "INSERT INTO Settings (Var, Value) VALUES (@var, @value)";
-            sQLiteCommand.Parameters.AddWithValue("@var", var ?? "");
-            sQLiteCommand.Parameters.AddWithValue("@value", value ?? "");
-            sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
-            sQLiteConnection.Close();
+            command.CommandText = "INSERT INTO Settings (Var, Value) VALUES (@var, @value)";
+            command.Parameters.AddWithValue("@var", var ?? "");
+            command.Parameters.AddWithValue("@value", value ?? "");
+            command.ExecuteNonQuery(CommandBehavior.Default);
+            connection.Close();
         }
 
         public static void DBUpdateFieldNames(string[] fields)
         {
 
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
                 MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                 return;
             }
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+            SQLiteCommand command = connection.CreateCommand();
             // All FieldName rows are removed before the new ones are written, so names left over
             // from a longer list do not survive. The fields array must not be null, because its
             // Length is read after this delete has run.
-            sQLiteCommand.CommandText = "DELETE FROM Settings WHERE Var LIKE \"FieldName%\"";
-            sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
-            int num = 1;
+            command.CommandText = "DELETE FROM Settings WHERE Var LIKE \"FieldName%\"";
+            command.ExecuteNonQuery(CommandBehavior.Default);
+            int fieldNumber = 1;
             for (int i = 0; i < fields.Length; i++)
             {
                 string field = fields[i];
@@ -632,16 +632,16 @@ namespace SQLDir
                 {
                     break;
                 }
-                sQLiteCommand = sQLiteConnection.CreateCommand();
-                sQLiteCommand.CommandText = "INSERT INTO Settings (Var, Value) VALUES (@var, @value)";
+                command = connection.CreateCommand();
+                command.CommandText = "INSERT INTO Settings (Var, Value) VALUES (@var, @value)";
                 // Keys are numbered from 1 with no zero padding: FieldName1, FieldName2 …
                 // FieldName13.
-                sQLiteCommand.Parameters.AddWithValue("@var", "FieldName" + num.ToString());
-                sQLiteCommand.Parameters.AddWithValue("@value", field);
-                sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
-                num++;
+                command.Parameters.AddWithValue("@var", "FieldName" + fieldNumber.ToString());
+                command.Parameters.AddWithValue("@value", field);
+                command.ExecuteNonQuery(CommandBehavior.Default);
+                fieldNumber++;
             }
-            sQLiteConnection.Close();
+            connection.Close();
         }
 
         /// <summary>
@@ -654,21 +654,21 @@ namespace SQLDir
             string result;
             try
             {
-                SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+                SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
                 try
                 {
-                    sQLiteConnection.Open();
+                    connection.Open();
                 }
                 catch (Exception)
                 {
                     MessageBox.Show("Kommer inte åt Databasen. Kontrollera att sökvägen är rätt inställd.", "Öppna databas", MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     return null;
                 }
-                SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+                SQLiteCommand command = connection.CreateCommand();
                 // VACUUM rebuilds the whole database file to reclaim free pages.
-                sQLiteCommand.CommandText = "VACUUM;";
-                sQLiteCommand.ExecuteNonQuery(CommandBehavior.Default);
-                sQLiteConnection.Close();
+                command.CommandText = "VACUUM;";
+                command.ExecuteNonQuery(CommandBehavior.Default);
+                connection.Close();
                 result = "OK";
             }
             catch (Exception ex)
@@ -684,10 +684,10 @@ namespace SQLDir
         /// </summary>
         public static string Integrity()
         {
-            SQLiteConnection sQLiteConnection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
+            SQLiteConnection connection = new SQLiteConnection(string.Concat("Data Source=", frmSQLDIR.DBPath(), ";Version=3;"));
             try
             {
-                sQLiteConnection.Open();
+                connection.Open();
             }
             catch (Exception)
             {
@@ -695,17 +695,17 @@ namespace SQLDir
                 return null;
             }
             string lastRow = "";
-            SQLiteCommand sQLiteCommand = sQLiteConnection.CreateCommand();
+            SQLiteCommand command = connection.CreateCommand();
             // integrity_check gives one row reading "ok" for a sound database, or one row per
             // problem found. Only the last row read is kept.
-            sQLiteCommand.CommandText = "PRAGMA integrity_check;";
-            SQLiteDataReader sQLiteDataReader = sQLiteCommand.ExecuteReader(CommandBehavior.Default);
-            while (sQLiteDataReader.Read())
+            command.CommandText = "PRAGMA integrity_check;";
+            SQLiteDataReader reader = command.ExecuteReader(CommandBehavior.Default);
+            while (reader.Read())
             {
-                lastRow = sQLiteDataReader.GetString(0);
+                lastRow = reader.GetString(0);
             }
-            sQLiteDataReader.Close();
-            sQLiteConnection.Close();
+            reader.Close();
+            connection.Close();
             return lastRow;
         }
     }
