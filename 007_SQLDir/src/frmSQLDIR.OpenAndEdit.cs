@@ -726,17 +726,17 @@ namespace SQLDir
     /// <summary>
     /// Returns a copy without the first element; an empty array is returned as it is.
     /// </summary>
-    public static string[] RemoveArrayIndex0(string[] array)
+    public static string[] RemoveArrayIndex0(string[] source)
     {
       string[] other;
-      if (array.Length == 0)
+      if (source.Length == 0)
       {
-        other = array;
+        other = source;
       }
       else
       {
-        other = new string[array.Length - 1];
-        Array.Copy(array, 1, other, 0, array.Length - 1);
+        other = new string[source.Length - 1];
+        Array.Copy(source, 1, other, 0, source.Length - 1);
       }
       return other;
     }
