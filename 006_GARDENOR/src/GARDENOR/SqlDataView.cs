@@ -422,14 +422,14 @@ namespace GARDENOR
 			{
 				// Type -1 is always opened through the shell, whatever the INI says.
 				case -1:
-					Process proc55 = new Process();
-					proc55.StartInfo.UseShellExecute = true; 
-					proc55.StartInfo.FileName = link; 
-					proc55.StartInfo.Arguments = string.Empty; 
-					proc55.StartInfo.Verb = "Open";
+					Process unknownTypeProcess = new Process();
+					unknownTypeProcess.StartInfo.UseShellExecute = true; 
+					unknownTypeProcess.StartInfo.FileName = link; 
+					unknownTypeProcess.StartInfo.Arguments = string.Empty; 
+					unknownTypeProcess.StartInfo.Verb = "Open";
 					try
 					{
-						proc55.Start();
+						unknownTypeProcess.Start();
 						return ;
 					}
 					catch (Exception ex)
@@ -441,12 +441,12 @@ namespace GARDENOR
 					switch (geb_LinkTyp)
 				    {
 						case 0:
-							Process proc28 = new Process();
-							proc28.StartInfo.FileName = geb_Programm;
-							proc28.StartInfo.Arguments = "\"" + link + "\"";
+							Process programProcess = new Process();
+							programProcess.StartInfo.FileName = geb_Programm;
+							programProcess.StartInfo.Arguments = "\"" + link + "\"";
 							try
 							{
-								proc28.Start();
+								programProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -454,14 +454,14 @@ namespace GARDENOR
 							}
 							return;
 						case 1:
-							Process proc29 = new Process();
-							proc29.StartInfo.UseShellExecute = true;
-							proc29.StartInfo.FileName = link;
-							proc29.StartInfo.Arguments = string.Empty;
-							proc29.StartInfo.Verb = "Open";
+							Process shellProcess = new Process();
+							shellProcess.StartInfo.UseShellExecute = true;
+							shellProcess.StartInfo.FileName = link;
+							shellProcess.StartInfo.Arguments = string.Empty;
+							shellProcess.StartInfo.Verb = "Open";
 							try
 							{
-								proc29.Start();
+								shellProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -474,12 +474,12 @@ namespace GARDENOR
 					switch (datei_LinkTyp)
 					{
 						case 0:
-							Process proc31 = new Process();
-							proc31.StartInfo.FileName = datei_Programm;
-							proc31.StartInfo.Arguments = "\"" + link + "\"";
+							Process programProcess = new Process();
+							programProcess.StartInfo.FileName = datei_Programm;
+							programProcess.StartInfo.Arguments = "\"" + link + "\"";
 							try
 							{
-								proc31.Start();
+								programProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -487,14 +487,14 @@ namespace GARDENOR
 							}
 							return;
 						case 1:
-							Process proc32 = new Process();
-							proc32.StartInfo.UseShellExecute = true;
-							proc32.StartInfo.FileName = link;
-							proc32.StartInfo.Arguments = string.Empty;
-							proc32.StartInfo.Verb = "Open";
+							Process shellProcess = new Process();
+							shellProcess.StartInfo.UseShellExecute = true;
+							shellProcess.StartInfo.FileName = link;
+							shellProcess.StartInfo.Arguments = string.Empty;
+							shellProcess.StartInfo.Verb = "Open";
 							try
 							{
-								proc32.Start();
+								shellProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -507,12 +507,12 @@ namespace GARDENOR
 					switch (siteLines_LinkTyp)
 					{
 						case 0:
-							Process proc33 = new Process();
-							proc33.StartInfo.FileName = siteLines_Programm;
-							proc33.StartInfo.Arguments = "\"" + link + "\"";
+							Process programProcess = new Process();
+							programProcess.StartInfo.FileName = siteLines_Programm;
+							programProcess.StartInfo.Arguments = "\"" + link + "\"";
 							try
 							{
-								proc33.Start();
+								programProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -520,14 +520,14 @@ namespace GARDENOR
 							}
 							return;
 						case 1:
-							Process proc34 = new Process();
-							proc34.StartInfo.UseShellExecute = true;
-							proc34.StartInfo.FileName = link;
-							proc34.StartInfo.Arguments = string.Empty;
-							proc34.StartInfo.Verb = "Open";
+							Process shellProcess = new Process();
+							shellProcess.StartInfo.UseShellExecute = true;
+							shellProcess.StartInfo.FileName = link;
+							shellProcess.StartInfo.Arguments = string.Empty;
+							shellProcess.StartInfo.Verb = "Open";
 							try
 							{
-								proc34.Start();
+								shellProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -535,14 +535,14 @@ namespace GARDENOR
 							}
 							return ;
 						case 2:
-							Process proc35 = new Process();
-							proc35.StartInfo.UseShellExecute = true;
+							Process searchProcess = new Process();
+							searchProcess.StartInfo.UseShellExecute = true;
 							// The link is escaped with Uri.EscapeDataString before it is added as
 							// a search query. This branch has no try/catch, so a failure to start
 							// throws.
-							proc35.StartInfo.FileName = @"http://www.google.de";
-							proc35.StartInfo.Arguments = @"?q=" + Uri.EscapeDataString(link ?? string.Empty);
-							proc35.Start();
+							searchProcess.StartInfo.FileName = @"http://www.google.de";
+							searchProcess.StartInfo.Arguments = @"?q=" + Uri.EscapeDataString(link ?? string.Empty);
+							searchProcess.Start();
 							return ;
 					}
 					break;
@@ -550,12 +550,12 @@ namespace GARDENOR
 					switch (steckdose_LinkTyp)
 					{
 						case 0:
-							Process proc36 = new Process();
-							proc36.StartInfo.FileName = steckdose_Programm;
-							proc36.StartInfo.Arguments = "\"" + link + "\"";
+							Process programProcess = new Process();
+							programProcess.StartInfo.FileName = steckdose_Programm;
+							programProcess.StartInfo.Arguments = "\"" + link + "\"";
 							try
 							{
-								proc36.Start();
+								programProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -563,14 +563,14 @@ namespace GARDENOR
 							}
 							return;
 						case 1:
-							Process proc37 = new Process();
-							proc37.StartInfo.UseShellExecute = true;
-							proc37.StartInfo.FileName = link;
-							proc37.StartInfo.Arguments = string.Empty;
-							proc37.StartInfo.Verb = "Open";
+							Process shellProcess = new Process();
+							shellProcess.StartInfo.UseShellExecute = true;
+							shellProcess.StartInfo.FileName = link;
+							shellProcess.StartInfo.Arguments = string.Empty;
+							shellProcess.StartInfo.Verb = "Open";
 							try
 							{
-								proc37.Start();
+								shellProcess.Start();
 							}
 							catch (Exception ex)
 							{
@@ -687,13 +687,13 @@ namespace GARDENOR
            if (activeListView.SelectedItems!=null && activeListView.SelectedItems.Count > 0)
            {
                LinkedFile linkedFile = (LinkedFile)activeListView.SelectedItems[0].Tag;
-               SQLDir.frmRename obj = new frmRename();
-               obj.Filename = Path.GetFileName(linkedFile.FilePath);
-               DialogResult res = obj.ShowDialog(this);
+               SQLDir.frmRename renameForm = new frmRename();
+               renameForm.Filename = Path.GetFileName(linkedFile.FilePath);
+               DialogResult res = renameForm.ShowDialog(this);
                if (res == DialogResult.OK)
                {
-                   string dy = AppPaths.GetPathWithBackslash(Path.GetDirectoryName(linkedFile.FilePath)); 
-                   string newFileName = dy + obj.Filename;
+                   string folder = AppPaths.GetPathWithBackslash(Path.GetDirectoryName(linkedFile.FilePath)); 
+                   string newFileName = folder + renameForm.Filename;
                    try
                    {
                        // The file on disk is moved before the database link is renamed. If the
