@@ -249,7 +249,7 @@ namespace GARDENOR
                 }
                 else
                 {
-                    System.Drawing.Icon newicn = AppPaths.GetIconFromFile(@"EDITOR\BilddateienImportieren.ico", 0, true);
+                    System.Drawing.Icon newicn = AppPaths.GetIconFromFile(@"EDITOR\BilddateienImportieren.ico", IconSize.SHGFI_LARGEICON, true);
                     newicn = AppPaths.ChangeIconSize(newicn, ImageResources.LoadIcon02());
                     imageListFiles.Images.Add(newicn);
                 }
