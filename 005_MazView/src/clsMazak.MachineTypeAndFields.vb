@@ -314,8 +314,8 @@ Partial Public Class clsMazak
 
     End Function
 
-    Private Shared Function Bit(b As Byte, num As Byte) As String
-        If (b And num) <> 0 Then
+    Private Shared Function Bit(b As Byte, mask As Byte) As String
+        If (b And mask) <> 0 Then
             Return "1"
         Else
             Return "0"
