@@ -112,7 +112,7 @@ Partial Public Class clsMazak
         Select Case CheckFileFormat(sFilename)
             Case cMazFormat.EIA
                 eType = cMazTypes.EIA
-            Case 0
+            Case cMazFormat.STELLA_NEW
                 eType = GetMachineType(sFilename)
             Case Else
                 ' Without Convert, the original file is read unconverted.
