@@ -114,18 +114,18 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     string tabText = this.documentTabs.SelectedTab.Text;
                     IDocumentTab textDocument = this.activeDocument;
                     MainForm.DocumentTag textTag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
-                    IDocumentTab newDocument2 = this.CreateUntitledDocumentTab(tabText, this.documentTabs);
-                    newDocument2.SetText(textDocument.GetText());
-                    newDocument2.SetUnsavedChanges(textDocument.HasUnsavedChanges());
-                    textTag.Document = newDocument2;
+                    IDocumentTab newDocument = this.CreateUntitledDocumentTab(tabText, this.documentTabs);
+                    newDocument.SetText(textDocument.GetText());
+                    newDocument.SetUnsavedChanges(textDocument.HasUnsavedChanges());
+                    textTag.Document = newDocument;
                     this.documentTabs.SelectedTab.Tag = textTag;
                     this.documentTabs.Tabs.Remove(textDocument.GetTab());
                     this.documentTabs.Refresh();
                     this.secondaryTabs.Refresh();
-                    this.activeDocument = newDocument2;
+                    this.activeDocument = newDocument;
                     this.activeTab = this.documentTabs.SelectedTab;
-                    newDocument2.FocusEditor();
-                    this.RegisterDocument(newDocument2);
+                    newDocument.FocusEditor();
+                    this.RegisterDocument(newDocument);
                     return;
                 }
                 // A multi-file document is split into one new tab per file. Two tabs are always
@@ -135,12 +135,12 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 if (this.activeDocument is EditorTab2)
                 {
                     EditorTab2 multiDocument = (EditorTab2)this.activeDocument;
-                    IDocumentTab newDocument3;
+                    IDocumentTab newDocument;
                     TabControl tabControl = this.documentTabs;
                     MainForm.DocumentTag multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
-                    newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFirstFilePath()), this.documentTabs);
-                    newDocument3.SetText(multiDocument.GetHeader());
-                    newDocument3.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
+                    newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFirstFilePath()), this.documentTabs);
+                    newDocument.SetText(multiDocument.GetHeader());
+                    newDocument.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
                     multiTag.FilePath = multiDocument.GetFirstFilePath();
                     multiTag.IsChanged = true;
                     multiTag.Description = this.ProfileCombo.Text;
@@ -148,26 +148,26 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     // 1601 UTC placeholder time, so CreatedAt can hold that value for a path that
                     // does not exist.
                     multiTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(multiTag.FilePath);
-                    multiTag.Document = newDocument3;
+                    multiTag.Document = newDocument;
                     tabControl.SelectedTab.Tag = multiTag;
-                    newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetSecondFilePath()), this.documentTabs);
-                    newDocument3.SetText(multiDocument.GetFooter());
-                    newDocument3.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
+                    newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetSecondFilePath()), this.documentTabs);
+                    newDocument.SetText(multiDocument.GetFooter());
+                    newDocument.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
                     multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                     multiTag.FilePath = multiDocument.GetSecondFilePath();
                     multiTag.IsChanged = true;
                     multiTag.Description = this.ProfileCombo.Text;
                     multiTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(multiTag.FilePath);
-                    multiTag.Document = newDocument3;
+                    multiTag.Document = newDocument;
                     tabControl.SelectedTab.Tag = multiTag;
 
                     // The third and fourth tabs do not assign Document on their tag, unlike the
                     // first two.
                     if (multiDocument.GetThirdFilePath() != null)
                     {
-                        newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetThirdFilePath()), this.documentTabs);
-                        newDocument3.SetText(multiDocument.GetStatus());
-                        newDocument3.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
+                        newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetThirdFilePath()), this.documentTabs);
+                        newDocument.SetText(multiDocument.GetStatus());
+                        newDocument.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
                         multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                         multiTag.FilePath = multiDocument.GetThirdFilePath();
                         multiTag.IsChanged = true;
@@ -177,9 +177,9 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     }
                     if (multiDocument.GetFourthFilePath() != null)
                     {
-                        newDocument3 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFourthFilePath()), this.documentTabs);
-                        newDocument3.SetText(multiDocument.GetSource());
-                        newDocument3.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
+                        newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(multiDocument.GetFourthFilePath()), this.documentTabs);
+                        newDocument.SetText(multiDocument.GetSource());
+                        newDocument.SetUnsavedChanges(multiDocument.HasUnsavedChanges());
                         multiTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                         multiTag.FilePath = multiDocument.GetFourthFilePath();
                         multiTag.IsChanged = true;
@@ -188,34 +188,34 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                         tabControl.SelectedTab.Tag = multiTag;
                     }
                     this.documentTabs.Tabs.Remove(multiDocument.GetTab());
-                    // newDocument3 holds the last tab created, so the active document becomes the
+                    // newDocument holds the last tab created, so the active document becomes the
                     // final file of the group, which is the second, third or fourth depending on
                     // which paths were present.
-                    this.activeDocument = newDocument3;
+                    this.activeDocument = newDocument;
                     this.activeTab = this.documentTabs.SelectedTab;
                     this.documentTabs.Refresh();
                     this.secondaryTabs.Refresh();
-                    newDocument3.FocusEditor();
-                    this.RegisterDocument(newDocument3);
+                    newDocument.FocusEditor();
+                    this.RegisterDocument(newDocument);
                     return;
                 }
                 if (this.activeDocument is EditorTab4)
                 {
-                    string tabText2 = this.documentTabs.SelectedTab.Text;
+                    string tabText = this.documentTabs.SelectedTab.Text;
                     IDocumentTab oldDocument = this.activeDocument;
                     MainForm.DocumentTag oldTag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
-                    IDocumentTab newDocument4 = this.CreateUntitledDocumentTab(tabText2, this.documentTabs);
-                    newDocument4.SetText(oldDocument.GetText());
-                    newDocument4.SetUnsavedChanges(oldDocument.HasUnsavedChanges());
-                    oldTag.Document = newDocument4;
+                    IDocumentTab newDocument = this.CreateUntitledDocumentTab(tabText, this.documentTabs);
+                    newDocument.SetText(oldDocument.GetText());
+                    newDocument.SetUnsavedChanges(oldDocument.HasUnsavedChanges());
+                    oldTag.Document = newDocument;
                     this.documentTabs.SelectedTab.Tag = oldTag;
                     this.documentTabs.Tabs.Remove(oldDocument.GetTab());
                     this.documentTabs.Refresh();
                     this.secondaryTabs.Refresh();
-                    this.activeDocument = newDocument4;
+                    this.activeDocument = newDocument;
                     this.activeTab = this.documentTabs.SelectedTab;
-                    newDocument4.FocusEditor();
-                    this.RegisterDocument(newDocument4);
+                    newDocument.FocusEditor();
+                    this.RegisterDocument(newDocument);
                     return;
                 }
                 // Comparison documents in LIBRARY mode become one tab, and MULTIMODE or TWOMODE
@@ -224,19 +224,19 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 {
                     EditorTab3 diffDocument = (EditorTab3)this.activeDocument;
 
-                    TabControl tabControl2 = this.documentTabs;
+                    TabControl tabControl = this.documentTabs;
                     if (diffDocument.GetOption() == DiffControl.DiffMode.LIBRARY)
                     {
-                        MainForm.DocumentTag libraryTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
-                        IDocumentTab newDocument5 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
-                        newDocument5.SetText(diffDocument.GetText());
-                        newDocument5.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
+                        MainForm.DocumentTag libraryTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
+                        IDocumentTab newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
+                        newDocument.SetText(diffDocument.GetText());
+                        newDocument.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
                         libraryTag.FilePath = diffDocument.GetLeftFilePath();
                         libraryTag.IsChanged = true;
                         libraryTag.Description = this.ProfileCombo.Text;
                         libraryTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(libraryTag.FilePath);
-                        libraryTag.Document = newDocument5;
-                        tabControl2.SelectedTab.Tag = libraryTag;
+                        libraryTag.Document = newDocument;
+                        tabControl.SelectedTab.Tag = libraryTag;
                         // In these branches the active document and active tab are not reassigned
                         // and RegisterDocument is not called, unlike the other conversions.
                         this.documentTabs.Tabs.Remove(diffDocument.GetTab());
@@ -246,26 +246,26 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     }
                     if (diffDocument.GetOption() == DiffControl.DiffMode.MULTIMODE || diffDocument.GetOption() == DiffControl.DiffMode.TWOMODE)
                     {
-                        MainForm.DocumentTag modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
-                        IDocumentTab newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
-                        newDocument6.SetText(diffDocument.GetDocumentText());
-                        newDocument6.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
+                        MainForm.DocumentTag modeTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
+                        IDocumentTab newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetLeftFilePath()), this.documentTabs);
+                        newDocument.SetText(diffDocument.GetDocumentText());
+                        newDocument.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
                         modeTag.FilePath = diffDocument.GetLeftFilePath();
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
-                        modeTag.Document = newDocument6;
-                        tabControl2.SelectedTab.Tag = modeTag;
-                        newDocument6 = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetRightFilePath()), this.documentTabs);
-                        newDocument6.SetText(diffDocument.GetStatusText());
-                        newDocument6.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
-                        modeTag = (MainForm.DocumentTag)tabControl2.SelectedTab.Tag;
+                        modeTag.Document = newDocument;
+                        tabControl.SelectedTab.Tag = modeTag;
+                        newDocument = this.CreateUntitledDocumentTab(System.IO.Path.GetFileName(diffDocument.GetRightFilePath()), this.documentTabs);
+                        newDocument.SetText(diffDocument.GetStatusText());
+                        newDocument.SetUnsavedChanges(diffDocument.HasUnsavedChanges());
+                        modeTag = (MainForm.DocumentTag)tabControl.SelectedTab.Tag;
                         modeTag.FilePath = diffDocument.GetRightFilePath();
                         modeTag.IsChanged = true;
                         modeTag.Description = this.ProfileCombo.Text;
                         modeTag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(modeTag.FilePath);
-                        modeTag.Document = newDocument6;
-                        tabControl2.SelectedTab.Tag = modeTag;
+                        modeTag.Document = newDocument;
+                        tabControl.SelectedTab.Tag = modeTag;
                         this.documentTabs.Tabs.Remove(diffDocument.GetTab());
                         this.documentTabs.Refresh();
                         this.secondaryTabs.Refresh();
@@ -285,14 +285,14 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         {
             if (this.activeTab != null && this.activeDocument != null)
             {
-                string text = this.documentTabs.SelectedTab.Text;
-                text = StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(this.documentTabs.SelectedTab.Text) + StringResources.GetResourceString(-753123260);
+                string tabText = this.documentTabs.SelectedTab.Text;
+                tabText = StringResources.GetResourceString(-753118582) + System.IO.Path.GetFileName(this.documentTabs.SelectedTab.Text) + StringResources.GetResourceString(-753123260);
                 IDocumentTab oldDocument = this.activeDocument;
                 IDocumentTab newDocument;
                 MainForm.DocumentTag tag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                 if (this.activeDocument is EditorTab5)
                 {
-                    newDocument = this.CreateUntitledAlignedTabPage(text, this.documentTabs);
+                    newDocument = this.CreateUntitledAlignedTabPage(tabText, this.documentTabs);
                 }
                 else
                     return;
@@ -324,8 +324,8 @@ using TabControl = DevComponents.DotNetBar.TabControl;
             for (int i = this.documentTabs.Tabs.Count - 1; i >= 0; i--)
             {
                 TabItem tabItem = this.documentTabs.Tabs[i];
-                object obj = this.GetDocumentFromTab(tabItem);
-                if (obj is EditorTab5)
+                object document = this.GetDocumentFromTab(tabItem);
+                if (document is EditorTab5)
                 {
                     MainForm.NamedValue item = new MainForm.NamedValue();
                     MainForm.DocumentTag tag = (MainForm.DocumentTag)tabItem.Tag;
@@ -338,14 +338,14 @@ using TabControl = DevComponents.DotNetBar.TabControl;
             for (int j = this.secondaryTabs.Tabs.Count - 1; j >= 0; j--)
             {
                 TabItem secondaryItem = this.secondaryTabs.Tabs[j];
-                object obj = this.GetDocumentFromTab(secondaryItem);
-                if (obj is EditorTab5)
+                object document = this.GetDocumentFromTab(secondaryItem);
+                if (document is EditorTab5)
                 {
-                    MainForm.NamedValue item2 = new MainForm.NamedValue();
-                    MainForm.DocumentTag tag2 = (MainForm.DocumentTag)secondaryItem.Tag;
-                    item2.SetValue(tag2.FilePath);
-                    item2.SetName(System.IO.Path.GetFileName(tag2.FilePath));
-                    list.Add(item2);
+                    MainForm.NamedValue secondaryEntry = new MainForm.NamedValue();
+                    MainForm.DocumentTag secondaryTag = (MainForm.DocumentTag)secondaryItem.Tag;
+                    secondaryEntry.SetValue(secondaryTag.FilePath);
+                    secondaryEntry.SetName(System.IO.Path.GetFileName(secondaryTag.FilePath));
+                    list.Add(secondaryEntry);
                 }
             }
             return list.ToArray();
@@ -378,14 +378,14 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         {
             if (this.activeTab != null && this.activeDocument != null)
             {
-                string text = this.documentTabs.SelectedTab.Text;
+                string tabText = this.documentTabs.SelectedTab.Text;
                 MainForm.DocumentTag tag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                 IDocumentTab oldDocument = this.activeDocument;
                 GARDENOR.cSettings config = new GARDENOR.cSettings(StringResources.GetResourceString(-753123192));
-                // This call's result is discarded. Only the second read, stored in num, affects
+                // This call's result is discarded. Only the second read, stored in openMode, affects
                 // the behaviour.
                 config.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753089964), 4);
-                int num = config.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
+                int openMode = config.ReadInteger(StringResources.GetResourceString(-753090037), StringResources.GetResourceString(-753118459), 0);
                 EditorTab3 diffDocument = null;
                 TabControl tabControl = this.documentTabs;
                 // The comparison tab is created before the tag is changed. The updated copy is then
@@ -396,7 +396,7 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 tag.CreatedAt = System.IO.File.GetLastWriteTimeUtc(tag.FilePath);
                 tag.Document = diffDocument;
                 tabControl.SelectedTab.Tag = tag;
-                if (num == 3)
+                if (openMode == 3)
                 {
                     diffDocument.SetOption(DiffControl.DiffMode.LIBRARY);
                     diffDocument.SetNote(config.Path);
@@ -405,17 +405,17 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                     diffDocument.SetLeftSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123150), string.Empty));
                     diffDocument.SetRightSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123131), string.Empty));
                     diffDocument.SetCommonSectionPattern(config.ReadString(StringResources.GetResourceString(-753123165), StringResources.GetResourceString(-753123116), string.Empty));
-                    int num2 = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
-                    int num3 = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
+                    int recentStart = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104555), 0);
+                    int recentEnd = config.ReadInteger(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753104543), -1);
                     // Recent files are built from a template by substituting each index from the
                     // start value up to, but not including, the end value. For example, start 0
                     // and end 3 give indexes 0, 1 and 2. With the default end of -1 the loop does
                     // not run.
-                    for (int i = num2; i < num3; i++)
+                    for (int i = recentStart; i < recentEnd; i++)
                     {
-                        string text2 = config.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
-                        text2 = text2.Replace(StringResources.GetResourceString(-753123047), i.ToString());
-                        diffDocument.GetRecentFiles().Add(text2);
+                        string recentFile = config.ReadString(StringResources.GetResourceString(-753123097), StringResources.GetResourceString(-753123059), string.Empty);
+                        recentFile = recentFile.Replace(StringResources.GetResourceString(-753123047), i.ToString());
+                        diffDocument.GetRecentFiles().Add(recentFile);
                     }
                     diffDocument.SetHighlightPattern(config.ReadString(StringResources.GetResourceString(-753123050), StringResources.GetResourceString(-753092737), string.Empty));
                     // Loads the whole file from disk, so this can throw if the path no longer
@@ -514,14 +514,14 @@ using TabControl = DevComponents.DotNetBar.TabControl;
                 this.EndProcessing();
                 if (this.errorCount > 0)
                 {
-                    string text = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
+                    string errorMessage = string.Format(this.language.GetText(StringResources.GetResourceString(-753117122)), this.errorCount.ToString());
                     string caption = string.Format(this.language.GetText(StringResources.GetResourceString(-753123011)), string.Empty);
-                    MessageBox.Show(text, caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                    MessageBox.Show(errorMessage, caption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                     return;
                 }
-                string text2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), string.Empty);
-                string caption2 = string.Format(this.language.GetText(StringResources.GetResourceString(-753123011)), string.Empty);
-                MessageBox.Show(text2, caption2, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                string successMessage = string.Format(this.language.GetText(StringResources.GetResourceString(-753117085)), string.Empty);
+                string successCaption = string.Format(this.language.GetText(StringResources.GetResourceString(-753123011)), string.Empty);
+                MessageBox.Show(successMessage, successCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
 
         }
@@ -559,13 +559,13 @@ using TabControl = DevComponents.DotNetBar.TabControl;
         {
             if (this.activeTab != null && this.activeDocument != null)
             {
-                string text = this.documentTabs.SelectedTab.Text;
+                string tabText = this.documentTabs.SelectedTab.Text;
                 IDocumentTab oldDocument = this.activeDocument;
                 IDocumentTab newDocument;
                 MainForm.DocumentTag tag = (MainForm.DocumentTag)this.documentTabs.SelectedTab.Tag;
                 if (this.activeDocument is EditorTab5)
                 {
-                    newDocument = this.CreateUntitledAlignedTab(text, this.documentTabs);
+                    newDocument = this.CreateUntitledAlignedTab(tabText, this.documentTabs);
                 }
                 else
                     return;
