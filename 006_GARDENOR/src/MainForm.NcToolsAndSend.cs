@@ -8,7 +8,7 @@ using GARDENOR;
 
 public sealed partial class MainForm : Office2007RibbonForm {
     public static void NormalizeSettings(cSettings settings) {
-        string text = string.Empty;
+        string value = string.Empty;
         // Settings whose stored version is greater than 6 are taken as already migrated and left
         // untouched. A missing key reads as 0, so a file with no version stamp always runs the
         // migration.
@@ -19,94 +19,94 @@ public sealed partial class MainForm : Office2007RibbonForm {
         // Old files kept these options as text and newer ones keep an integer. Each value is
         // upper-cased before comparison, so the match ignores case. Text that matches no branch,
         // including an integer already written, is left exactly as stored.
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), string.Empty).ToUpper();
-        if(text == StringResources.GetResourceString(-753078959)) {
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), string.Empty).ToUpper();
+        if(value == StringResources.GetResourceString(-753078959)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 0);
         }
-        else if(text == StringResources.GetResourceString(-753118021)) {
+        else if(value == StringResources.GetResourceString(-753118021)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 4);
         }
-        else if(text == StringResources.GetResourceString(-753118025)) {
+        else if(value == StringResources.GetResourceString(-753118025)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 0);
         }
-        else if(text == StringResources.GetResourceString(-753078929)) {
+        else if(value == StringResources.GetResourceString(-753078929)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 1);
         }
-        else if(text == StringResources.GetResourceString(-753118012)) {
+        else if(value == StringResources.GetResourceString(-753118012)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 2);
         }
-        else if(text == StringResources.GetResourceString(-753117995)) {
+        else if(value == StringResources.GetResourceString(-753117995)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), 3);
         }
-        else if(text == StringResources.GetResourceString(-753117981)) {
+        else if(value == StringResources.GetResourceString(-753117981)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083319), -1);
         }
 
         // The same conversion from text to integer is done for a second key. Any unmatched value
         // is kept as it is.
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), string.Empty).ToUpper();
-        if(text == StringResources.GetResourceString(-753079026)) {
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), string.Empty).ToUpper();
+        if(value == StringResources.GetResourceString(-753079026)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), 0);
         }
-        else if(text == StringResources.GetResourceString(-753079016)) {
+        else if(value == StringResources.GetResourceString(-753079016)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), 1);
         }
-        else if(text == StringResources.GetResourceString(-753117967)) {
+        else if(value == StringResources.GetResourceString(-753117967)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753085441), 2);
         }
 
         // For this key the integers run in the opposite order to the branches: the first match
         // writes 2 and the last writes 0.
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), string.Empty).ToUpper();
-        if(text == StringResources.GetResourceString(-753117939)) {
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), string.Empty).ToUpper();
+        if(value == StringResources.GetResourceString(-753117939)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), 2);
         }
-        else if(text == StringResources.GetResourceString(-753117946)) {
+        else if(value == StringResources.GetResourceString(-753117946)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), 1);
         }
-        else if(text == StringResources.GetResourceString(-753118021)) {
+        else if(value == StringResources.GetResourceString(-753118021)) {
             settings.WriteInteger(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753083159), 0);
         }
 
         // This key stays a string. A matched old value is replaced by its new spelling, and
         // anything else is kept.
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), string.Empty).ToUpper();
-        if(text == StringResources.GetResourceString(-753117933)) {
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), string.Empty).ToUpper();
+        if(value == StringResources.GetResourceString(-753117933)) {
             settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753074399));
         }
-        else if(text == StringResources.GetResourceString(-753083730)) {
+        else if(value == StringResources.GetResourceString(-753083730)) {
             settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753079282));
         }
-        else if(text == StringResources.GetResourceString(-753083787)) {
+        else if(value == StringResources.GetResourceString(-753083787)) {
             settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753086458));
         }
-        else if(text == StringResources.GetResourceString(-753117905)) {
+        else if(value == StringResources.GetResourceString(-753117905)) {
             settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086456), StringResources.GetResourceString(-753079269));
         }
 
         // These five list keys are upper-cased and rewritten through QuoteEachItem. An empty value
         // is written back as empty. Because the whole migration runs once, wrapping already-quoted
         // items again is not a concern here.
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074367), string.Empty).ToUpper();
-        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074367), QuoteEachItem(text));
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074367), string.Empty).ToUpper();
+        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074367), QuoteEachItem(value));
 
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), string.Empty).ToUpper();
-        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), QuoteEachItem(text));
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), string.Empty).ToUpper();
+        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086445), QuoteEachItem(value));
 
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), string.Empty).ToUpper();
-        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), QuoteEachItem(text));
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), string.Empty).ToUpper();
+        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086386), QuoteEachItem(value));
 
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074370), string.Empty).ToUpper();
-        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074370), QuoteEachItem(text));
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074370), string.Empty).ToUpper();
+        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753074370), QuoteEachItem(value));
 
-        text = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086370), string.Empty).ToUpper();
-        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086370), QuoteEachItem(text));
+        value = settings.ReadString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086370), string.Empty).ToUpper();
+        settings.WriteString(StringResources.GetResourceString(-753095009), StringResources.GetResourceString(-753086370), QuoteEachItem(value));
 
         // The matched substring is removed from this path value before it is stored again. The
         // next key is overwritten without reading its old value.
-        text = settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234));
-        text = text.Replace(StringResources.GetResourceString(-753100275), string.Empty);
-        settings.WriteString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), text);
+        value = settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234));
+        value = value.Replace(StringResources.GetResourceString(-753100275), string.Empty);
+        settings.WriteString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), value);
         settings.WriteString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
 
         // Stamping the version as 8 makes every later call return at the guard, so the migration
@@ -131,14 +131,13 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return StringResources.GetResourceString(-753097239) + value + StringResources.GetResourceString(-753097224);
         }
 
-        string text = string.Empty;
+        string result = string.Empty;
         // The split is always on ',', whatever separator the check above looked for. Empty items
         // between two commas are still wrapped.
-        string[] array = value.Split(new char[] { ',' });
-        foreach(string item in array) {
-            text = text + StringResources.GetResourceString(-753097239) + item + StringResources.GetResourceString(-753097224);
+        foreach(string item in value.Split(new char[] { ',' })) {
+            result = result + StringResources.GetResourceString(-753097239) + item + StringResources.GetResourceString(-753097224);
         }
-        return text;
+        return result;
     }
 
     /// <summary>
@@ -152,10 +151,9 @@ public sealed partial class MainForm : Office2007RibbonForm {
 
         // The document text is passed to the worker, and its length is used in the Remove calls
         // below.
-        string text = this.activeDocument.GetText();
+        string source = this.activeDocument.GetText();
         this.BeginProcessing(this);
-        object[] value = new object[] { EditCommand.Expand, text };
-        this.worker.RunWorkerAsync(value);
+        this.worker.RunWorkerAsync(new object[] { EditCommand.Expand, source });
         // The UI thread pumps messages until the worker finishes, so the form keeps painting while
         // the work runs. Other handlers, including this one, can run again during the loop, so
         // code after it must not assume that nothing else happened.
@@ -199,10 +197,9 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetText();
+        string source = this.activeDocument.GetText();
         this.BeginProcessing(this);
-        object[] value = new object[] { EditCommand.Compress, text };
-        this.worker.RunWorkerAsync(value);
+        this.worker.RunWorkerAsync(new object[] { EditCommand.Compress, source });
         while(this.worker.IsBusy) {
             Application.DoEvents();
         }
@@ -230,13 +227,12 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetText();
+        string source = this.activeDocument.GetText();
         // errorCount is reset before the worker starts, because the worker adds to it and the
         // summary below depends on it.
         this.errorCount = 0;
         this.BeginProcessing(this);
-        object[] value = new object[] { EditCommand.ClearAscii, text };
-        this.worker.RunWorkerAsync(value);
+        this.worker.RunWorkerAsync(new object[] { EditCommand.ClearAscii, source });
         while(this.worker.IsBusy) {
             Application.DoEvents();
         }
@@ -281,12 +277,11 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetText();
+        string source = this.activeDocument.GetText();
         // The count is reset so that the message afterwards reflects only this run.
         this.errorCount = 0;
         this.BeginProcessing(this);
-        object[] value = new object[] { EditCommand.Capitalize, text };
-        this.worker.RunWorkerAsync(value);
+        this.worker.RunWorkerAsync(new object[] { EditCommand.Capitalize, source });
         while(this.worker.IsBusy) {
             Application.DoEvents();
         }
@@ -327,12 +322,11 @@ public sealed partial class MainForm : Office2007RibbonForm {
             return;
         }
 
-        string text = this.activeDocument.GetText();
+        string source = this.activeDocument.GetText();
         // The count is reset before the run for the same reason as in the other clean-ups.
         this.errorCount = 0;
         this.BeginProcessing(this);
-        object[] value = new object[] { EditCommand.RemoveEmpty, text };
-        this.worker.RunWorkerAsync(value);
+        this.worker.RunWorkerAsync(new object[] { EditCommand.RemoveEmpty, source });
         while(this.worker.IsBusy) {
             Application.DoEvents();
         }
@@ -404,12 +398,11 @@ public sealed partial class MainForm : Office2007RibbonForm {
             // The transfer starts only if a folder was chosen and confirmed in the browser. That
             // folder becomes the output root.
             if(browser.ShowWithMode(this, ListingBrowserForm.BrowseMode.Send) == DialogResult.OK) {
-                string[] sourceFiles = fileNames;
                 TransferDialog2 transferDialog = new TransferDialog2() {
                     appSettings = this.fileSettings,
                     Text = this.language.GetText(StringResources.GetResourceString(-753097843))
                 };
-                transferDialog.SetSourceFiles(sourceFiles);
+                transferDialog.SetSourceFiles(fileNames);
                 transferDialog.SetTargetPath(sourcePath);
                 transferDialog.SetOutputRoot(browser.GetCurrentPath());
                 transferDialog.currentFileLabel.Text = fileNames[0];
@@ -425,12 +418,11 @@ public sealed partial class MainForm : Office2007RibbonForm {
             selector.SetLastPath(Path.GetFileName(fileNames[0]));
             // As with mode 2, the transfer form opens only after a confirmed page selection.
             if(selector.ShowSelector(this, PageSelectorForm.SelectorMode.Send) == DialogResult.OK) {
-                string[] sourceFiles = fileNames;
                 FileTransferForm transferForm = new FileTransferForm() {
                     Settings = this.fileSettings,
                     Text = this.language.GetText(StringResources.GetResourceString(-753097843))
                 };
-                transferForm.SetSourceFiles(sourceFiles);
+                transferForm.SetSourceFiles(fileNames);
                 transferForm.SetRemoteRoot(sourcePath);
                 transferForm.SetRemoteFolder(selector.GetCurrentPath());
                 transferForm.CurrentFileLabel.Text = fileNames[0];
@@ -441,11 +433,10 @@ public sealed partial class MainForm : Office2007RibbonForm {
             }
         }
         else if(transferMode == 4) {
-            string[] sourceFiles = fileNames;
             TransferDialog transferDialog = new TransferDialog();
             transferDialog.Settings = this.fileSettings;
             transferDialog.Text = this.language.GetText(StringResources.GetResourceString(-753097843));
-            transferDialog.SetSourceFiles(sourceFiles);
+            transferDialog.SetSourceFiles(fileNames);
             transferDialog.SetDestinationName(sourcePath);
             // Mode 4 has no browse step, so a fixed target folder is set here.
             transferDialog.SetTargetFolder(StringResources.GetResourceString(-753094989));
@@ -496,12 +487,12 @@ public sealed partial class MainForm : Office2007RibbonForm {
         else
             if(transferMode == 1) {
             // The profile file path is built the same way as in EditDisplayName.
-            cIniFile.clsIniFile clsIniFile = new cIniFile.clsIniFile(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)) + StringResources.GetResourceString(-753132034));
+            cIniFile.clsIniFile profileIni = new cIniFile.clsIniFile(this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519)) + StringResources.GetResourceString(-753132034));
             ProgressForm progressForm = new ProgressForm();
             // The job id is taken from fileSettings and defaults to -1.
             progressForm.JobId2 = this.fileSettings.ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753077671), -1);
             progressForm.Message = Path.GetFileNameWithoutExtension(machineSettings.Path);
-            progressForm.OutputDirectory = clsIniFile.GetString(StringResources.GetResourceString(-753135104), StringResources.GetResourceString(-753117892), string.Empty);
+            progressForm.OutputDirectory = profileIni.GetString(StringResources.GetResourceString(-753135104), StringResources.GetResourceString(-753117892), string.Empty);
             progressForm.ConfigDirectory = this.settings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753137625), StringResources.GetResourceString(-753116519));
             progressForm.SourceFile = sourcePath;
             progressForm.DisplayName = fileName;
@@ -582,9 +573,9 @@ public sealed partial class MainForm : Office2007RibbonForm {
             }
         }
         else if(this.activeTab != null) {
-            DocumentTag documentTag2 = (DocumentTag)this.activeTab.Tag;
+            DocumentTag documentTag = (DocumentTag)this.activeTab.Tag;
             // Here the saved file is sent directly from its own path on disk.
-            this.SendFile(this.fileSettings, Path.GetFileName(documentTag2.FilePath), documentTag2.FilePath);
+            this.SendFile(this.fileSettings, Path.GetFileName(documentTag.FilePath), documentTag.FilePath);
         }
     }
 
