@@ -23,12 +23,12 @@ public sealed class FileBrowserForm3 : Form
 	/// </summary>
 	public static bool HasEntries(string backupName)
 	{
-		string[] array = AppPaths.GetSortedFileNames(new cSettings(AppPaths.GetDataPath() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
-		if (array == null)
+		string[] fileNames = AppPaths.GetSortedFileNames(new cSettings(AppPaths.GetDataPath() + backupName + StringResources.GetResourceString(-753103138)).ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty));
+		if (fileNames == null)
 		{
 			return false;
 		}
-		return array.Length != 0;
+		return fileNames.Length != 0;
 	}
 
 	private void LoadBackupList(string category)
@@ -48,25 +48,25 @@ public sealed class FileBrowserForm3 : Form
 		string[] files = Directory.GetFiles(AppPaths.GetDataPath(), category + StringResources.GetResourceString(-753103138));
 		foreach (string path in files)
 		{
-			cSettings cSettings = new cSettings(path);
+			cSettings machineSettings = new cSettings(path);
 			ListViewGroup listViewGroup = lv_backups.Groups.Add(Path.GetFileNameWithoutExtension(path), Path.GetFileNameWithoutExtension(path));
-			string @string = cSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
+			string folder = machineSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), string.Empty);
 			// A machine with no folder value, or one for which AppPaths.GetSortedFileNames returns null, still
 			// gets an empty group header.
-			if (!String.IsNullOrEmpty(@string))
+			if (!String.IsNullOrEmpty(folder))
 			{
-				string[] array = AppPaths.GetSortedFileNames(@string);
-				if (array != null)
+				string[] fileNames = AppPaths.GetSortedFileNames(folder);
+				if (fileNames != null)
 				{
-					foreach (string item in array)
+					foreach (string item in fileNames)
 					{
 						// The first column is the file's last write time as text, so
 						// lv_backups.Sort orders it as a string, not chronologically.
-						ListViewItem listViewItem = lv_backups.Items.Add(File.GetLastWriteTime(@string + StringResources.GetResourceString(-753104483) + item).ToString());
+						ListViewItem listViewItem = lv_backups.Items.Add(File.GetLastWriteTime(folder + StringResources.GetResourceString(-753104483) + item).ToString());
 						listViewItem.Group = listViewGroup;
 						listViewItem.SubItems.Add(item);
-						listViewItem.SubItems.Add(AppPaths.FormatFileSize(@string + StringResources.GetResourceString(-753104483) + item, true));
-						listViewItem.Tag = @string + StringResources.GetResourceString(-753104483) + item;
+						listViewItem.SubItems.Add(AppPaths.FormatFileSize(folder + StringResources.GetResourceString(-753104483) + item, true));
+						listViewItem.Tag = folder + StringResources.GetResourceString(-753104483) + item;
 					}
 				}
 			}
@@ -79,13 +79,13 @@ public sealed class FileBrowserForm3 : Form
 		string result;
 		try
 		{
-			frmDBDIR frmDBDIR = new frmDBDIR();
-			frmDBDIR.Mode = frmDBDIR.Modes.ModeDbdir;
-			frmDBDIR.DefaultMachine = group;
-			frmDBDIR.Filename = outputFile;
-			if (frmDBDIR.ShowDialog(this) == DialogResult.OK)
+			frmDBDIR picker = new frmDBDIR();
+			picker.Mode = frmDBDIR.Modes.ModeDbdir;
+			picker.DefaultMachine = group;
+			picker.Filename = outputFile;
+			if (picker.ShowDialog(this) == DialogResult.OK)
 			{
-				result = frmDBDIR.Filename;
+				result = picker.Filename;
 			}
 			else
 			{
@@ -96,9 +96,9 @@ public sealed class FileBrowserForm3 : Form
 		{
 			// Any failure while showing the picker is reported and returned as an empty string,
 			// which callers treat the same as a cancel.
-			string text = String.Format(String.Concat(StringResources.GetResourceString(-753093310), ex.Message), string.Empty);
+			string message = String.Format(String.Concat(StringResources.GetResourceString(-753093310), ex.Message), string.Empty);
 			string caption = String.Format(StringResources.GetResourceString(-753093277), string.Empty);
-			MessageBox.Show(text, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+			MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			result = string.Empty;
 		}
 		return result;
@@ -106,26 +106,26 @@ public sealed class FileBrowserForm3 : Form
 
 	private string SelectSaveFile(string outputFile, string currentMachine)
 	{
-		cSettings cSettings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
+		cSettings machineSettings = new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104483) + currentMachine + StringResources.GetResourceString(-753103138));
 		SaveFileDialog saveFileDialog = new SaveFileDialog();
 		try
 		{
-			string text = cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234)) + StringResources.GetResourceString(-753093221) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093230));
-			text = text + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093176)) + StringResources.GetResourceString(-753093203) + cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
-			saveFileDialog.Filter = text;
+			string filter = machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093234)) + StringResources.GetResourceString(-753093221) + machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753093230));
+			filter = filter + StringResources.GetResourceString(-753093203) + machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093176)) + StringResources.GetResourceString(-753093203) + machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093211), StringResources.GetResourceString(-753093154));
+			saveFileDialog.Filter = filter;
 		}
 		catch (ArgumentException)
 		{
 		}
 		// A filter value equal to the shared resource string is swapped for a fixed default
 		// extension instead of being used as is.
-		if (cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753103091)) == StringResources.GetResourceString(-753093154))
+		if (machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753103091)) == StringResources.GetResourceString(-753093154))
 		{
 			saveFileDialog.DefaultExt = StringResources.GetResourceString(-753093529);
 		}
 		else
 		{
-			saveFileDialog.DefaultExt = cSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753103091));
+			saveFileDialog.DefaultExt = machineSettings.ReadString(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753103125), StringResources.GetResourceString(-753103091));
 		}
 		saveFileDialog.FileName = Path.GetFileName(outputFile);
 		saveFileDialog.InitialDirectory = Path.GetDirectoryName(outputFile);
@@ -133,7 +133,7 @@ public sealed class FileBrowserForm3 : Form
 		// settings value.
 		if (String.IsNullOrEmpty(saveFileDialog.InitialDirectory))
 		{
-			saveFileDialog.InitialDirectory = cSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), StringResources.GetResourceString(-753105287));
+			saveFileDialog.InitialDirectory = machineSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753104392), StringResources.GetResourceString(-753105287));
 		}
 		if (saveFileDialog.ShowDialog() == DialogResult.OK)
 		{
@@ -150,43 +150,43 @@ public sealed class FileBrowserForm3 : Form
 		}
 		// Tag holds the full backup path set in LoadBackupList; the group's text is passed on as
 		// the machine name.
-		string text = lv_backups.SelectedItems[0].Tag.ToString();
-		string text2 = lv_backups.SelectedItems[0].Group.ToString();
+		string backupPath = lv_backups.SelectedItems[0].Tag.ToString();
+		string machineName = lv_backups.SelectedItems[0].Group.ToString();
 		// Setting value 2 routes the move through the frmDBDIR picker; any other value, including
 		// the default of 1 when the key is absent, uses the plain save dialog.
 		if (new cSettings(AppPaths.GetDataPath() + StringResources.GetResourceString(-753104504)).ReadInteger(StringResources.GetResourceString(-753104491), StringResources.GetResourceString(-753093144), 1) == 2)
 		{
-			string text3 = SelectDbDirFile(text, text2);
-			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
+			string targetPath = SelectDbDirFile(backupPath, machineName);
+			if (targetPath != string.Empty && !String.Equals(Path.GetFullPath(targetPath), Path.GetFullPath(backupPath), StringComparison.OrdinalIgnoreCase))
 			{
 				// Same replace sequence as the save-dialog branch: pass the existing target to
 				// AppPaths.KeepBackup first, then delete it, then move the backup in.
-				if (File.Exists(text3))
+				if (File.Exists(targetPath))
 				{
-					AppPaths.KeepBackup(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
-					File.Delete(text3);
+					AppPaths.KeepBackup(targetPath, Path.GetDirectoryName(targetPath) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
+					File.Delete(targetPath);
 				}
 				// A move, not a copy: the backup leaves its folder, so the list is reloaded to
 				// drop it.
-				File.Move(text, text3);
+				File.Move(backupPath, targetPath);
 				LoadBackupList(string.Empty);
 			}
 		}
 		else
 		{
-			string text3 = SelectSaveFile(text, text2);
-			if (text3 != string.Empty && !String.Equals(Path.GetFullPath(text3), Path.GetFullPath(text), StringComparison.OrdinalIgnoreCase))
+			string targetPath = SelectSaveFile(backupPath, machineName);
+			if (targetPath != string.Empty && !String.Equals(Path.GetFullPath(targetPath), Path.GetFullPath(backupPath), StringComparison.OrdinalIgnoreCase))
 			{
 				// Replacing an existing target: AppPaths.KeepBackup is handed the target path and a
 				// folder beside it, and only after that returns is the target deleted, so
 				// File.Move never finds a file already at the destination (it throws if one
 				// exists).
-				if (File.Exists(text3))
+				if (File.Exists(targetPath))
 				{
-					AppPaths.KeepBackup(text3, Path.GetDirectoryName(text3) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
-					File.Delete(text3);
+					AppPaths.KeepBackup(targetPath, Path.GetDirectoryName(targetPath) + StringResources.GetResourceString(-753093121), 10, false, string.Empty, false);
+					File.Delete(targetPath);
 				}
-				File.Move(text, text3);
+				File.Move(backupPath, targetPath);
 				LoadBackupList(string.Empty);
 			}
 		}
@@ -201,11 +201,11 @@ public sealed class FileBrowserForm3 : Form
 	/// Changes only the button caption; the list is left as it is. If no menu text matches, nothing
 	/// happens.
 	/// </summary>
-	public void SelectMachine(string arg)
+	public void SelectMachine(string machineName)
 	{
 		foreach (ToolStripItem toolStripItem in categoryBtn.DropDownItems)
 		{
-			if (toolStripItem.Text == arg)
+			if (toolStripItem.Text == machineName)
 			{
 				categoryBtn.Text = toolStripItem.Text;
 				return;
@@ -231,8 +231,7 @@ public sealed class FileBrowserForm3 : Form
 
 	private void categoryBtn_Click(object sender, EventArgs e)
 	{
-		string text = ((ToolStripItem)sender).Text;
-		categoryBtn.Text = text;
+		categoryBtn.Text = ((ToolStripItem)sender).Text;
 		LoadBackupList(((ToolStripItem)sender).Text);
 	}
 
@@ -303,8 +302,8 @@ public sealed class FileBrowserForm3 : Form
 				{
 					if (lv_backups.SelectedItems[0].Tag != null)
 					{
-						string position = lv_backups.SelectedItems[0].Tag.ToString();
-						textEditorControl1.LoadFile(position);
+						string path = lv_backups.SelectedItems[0].Tag.ToString();
+						textEditorControl1.LoadFile(path);
 						textEditorControl1.Visible = true;
 					}
 					SelectMachine(lv_backups.SelectedItems[0].Group.ToString());
