@@ -107,13 +107,13 @@ internal sealed class EditorTab2 : IDocumentTab
             // Turning AutoClearSelection off keeps the selection from being cleared by the caret
             // move below.
             this.GetEditor().ActiveTextAreaControl.TextArea.AutoClearSelection = false;
-            ICSharpCode.TextEditor.TextLocation textLocation = new ICSharpCode.TextEditor.TextLocation(0, 0);
+            ICSharpCode.TextEditor.TextLocation startPosition = new ICSharpCode.TextEditor.TextLocation(0, 0);
             ICSharpCode.TextEditor.TextLocation endPosition = this.GetEditor().ActiveTextAreaControl.
                 TextArea.Document.OffsetToPosition(this.GetEditor().ActiveTextAreaControl.TextArea.Document.TextLength);
             // SelectionCollection[0] is read only after HasSomethingSelected is true, so the index
             // is present.
             if (this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.HasSomethingSelected &&
-                this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == textLocation &&
+                this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == startPosition &&
                 this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].EndPosition == endPosition)
             {
                 return;
@@ -122,7 +122,7 @@ internal sealed class EditorTab2 : IDocumentTab
             // position. SetDesiredColumn then keeps vertical caret moves in that column.
             this.GetEditor().ActiveTextAreaControl.TextArea.Caret.Position =
                 this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.NextValidPosition(endPosition.Y);
-            this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(textLocation, endPosition);
+            this.GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(startPosition, endPosition);
             this.GetEditor().ActiveTextAreaControl.TextArea.SetDesiredColumn();
         }
     }
@@ -182,57 +182,57 @@ internal sealed class EditorTab2 : IDocumentTab
     public void SaveFile(string fileName)
     {
         string path = string.Empty;
-        string str2 = string.Empty;
-        string str3 = string.Empty;
-        string str4 = string.Empty;
+        string secondPath = string.Empty;
+        string thirdPath = string.Empty;
+        string fourthPath = string.Empty;
         // A '|' in fileName means it is an explicit path list. For example, "a.nc|b.nc" gives path
-        // a.nc and str2 b.nc, and leaves str3 and str4 empty. Parts after the fourth are ignored.
+        // a.nc and secondPath b.nc, and leaves thirdPath and fourthPath empty. Parts after the fourth are ignored.
         if (fileName.IndexOf('|') != -1)
         {
-            string[] strArray = fileName.Split(new char[] { '|' });
+            string[] parts = fileName.Split(new char[] { '|' });
             // Each longer branch reassigns all the earlier parts as well, so only the longest
             // match decides the result.
-            if (strArray.Length > 1)
+            if (parts.Length > 1)
             {
-                path = strArray[0];
-                str2 = strArray[1];
+                path = parts[0];
+                secondPath = parts[1];
             }
-            if (strArray.Length > 2)
+            if (parts.Length > 2)
             {
-                path = strArray[0];
-                str2 = strArray[1];
-                str3 = strArray[2];
+                path = parts[0];
+                secondPath = parts[1];
+                thirdPath = parts[2];
             }
-            if (strArray.Length > 3)
+            if (parts.Length > 3)
             {
-                path = strArray[0];
-                str2 = strArray[1];
-                str3 = strArray[2];
-                str4 = strArray[3];
+                path = parts[0];
+                secondPath = parts[1];
+                thirdPath = parts[2];
+                fourthPath = parts[3];
             }
         }
         else
         {
             // Without '|', the whole argument is ignored and the stored paths are reused.
             path = this.GetFirstFilePath();
-            str2 = this.GetSecondFilePath();
-            str3 = this.GetThirdFilePath();
-            str4 = this.GetFourthFilePath();
+            secondPath = this.GetSecondFilePath();
+            thirdPath = this.GetThirdFilePath();
+            fourthPath = this.GetFourthFilePath();
         }
         // Pane n is written only when GetPaneCount() is above n-1. With 2 visible panes, only path
-        // and str2 are written, and each written pane needs a usable path.
+        // and secondPath are written, and each written pane needs a usable path.
         System.IO.File.WriteAllText(path, this.GetFirstEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         if (this.GetPaneCount() > 1)
         {
-            System.IO.File.WriteAllText(str2, this.GetSecondEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(secondPath, this.GetSecondEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         if (this.GetPaneCount() > 2)
         {
-            System.IO.File.WriteAllText(str3, this.GetThirdEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(thirdPath, this.GetThirdEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         if (this.GetPaneCount() > 3)
         {
-            System.IO.File.WriteAllText(str4, this.GetFourthEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
+            System.IO.File.WriteAllText(fourthPath, this.GetFourthEditor().Text, System.Text.Encoding.GetEncoding(0x4e4));
         }
         // All four dirty flags are cleared, including panes that were not written.
         this.GetFirstEditor().IsDirty = false;
@@ -242,9 +242,9 @@ internal sealed class EditorTab2 : IDocumentTab
         // The paths are stored only after every write has finished. If a write throws, the
         // previous paths are kept.
         this.SetFirstFilePath(path);
-        this.SetSecondFilePath(str2);
-        this.SetThirdFilePath(str3);
-        this.SetFourthFilePath(str4);
+        this.SetSecondFilePath(secondPath);
+        this.SetThirdFilePath(thirdPath);
+        this.SetFourthFilePath(fourthPath);
     }
 
     /// <summary>
