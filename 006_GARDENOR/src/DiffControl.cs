@@ -797,25 +797,23 @@ public sealed class DiffControl : UserControl
 			Match mr = rt.Match(righttext);
 			if (ml.Success)
 			{
-				string m = ml.Value.ToString();
-				foreach (object obj in ml.Groups)
+				string leftValue = ml.Value.ToString();
+				foreach (Group group in ml.Groups)
 				{
-					Group group = (Group)obj;
-					m = group.Value.ToString();
+					leftValue = group.Value.ToString();
 				}
-				this.LeftMatches.Add(m);
+				this.LeftMatches.Add(leftValue);
 			}
 			if (mr.Success)
 			{
-				string m2 = mr.Value.ToString();
-				foreach (object obj2 in mr.Groups)
+				string rightValue = mr.Value.ToString();
+				foreach (Group group in mr.Groups)
 				{
-					Group group2 = (Group)obj2;
-					m2 = group2.Value.ToString();
+					rightValue = group.Value.ToString();
 				}
-				if (!string.IsNullOrEmpty(m2) && !this.LeftMatches.Contains(m2))
+				if (!string.IsNullOrEmpty(rightValue) && !this.LeftMatches.Contains(rightValue))
 				{
-					this.LeftMatches.Add(m2);
+					this.LeftMatches.Add(rightValue);
 				}
 			}
 		}
@@ -840,23 +838,21 @@ public sealed class DiffControl : UserControl
 			Match msecond = rsecond.Match(righttext);
 			if (mfirst.Success)
 			{
-				string m = mfirst.Value.ToString();
-				foreach (object obj in mfirst.Groups)
+				string leftToken = mfirst.Value.ToString();
+				foreach (Group group in mfirst.Groups)
 				{
-					Group group = (Group)obj;
-					m = group.Value.ToString();
+					leftToken = group.Value.ToString();
 				}
-				this.LeftTokens.Add(m);
+				this.LeftTokens.Add(leftToken);
 			}
 			if (msecond.Success)
 			{
-				string m2 = msecond.Value.ToString();
-				foreach (object obj2 in msecond.Groups)
+				string rightToken = msecond.Value.ToString();
+				foreach (Group group in msecond.Groups)
 				{
-					Group group2 = (Group)obj2;
-					m2 = group2.Value.ToString();
+					rightToken = group.Value.ToString();
 				}
-				this.RightTokens.Add(m2);
+				this.RightTokens.Add(rightToken);
 			}
 		}
 	}
@@ -1462,9 +1458,9 @@ public sealed class DiffControl : UserControl
 			}
 			if (this.Mode == DiffMode.Ini)
 			{
-				foreach (string teststring in this.LeftTokens)
+				foreach (string leftToken in this.LeftTokens)
 				{
-					if (new Regex(Regex.Escape(teststring)).Match(mytext).Success)
+					if (new Regex(Regex.Escape(leftToken)).Match(mytext).Success)
 					{
 						backgroundBrush = new SolidBrush(Color.Orange);
 						return;
@@ -1475,9 +1471,9 @@ public sealed class DiffControl : UserControl
 						return;
 					}
 				}
-				foreach (string teststring2 in this.RightTokens)
+				foreach (string rightToken in this.RightTokens)
 				{
-					if (new Regex(Regex.Escape(teststring2)).Match(mytext).Success)
+					if (new Regex(Regex.Escape(rightToken)).Match(mytext).Success)
 					{
 						backgroundBrush = new SolidBrush(Color.Orange);
 						return;
@@ -1796,22 +1792,22 @@ public sealed class DiffControl : UserControl
 			rLocation.Column = 0;
 			string lRow = this.leftText.Document.GetText(this.leftText.Document.GetLineSegment(lLocation.Line));
 			string rRow = this.rightText.Document.GetText(this.rightText.Document.GetLineSegment(rLocation.Line));
-			OptionsDialog2 tf2 = new OptionsDialog2();
-			tf2.SetInputText(tagName);
-			tf2.SetOptionState(1, this.leftText.Visible);
-			tf2.SetOptionState(2, this.rightText.Visible);
-			tf2.SetOptionState(3, false);
-			tf2.SetOptionState(4, false);
-			tf2.SetValueText(1, lRow);
-			tf2.SetValueText(2, rRow);
-			if (tf2.ShowDialog() == DialogResult.OK)
+			OptionsDialog2 tf = new OptionsDialog2();
+			tf.SetInputText(tagName);
+			tf.SetOptionState(1, this.leftText.Visible);
+			tf.SetOptionState(2, this.rightText.Visible);
+			tf.SetOptionState(3, false);
+			tf.SetOptionState(4, false);
+			tf.SetValueText(1, lRow);
+			tf.SetValueText(2, rRow);
+			if (tf.ShowDialog() == DialogResult.OK)
 			{
-				if (tf2.IsOptionChecked(1) && tf2.IsOptionChecked(2) && !tf2.IsOptionChecked(3) && !tf2.IsOptionChecked(4))
+				if (tf.IsOptionChecked(1) && tf.IsOptionChecked(2) && !tf.IsOptionChecked(3) && !tf.IsOptionChecked(4))
 				{
 					string leftInsert = string.Empty;
 					string rightInsert = string.Empty;
-					leftInsert = this.LeftInsertTemplate + StringResources.GetResourceString(-753093407) + tf2.GetInputText() + StringResources.GetResourceString(-753026832);
-					rightInsert = this.RightInsertTemplate + StringResources.GetResourceString(-753093407) + tf2.GetInputText() + StringResources.GetResourceString(-753026832);
+					leftInsert = this.LeftInsertTemplate + StringResources.GetResourceString(-753093407) + tf.GetInputText() + StringResources.GetResourceString(-753026832);
+					rightInsert = this.RightInsertTemplate + StringResources.GetResourceString(-753093407) + tf.GetInputText() + StringResources.GetResourceString(-753026832);
 					this.leftText.ActiveTextAreaControl.Document.Insert(this.leftText.ActiveTextAreaControl.Document.PositionToOffset(lLocation), leftInsert);
 					this.rightText.ActiveTextAreaControl.Document.Insert(this.rightText.ActiveTextAreaControl.Document.PositionToOffset(rLocation), rightInsert);
 					this.RefreshDiff();
@@ -1968,32 +1964,32 @@ public sealed class DiffControl : UserControl
 			{
 				return;
 			}
-			string item = this.lblStatus.Tag.ToString();
-			string item2 = item;
-			if (item.IndexOf(StringResources.GetResourceString(-753094989)) > 0)
+			string leftTag = this.lblStatus.Tag.ToString();
+			string rightTag = leftTag;
+			if (leftTag.IndexOf(StringResources.GetResourceString(-753094989)) > 0)
 			{
-				string[] parts = item.Split(new char[]
+				string[] parts = leftTag.Split(new char[]
 				{
 					'/'
 				});
 				if (parts.Length == 2)
 				{
-					item = parts[0];
-					item2 = parts[1];
+					leftTag = parts[0];
+					rightTag = parts[1];
 				}
 			}
-			int leftIndex = this.leftText.Text.IndexOf(item, 0, StringComparison.OrdinalIgnoreCase);
+			int leftIndex = this.leftText.Text.IndexOf(leftTag, 0, StringComparison.OrdinalIgnoreCase);
 			if (leftIndex != -1)
 			{
-				this.leftText.ActiveTextAreaControl.SelectionManager.SetSelection(this.leftText.Document.OffsetToPosition(leftIndex), this.leftText.Document.OffsetToPosition(leftIndex + item.Length));
-				this.leftText.ActiveTextAreaControl.Caret.Position = this.leftText.Document.OffsetToPosition(leftIndex + item.Length);
+				this.leftText.ActiveTextAreaControl.SelectionManager.SetSelection(this.leftText.Document.OffsetToPosition(leftIndex), this.leftText.Document.OffsetToPosition(leftIndex + leftTag.Length));
+				this.leftText.ActiveTextAreaControl.Caret.Position = this.leftText.Document.OffsetToPosition(leftIndex + leftTag.Length);
 				this.leftText.ActiveTextAreaControl.ScrollToCaret();
 			}
-			int rightIndex = this.rightText.Text.IndexOf(item2, 0, StringComparison.OrdinalIgnoreCase);
+			int rightIndex = this.rightText.Text.IndexOf(rightTag, 0, StringComparison.OrdinalIgnoreCase);
 			if (rightIndex != -1)
 			{
-				this.rightText.ActiveTextAreaControl.SelectionManager.SetSelection(this.rightText.Document.OffsetToPosition(rightIndex), this.rightText.Document.OffsetToPosition(rightIndex + item2.Length));
-				this.rightText.ActiveTextAreaControl.Caret.Position = this.rightText.Document.OffsetToPosition(rightIndex + item2.Length);
+				this.rightText.ActiveTextAreaControl.SelectionManager.SetSelection(this.rightText.Document.OffsetToPosition(rightIndex), this.rightText.Document.OffsetToPosition(rightIndex + rightTag.Length));
+				this.rightText.ActiveTextAreaControl.Caret.Position = this.rightText.Document.OffsetToPosition(rightIndex + rightTag.Length);
 				this.rightText.ActiveTextAreaControl.ScrollToCaret();
 			}
 		};
