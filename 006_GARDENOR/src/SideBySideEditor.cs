@@ -212,13 +212,13 @@ public sealed class SideBySideEditor : UserControl {
 	/// <summary>
 	/// Splits an array of lines and stores the sections in the matching editors.
 	/// </summary>
-	/// <param name="aray"></param>
+	/// <param name="lines"></param>
 	/// <returns></returns>
-	private int FillEditors(string[] aray) {
+	private int FillEditors(string[] lines) {
 		string sInfo = string.Empty;
 		int edit = 0;
 		bool fInfo = false;
-		foreach (String str in aray) {
+		foreach (String str in lines) {
 			if(AppPaths.ReadAddressInt('G', str) == 13 || 
 			   AppPaths.ReadAddressInt('G', str) == 14) {
 				int nDit = AppPaths.ReadAddressInt('G', str) - 12;
@@ -271,7 +271,7 @@ public sealed class SideBySideEditor : UserControl {
 	/// it opens. The return value is the highest section seen, 0 if there are no markers. Section
 	/// order in the input does not matter, because a later 13 switches back to the left buffer.
 	/// </summary>
-	private int SplitSections(string[] aray) {
+	private int SplitSections(string[] lines) {
 		string sInfo = string.Empty;
 		string eInfo = string.Empty;
 		int edit = 0;
@@ -280,7 +280,7 @@ public sealed class SideBySideEditor : UserControl {
 		// every load.
 		SetHeaderText(string.Empty);
 		
-		foreach (String str in aray) {
+		foreach (String str in lines) {
 			if (AppPaths.ReadAddressInt('G', str) == 13 || 
 			    AppPaths.ReadAddressInt('G', str) == 14) {
 				int nDit = 0; 
@@ -333,15 +333,15 @@ public sealed class SideBySideEditor : UserControl {
 		List<int> pDicValue = new List<int>(); 
 		
 		for(int i=0;i<parseTextEditor.Document.TotalNumberOfLines;i++) {
-			string text = string.Empty;
+			string line = string.Empty;
 			if(i < parseTextEditor.Document.TotalNumberOfLines) {
-				text = parseTextEditor.Document.GetText(parseTextEditor.Document.GetLineSegment(i));
+				line = parseTextEditor.Document.GetText(parseTextEditor.Document.GetLineSegment(i));
 				
 			} else {
-				text = string.Empty;
+				line = string.Empty;
 			}
 			
-			int bsInfo = AppPaths.ReadAddressInt('P', text);
+			int bsInfo = AppPaths.ReadAddressInt('P', line);
 			if(bsInfo != int.MaxValue) {
 				if(pDicValue.Contains(bsInfo)) {
 					pDicValue.Remove(bsInfo);
@@ -352,14 +352,14 @@ public sealed class SideBySideEditor : UserControl {
 		}
 
 		for(int i=0;i<generateTextEditor.Document.TotalNumberOfLines;i++) {
-			string text = string.Empty;
+			string line = string.Empty;
 			if(i < generateTextEditor.Document.TotalNumberOfLines) {
-				text = generateTextEditor.Document.GetText(generateTextEditor.Document.GetLineSegment(i));
+				line = generateTextEditor.Document.GetText(generateTextEditor.Document.GetLineSegment(i));
 			} else {
-				text = string.Empty;
+				line = string.Empty;
 			}
 			
-			int bsInfo = AppPaths.ReadAddressInt('P', text);
+			int bsInfo = AppPaths.ReadAddressInt('P', line);
 			if(bsInfo != int.MaxValue) {
 				if(pDicValue.Contains(bsInfo)) {
 					pDicValue.Remove(bsInfo);
@@ -523,8 +523,8 @@ public sealed class SideBySideEditor : UserControl {
 
 			if (foundInGenerate) {
 				for(int i=startLine; i < parseTextEditor.Document.TotalNumberOfLines; i++) {
-					string text = parseTextEditor.Document.GetText(parseTextEditor.Document.GetLineSegment(i));
-					if (AppPaths.ReadAddressInt('P', text) == matchNumber) {
+					string line = parseTextEditor.Document.GetText(parseTextEditor.Document.GetLineSegment(i));
+					if (AppPaths.ReadAddressInt('P', line) == matchNumber) {
 						if (i > targetLine) {
 							targetLine = i;
 						}
@@ -536,8 +536,8 @@ public sealed class SideBySideEditor : UserControl {
 
 			if (foundInParse) {
 				for(int i=startLine; i < generateTextEditor.Document.TotalNumberOfLines; i++) {
-					string text = generateTextEditor.Document.GetText(generateTextEditor.Document.GetLineSegment(i));
-					if (AppPaths.ReadAddressInt('P', text) == matchNumber) {
+					string line = generateTextEditor.Document.GetText(generateTextEditor.Document.GetLineSegment(i));
+					if (AppPaths.ReadAddressInt('P', line) == matchNumber) {
 						if (i > targetLine) {
 							targetLine = i;
 						}
@@ -581,23 +581,23 @@ public sealed class SideBySideEditor : UserControl {
 	}
 
 	/// <summary>
-	/// num is 1 or 2 depending on which editors are visible. The scrollbar width is shared equally,
+	/// columns is 1 or 2 depending on which editors are visible. The scrollbar width is shared equally,
 	/// so with 816 px, a 17 px bar and two editors, each editor gets 408 - 8 = 400 px.
 	/// </summary>
 	private void Control_Resize(object sender, EventArgs e) {
 		int width = this.Width;
-		int num = 1;
-		if(parseTextEditor.Visible) num = 1;
-		if(sectionCount > 1) num = 2;
+		int columns = 1;
+		if(parseTextEditor.Visible) columns = 1;
+		if(sectionCount > 1) columns = 2;
 		tailer1.Font = new System.Drawing.Font( parseTextEditor.Font.Name, parseTextEditor.Font.Size);
 		tailer0.Font = new System.Drawing.Font( parseTextEditor.Font.Name, parseTextEditor.Font.Size);
-		parseTextEditor.Width = width/num-vScrollBar1.Width/num;
-		generateTextEditor.Width = width/num-vScrollBar1.Width/num;
-		panel6.Width = width/num - vScrollBar1.Width/num;
-		panel7.Width = width/num - vScrollBar1.Width/num;
+		parseTextEditor.Width = width/columns-vScrollBar1.Width/columns;
+		generateTextEditor.Width = width/columns-vScrollBar1.Width/columns;
+		panel6.Width = width/columns - vScrollBar1.Width/columns;
+		panel7.Width = width/columns - vScrollBar1.Width/columns;
 		panel6.Height = tailer1.Height;
 		panel7.Height = tailer0.Height;
-		panel1.Width = width/num + 1;
+		panel1.Width = width/columns + 1;
 	}
 
 	/// <summary>
@@ -812,7 +812,7 @@ public sealed class SideBySideEditor : UserControl {
 		}
 	}
 
-	public void SetActiveEditor(TextEditorControl obj) {
+	public void SetActiveEditor(TextEditorControl editor) {
 		
 	}
 
