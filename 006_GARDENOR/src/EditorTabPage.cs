@@ -124,24 +124,24 @@ internal sealed class EditorTabPage : IDocumentTab
 			// caret moves.
 			GetEditor().ActiveTextAreaControl.TextArea.AutoClearSelection = false;
 
-			ICSharpCode.TextEditor.TextLocation cond1 = new ICSharpCode.TextEditor.TextLocation(0, 0);
+			ICSharpCode.TextEditor.TextLocation startPosition = new ICSharpCode.TextEditor.TextLocation(0, 0);
 			// The end of the document is the position of offset TextLength, so the selection runs
 			// from the first line to the last character.
-			ICSharpCode.TextEditor.TextLocation cond2 = GetEditor().ActiveTextAreaControl.TextArea.Document.OffsetToPosition(GetEditor( ).ActiveTextAreaControl.TextArea.Document.TextLength);
+			ICSharpCode.TextEditor.TextLocation endPosition = GetEditor().ActiveTextAreaControl.TextArea.Document.OffsetToPosition(GetEditor( ).ActiveTextAreaControl.TextArea.Document.TextLength);
 
 			// If the whole text is already selected, the method returns without moving the caret
 			// or extending the selection again.
 			if( GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.HasSomethingSelected &&
-				GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == cond1 &&
-				GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].EndPosition == cond2 )
+				GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].StartPosition == startPosition &&
+				GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.SelectionCollection[0].EndPosition == endPosition )
 			{
 				return;
 			}
 
 			// The caret is placed first at a valid position on the last line, then the selection
 			// is extended over the full range.
-			GetEditor().ActiveTextAreaControl.TextArea.Caret.Position = GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.NextValidPosition(cond2.Y);
-			GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(cond1, cond2);
+			GetEditor().ActiveTextAreaControl.TextArea.Caret.Position = GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.NextValidPosition(endPosition.Y);
+			GetEditor().ActiveTextAreaControl.TextArea.SelectionManager.ExtendSelection(startPosition, endPosition);
 			GetEditor().ActiveTextAreaControl.TextArea.SetDesiredColumn();
 		}
 	}
