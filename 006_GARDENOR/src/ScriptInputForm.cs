@@ -39,41 +39,41 @@ public sealed partial class ScriptInputForm : Form
 
 	public bool LoadFile(string cad)
 	{
-		string text = string.Empty;
+		string picturePath = string.Empty;
 		Text = Path.GetFileNameWithoutExtension(cad);
 		titleLabel.Text = Text;
 		fieldTextBoxes = new TextBox[50];
 		fieldLabels = new Label[50];
 		shortcutLabels = new Label[50];
 		scriptLines.AddRange(File.ReadAllLines(cad, Encoding.Default));
-		int num = 0;
-		foreach (string text2 in scriptLines)
+		int linesRead = 0;
+		foreach (string line in scriptLines)
 		{
-			num++;
+			linesRead++;
 			// The picture line starts with # too, so it is read before the first other # line ends
 			// the field list.
-			Match match = Regex.Match(text2.ToUpper(), "#PICTURE=(.*)");
-			if (text2.StartsWith("#") && !match.Success)
+			Match match = Regex.Match(line.ToUpper(), "#PICTURE=(.*)");
+			if (line.StartsWith("#") && !match.Success)
 			{
-				scriptLines.RemoveRange(0, num);
+				scriptLines.RemoveRange(0, linesRead);
 				break;
 			}
 			if (match.Success && !string.IsNullOrEmpty(match.Groups[1].Value))
 			{
-				text = Path.GetDirectoryName(cad) + "\\" + match.Groups[1].Value;
-				if (File.Exists(text))
+				picturePath = Path.GetDirectoryName(cad) + "\\" + match.Groups[1].Value;
+				if (File.Exists(picturePath))
 				{
 					try
 					{
 						pictureBox.Visible = true;
-						pictureBox.Load(text);
+						pictureBox.Load(picturePath);
 					}
 					catch (Exception)
 					{
 					}
 				}
 			}
-			match = Regex.Match(text2, "ED\\((\\d{1,5}),(.*?),(.*?),(.*?)\\)");
+			match = Regex.Match(line, "ED\\((\\d{1,5}),(.*?),(.*?),(.*?)\\)");
 			if (match.Success)
 			{
 				int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
@@ -110,7 +110,7 @@ public sealed partial class ScriptInputForm : Form
 			}
 			else
 			{
-				match = Regex.Match(text2, "E\\((\\d{1,5}),(.*?),(.*)\\)");
+				match = Regex.Match(line, "E\\((\\d{1,5}),(.*?),(.*)\\)");
 				if (match.Success)
 				{
 					int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
@@ -138,7 +138,7 @@ public sealed partial class ScriptInputForm : Form
 				}
 				else
 				{
-					match = Regex.Match(text2, "E\\((\\d{1,5}),(.*)\\)");
+					match = Regex.Match(line, "E\\((\\d{1,5}),(.*)\\)");
 					if (match.Success)
 					{
 						int fieldIndex = Convert.ToInt16(match.Groups[1].Value);
@@ -166,7 +166,7 @@ public sealed partial class ScriptInputForm : Form
 				}
 			}
 		}
-		if (text == string.Empty)
+		if (picturePath == string.Empty)
 		{
 			pictureBox.Visible = false;
 			Width = 502;
@@ -199,23 +199,23 @@ public sealed partial class ScriptInputForm : Form
 
 	private void PrintButton_Click(object sender, EventArgs e)
 	{
-		string[] array = BuildOutputs();
-		if (!string.IsNullOrEmpty(array[0]))
+		string[] outputs = BuildOutputs();
+		if (!string.IsNullOrEmpty(outputs[0]))
 		{
-			FirstOutput = array[0];
-			Clipboard.SetText(array[0]);
+			FirstOutput = outputs[0];
+			Clipboard.SetText(outputs[0]);
 		}
-		if (!string.IsNullOrEmpty(array[1]))
+		if (!string.IsNullOrEmpty(outputs[1]))
 		{
-			SecondOutput = array[1];
+			SecondOutput = outputs[1];
 		}
-		if (!string.IsNullOrEmpty(array[2]))
+		if (!string.IsNullOrEmpty(outputs[2]))
 		{
-			ThirdOutput = array[2];
+			ThirdOutput = outputs[2];
 		}
-		if (!string.IsNullOrEmpty(array[3]))
+		if (!string.IsNullOrEmpty(outputs[3]))
 		{
-			FourthOutput = array[3];
+			FourthOutput = outputs[3];
 		}
 		DialogResult = DialogResult.OK;
 		Close();
@@ -223,28 +223,28 @@ public sealed partial class ScriptInputForm : Form
 
 	private string[] BuildOutputs()
 	{
-		bool flag = true;
+		bool inCalculation = true;
 		bool ztrim = false;
-		int oFFSET_0 = 10;
-		int oFFSET_1 = 10;
-		int num = 0;
+		int offset0 = 10;
+		int offset1 = 10;
+		int precaret = 0;
 		int lineNumber = 0;
 		int outputIndex = 0;
 		string dec = ".";
-		string[] array = new string[4]
+		string[] outputs = new string[4]
 		{
 			string.Empty,
 			string.Empty,
 			string.Empty,
 			string.Empty
 		};
-		clsExpressionParser clsExpressionParser = new clsExpressionParser();
-		string[] array2 = new string[99];
+		clsExpressionParser parser = new clsExpressionParser();
+		string[] fieldTexts = new string[99];
 		for (int i = 0; i < fieldTextBoxes.Length; i++)
 		{
 			if (fieldTextBoxes[i] != null)
 			{
-				array2[i] = fieldTextBoxes[i].Text;
+				fieldTexts[i] = fieldTextBoxes[i].Text;
 			}
 		}
 		foreach (string item in scriptLines)
@@ -278,37 +278,36 @@ public sealed partial class ScriptInputForm : Form
 			{
 				if (StrNorm.IndexOf("#BE") != -1)
 				{
-					flag = true;
+					inCalculation = true;
 					ztrim = true;
 				}
-				if (!flag)
+				if (!inCalculation)
 				{
-					array[outputIndex] += FormatLine(StrNorm, ztrim);
+					outputs[outputIndex] += FormatLine(StrNorm, ztrim);
 					continue;
 				}
 				if (StrNorm.IndexOf("#KI") != -1)
 				{
-					flag = false;
+					inCalculation = false;
 					ztrim = false;
 					continue;
 				}
-				string input = StrNorm;
-				Match match = Regex.Match(input, "OFFSET_0=(\\d{1,4})", RegexOptions.IgnoreCase);
+				Match match = Regex.Match(StrNorm, "OFFSET_0=(\\d{1,4})", RegexOptions.IgnoreCase);
 				if (match.Success)
 				{
-					oFFSET_0 = Convert.ToInt32(match.Groups[1].Value);
-					StrNorm = Regex.Replace(input, "OFFSET_0=(\\d{1,4})", string.Empty);
+					offset0 = Convert.ToInt32(match.Groups[1].Value);
+					StrNorm = Regex.Replace(StrNorm, "OFFSET_0=(\\d{1,4})", string.Empty);
 				}
 				match = Regex.Match(StrNorm, "OFFSET_1=(\\d{1,4})", RegexOptions.IgnoreCase);
 				if (match.Success)
 				{
-					oFFSET_1 = Convert.ToInt32(match.Groups[1].Value);
+					offset1 = Convert.ToInt32(match.Groups[1].Value);
 					StrNorm = Regex.Replace(StrNorm, "OFFSET_1=(\\d{1,4})", string.Empty);
 				}
 				match = Regex.Match(StrNorm, "PRECARET=(\\d{1,4})", RegexOptions.IgnoreCase);
 				if (match.Success)
 				{
-					num = Convert.ToInt32(match.Groups[1].Value);
+					precaret = Convert.ToInt32(match.Groups[1].Value);
 					StrNorm = Regex.Replace(StrNorm, "PRECARET=(\\d{1,4})", string.Empty);
 				}
 				match = Regex.Match(StrNorm, "DEC=(\\d{1,4})", RegexOptions.IgnoreCase);
@@ -335,15 +334,15 @@ public sealed partial class ScriptInputForm : Form
 							if (match.Success)
 							{
 								int index = Convert.ToInt32(match.Groups[1].Value);
-								value = value.Replace("[" + match.Groups[1].Value + "]", array2[index]);
+								value = value.Replace("[" + match.Groups[1].Value + "]", fieldTexts[index]);
 							}
 						}
-						double constantValue = clsExpressionParser.ParseExpression(ref value, false);
-						if (clsExpressionParser.ConstExists(ref name))
+						double constantValue = parser.ParseExpression(ref value, false);
+						if (parser.ConstExists(ref name))
 						{
-							clsExpressionParser.RemoveConstant(ref name);
+							parser.RemoveConstant(ref name);
 						}
-						clsExpressionParser.AddConstant(ref name, ref constantValue);
+						parser.AddConstant(ref name, ref constantValue);
 						StrNorm = Regex.Replace(StrNorm, "C\\((E|ED)\\[(\\d{1,4})\\]=(.*)\\)", string.Empty, RegexOptions.IgnoreCase);
 						changed = true;
 					}
@@ -374,7 +373,7 @@ public sealed partial class ScriptInputForm : Form
 						{
 							name = fieldTextBoxes[Convert.ToInt32(name)].Text;
 						}
-						double fieldValue = clsExpressionParser.ParseExpression(ref name, false);
+						double fieldValue = parser.ParseExpression(ref name, false);
 						bool dropRest = true;
 						switch (comparison)
 						{
@@ -426,78 +425,78 @@ public sealed partial class ScriptInputForm : Form
 					{
 						continue;
 					}
-					string input2 = match.Groups[1].Value;
+					string expression = match.Groups[1].Value;
 					bool asInteger = false;
-					if (input2.StartsWith("#"))
+					if (expression.StartsWith("#"))
 					{
 						asInteger = true;
-						input2 = input2.Substring(1);
+						expression = expression.Substring(1);
 					}
-					for (match = Regex.Match(input2, "\\[(\\d{1,4})\\]"); match.Success; match = Regex.Match(input2, "\\[(\\d{1,4})\\]"))
+					for (match = Regex.Match(expression, "\\[(\\d{1,4})\\]"); match.Success; match = Regex.Match(expression, "\\[(\\d{1,4})\\]"))
 					{
 						int fieldIndex = Convert.ToInt32(match.Groups[1].Value);
-						string text = "E" + fieldIndex.ToString();
-						if (clsExpressionParser.ConstExists(ref text))
+						string constantName = "E" + fieldIndex.ToString();
+						if (parser.ConstExists(ref constantName))
 						{
-							clsExpressionParser.RemoveConstant(ref text);
+							parser.RemoveConstant(ref constantName);
 						}
-						double value2 = 0d;
-						NumberFormatInfo numberFormatInfo = new NumberFormatInfo();
-						numberFormatInfo.NumberDecimalSeparator = ".";
+						double parsedValue = 0d;
+						NumberFormatInfo dotFormat = new NumberFormatInfo();
+						dotFormat.NumberDecimalSeparator = ".";
 						NumberStyles style = NumberStyles.Any;
-						if (double.TryParse(fieldTextBoxes[fieldIndex].Text, out value2))
+						if (double.TryParse(fieldTextBoxes[fieldIndex].Text, out parsedValue))
 						{
-							clsExpressionParser.AddConstant(ref text, ref value2);
-							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
+							parser.AddConstant(ref constantName, ref parsedValue);
+							expression = expression.Replace("[" + match.Groups[1].Value + "]", constantName);
 						}
-						else if (double.TryParse(fieldTextBoxes[fieldIndex].Text, style, numberFormatInfo, out value2))
+						else if (double.TryParse(fieldTextBoxes[fieldIndex].Text, style, dotFormat, out parsedValue))
 						{
-							clsExpressionParser.AddConstant(ref text, ref value2);
-							input2 = input2.Replace("[" + match.Groups[1].Value + "]", text);
+							parser.AddConstant(ref constantName, ref parsedValue);
+							expression = expression.Replace("[" + match.Groups[1].Value + "]", constantName);
 						}
 						else
 						{
 							MessageBox.Show("[" + match.Groups[1].Value + "] formázás hiba!" + lineNumber, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-							input2 = input2.Replace("[" + match.Groups[1].Value + "]", string.Empty);
+							expression = expression.Replace("[" + match.Groups[1].Value + "]", string.Empty);
 						}
 					}
-					double result = clsExpressionParser.ParseExpression(ref input2, false);
-					string text2;
+					double result = parser.ParseExpression(ref expression, false);
+					string formattedResult;
 					if (asInteger)
 					{
-						text2 = ((int)result).ToString();
+						formattedResult = ((int)result).ToString();
 					}
 					else
 					{
-						NumberFormatInfo numberFormatInfo2 = new NumberFormatInfo();
-						numberFormatInfo2.NumberDecimalSeparator = dec;
+						NumberFormatInfo outputFormat = new NumberFormatInfo();
+						outputFormat.NumberDecimalSeparator = dec;
 						string format = "F";
-						for (int j = 0; j < num; j++)
+						for (int j = 0; j < precaret; j++)
 						{
 							format += "0";
 						}
-						text2 = result.ToString(format, numberFormatInfo2);
+						formattedResult = result.ToString(format, outputFormat);
 					}
 					Regex regex = new Regex("¤(.*?)¤");
-					StrNorm = regex.Replace(StrNorm, text2, 1);
+					StrNorm = regex.Replace(StrNorm, formattedResult, 1);
 					changed = true;
 				}
 				while (StrNorm.IndexOf("#SORKOZ") != -1)
 				{
-					StrNorm = StrNorm.Replace("#SORKOZ", oFFSET_0.ToString());
-					oFFSET_0 += oFFSET_1;
+					StrNorm = StrNorm.Replace("#SORKOZ", offset0.ToString());
+					offset0 += offset1;
 				}
-				array[outputIndex] += FormatLine(StrNorm, ztrim);
+				outputs[outputIndex] += FormatLine(StrNorm, ztrim);
 			}
 		}
 		for (int k = 0; k < 4; k++)
 		{
-			array[k] = array[k].Replace("$DATUM", DateTime.Now.ToShortDateString());
-			array[k] = array[k].Replace("$IDO", DateTime.Now.ToShortTimeString());
-			array[k] = array[k].Replace("$EV", DateTime.Now.Year.ToString());
-			array[k] = array[k].Replace("$HONAP", DateTime.Now.Month.ToString());
-			array[k] = array[k].Replace("$NAP", DateTime.Now.Day.ToString());
-			for (Match match = Regex.Match(array[k], "\\[(\\d{1,3})\\]"); match.Success; match = Regex.Match(array[k], "\\[(\\d{1,3})\\]"))
+			outputs[k] = outputs[k].Replace("$DATUM", DateTime.Now.ToShortDateString());
+			outputs[k] = outputs[k].Replace("$IDO", DateTime.Now.ToShortTimeString());
+			outputs[k] = outputs[k].Replace("$EV", DateTime.Now.Year.ToString());
+			outputs[k] = outputs[k].Replace("$HONAP", DateTime.Now.Month.ToString());
+			outputs[k] = outputs[k].Replace("$NAP", DateTime.Now.Day.ToString());
+			for (Match match = Regex.Match(outputs[k], "\\[(\\d{1,3})\\]"); match.Success; match = Regex.Match(outputs[k], "\\[(\\d{1,3})\\]"))
 			{
 				if (match.Success)
 				{
@@ -508,28 +507,28 @@ public sealed partial class ScriptInputForm : Form
 						{
 							if (fieldTextBoxes[fieldIndex] != null)
 							{
-								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", fieldTextBoxes[fieldIndex].Text);
+								outputs[k] = outputs[k].Replace("[" + match.Groups[1].Value + "]", fieldTextBoxes[fieldIndex].Text);
 							}
 							else
 							{
-								array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
+								outputs[k] = outputs[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
 							}
 						}
 						else
 						{
 							MessageBox.Show("Hiba a [" + match.Groups[1].Value + "] indexnél!" + lineNumber, "Barcode Hiba", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-							array[k] = array[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
+							outputs[k] = outputs[k].Replace("[" + match.Groups[1].Value + "]", string.Empty);
 						}
 					}
 				}
 			}
-			array[k] = array[k].Replace("pr", "[");
-			array[k] = array[k].Replace("fd", "]");
-			array[k] = array[k].Replace("$TIZED", "²");
-			array[k] = array[k].Replace("$HARMAD", "³");
-			array[k] = array[k].Replace(",", ".");
+			outputs[k] = outputs[k].Replace("pr", "[");
+			outputs[k] = outputs[k].Replace("fd", "]");
+			outputs[k] = outputs[k].Replace("$TIZED", "²");
+			outputs[k] = outputs[k].Replace("$HARMAD", "³");
+			outputs[k] = outputs[k].Replace(",", ".");
 		}
-		return array;
+		return outputs;
 	}
 
 	private void Field_KeyUp(object sender, KeyEventArgs e)
