@@ -280,9 +280,9 @@ public sealed partial class SettingsForm : Office2007Form {
 			return;
 		}
 		if (isDirty && lastSelectedIndex != -1 && lastSelectedIndex != ProfileCombo.SelectedIndex && lastSelectedIndex < ProfileCombo.Items.Count) {
-			String str = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
-			String str2 = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
-			if (MessageBox.Show(str, str2, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
+			String message = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
+			String caption = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
+			if (MessageBox.Show(message, caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
 				SaveSettings(ProfileCombo.Items[lastSelectedIndex].ToString());
 			}
 		}
@@ -569,10 +569,10 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// </summary>
 	private void OnNewProfileClick(object sender, EventArgs e) {
 		if (isDirty) {
-			String str = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
-			String str2 = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
+			String message = String.Format(language.GetText(StringResources.GetResourceString(-753074495 )), String.Empty);
+			String caption = String.Format(language.GetText(StringResources.GetResourceString(-753074464 )), String.Empty);
 
-			if (MessageBox.Show(str, str2, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
+			if (MessageBox.Show(message, caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes) {
 				SaveSettings(ProfileCombo.Items[lastSelectedIndex].ToString());
 				isDirty = false;
 			}
@@ -586,30 +586,30 @@ public sealed partial class SettingsForm : Office2007Form {
 			// template picked by GetTemplateIndex() values 0 to 7, with any other value keeping the default
 			// template.
 			if (s != String.Empty) {
-				String s2 = StringResources.GetResourceString(-753077492 );
+				String templateText = StringResources.GetResourceString(-753077492 );
 				if (profileDialog.GetTemplateIndex() == 0) {
-					s2 = StringResources.GetResourceString(-753077476 );
+					templateText = StringResources.GetResourceString(-753077476 );
 				} else {
 					if (profileDialog.GetTemplateIndex() == 1) {
-						s2 = StringResources.GetResourceString(-753077447 );
+						templateText = StringResources.GetResourceString(-753077447 );
 					} else {
 						if (profileDialog.GetTemplateIndex() == 2) {
-							s2 = StringResources.GetResourceString(-753077438 );
+							templateText = StringResources.GetResourceString(-753077438 );
 						} else {
 							if (profileDialog.GetTemplateIndex() == 3) {
-								s2 = StringResources.GetResourceString(-753077393 );
+								templateText = StringResources.GetResourceString(-753077393 );
 							} else {
 								if (profileDialog.GetTemplateIndex() == 4) {
-									s2 = StringResources.GetResourceString(-753077368 );
+									templateText = StringResources.GetResourceString(-753077368 );
 								} else {
 									if (profileDialog.GetTemplateIndex() == 5) {
-										s2 = StringResources.GetResourceString(-753077325 );
+										templateText = StringResources.GetResourceString(-753077325 );
 									} else {
 										if (profileDialog.GetTemplateIndex() == 6) {
-											s2 = StringResources.GetResourceString(-753077284);
+											templateText = StringResources.GetResourceString(-753077284);
 										} else {
 											if (profileDialog.GetTemplateIndex() == 7) {
-												s2 = StringResources.GetResourceString(-753077255 );
+												templateText = StringResources.GetResourceString(-753077255 );
 											}
 										}
 									}
@@ -619,7 +619,7 @@ public sealed partial class SettingsForm : Office2007Form {
 					}
 				}
 				// WriteAllText overwrites an existing profile of the same name without asking.
-				File.WriteAllText(AppPaths.GetDataPath() + s+ StringResources.GetResourceString(-753103138 ), s2);
+				File.WriteAllText(AppPaths.GetDataPath() + s+ StringResources.GetResourceString(-753103138 ), templateText);
 				LoadFileList(s);
 				SelectComboItem(ref ProfileCombo, s);
 				// Marked dirty so the user is prompted or can save immediately; the new file so
@@ -818,8 +818,8 @@ public sealed partial class SettingsForm : Office2007Form {
 				this.comboLineEnding.Items.Add(item);
 				// Reselects the item whose stored path equals the one SaveSettings wrote, so the
 				// saved choice survives a rebuild.
-				String s1 = settings.ReadString(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077713), String.Empty);
-				if (item.Value.ToString() == s1) {
+				String savedPath = settings.ReadString(StringResources.GetResourceString(-753076176 ), StringResources.GetResourceString(-753077713), String.Empty);
+				if (item.Value.ToString() == savedPath) {
 					this.comboLineEnding.Text = item.Text;
 				}
 			}
@@ -855,8 +855,8 @@ public sealed partial class SettingsForm : Office2007Form {
 	/// failure.
 	/// </summary>
 	private void OnPortNumberValidating(object sender, CancelEventArgs e) {
-		int num;
-		e.Cancel = !int.TryParse(this.clientIdText.Text, out num);
+		int portNumber;
+		e.Cancel = !int.TryParse(this.clientIdText.Text, out portNumber);
 		if (e.Cancel) {
 			this.clientIdText.BackColor = Color.Red;
 		} else {
