@@ -164,16 +164,16 @@ public sealed class ProfileEditorForm : DevComponents.DotNetBar.Office2007Form
 
 	private void LoadTemplate(string strTemplateName)
 	{
-		cIniFile.clsIniFile clsIniFile = new cIniFile.clsIniFile(AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456) + strTemplateName + StringResources.GetResourceString(-753088438));
-		txtSplitterField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088427), StringResources.GetResourceString(-753106389));
-		txtXField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088416), StringResources.GetResourceString(-753096716));
-		txtZField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088400), StringResources.GetResourceString(-753087733));
-		txtYField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088369), StringResources.GetResourceString(-753087733));
-		txtVecField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104555), StringResources.GetResourceString(-753088480));
-		txtUnitField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104543), StringResources.GetResourceString(-753088480));
-		txtDiaField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088355), StringResources.GetResourceString(-753087723));
-		txtTempField.Text = clsIniFile.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088339), string.Empty);
-		chkIsSolenoid.Checked = clsIniFile.GetBoolean(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088324), true);
+		cIniFile.clsIniFile templateIni = new cIniFile.clsIniFile(AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456) + strTemplateName + StringResources.GetResourceString(-753088438));
+		txtSplitterField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088427), StringResources.GetResourceString(-753106389));
+		txtXField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088416), StringResources.GetResourceString(-753096716));
+		txtZField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088400), StringResources.GetResourceString(-753087733));
+		txtYField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088369), StringResources.GetResourceString(-753087733));
+		txtVecField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104555), StringResources.GetResourceString(-753088480));
+		txtUnitField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104543), StringResources.GetResourceString(-753088480));
+		txtDiaField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088355), StringResources.GetResourceString(-753087723));
+		txtTempField.Text = templateIni.GetString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088339), string.Empty);
+		chkIsSolenoid.Checked = templateIni.GetBoolean(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088324), true);
 	}
 
 	private void buttonX4_Click(object sender, EventArgs e)
@@ -200,12 +200,12 @@ public sealed class ProfileEditorForm : DevComponents.DotNetBar.Office2007Form
 
 	private void ProfileEditorForm_Load(object sender, EventArgs e)
 	{
-		string text = AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456);
-		if (!Directory.Exists(text))
+		string templatesFolder = AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456);
+		if (!Directory.Exists(templatesFolder))
 		{
-			Directory.CreateDirectory(text);
+			Directory.CreateDirectory(templatesFolder);
 		}
-		string[] files = Directory.GetFiles(text);
+		string[] files = Directory.GetFiles(templatesFolder);
 		foreach (string path in files)
 		{
 			cmboCoordTempl.Items.Add(Path.GetFileNameWithoutExtension(path));
@@ -314,25 +314,25 @@ public sealed class ProfileEditorForm : DevComponents.DotNetBar.Office2007Form
 		// writes a file under that display text; later it is reached through the file branch, not
 		// the built-in case.
 		string defaultName = (cmboCoordTempl.SelectedItem != null) ? cmboCoordTempl.SelectedItem.ToString() : string.Empty;
-		string text2 = inputDialog.Prompt(StringResources.GetResourceString(-753088242), StringResources.GetResourceString(-753098238), StringResources.GetResourceString(-753088217), defaultName);
-		if (!string.IsNullOrEmpty(text2))
+		string templateName = inputDialog.Prompt(StringResources.GetResourceString(-753088242), StringResources.GetResourceString(-753098238), StringResources.GetResourceString(-753088217), defaultName);
+		if (!string.IsNullOrEmpty(templateName))
 		{
 			// Each key is written under the same section and key names LoadTemplate reads, so a
 			// saved template loads back into the same boxes. Keep the two lists in step when
 			// adding a field.
-			cIniFile.clsIniFile clsIniFile = new cIniFile.clsIniFile(AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456) + text2 + StringResources.GetResourceString(-753088438));
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088427), txtSplitterField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088416), txtXField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088400), txtZField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088369), txtYField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104555), txtVecField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104543), txtUnitField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088355), txtDiaField.Text);
-			clsIniFile.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088339), txtTempField.Text);
-			clsIniFile.WriteBoolean(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088324), chkIsSolenoid.Checked);
+			cIniFile.clsIniFile templateIni = new cIniFile.clsIniFile(AppPaths.GetConfigFolder() + StringResources.GetResourceString(-753088456) + templateName + StringResources.GetResourceString(-753088438));
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088427), txtSplitterField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088416), txtXField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088400), txtZField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088369), txtYField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104555), txtVecField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753104543), txtUnitField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088355), txtDiaField.Text);
+			templateIni.WriteString(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088339), txtTempField.Text);
+			templateIni.WriteBoolean(StringResources.GetResourceString(-753088423), StringResources.GetResourceString(-753088324), chkIsSolenoid.Checked);
 			// The name is appended even when a file of that name was already listed, so
 			// overwriting a template leaves a duplicate entry in the combo.
-			cmboCoordTempl.Items.Add(text2);
+			cmboCoordTempl.Items.Add(templateName);
 		}
 	}
 
@@ -456,8 +456,8 @@ public sealed class ProfileEditorForm : DevComponents.DotNetBar.Office2007Form
 		rdAutoCoords.UseVisualStyleBackColor = false;
 		rdAutoCoords.CheckedChanged += delegate
 		{
-			GARDENOR.cSettings cSettings = new GARDENOR.cSettings(SettingsPath);
-			txtCoordPath.Text = cSettings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753088280), StringResources.GetResourceString(-753088257));
+			GARDENOR.cSettings settings = new GARDENOR.cSettings(SettingsPath);
+			txtCoordPath.Text = settings.ReadString(StringResources.GetResourceString(-753104426), StringResources.GetResourceString(-753088280), StringResources.GetResourceString(-753088257));
 		};
         rdManualCoords.AutoSize = true;
         rdManualCoords.BackColor = System.Drawing.Color.Transparent;
