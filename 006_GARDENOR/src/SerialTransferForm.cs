@@ -208,9 +208,9 @@ public class SerialTransferForm : Form
 		}
 		catch (Exception ex)
 		{
-			string text = string.Format(language.GetText(StringResources.GetResourceString(-753083084)) + ex.Message, string.Empty);
+			string message = string.Format(language.GetText(StringResources.GetResourceString(-753083084)) + ex.Message, string.Empty);
 			string caption = string.Format(language.GetText(StringResources.GetResourceString(-753083027)), string.Empty);
-			MessageBox.Show(text, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+			MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			return false;
 		}
 		try
@@ -227,11 +227,11 @@ public class SerialTransferForm : Form
 			}
 			UpdateLineStatus();
 		}
-		catch (Exception ex2)
+		catch (Exception ex)
 		{
-			string text2 = string.Format(language.GetText(StringResources.GetResourceString(-753135270)) + ex2.Message, string.Empty);
-			string caption2 = string.Format(language.GetText(StringResources.GetResourceString(-753135258)), string.Empty);
-			MessageBox.Show(text2, caption2, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+			string message = string.Format(language.GetText(StringResources.GetResourceString(-753135270)) + ex.Message, string.Empty);
+			string caption = string.Format(language.GetText(StringResources.GetResourceString(-753135258)), string.Empty);
+			MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			return false;
 		}
 		return true;
@@ -293,9 +293,9 @@ public class SerialTransferForm : Form
 		}
 		catch (Exception ex)
 		{
-			string text = string.Format(language.GetText(StringResources.GetResourceString(-753135190)) + ex.Message, string.Empty);
+			string message = string.Format(language.GetText(StringResources.GetResourceString(-753135190)) + ex.Message, string.Empty);
 			string caption = string.Format(language.GetText(StringResources.GetResourceString(-753077886)), string.Empty);
-			MessageBox.Show(text, caption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			MessageBox.Show(message, caption, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 		}
 		mode = TransferMode.Idle;
 		return true;
@@ -535,17 +535,17 @@ public class SerialTransferForm : Form
 			Invoke(handler, value);
 			return;
 		}
-		string text = TailLabel.Tag + value;
+		string tail = TailLabel.Tag + value;
 		int index = 0;
-		index = text.IndexOf('\n');
-		text = text.Replace(StringResources.GetResourceString(-753093384), string.Empty);
+		index = tail.IndexOf('\n');
+		tail = tail.Replace(StringResources.GetResourceString(-753093384), string.Empty);
 		if (index > 0)
 		{
-			value = text.Substring(index);
+			value = tail.Substring(index);
 		}
 		else
 		{
-			value = text;
+			value = tail;
 		}
 		if (value.Length > 100)
 		{
@@ -1077,7 +1077,7 @@ public class SerialTransferForm : Form
 	private void InitializeComponent()
 	{
 		components = new Container();
-		ComponentResourceManager componentResourceManager = new ComponentResourceManager(typeof(SerialTransferForm));
+		ComponentResourceManager resources = new ComponentResourceManager(typeof(SerialTransferForm));
 		TimeValueLabel = new Label();
 		PortValueLabel = new Label();
 		TitleLabel = new Label();
@@ -1226,7 +1226,7 @@ public class SerialTransferForm : Form
 			}
 		};
 		HeaderPanel.BackColor = SystemColors.ActiveCaption;
-		HeaderPanel.BackgroundImage = (Image)componentResourceManager.GetObject(StringResources.GetResourceString(-753098108));
+		HeaderPanel.BackgroundImage = (Image)resources.GetObject(StringResources.GetResourceString(-753098108));
 		HeaderPanel.BackgroundImageLayout = ImageLayout.Stretch;
 		HeaderPanel.Controls.Add(disabledButton);
 		HeaderPanel.Controls.Add(spareButton);
