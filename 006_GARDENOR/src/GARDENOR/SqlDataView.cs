@@ -728,16 +728,16 @@ namespace GARDENOR
 		private void OnRemoveClick(object sender,System.EventArgs e)
 		{
 			string name = string.Empty;
-            string extens = string.Empty;
+            string linkKey = string.Empty;
            // Removal needs an active list; it returns if no item is selected or the item's LinkKey
            // is empty.
            if (activeListView.SelectedItems!=null && activeListView.SelectedItems.Count > 0)
            {
                name = activeListView.SelectedItems[0].Text;
-               extens = ((LinkedFile)activeListView.SelectedItems[0].Tag).LinkKey;
+               linkKey = ((LinkedFile)activeListView.SelectedItems[0].Tag).LinkKey;
 
            }
-           if (string.IsNullOrEmpty(extens))
+           if (string.IsNullOrEmpty(linkKey))
            {
                return;
            }
@@ -773,8 +773,8 @@ namespace GARDENOR
 		{
            if (activeListView.SelectedItems!=null && activeListView.SelectedItems.Count > 0)
            {
-               string extens = ((LinkedFile)activeListView.SelectedItems[0].Tag).LinkKey;
-			   SQLDir.clsFunctions.ShowFileProperties(frmSQLDIR.ConstToFilename(extens, OwnerKey));
+               string linkKey = ((LinkedFile)activeListView.SelectedItems[0].Tag).LinkKey;
+			   SQLDir.clsFunctions.ShowFileProperties(frmSQLDIR.ConstToFilename(linkKey, OwnerKey));
            }
 		}
 
