@@ -208,12 +208,12 @@ Public Class CAlderiaUpdate
         pos = 0
         Do
             ' The loop ends once a read returns fewer than 128 bytes, so a file whose length is a
-            ' multiple of 128 ends with one more block that reads 0 bytes.
+            ' multiple of 128 ends with one more block that reads 0 bytes and carries no data.
             bytesRead = FileStream.Read(bufferArray, 0, 128)
             ' Progress advances by 128 per block, not by the bytes read. A 300-byte file reports
             ' 128, 256 and 384.
             pos = pos + 128
-            BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray)
+            BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray, 0, bytesRead)
             retries = 0
 
 
@@ -330,6 +330,7 @@ RETRYDHCP:
         pos = 0
         Do
             bytesRead = FileStream.Read(bufferArray, 0, 128)
+            If bytesRead = 0 Then Exit Do
             pos = pos + 128
             BuffS = System.Text.Encoding.GetEncoding(1252).GetString(bufferArray)
             retries = 0

@@ -33,11 +33,13 @@ Public Class AlderiaTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub FirmwareUploadedAndUnitRebooted()
+    <Theory>
+    <InlineData(300, 384)>
+    <InlineData(256, 256)>
+    Public Sub FirmwareUploadedAndUnitRebooted(ByVal iLength As Integer, ByVal iSent As Integer)
         Using device As New AlderiaDevice.AlderiaDevice(DeviceIp, DeviceMac)
             Dim file As String = Path.GetTempFileName
-            Dim data = TempImage(300)
+            Dim data = TempImage(iLength)
             IO.File.WriteAllBytes(file, data)
             Dim upd As New CAlderiaUpdate
             Dim finished As Boolean = False
@@ -49,18 +51,20 @@ Public Class AlderiaTests
             IO.File.Delete(file)
             Assert.True(ok)
             Assert.True(finished)
-            Assert.Equal(384, device.Image.Length)
-            Assert.Equal(data, device.Image.Take(300).ToArray)
+            Assert.Equal(iSent, device.Image.Length)
+            Assert.Equal(data, device.Image.Take(iLength).ToArray)
             Assert.True(device.SessionEnded)
             Assert.Equal(1, device.Reboots)
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ApplicationUploaded()
+    <Theory>
+    <InlineData(200)>
+    <InlineData(256)>
+    Public Sub ApplicationUploaded(ByVal iLength As Integer)
         Using device As New AlderiaDevice.AlderiaDevice(DeviceIp, DeviceMac)
             Dim file As String = Path.GetTempFileName
-            Dim data = TempImage(200)
+            Dim data = TempImage(iLength)
             IO.File.WriteAllBytes(file, data)
             Dim upd As New CAlderiaUpdate
             upd.TargetMac = DeviceMac
@@ -69,7 +73,7 @@ Public Class AlderiaTests
             upd.Close()
             IO.File.Delete(file)
             Assert.True(ok)
-            Assert.Equal(data, device.Image.Take(200).ToArray)
+            Assert.Equal(data, device.Image)
             Assert.Equal(1, device.Reboots)
         End Using
     End Sub
