@@ -205,6 +205,7 @@ Public Class CAlderiaUpdate
             End If
         End While
         FileStream = IO.File.OpenRead(sFilename)
+        actSendSequence = 0
         pos = 0
         Do
             ' The loop ends once a read returns fewer than 128 bytes, so a file whose length is a
