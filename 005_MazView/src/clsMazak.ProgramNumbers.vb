@@ -34,8 +34,8 @@ Partial Public Class clsMazak
 
                 ' T1 holds a single table on the first examined line. It has 16 entries of 4
                 ' characters each, starting at position 2: a 2-digit hex start value followed by a
-                ' 2-digit hex end value. An entry is listed when either value is not "00", and its
-                ' program number is its position in the table, from 1 to 16.
+                ' 2-digit hex end value. An entry is listed when either value is not "00" and both
+                ' read as hex, and its program number is its position in the table, from 1 to 16.
                 If eMazakType = cMazTypes.T1 Then
                     For i As Integer = 0 To 15
                         strHex = Mid(line, i * 4 + 2, 2)
@@ -56,10 +56,10 @@ Partial Public Class clsMazak
                                 ProgramString(iCurProg) = sProgramString
                                 Dates(iCurProg) = sDate
                                 Sizes(iCurProg) = sSize
+                                iCurProg = iCurProg + 1
                             Catch ex As Exception
 
                             End Try
-                            iCurProg = iCurProg + 1
                         End If
                     Next
                     ' T1 returns after the first examined line. Any later lines are never read.
