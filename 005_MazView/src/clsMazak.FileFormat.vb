@@ -264,7 +264,8 @@ Partial Public Class clsMazak
 
     ''' <summary>
     ''' True means no exception escaped. NOT_VALID and converters that catch their own errors still
-    ''' return True. CheckFileFormat runs outside the Try, so its own exceptions propagate.
+    ''' return True; a format with no converter here returns False. CheckFileFormat runs outside the
+    ''' Try, so its own exceptions propagate.
     ''' </summary>
     Public Shared Function ConvertMazakProg(Filename As String, NewName As String) As Boolean
         Dim MazakFormat As cMazFormat = CheckFileFormat(Filename)
@@ -310,6 +311,8 @@ Partial Public Class clsMazak
                     File.Copy(Filename, NewName, True)
                 Case cMazFormat.NOT_VALID
 
+                Case Else
+                    Return False
             End Select
         Catch ex As Exception
             Return False

@@ -56,6 +56,32 @@ Public Class MazakTests
         Assert.Equal(F.C_FORMAT_UNKNOWN, clsMazak.CheckFileFormat(Data("missing.maz")))
     End Sub
 
+    <Theory>
+    <InlineData(".maz", "(C)[]{13}{13}{10}{12}{13}{13}{10}{2}{HDR}{3}00{4}{13}{13}{10}")>
+    <InlineData(".txt", "TAPE_MARK{10}{10}{10}{10}{10}{10}{10}{10}{10}{10}")>
+    Public Sub FormatWithoutConverterIsNotConverted(ByVal sExt As String, ByVal sText As String)
+        Dim f As String = Make(sExt, sText)
+        Try
+            Assert.False(clsMazak.ConvertMazakProg(f, f & ".out"))
+            Assert.False(File.Exists(f & ".out"))
+        Finally
+            File.Delete(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShortT1TableListsOnlyItsEntries()
+        Dim f As String = Make(".txt", "X0A1E{13}{10}")
+        Try
+            Dim nums() As String = Nothing, names() As String = Nothing, sizes() As String = Nothing, dates() As String = Nothing
+            Assert.Equal(1, New clsMazak().GetProgramNumbers(f, clsMazak.cMazTypes.T1, nums, names, sizes, dates))
+            Assert.Equal({"1"}, nums)
+            Assert.Equal({"20"}, sizes)
+        Finally
+            File.Delete(f)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Runs the work and closes each message box that it shows, so that a failed conversion fails
     ''' the test instead of waiting; returns how many were closed.
