@@ -17,8 +17,7 @@ Public Class ScriptInterpreter
     ''' </summary>
     Private Vars(-1) As Var_list
     ''' <summary>
-    ''' A label is recorded only when its line is executed, so GOTO can reach only labels already
-    ''' passed.
+    ''' A label is recorded when its line is executed, or when a GOTO finds it in a later line.
     ''' </summary>
     Private Labels(-1) As Label_list
     Private Funcs As New ArrayList
@@ -1031,7 +1030,15 @@ ThisLine:
 
                         Case "GOTO"
                             Dim label As String = GetToken(sLine)
+                            ' A label further down is recorded from the first later line that
+                            ' starts with it, as if that line had run; one recorded before wins.
+                            Dim arrLines() As String = Split(sLines, vbCrLf)
+                            For i As Integer = LineNum To arrLines.Length - 1
+                                TokenPos = 1
+                                If UCase(GetToken(arrLines(i))) = UCase(label).TrimEnd(":"c) & ":" Then AddLabel(label, i + 1) : Exit For
+                            Next
                             LineNum = LabelToNum(label)
+                            If bErr Then Return False
                         ' "IF cond THEN stmt" runs stmt on the same line. Without a statement, a
                         ' false condition skips lines up to the first END IF. There is no nesting
                         ' or ELSE.

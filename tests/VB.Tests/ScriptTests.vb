@@ -71,4 +71,15 @@ Public Class ScriptTests
         Assert.Equal({"MISSING_FUNCTION@2"}, errs)
     End Sub
 
+    <Fact>
+    Public Sub GotoJumpsForwardAndStopsOnAMissingLabel()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript(String.Join(vbCrLf, "GOTO SKIP", "REPORT(""A"")", "SKIP:", "REPORT(""B"")"), errs)
+        Assert.Empty(errs)
+        Assert.Equal({"B"}, r)
+        r = RunScript(String.Join(vbCrLf, "GOTO NOWHERE", "REPORT(""A"")"), errs)
+        Assert.Empty(r)
+        Assert.Equal({"MISSING_LABEL@1"}, errs)
+    End Sub
+
 End Class
