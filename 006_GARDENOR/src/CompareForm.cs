@@ -241,12 +241,19 @@ public sealed class CompareForm : DevComponents.DotNetBar.Office2007Form
 
         try
         {
-            for (; idx1 < rchtbxTNCOriginal.Document.TotalNumberOfLines && idx1 < lines; idx1++)
+            for (; (idx1 < rchtbxTNCOriginal.Document.TotalNumberOfLines || idx1 < tbxTNCCompare.Document.TotalNumberOfLines) && idx1 < lines; idx1++)
             {
                 // The maximum was taken before any lines were inserted, so idx1 can pass it.
                 // Math.Min keeps the value in range, because a ProgressBar throws on out-of-range
                 // values.
                 progressBar1.Value = Math.Min(idx1, progressBar1.Maximum);
+
+                // A file that has run out of lines gets an empty one, so the other file's
+                // remaining lines are compared and counted too.
+                if (idx1 >= rchtbxTNCOriginal.Document.TotalNumberOfLines)
+                    rchtbxTNCOriginal.Document.Insert(rchtbxTNCOriginal.Document.TextLength, "\n");
+                if (idx1 >= tbxTNCCompare.Document.TotalNumberOfLines)
+                    tbxTNCCompare.Document.Insert(tbxTNCCompare.Document.TextLength, "\n");
 
                 // The marker and placeholder insertions grow the documents during the loop, so the
                 // line count is re-read on every pass instead of being cached.

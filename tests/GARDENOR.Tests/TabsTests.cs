@@ -460,6 +460,9 @@ public class TabsTests
         // A line only on the left gets a placeholder on the right.
         Tuple<string, string, List<int>> missing = Compare("A\nB\nC\n", "A\nC\n", null);
         Assert.Equal("A\n//---\nC\n", missing.Item2);
+        // A line past the other file's end is compared and marked too, on either side.
+        Assert.Equal(new List<int> { 1 }, Compare("A\nB", "A", null).Item3);
+        Assert.Equal(new List<int> { 1 }, Compare("A", "A\nB", null).Item3);
         // With expandChar, the $M127/$M128 markers do not count as a change.
         Tuple<string, string, List<int>> expanded = Compare("A$M127\nB\n", "A\nX\n", "expandChar");
         Assert.Equal(new List<int> { 1 }, expanded.Item3);
