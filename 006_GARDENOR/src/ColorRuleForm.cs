@@ -382,14 +382,14 @@ public sealed class ColorRuleForm : Form {
 	}
 
 	/// <summary>
-	/// Pattern rows carry an empty data cell at index 1, so the pattern column indexes are one
-	/// higher than the command ones.
+	/// Pattern rows carry the data cell at index 1, so the pattern column indexes are one higher
+	/// than the command ones.
 	/// </summary>
 	private void OnPatternAdd(object sender, EventArgs e) {
 		RuleDialog dialog = new RuleDialog(RuleDialogMode.Pattern);
 		if (dialog.ShowDialog() == DialogResult.OK) {
 			ListViewItem item = new ListViewItem(dialog.GetName());
-			ListViewItem.ListViewSubItem subItem = new ListViewItem.ListViewSubItem(item, string.Empty);
+			ListViewItem.ListViewSubItem subItem = new ListViewItem.ListViewSubItem(item, dialog.GetData());
 			item.SubItems.Add(subItem);
 			subItem = new ListViewItem.ListViewSubItem(item, StringResources.GetResourceString(-753103681));
 			subItem.BackColor = dialog.GetBackColor();

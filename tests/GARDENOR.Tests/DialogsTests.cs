@@ -367,11 +367,14 @@ public class DialogsTests : IDisposable
             {
                 form.Show();
                 typeof(ColorRuleForm).GetMethod("OnCommandAdd", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { form, EventArgs.Empty });
+                typeof(ColorRuleForm).GetMethod("OnPatternAdd", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, new object[] { form, EventArgs.Empty });
                 GARDENOR.cSettings rules = new GARDENOR.cSettings(Field<string>(form, "tempRuleFile"));
                 Assert.Equal("G01", rules.ReadString(S(-753104644), "1", string.Empty));
                 Assert.Equal(ColorTranslator.ToHtml(Color.Lime), rules.ReadString(S(-753104628), "1", string.Empty));
                 Assert.True(rules.ReadBool(S(-753104598), "1", false));
                 Assert.Equal("INT", rules.ReadString(S(-753103710), "1", string.Empty));
+                // The pattern dialog's data is typed in the box the data type uses.
+                Assert.Equal("INT", rules.ReadString(S(-753104572), "100" + S(-753104543), string.Empty));
                 form.Close();
             }
         }, f =>
