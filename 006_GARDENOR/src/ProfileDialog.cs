@@ -495,14 +495,17 @@ public sealed class ProfileDialog : Form
                 this.label3.Visible = true;
                 this.btn_G_Save_As.Visible = true;
             }
-            // Unlike the two slots above, the fourth slot is only ever hidden here, never shown
-            // again, so after a profile with fewer than four slots it stays hidden for the rest of
-            // this dialog.
             if (countshow < 4)
             {
                 this.cmb_G_Replace.Visible = false;
                 this.label4.Visible = false;
                 this.btn_SG_Load.Visible = false;
+            }
+            else
+            {
+                this.cmb_G_Replace.Visible = true;
+                this.label4.Visible = true;
+                this.btn_SG_Load.Visible = true;
             }
             SelectSettingsByName(file);
         }

@@ -302,6 +302,8 @@ public class DialogsTests : IDisposable
         Directory.CreateDirectory(ext);
         string config = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
         File.WriteAllText(config, "[NcEdit]\ncaption=Mill\nshorttyp=1\n[" + S(-753090037) + "]\n" + S(-753118459) + "=10\n");
+        string fourSlots = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
+        File.WriteAllText(fourSlots, "[NcEdit]\ncaption=Lathe\n");
         try
         {
             ProgramRun.FreshSettings();
@@ -316,6 +318,10 @@ public class DialogsTests : IDisposable
                     configs.Add(item.GetName());
                 settings.SelectedIndex = configs.IndexOf("Mill ()");
                 Assert.False(Field<ComboBox>(f, "cmb_SC").Visible);
+                // A configuration with all four slots shows the fourth again.
+                settings.SelectedIndex = configs.IndexOf("Lathe ()");
+                Assert.True(Field<ComboBox>(f, "cmb_G_Replace").Visible);
+                settings.SelectedIndex = configs.IndexOf("Mill ()");
                 Field<ComboBox>(f, "cmb_G").SelectedIndex = 0;
                 Press(f, "btn_GR_Save_as");
                 return f.DialogResult;
@@ -333,6 +339,7 @@ public class DialogsTests : IDisposable
         finally
         {
             File.Delete(config);
+            File.Delete(fourSlots);
             if (made)
                 Directory.Delete(ext, true);
         }
