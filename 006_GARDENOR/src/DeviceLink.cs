@@ -89,9 +89,9 @@ internal sealed partial class DeviceLink
 				this.serialBuffer += received;
 				string[] fields = null;
 				string frame = string.Empty;
-				// Bytes are gathered until the buffer matches one of the frame shapes. An
-				// unrecognised buffer breaks out and waits for more data; recognised shapes clear
-				// the buffer and acknowledge.
+				// Bytes are gathered until the buffer holds one of the frame shapes. An
+				// unrecognised buffer breaks out and waits for more data; a recognised frame is
+				// taken from the buffer and acknowledged, and the bytes after it stay for the next.
 				while (this.serialBuffer.Length > 2)
 				{
 					frame = this.serialBuffer;
@@ -100,45 +100,62 @@ internal sealed partial class DeviceLink
 					int textStart = frame.IndexOf(StringResources.GetResourceString(-753092777));
 					int lastEnd = frame.IndexOf(StringResources.GetResourceString(-753092753));
 					int blockEnd = frame.IndexOf(StringResources.GetResourceString(-753092761));
-					// A match requires the end marker to be followed by exactly four more
-					// characters, the checksum length SendSerial appends. A partial or over-long
-					// buffer matches none of these branches.
-					if (headerStart != -1 && lastEnd != -1 && frame.Length == lastEnd + 5)
+					// Only the first frame is read: markers past its end marker belong to the next.
+					if (lastEnd != -1 && blockEnd > lastEnd)
+					{
+						blockEnd = -1;
+					}
+					else if (blockEnd != -1 && lastEnd > blockEnd)
+					{
+						lastEnd = -1;
+					}
+					if (headerStart > lastEnd && headerStart > blockEnd)
+					{
+						headerStart = -1;
+					}
+					if (textStart > lastEnd && textStart > blockEnd)
+					{
+						textStart = -1;
+					}
+					// A match requires the end marker to be followed by at least four more
+					// characters, the checksum length SendSerial appends. A partial buffer matches
+					// none of these branches.
+					if (headerStart != -1 && lastEnd != -1 && frame.Length >= lastEnd + 5)
 					{
 						frame = frame.Substring(headerStart + 1, lastEnd - headerStart - 1);
 						this.response = frame;
 						this.receivedData = string.Empty;
 						this.transferEnded = false;
-						this.serialBuffer = string.Empty;
+						this.serialBuffer = this.serialBuffer.Substring(lastEnd + 5);
 						this.serialPort.Write(StringResources.GetResourceString(-753092737));
 					}
-					else if (headerStart != -1 && blockEnd != -1 && frame.Length == blockEnd + 5)
+					else if (headerStart != -1 && blockEnd != -1 && frame.Length >= blockEnd + 5)
 					{
 						frame = frame.Substring(headerStart + 1, blockEnd - headerStart - 1);
 						this.response = frame;
 						this.receivedData = string.Empty;
 						this.responseComplete = false;
 						this.transferEnded = false;
-						this.serialBuffer = string.Empty;
+						this.serialBuffer = this.serialBuffer.Substring(blockEnd + 5);
 						this.serialPort.Write(StringResources.GetResourceString(-753092737));
 					}
-					else if (textStart != -1 && blockEnd != -1 && frame.Length == blockEnd + 5)
+					else if (textStart != -1 && blockEnd != -1 && frame.Length >= blockEnd + 5)
 					{
 						frame = frame.Substring(textStart + 1, blockEnd - textStart - 1);
 						this.receivedData = this.receivedData + frame;
 						this.responseComplete = false;
 						this.transferEnded = false;
-						this.serialBuffer = string.Empty;
+						this.serialBuffer = this.serialBuffer.Substring(blockEnd + 5);
 						this.serialPort.Write(StringResources.GetResourceString(-753092737));
 					}
-					else if (textStart != -1 && lastEnd != -1 && frame.Length == lastEnd + 5)
+					else if (textStart != -1 && lastEnd != -1 && frame.Length >= lastEnd + 5)
 					{
 						// Unlike its TCP counterpart, this branch leaves responseComplete
 						// unchanged.
 						frame = frame.Substring(textStart + 1, lastEnd - textStart - 1);
 						this.receivedData = this.receivedData + frame;
 						this.transferEnded = false;
-						this.serialBuffer = string.Empty;
+						this.serialBuffer = this.serialBuffer.Substring(lastEnd + 5);
 						this.serialPort.Write(StringResources.GetResourceString(-753092737));
 					}
 					else if (frame == StringResources.GetResourceString(-753092745))
@@ -146,12 +163,14 @@ internal sealed partial class DeviceLink
 						this.transferEnded = true;
 						this.responseComplete = true;
 						this.response = frame;
+						this.serialBuffer = string.Empty;
 					}
 					else if (frame == StringResources.GetResourceString(-753092830))
 					{
 						this.transferEnded = false;
 						this.responseComplete = true;
 						this.response = frame;
+						this.serialBuffer = string.Empty;
 					}
 					else
 					{
@@ -162,6 +181,7 @@ internal sealed partial class DeviceLink
 						this.transferEnded = false;
 						this.responseComplete = true;
 						this.response = frame;
+						this.serialBuffer = string.Empty;
 					}
 					// Any handled frame is also checked as comma-separated fields. When the first
 					// two match, the third becomes resultValue, if there is a third.
@@ -170,6 +190,13 @@ internal sealed partial class DeviceLink
 					{
 						this.resultValue = fields[2];
 					}
+				}
+				// A terminator read together with the frame before it ends the reply, as it does
+				// when read alone.
+				if (this.serialBuffer == StringResources.GetResourceString(-753092806))
+				{
+					this.serialBuffer = string.Empty;
+					this.responseComplete = true;
 				}
 			};
 			this.serialPort.PinChanged += new SerialPinChangedEventHandler(this.OnPinChanged);

@@ -601,6 +601,39 @@ public class CommsTests : IDisposable
     }
 
     [Fact]
+    public void DeviceLinkTakesEverySerialFrameOfOneReadAndKeepsTheBytesAfterThem()
+    {
+        string dir = TempDir();
+        Process socat = NullModem(dir);
+        Type type = typeof(MainForm).Assembly.GetType("DeviceLink");
+        object link = Activator.CreateInstance(type, Enum.Parse(type.GetNestedType("ConnectionKind"), "Serial"));
+        try
+        {
+            Assert.True((bool)Call(link, "OpenSerialPort", dir + "/pc", 9600));
+            System.IO.Ports.SerialPort port = Field<System.IO.Ports.SerialPort>(link, "serialPort");
+            type.GetField("receiveEnabled", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(link, true);
+            // Mono's SerialPort raises no DataReceived, so the handler the link gives it is called as the event would be.
+            MethodInfo received = type.GetMethods(BindingFlags.NonPublic | BindingFlags.Instance).Single(m => m.Name.StartsWith("<.ctor>"));
+            string start = S(-753092777), end = S(-753092753);
+            // A header frame, a last text frame, each with four checksum characters, and the start of the next in one read.
+            foreach (string read in new[] { S(-753092769) + "REPLY" + S(-753092761) + "0000" + start + "BODY" + end + "0000" + start, "MORE" + end + "0000" })
+            {
+                using (FileStream machine = new FileStream(dir + "/machine", FileMode.Open, FileAccess.Write))
+                    machine.Write(Encoding.GetEncoding(1252).GetBytes(read), 0, read.Length);
+                Assert.True(SpinWait.SpinUntil(() => port.BytesToRead == read.Length, 5000));
+                received.Invoke(link, new object[] { port, null });
+            }
+            Assert.EndsWith("REPLY", Field<string>(link, "response"));
+            Assert.EndsWith("BODY" + start.Substring(1) + "MORE", Field<string>(link, "receivedData"));
+        }
+        finally
+        {
+            Call(link, "Disconnect");
+            Stop(socat);
+        }
+    }
+
+    [Fact]
     public void CrcCalculatorIsCrc16WithPolynomial8005Reflected()
     {
         // The standard check value of CRC-16/ARC for "123456789", and a run continued from it.
