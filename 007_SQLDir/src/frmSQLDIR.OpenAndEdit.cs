@@ -61,7 +61,7 @@ namespace SQLDir
       pattern = pattern.Replace("?", "_");
 
       // With sameroot the listing ignores the machine and matches on path alone; otherwise only
-      // rows stored for the given machine are returned and the search pattern is not applied.
+      // rows stored for the given machine are returned.
       if (sameroot)
       {
         if (String.IsNullOrEmpty(pattern))
@@ -95,6 +95,16 @@ namespace SQLDir
           "SUBSTR(path, LENGTH(@path)+1, 999) AS slashless FROM NcData WHERE path LIKE @pathlike ESCAPE '\\' AND Machine=@machine AND " +
           "slashless NOT LIKE \"%\\%\"";
         c.Parameters.AddWithValue("@machine", machine ?? "");
+        if (!String.IsNullOrEmpty(pattern))
+        {
+          c.CommandText +=
+            " AND (path LIKE @pattern ESCAPE '\\' OR Field1 LIKE @pattern ESCAPE '\\' OR Field2 LIKE @pattern " +
+            "ESCAPE '\\' OR Field3 LIKE @pattern ESCAPE '\\' OR Field4 LIKE @pattern ESCAPE '\\' OR " +
+            "Field5 LIKE @pattern ESCAPE '\\' OR Field6 LIKE @pattern ESCAPE '\\' OR Field7 LIKE @pattern " +
+            "ESCAPE '\\' OR Field8 LIKE @pattern ESCAPE '\\' OR Field9 LIKE @pattern ESCAPE '\\' OR " +
+            "Field10 LIKE @pattern ESCAPE '\\')";
+          c.Parameters.AddWithValue("@pattern", "%" + pattern + "%");
+        }
       }
       c.Parameters.AddWithValue("@path", path);
       // The trailing % makes this a prefix match on the folder, so @path must end with a separator

@@ -346,6 +346,26 @@ public class DbTests
     }
 
     [Fact]
+    public void ASearchListsOnlyTheMachinesRowsThatMatchIt()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(cat.Nc, "O1000.nc"), Catalogue.Machine, new[] { "Flange" });
+            frmSQLDIR.DBUpdateFieldDataEx(cat.NewFile(cat.Nc, "O1001.nc"), Catalogue.Machine, new[] { "Shaft" });
+            Ui.Run(() =>
+            {
+                frmSQLDIR browser = Browser();
+                Assert.Equal(2, Listed(browser).Length);
+                Field<DevComponents.DotNetBar.TextBoxItem>(browser, "txtSearch").Text = "Flange";
+                Call(browser, "btnSearch_Click", browser, EventArgs.Empty);
+                Assert.Equal("O1000.nc", Listed(browser).Single().Text);
+                browser.Dispose();
+                return 0;
+            }, f => null);
+        }
+    }
+
+    [Fact]
     public void ALinkedFileShowsUnderItsProgramInItsOwnCaseOnEveryRefresh()
     {
         using (Catalogue cat = new Catalogue())
