@@ -556,7 +556,21 @@ namespace SQLDir
             sql_cmd = sqlite_conn.CreateCommand();
 
             sql_cmd.CommandText = "BEGIN TRANSACTION; \r\n" + line + "END TRANSACTION;";
-            sql_cmd.ExecuteNonQuery();
+            try
+            {
+                sql_cmd.ExecuteNonQuery();
+            }
+            catch (Exception)
+            {
+                // A failed statement skips END TRANSACTION; the shared connection must not stay
+                // inside the transaction, or later writes on it are never committed.
+                if (!sqlite_conn.AutoCommit)
+                {
+                    sql_cmd.CommandText = "ROLLBACK;";
+                    sql_cmd.ExecuteNonQuery();
+                }
+                throw;
+            }
 
 
             return true;

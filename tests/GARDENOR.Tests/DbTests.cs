@@ -366,6 +366,33 @@ public class DbTests
     }
 
     [Fact]
+    public void ABatchOfNewFilesThatFailsLeavesLaterWritesCommitted()
+    {
+        using (Catalogue cat = new Catalogue())
+        {
+            Ui.Run(() =>
+            {
+                frmSQLDIR browser = new frmSQLDIR();
+                Assert.True((bool)Call(browser, "OpenDB"));
+                Field<SQLiteConnection>(browser, "sqlite_conn").DefaultTimeout = 1;
+                string line = (string)Call(browser, "DBTransAddFieldDataLine", Path.Combine(cat.Nc, "O1000.nc"), Catalogue.Machine, "", 10L, DateTime.Now);
+                // Another user of the catalogue is writing, so the batch fails as busy.
+                using (SQLiteConnection other = new SQLiteConnection("Data Source=" + frmSQLDIR.DBPath() + ";Version=3;"))
+                using (SQLiteCommand write = new SQLiteCommand("BEGIN IMMEDIATE;", other))
+                {
+                    other.Open();
+                    write.ExecuteNonQuery();
+                    Assert.ThrowsAny<Exception>(() => Call(browser, "DBTransAddFieldData", line));
+                }
+                Call(browser, "DBAddFieldData", Path.Combine(cat.Nc, "O1001.nc"), Catalogue.Machine, "", 10L, DateTime.Now);
+                browser.Dispose();
+                return 0;
+            }, f => null);
+            Assert.Equal(@"$root$\O1001.nc", cat.Rows("SELECT path FROM NcData").Single()[0]);
+        }
+    }
+
+    [Fact]
     public void ALinkedFileShowsUnderItsProgramInItsOwnCaseOnEveryRefresh()
     {
         using (Catalogue cat = new Catalogue())
