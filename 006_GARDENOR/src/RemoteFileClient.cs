@@ -86,10 +86,11 @@ public sealed class RemoteFileClient
 		return Done(source.Execute(WebRequestMethods.Ftp.Rename, path, newName));
 	}
 
-	/// <summary>Removes the folder (PageSelectorForm's delete-folder command); one already gone counts as removed.</summary>
+	/// <summary>Removes the folder (PageSelectorForm's delete-folder command). The server answers 550
+	/// for a folder it won't remove, such as one that still holds files, so that is a failure.</summary>
 	public bool EnsureRemoteFolder(string path)
 	{
-		return Done(source.Execute(WebRequestMethods.Ftp.RemoveDirectory, path, null) || Missing());
+		return Done(source.Execute(WebRequestMethods.Ftp.RemoveDirectory, path, null));
 	}
 
 	public bool CreateDirectory(string name)

@@ -488,6 +488,58 @@ public class CommsTests : IDisposable
         }
     }
 
+    [Fact]
+    public void PageSelectorReportsAFolderTheServerWontRemove()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root + "/data");
+        File.WriteAllText(root + "/data/P1.nc", "%\nM30");
+        File.WriteAllText(dir + "/O5000.nc", NcProgram(30));
+        int port = FreePort();
+        Profile(s =>
+        {
+            Mode(s, 3);
+            s.WriteString("Settings", "IP_Address", "127.0.0.1");
+            s.WriteString("Settings", "Port_Number", port.ToString());
+            s.WriteString("Settings", "Default_Path", "/data");
+        });
+        Process server = FtpServer(root, port);
+        List<Form> boxes = new List<Form>();
+        DateTime asked = DateTime.MaxValue;
+        try
+        {
+            // The folder still holds a file, so the server refuses to remove it: after Yes to the
+            // question, an error box must follow.
+            Send(dir + "/O5000.nc", f =>
+            {
+                if (f is PageSelectorForm)
+                {
+                    if (Field<string>(f, "currentPath") == null)
+                        return DialogResult.None;
+                    if (asked == DateTime.MaxValue)
+                    {
+                        asked = DateTime.Now;
+                        f.BeginInvoke((Action)(() => Call(f, "OnDeleteFolderClick", f, EventArgs.Empty)));
+                    }
+                    return boxes.Count == 2 || DateTime.Now - asked > TimeSpan.FromSeconds(10) ? DialogResult.Cancel : DialogResult.None;
+                }
+                if (f.GetType().Name == "MessageBoxForm" && asked != DateTime.MaxValue)
+                {
+                    if (!boxes.Contains(f))
+                        boxes.Add(f);
+                    return boxes[0] == f ? DialogResult.Yes : DialogResult.OK;
+                }
+                return KeepTransferOpen(f);
+            });
+            Assert.Equal(2, boxes.Count);
+            Assert.True(File.Exists(root + "/data/P1.nc"));
+        }
+        finally
+        {
+            Stop(server);
+        }
+    }
+
     private static Process Device(string folder, int port)
     {
         string words = folder + "/../words";
