@@ -501,8 +501,14 @@ public sealed class AlignedEditorsControl : UserControl {
             }
         }
 
-        // After the last line only panes 2 to 4 and the hash are written out. A section for pane 1
-        // or the details has to be followed by another header, or its body is dropped.
+        // After the last line the last pane or the hash is written out. Details have to be
+        // followed by a header, or their body is dropped.
+        if (currentString != string.Empty) {
+            if (currentOffset == 1) {
+                editor1.Text = currentString;
+            }
+        }
+
         if (currentString != string.Empty) {
             if (currentOffset == 2) {
                 editor2.Text = currentString;
@@ -1239,20 +1245,18 @@ public sealed class AlignedEditorsControl : UserControl {
     /// </summary>
     private void OnControlResize(object sender, EventArgs e) {
         int aWidth = this.Width;
-        int tabs = 0;
+        int tabs = 1;
 
-        // tabs is the index of the last visible editor, not the number of visible editors. A
-        // hidden pane in the middle still keeps its share.
-        if (editor1.Visible == true) {
-            tabs = 1;
-        }
-        if (editor2.Visible == true) {
+        // tabs is the index of the last visible editor, not the number of visible editors. Pane 1
+        // is always shown and LoadContent shows panes 2 to 4 by paneCount, which is read here
+        // because an editor's Visible stays false while the control's parent is not shown.
+        if (paneCount > 1) {
             tabs = 2;
         }
-        if (editor3.Visible == true) {
+        if (paneCount > 2) {
             tabs = 3;
         }
-        if (editor4.Visible == true) {
+        if (paneCount > 3) {
             tabs = 4;
         }
 

@@ -239,7 +239,7 @@ public class TabsTests
     [Fact]
     public void FourPaneTabReloadsADocumentWithAHashSection()
     {
-        string dir = Files("fourpane.txt");
+        string dir = Files("fourpane.txt", "prog.nc");
         string profile = Profile(s =>
         {
             s.WriteInteger(S(-753076176), S(-753077697), 4);
@@ -263,6 +263,16 @@ public class TabsTests
             Assert.Contains("C1", tab.GetThirdEditor().Text);
             Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetText());
             Assert.Equal(3, Call(tab, "GetRevision"));
+            // A document whose last section is pane 1 keeps that pane's text.
+            tab.SetText("DETAILS\r\n#1 FIRST\r\nA9\r\n");
+            Assert.StartsWith("A9\r\n", tab.GetFirstEditor().Text);
+            // Text loaded while another tab is shown lays the panes out as when shown.
+            tab.SetText(saved);
+            int width = tab.GetSecondEditor().Width;
+            r.Drop(Path.Combine(dir, "prog.nc"));
+            Assert.NotSame(tab, r.Document);
+            tab.SetText(saved);
+            Assert.Equal(width, tab.GetSecondEditor().Width);
         });
     }
 
