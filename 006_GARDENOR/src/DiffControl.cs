@@ -346,8 +346,8 @@ public sealed class DiffControl : UserControl
 	}
 
 	/// <summary>
-	/// The tag is escaped, so it is searched as literal text. Only the first hit on each line is
-	/// collected.
+	/// The tag is a regex, as the error patterns are everywhere else. Only the first hit on each
+	/// line is collected.
 	/// </summary>
 	private List<string> FindTagMatches(string tag, int iside)
 	{
@@ -362,7 +362,7 @@ public sealed class DiffControl : UserControl
 			for (int k = 0; k < te.Document.TotalNumberOfLines; k++)
 			{
 				line = te.Document.GetText(te.Document.GetLineSegment(k));
-				Regex rstart = new Regex(Regex.Escape(tag));
+				Regex rstart = new Regex(tag);
 				Match mstart = rstart.Match(line);
 				if (mstart.Success)
 				{
@@ -377,7 +377,7 @@ public sealed class DiffControl : UserControl
 			for (int j = 0; j < te.Document.TotalNumberOfLines; j++)
 			{
 				line = te.Document.GetText(te.Document.GetLineSegment(j));
-				Regex rstart = new Regex(Regex.Escape(tag));
+				Regex rstart = new Regex(tag);
 				Match mstart = rstart.Match(line);
 				if (mstart.Success)
 				{
@@ -665,7 +665,7 @@ public sealed class DiffControl : UserControl
 		else if (this.Mode == DiffMode.Text)
 		{
 			List<string> lb = this.FindTagMatches(this.LeftErrorPattern, 1);
-			List<string> le = this.FindTagMatches(this.LeftErrorPattern, 2);
+			List<string> le = this.FindTagMatches(this.RightErrorPattern, 2);
 			// In Text mode only the counts are compared, and the last hit on the longer side is
 			// reported.
 			if (lb.Count > le.Count)

@@ -86,6 +86,12 @@ public class TabsTests
             Assert.Equal(Path.Combine(dir, "prog.sub"), tag.Title);
             // With no pane focused, the tab's text is the left pane's.
             Assert.Equal((string)Call(r.Document, "GetDocumentText"), r.Document.GetText());
+            // Each side is searched with its own pattern, as a regex: two blocks left, three tools right.
+            Call(r.Document, "SetLeftErrorPattern", @"^BLK\d");
+            Call(r.Document, "SetRightErrorPattern", @"^T\d");
+            DiffControl diff = Field<DiffControl>(r.Document, "_editorNC");
+            Assert.True(diff.UpdateStatus());
+            Assert.Equal("T3", Field<Label>(diff, "lblStatus").Tag);
         });
     }
 
