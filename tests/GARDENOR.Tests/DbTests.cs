@@ -436,6 +436,9 @@ public class DbTests
                 // A program in the catalogue's folders opens with its record panel.
                 r.Drop(program);
                 GARDENOR.SqlDataView view = r.Document.GetTabPanel().Controls.OfType<GARDENOR.SqlDataView>().Single();
+                // Shown at its own height, the memo fills the room the fields and file lists leave, above the splitter.
+                r.Form.Height += 608 - view.Height;
+                Assert.Equal(Field<Splitter>(view, "splitter").Top, Field<Panel>(view, "panelMemo").Bottom);
                 Field<TextBox>(view, "txtField1").Text = "Flange";
                 Field<RichTextBox>(view, "rtbMemo").Text = "Clamp twice";
                 // Leaving an edited field marks the record changed.

@@ -576,9 +576,9 @@ namespace GARDENOR
 			// 
 			this.AutoScaleDimensions = new global::System.Drawing.SizeF(6F, 13F);
 			this.AutoScaleMode = global::System.Windows.Forms.AutoScaleMode.Font;
+			this.Controls.Add(this.panelMemo);
 			this.Controls.Add(this.splitter);
 			this.Controls.Add(this.panelFiles);
-			this.Controls.Add(this.panelMemo);
 			this.Controls.Add(this.panelFields);
 			this.Controls.Add(this.panelTop);
 			this.Font = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, ((byte)(0)));
