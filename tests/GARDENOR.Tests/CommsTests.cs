@@ -447,14 +447,9 @@ public class CommsTests : IDisposable
         }
     }
 
-    [Fact]
-    public void Mode3SendsToTheFolderChosenInThePageSelector()
+    /// <summary>A transfer mode 3 profile whose page selector opens /data on an FTP server of root.</summary>
+    private static Process PageSelectorServer(string root)
     {
-        string dir = TempDir(), root = dir + "/ftp";
-        Directory.CreateDirectory(root + "/data");
-        File.WriteAllText(root + "/data/P1.nc", "%\nM30");
-        string program = NcProgram(30);
-        File.WriteAllText(dir + "/O5000.nc", program);
         int port = FreePort();
         Profile(s =>
         {
@@ -463,7 +458,18 @@ public class CommsTests : IDisposable
             s.WriteString("Settings", "Port_Number", port.ToString());
             s.WriteString("Settings", "Default_Path", "/data");
         });
-        Process server = FtpServer(root, port);
+        return FtpServer(root, port);
+    }
+
+    [Fact]
+    public void Mode3SendsToTheFolderChosenInThePageSelector()
+    {
+        string dir = TempDir(), root = dir + "/ftp";
+        Directory.CreateDirectory(root + "/data");
+        File.WriteAllText(root + "/data/P1.nc", "%\nM30");
+        string program = NcProgram(30);
+        File.WriteAllText(dir + "/O5000.nc", program);
+        Process server = PageSelectorServer(root);
         string length = null;
         try
         {
@@ -495,15 +501,7 @@ public class CommsTests : IDisposable
         Directory.CreateDirectory(root + "/data");
         File.WriteAllText(root + "/data/P1.nc", "%\nM30");
         File.WriteAllText(dir + "/O5000.nc", NcProgram(30));
-        int port = FreePort();
-        Profile(s =>
-        {
-            Mode(s, 3);
-            s.WriteString("Settings", "IP_Address", "127.0.0.1");
-            s.WriteString("Settings", "Port_Number", port.ToString());
-            s.WriteString("Settings", "Default_Path", "/data");
-        });
-        Process server = FtpServer(root, port);
+        Process server = PageSelectorServer(root);
         List<Form> boxes = new List<Form>();
         DateTime asked = DateTime.MaxValue;
         try
