@@ -669,7 +669,7 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
             DocumentTag Tag = (DocumentTag)documentTabs.SelectedTab.Tag;
             if (Tag.IsChanged)
             {
-                Ex = Tag.FilePath;
+                Ex = "\"" + Tag.FilePath + "\"";
             }
         }
 
@@ -766,8 +766,10 @@ public sealed partial class MainForm : DevComponents.DotNetBar.Office2007RibbonF
                         }
                         else
                         {
-                            // No or Cancel stops the whole pass, and the remaining tabs keep their
-                            // old times until the next tick.
+                            // No or Cancel stops the whole pass. This tab's time is reset, so it
+                            // asks again in 10 minutes; the remaining tabs keep their old times
+                            // until the next tick.
+                            A.ModifiedAt = DateTime.Now;
                             refreshTimer.Enabled = true;
                             return;
                         }

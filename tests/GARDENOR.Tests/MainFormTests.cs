@@ -499,6 +499,22 @@ public class MainFormTests
     }
 
     [Fact]
+    public void AnUnsavedTabTenMinutesOldIsOfferedForSavingAndADeclineWaitsTenMinutesMore()
+    {
+        ProgramRun.FreshSettings();
+        new ProgramRun().Run(r =>
+        {
+            r.Click("NewButton");
+            r.Editor.ActiveTextAreaControl.TextArea.InsertString("G1");
+            ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).ModifiedAt = DateTime.Now.AddMinutes(-11);
+            int before = r.Dialogs.Count;
+            r.Call("CheckTabTimeouts", r.Form, EventArgs.Empty);     // answered No
+            r.Call("CheckTabTimeouts", r.Form, EventArgs.Empty);
+            Assert.Equal(before + 1, r.Dialogs.Count);
+        });
+    }
+
+    [Fact]
     public void CloseAllThenExit()
     {
         ProgramRun.FreshSettings();
