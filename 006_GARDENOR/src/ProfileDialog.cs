@@ -344,7 +344,7 @@ public sealed class ProfileDialog : Form
                 if (Path.GetExtension(citms.GetName()) == string.Empty)
                     ext = ext + @".tmp";
 
-                System.Text.RegularExpressions.Regex reg = new System.Text.RegularExpressions.Regex(greexpr);
+                System.Text.RegularExpressions.Regex reg = new System.Text.RegularExpressions.Regex(cgexpr);
                 System.Text.RegularExpressions.Match mat = reg.Match(ext);
                 if (mat.Groups.Count > 0)
                     if (mat.Groups.Count > 1)

@@ -318,9 +318,12 @@ public class DialogsTests : IDisposable
                     configs.Add(item.GetName());
                 settings.SelectedIndex = configs.IndexOf("Mill ()");
                 Assert.False(Field<ComboBox>(f, "cmb_SC").Visible);
-                // A configuration with all four slots shows the fourth again.
+                // A configuration with all four slots shows the fourth again, and preselects the
+                // third slot with its own pattern.
                 settings.SelectedIndex = configs.IndexOf("Lathe ()");
                 Assert.True(Field<ComboBox>(f, "cmb_G_Replace").Visible);
+                Assert.IsType<MainForm.NamedValue>(Field<ComboBox>(f, "cmb_SG").SelectedItem);
+                Field<ComboBox>(f, "cmb_SG").SelectedIndex = 0;
                 settings.SelectedIndex = configs.IndexOf("Mill ()");
                 Field<ComboBox>(f, "cmb_G").SelectedIndex = 0;
                 Press(f, "btn_GR_Save_as");
