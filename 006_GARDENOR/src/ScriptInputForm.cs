@@ -470,7 +470,7 @@ public sealed partial class ScriptInputForm : Form
 					{
 						NumberFormatInfo outputFormat = new NumberFormatInfo();
 						outputFormat.NumberDecimalSeparator = dec;
-						string format = "F";
+						string format = "0.";
 						for (int j = 0; j < precaret; j++)
 						{
 							format += "0";

@@ -303,7 +303,7 @@ public class DialogsTests : IDisposable
         string config = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
         File.WriteAllText(config, "[NcEdit]\ncaption=Mill\nshorttyp=1\n[" + S(-753090037) + "]\n" + S(-753118459) + "=10\n");
         string fourSlots = Path.Combine(ext, "dlg-" + Guid.NewGuid().ToString("N") + ".ncext");
-        File.WriteAllText(fourSlots, "[NcEdit]\ncaption=Lathe\n");
+        File.WriteAllText(fourSlots, "[NcEdit]\ncaption=Lathe\nsexpr=(nc)$\ngr1expr=(zz)$\n");
         try
         {
             ProgramRun.FreshSettings();
@@ -600,7 +600,7 @@ public class DialogsTests : IDisposable
         string gallery = TempDir();
         Directory.CreateDirectory(Path.Combine(gallery, "Forms"));
         File.WriteAllText(Path.Combine(gallery, "Forms", S(-753118700)),
-            "E(1,Length,)\nED(2,Depth,5,D)\n#\nG1 X[1] Z[2]\n*IF(E[1]>5*)M8\n*IFNOT(E[1]>5*)M9\n*IF(E[1]<5*)M7\nR¤[1]*2¤\n");
+            "E(1,Length,)\nED(2,Depth,5,D)\n#\nG1 X[1] Z[2]\n*IF(E[1]>5*)M8\n*IFNOT(E[1]>5*)M9\n*IF(E[1]<5*)M7\nR¤[1]*2¤\nPRECARET=3\nR¤[1]*2¤\n");
         ProgramRun.FreshSettings(s => s.WriteString("APPLICATION", S(-753077664), gallery));
         ProgramRun run = new ProgramRun();
         run.Answer = f =>
@@ -620,7 +620,7 @@ public class DialogsTests : IDisposable
             ChooseProfile(r);
             ButtonItem folder = (ButtonItem)r.Get<ItemContainer>("BookmarkContainer").SubItems[0];
             folder.SubItems[0].GetType().GetMethod("PerformUserClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(folder.SubItems[0], null);
-            Assert.Equal("G1 X10 Z5\nM8\nR20.00\n", r.Document.GetText().Replace("\r\n", "\n"));
+            Assert.Equal("G1 X10 Z5\nM8\nR20\nR20.000\n", r.Document.GetText().Replace("\r\n", "\n"));
         });
     }
 
