@@ -222,18 +222,10 @@ Public Class ScriptInterpreter
                             TokenPos = iChar : Return sToken
                         End If
                     End If
-                ' Outside a string an apostrophe starts a token. A line beginning "' " therefore
-                ' yields the token "'", which Tolka treats as a comment.
+                ' An apostrophe is kept in the token, inside a string or out. A first token beginning
+                ' with one is a comment to Tolka.
                 Case "'"
-                    If InString Then
-                        If sToken = "" Then
-                            Return sChar
-                        Else
-                            TokenPos = iChar : Return sToken
-                        End If
-                    Else
-                        sToken &= sChar : TokenPos = iChar + 1
-                    End If
+                    sToken &= sChar : TokenPos = iChar + 1
                 Case "(" ' Handle parenthesis for arguments
                     If Not InString Then
                         iDepth += 1 : sToken &= sChar : TokenPos = iChar
@@ -923,8 +915,8 @@ ThisLine:
                 If bErr Then Return False
                 If bEnd Then Return True
                 sToken = GetToken(sLine)
-                ' "'", REM and "//" make the rest of the line a comment.
-                If sToken = "'" Or sToken.ToUpper = "REM" Or sToken = "//" Then GoTo NextLine
+                ' A token beginning with "'" or "//", or REM, makes the rest of the line a comment.
+                If Left(sToken, 1) = "'" Or sToken.ToUpper = "REM" Or Left(sToken, 2) = "//" Then GoTo NextLine
 
                 If sToken <> "" Then
                     Select Case sToken.ToUpper.Trim
