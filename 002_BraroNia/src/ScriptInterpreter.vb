@@ -274,9 +274,8 @@ Public Class ScriptInterpreter
             Select Case sChar
                 Case """" : InString = Not InString : sToken &= sChar : TokenPos = iChar
                 Case " ", vbTab
-                    If InString Then
-                        sToken &= sChar : TokenPos = iChar
-                    End If
+                    If InString Then sToken &= sChar
+                    TokenPos = iChar
                 Case ":"
                     If Not InString Then
                         TokenPos = iChar + 1 : Return sToken
