@@ -493,6 +493,32 @@ Public Class ScriptInterpreter
     End Function
 
     ''' <summary>
+    ''' Splits sStr at each sFind outside quotes and parentheses, e.g. "a,b",F(1,2) on "," gives
+    ''' "a,b" and F(1,2).
+    ''' </summary>
+    Private Function SplitTokens(ByVal sStr As String, ByVal sFind As Char) As String()
+        Dim Parts As New ArrayList
+        Dim InString As Boolean = False
+        Dim iDepth As Integer = 0
+        Dim iStart As Integer = 0
+
+        For iChar As Integer = 0 To sStr.Length - 1
+            Select Case sStr(iChar)
+                Case """"c : InString = Not InString
+                Case "("c : If Not InString Then iDepth += 1
+                Case ")"c : If Not InString Then iDepth -= 1
+                Case sFind
+                    If Not InString AndAlso iDepth = 0 Then
+                        Parts.Add(sStr.Substring(iStart, iChar - iStart)) : iStart = iChar + 1
+                    End If
+            End Select
+        Next
+        Parts.Add(sStr.Substring(iStart))
+
+        Return Parts.ToArray(GetType(String))
+    End Function
+
+    ''' <summary>
     ''' sExpression is ByRef, so a caller passing a variable gets it back trimmed and reduced. First
     ''' every top-level parenthesis group or function call is replaced by its result, then &amp;
     ''' joins, numbers, literals, arithmetic and variable names are handled in that order.
@@ -545,7 +571,7 @@ Public Class ScriptInterpreter
 
                             ' Each comma-separated argument is reduced recursively before the call
                             ' is made.
-                            Dim arrParams() As String = Split(sParam, ",")
+                            Dim arrParams() As String = SplitTokens(sParam, ","c)
                             For i As Integer = 0 To arrParams.Length - 1
                                 arrParams(i) = HandleExpressions(arrParams(i))
                             Next
@@ -596,7 +622,7 @@ Public Class ScriptInterpreter
         ' Every part is reduced and unquoted, then the joined text is quoted again, e.g. "n="&X
         ' with X = 2 gives "n=2" in quotes.
         If InTokens("&"c, sExpression) Then
-            Dim arrExpressions() As String = Split(sExpression, "&")
+            Dim arrExpressions() As String = SplitTokens(sExpression, "&"c)
             Dim sResult As String = ""
             For i As Integer = 0 To arrExpressions.Length - 1
                 Dim sPart As String = HandleExpressions(arrExpressions(i))
@@ -1329,8 +1355,8 @@ ThisLine:
         ' Always returns at least one element, "" for "f()".
         ReDim arrParams(0)
 
-        ' Splits on commas outside quotes, e.g. F(a,"x,y") gives a and "x,y". The outer
-        ' parentheses are dropped.
+        ' Splits on commas outside quotes and inner parentheses, e.g. F(a,"x,y",G(1,2)) gives a,
+        ' "x,y" and G(1,2). The outer parentheses are dropped.
         For iChar As Integer = iOpenPos To sFunc.Length
             Dim sChar As String = Mid(sFunc, iChar, 1)
             Select Case sChar
@@ -1355,7 +1381,7 @@ ThisLine:
                         arrParams(UBound(arrParams)) &= sChar
                     End If
                 Case ","
-                    If Not inString Then
+                    If Not inString AndAlso charNr = 1 Then
                         ReDim Preserve arrParams(UBound(arrParams) + 1)
                     Else
                         arrParams(UBound(arrParams)) &= sChar
