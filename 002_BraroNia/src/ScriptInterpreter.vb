@@ -1436,7 +1436,7 @@ ThisLine:
             Case "SIN" : Return FixDouble(Math.Sin(Double.Parse(sParams(0), System.Globalization.CultureInfo.InvariantCulture)))
             Case "COS" : Return FixDouble(Math.Cos(Double.Parse(sParams(0), System.Globalization.CultureInfo.InvariantCulture)))
             Case "ABS" : Return FixDouble(Math.Abs(Double.Parse(sParams(0), System.Globalization.CultureInfo.InvariantCulture)))
-            Case "CHR" : Return Chr(CInt(sParams(0)))
+            Case "CHR" : Return AddQuotes(Chr(CInt(sParams(0))))
             Case "ASC" : Return Asc(sParams(0)).ToString
             Case "ROUND"
                 Select Case sParams.Length

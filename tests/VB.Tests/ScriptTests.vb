@@ -82,4 +82,14 @@ Public Class ScriptTests
         Assert.Equal({"MISSING_LABEL@1"}, errs)
     End Sub
 
+    <Fact>
+    Public Sub QuotedTextAndCallResultsKeepTheirCharacters()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript(String.Join(vbCrLf, "N = 3", "REPORT(""it's  ok"")", "S = ""a&b"" & N", "REPORT(S)",
+                                      "REPORT(TRIM("" x, y ""))", "C = CHR(65)", "REPORT(C)", "REPORT(ROUND(N / 8, 1))",
+                                      "T = TRIM(""t"")  ", "REPORT(T)"), errs)
+        Assert.Empty(errs)
+        Assert.Equal({"it's  ok", "a&b3", "x, y", "A", "0.4", "t"}, r)
+    End Sub
+
 End Class
