@@ -1255,10 +1255,11 @@ ThisLine:
                                         If sParams.Length > 0 Then sFont = sParams(0)
                                         If sParams.Length > 1 Then sSize = sParams(1)
                                         Form.Font = New Font(sFont, sSize)
+                                    Else
+                                        ' Any other call goes through the expression path and its
+                                        ' result is discarded.
+                                        HandleExpressions(sToken)
                                     End If
-                                    ' Any other call goes through the expression path and its
-                                    ' result is discarded.
-                                    HandleExpressions(sToken)
                                 End If
 
                             ElseIf Right(sToken, 1) = ":" Then

@@ -92,4 +92,12 @@ Public Class ScriptTests
         Assert.Equal({"it's  ok", "a&b3", "x, y", "A", "0.4", "t"}, r)
     End Sub
 
+    <Fact>
+    Public Sub FormFontIsAStatement()
+        Dim errs As List(Of String) = Nothing
+        Dim r = RunScript(String.Join(vbCrLf, "FORM.FONT(""Arial"", 12)", "REPORT(1)"), errs)
+        Assert.Empty(errs)
+        Assert.Equal({"1"}, r)
+    End Sub
+
 End Class
