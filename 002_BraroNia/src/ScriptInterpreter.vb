@@ -949,12 +949,15 @@ ThisLine:
                             ' Evaluate statements
                         Case "BEEP" : Beep()
                         ' The body runs to the first line whose first token is exactly "LOOP"
-                        ' (case-sensitive), so DO blocks do not nest.
+                        ' (case-sensitive), so DO blocks do not nest. Without one the script stops
+                        ' with DO_WITOUH_LOOP.
                         Case "DO"
                             Dim sDoCode As String = ""
                             Dim sDoToken As String = ""
+                            Dim iDoLine As Integer = LineNum
                             Do
                                 sLine = GetLine(sLines)
+                                If sLine = "" And LineNum >= iMaxLines Then bErr = True : RaiseEvent OnError(ERRORS.DO_WITOUH_LOOP, iDoLine) : Return False
                                 TokenPos = 1
                                 sDoToken = GetToken(sLine)
                                 If sDoToken = "LOOP" Then Exit Do
@@ -1020,10 +1023,12 @@ ThisLine:
                             Dim sForToken As String = ""
 
                             'Läs rader tills vi stöter på next
+                            Dim iForLine As Integer = LineNum
                             Do
                                 ' Collection stops at the first NEXT (any case), so FOR blocks do
-                                ' not nest.
+                                ' not nest. Without one the script stops with FOR_WITHOUT_NEXT.
                                 sLine = GetLine(sLines)
+                                If sLine = "" And LineNum >= iMaxLines Then bErr = True : RaiseEvent OnError(ERRORS.FOR_WITHOUT_NEXT, iForLine) : Return False
                                 TokenPos = 1
                                 sForToken = GetToken(sLine).ToUpper
                                 If sForToken = "NEXT" Then Exit Do
@@ -1057,8 +1062,8 @@ ThisLine:
                             LineNum = LabelToNum(label)
                             If bErr Then Return False
                         ' "IF cond THEN stmt" runs stmt on the same line. Without a statement, a
-                        ' false condition skips lines up to the first END IF. There is no nesting
-                        ' or ELSE.
+                        ' false condition skips lines up to the first END IF, and without one the
+                        ' script stops with MISSING_ENDIF. There is no nesting or ELSE.
                         Case "IF"
                             Dim bResult As Boolean
                             Dim sCondition As String = GetCondition(sLine)
@@ -1078,9 +1083,11 @@ ThisLine:
                                     If bErr Then Return False
                                     If sThen = "" Then
                                         Dim End_TOKEN As String = ""
+                                        Dim iIfLine As Integer = LineNum
                                         'Scanna efter End If
                                         Do
                                             sLine = GetLine(sLines)
+                                            If sLine = "" And LineNum >= iMaxLines Then bErr = True : RaiseEvent OnError(ERRORS.MISSING_ENDIF, iIfLine) : Return False
                                             TokenPos = 1
                                             End_TOKEN = GetToken(sLine).ToUpper
                                             If End_TOKEN = "END" Then
@@ -1117,13 +1124,13 @@ ThisLine:
                                 Console.WriteLine(sMsg)
                             End If
 
-                        ' Lines up to END SUB are skipped, not run.
+                        ' Lines up to END SUB, or to the end of the text, are skipped, not run.
                         Case "SUB"
 
                             Do
                                 sLine = GetLine(sLines)
                                 TokenPos = 1
-                            Loop Until GetToken(sLine).ToUpper = "END" AndAlso GetToken(sLine).ToUpper = "SUB"
+                            Loop Until sLine = "" And LineNum >= iMaxLines OrElse GetToken(sLine).ToUpper = "END" AndAlso GetToken(sLine).ToUpper = "SUB"
 
                         ' Height is set to the lowest control bottom plus 40.
                         Case "FORM.SHOW"

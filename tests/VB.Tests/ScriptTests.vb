@@ -93,6 +93,19 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub UnclosedBlocksEndTheScriptWithTheirError()
+        For Each c In {({"DO", "X = 1"}, "DO_WITOUH_LOOP@1"), ({"N = 1", "FOR I = 1 TO 2", "X = 1"}, "FOR_WITHOUT_NEXT@2"),
+                       ({"IF 1 > 2 THEN", "REPORT(1)"}, "MISSING_ENDIF@1"), ({"SUB S", "REPORT(1)"}, "")}
+            Dim errs As List(Of String) = Nothing
+            Dim r As List(Of String) = Nothing
+            Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, c.Item1), errs))
+            Assert.True(run.Wait(10000), c.Item1(0))
+            Assert.Empty(r)
+            Assert.Equal(c.Item2, String.Join(",", errs))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub FormFontIsAStatement()
         Dim errs As List(Of String) = Nothing
         Dim r = RunScript(String.Join(vbCrLf, "FORM.FONT(""Arial"", 12)", "REPORT(1)"), errs)
