@@ -948,9 +948,8 @@ ThisLine:
 
                             ' Evaluate statements
                         Case "BEEP" : Beep()
-                        ' The body runs to the first line whose first token is exactly "LOOP"
-                        ' (case-sensitive), so DO blocks do not nest. Without one the script stops
-                        ' with DO_WITOUH_LOOP.
+                        ' The body runs to the first line whose first token is "LOOP" (any case), so
+                        ' DO blocks do not nest. Without one the script stops with DO_WITOUH_LOOP.
                         Case "DO"
                             Dim sDoCode As String = ""
                             Dim sDoToken As String = ""
@@ -959,7 +958,7 @@ ThisLine:
                                 sLine = GetLine(sLines)
                                 If sLine = "" And LineNum >= iMaxLines Then bErr = True : RaiseEvent OnError(ERRORS.DO_WITOUH_LOOP, iDoLine) : Return False
                                 TokenPos = 1
-                                sDoToken = GetToken(sLine)
+                                sDoToken = GetToken(sLine).ToUpper
                                 If sDoToken = "LOOP" Then Exit Do
                                 sDoCode &= sLine & vbCrLf
                             Loop Until sDoToken = "LOOP"
@@ -990,10 +989,10 @@ ThisLine:
                                     RaiseEvent OnError(ERRORS.MISSING_ENDIF, LineNum)
                                     Return False
                             End Select
-                        ' Compared case-sensitively. EXIT leaves only the current body pass, and
-                        ' the enclosing DO or FOR sees BreakFlag.
+                        ' EXIT leaves only the current body pass, and the enclosing DO or FOR sees
+                        ' BreakFlag.
                         Case "EXIT"
-                            Select Case GetToken(sLine)
+                            Select Case GetToken(sLine).ToUpper
                                 Case "FOR", "WHILE", "DO"
                                     BreakFlag = True : Return True
                             End Select

@@ -106,6 +106,16 @@ Public Class ScriptTests
     End Sub
 
     <Fact>
+    Public Sub LowercaseLoopsAndUnspacedCommentsRun()
+        Dim errs As List(Of String) = Nothing
+        Dim r As List(Of String) = Nothing
+        Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, "'REPORT(2)", "//REPORT(3)", "do", "exit do", "loop", "REPORT(1)"), errs))
+        Assert.True(run.Wait(10000))
+        Assert.Empty(errs)
+        Assert.Equal({"1"}, r)
+    End Sub
+
+    <Fact>
     Public Sub FormFontIsAStatement()
         Dim errs As List(Of String) = Nothing
         Dim r = RunScript(String.Join(vbCrLf, "FORM.FONT(""Arial"", 12)", "REPORT(1)"), errs)
