@@ -460,7 +460,7 @@ public sealed class DiffControl : UserControl
 				line = te.Document.GetText(te.Document.GetLineSegment(i));
 				foreach (string regex in this.LeftMatches)
 				{
-					Regex rstart = new Regex(regex);
+					Regex rstart = new Regex(Regex.Escape(regex));
 					if (rstart.Match(line).Success)
 					{
 						result.Add(regex);
@@ -730,8 +730,8 @@ public sealed class DiffControl : UserControl
 				string rs = this.rightText.Document.GetText(this.rightText.Document.GetLineSegment(j));
 				foreach (string regex in this.LeftMatches)
 				{
-					Regex rbegintag = new Regex(regex);
-					Regex rendtag = new Regex(regex);
+					Regex rbegintag = new Regex(Regex.Escape(regex));
+					Regex rendtag = new Regex(Regex.Escape(regex));
 					Match mbegintag = rbegintag.Match(ls);
 					Match mendtag = rendtag.Match(rs);
 					if ((mbegintag.Success || mendtag.Success) && (!mbegintag.Success || !mendtag.Success))
@@ -904,7 +904,7 @@ public sealed class DiffControl : UserControl
 			}
 			foreach (string regex in this.LeftMatches)
 			{
-				Regex tag = new Regex(regex);
+				Regex tag = new Regex(Regex.Escape(regex));
 				Match m1 = tag.Match(ls);
 				Match m2 = tag.Match(rs);
 				if (m1.Success || m2.Success)
@@ -965,9 +965,8 @@ public sealed class DiffControl : UserControl
 			{
 				break;
 			}
-			// The value that matched is reused as a pattern, not escaped, so any regex characters
-			// in it keep their regex meaning on the other side.
-			Regex tag = new Regex(seentag);
+			// The value that matched is looked for as literal text on the other side.
+			Regex tag = new Regex(Regex.Escape(seentag));
 			if (tagseen == 1 && tag.Match(rs).Success)
 			{
 				// The padding equals the distance from the anchor to the partner line. For
@@ -1124,8 +1123,7 @@ public sealed class DiffControl : UserControl
 			{
 				break;
 			}
-			// Unlike AlignByMatches, the partner text is escaped here, so it is matched as literal
-			// text.
+			// As in AlignByMatches, the partner text is escaped, so it is matched as literal text.
 			Regex tag = new Regex(Regex.Escape(seentag));
 			if (tagseen == 1 && tag.Match(rs).Success)
 			{
@@ -1442,7 +1440,7 @@ public sealed class DiffControl : UserControl
 			{
 				foreach (string regex in this.LeftMatches)
 				{
-					if (new Regex(regex).Match(mytext).Success)
+					if (new Regex(Regex.Escape(regex)).Match(mytext).Success)
 					{
 						backgroundBrush = new SolidBrush(Color.Orange);
 						return;

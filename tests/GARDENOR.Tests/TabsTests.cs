@@ -193,6 +193,13 @@ public class TabsTests
             Assert.Equal(2, r.Tabs.Tabs.Count);
             Assert.Equal(Path.Combine(dir, "prog.sub"), ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).FilePath);
             Assert.Contains("T3 D3", ((MainForm.DocumentTag)r.Tabs.SelectedTab.Tag).Document.GetText());
+            // A tag holding a bracket is looked for as text on the other side.
+            Template(dir, s => s.WriteString(S(-753123097), S(-753123059), @"\(T" + S(-753122943)));
+            File.WriteAllText(Path.Combine(dir, "tags.nc"), "(T1 DRILL)\n(T2 MILL)\nN10");
+            File.WriteAllText(Path.Combine(dir, "tags.sub"), "(T1 DRILL)\nN5\n(T2 MILL)");
+            r.Form.OpenDocument(Path.Combine(dir, "tags.nc"), null, null, null, string.Empty, profile, null, null);
+            left = Lines(((string)Call(r.Document, "GetDocumentText")).Replace(S(-753094808), "\n"));
+            Assert.Equal(2, Array.IndexOf(left, "(T2 MILL)"));
         });
     }
 
