@@ -1330,8 +1330,8 @@ public sealed class DiffControl : UserControl
 
 	/// <summary>
 	/// Re-runs alignment from the top for the current mode and then widens the shared scroll bar.
-	/// Each align call inserts blank lines, which lengthens the documents. The loop limit,
-	/// maxlines, is captured once before the loop, while the cap of 100000 lines stops a run that
+	/// Each align call inserts blank lines, which lengthens the documents, so the loop limit,
+	/// maxlines, is read again after each call, while the cap of 100000 lines stops a run that
 	/// keeps returning ever larger line numbers.
 	/// </summary>
 	public void RefreshDiff()
@@ -1359,6 +1359,7 @@ public sealed class DiffControl : UserControl
 			while (this.currentLine < maxlines)
 			{
 				this.currentLine = this.AlignByErrorTags(this.currentLine);
+				maxlines = Math.Max(this.leftText.Document.TotalNumberOfLines, this.rightText.Document.TotalNumberOfLines);
 				if (this.currentLine > 100000)
 				{
 					break;
@@ -1371,6 +1372,7 @@ public sealed class DiffControl : UserControl
 			while (this.currentLine < maxlines)
 			{
 				this.currentLine = this.AlignByMatches(this.currentLine);
+				maxlines = Math.Max(this.leftText.Document.TotalNumberOfLines, this.rightText.Document.TotalNumberOfLines);
 				if (this.currentLine > 100000)
 				{
 					break;
