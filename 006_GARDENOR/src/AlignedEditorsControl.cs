@@ -264,6 +264,12 @@ public sealed class AlignedEditorsControl : UserControl {
         // blank padding rows are preserved.
         string[] lines = content.Split(new string[] { "\r\n", StringResources.GetResourceString(-753093384) }, StringSplitOptions.None);
 
+        // Panes, headers and the hash of earlier content are cleared, so none that the new content
+        // lacks is kept and saved again.
+        editor1.Text = editor2.Text = editor3.Text = editor4.Text = string.Empty;
+        headerBox1.Text = headerBox2.Text = headerBox3.Text = headerBox4.Text = string.Empty;
+        SetActiveTextHash(string.Empty);
+
         paneCount = ParseSections(lines);
 
         // Pane 1 is never hidden here. A document with no pane sections still returns 0 and hides

@@ -276,9 +276,11 @@ public class TabsTests
             Assert.Contains("C1", tab.GetThirdEditor().Text);
             Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetText());
             Assert.Equal(3, Call(tab, "GetRevision"));
-            // A document whose last section is pane 1 keeps that pane's text.
+            // A document whose last section is pane 1 keeps that pane's text, and nothing of the
+            // earlier panes or hash.
             tab.SetText("DETAILS\r\n#1 FIRST\r\nA9\r\n");
             Assert.StartsWith("A9\r\n", tab.GetFirstEditor().Text);
+            Assert.DoesNotMatch("B0|C1|SECOND|THIRD|#ACTIVETEXTHASH", tab.GetText());
             // Text loaded while another tab is shown lays the panes out as when shown.
             tab.SetText(saved);
             int width = tab.GetSecondEditor().Width;
