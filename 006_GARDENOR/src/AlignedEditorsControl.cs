@@ -1434,27 +1434,32 @@ public sealed class AlignedEditorsControl : UserControl {
 
     /// <summary>
     /// Wheel and scroll handlers take the scrolled editor's position as the shared position, then
-    /// push it to all four panes.
+    /// push it to all four panes. The shared maximum first grows to the scrolled editor's, which
+    /// typing can have raised since the last full alignment.
     /// </summary>
     private void Editor1MouseWheel(object sender, MouseEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor1.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor1.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor2MouseWheel(object sender, MouseEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor2.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor2.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor3MouseWheel(object sender, MouseEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor3.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor3.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor4MouseWheel(object sender, MouseEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor4.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor4.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
@@ -1652,24 +1657,28 @@ public sealed class AlignedEditorsControl : UserControl {
     }
 
     private void Editor1Scroll(object sender, ScrollEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor1.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor1.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor2Scroll(object sender, ScrollEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor2.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor2.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor3Scroll(object sender, ScrollEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor3.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor3.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);
     }
 
     private void Editor4Scroll(object sender, ScrollEventArgs e) {
+        sharedScrollBar.Maximum = Math.Max(sharedScrollBar.Maximum, editor4.ActiveTextAreaControl.VScrollBar.Maximum);
         sharedScrollBar.Value = editor4.ActiveTextAreaControl.VScrollBar.Value;
 
         SharedScrollBarScroll(null, null);

@@ -276,6 +276,11 @@ public class TabsTests
             Assert.Contains("C1", tab.GetThirdEditor().Text);
             Assert.Contains("#ACTIVETEXTHASHH1\r\nH2", tab.GetText());
             Assert.Equal(3, Call(tab, "GetRevision"));
+            // Scrolling a pane that has grown past the shared bar moves the bar with it.
+            TextEditorControl first = tab.GetFirstEditor();
+            first.Document.Insert(0, string.Concat(Enumerable.Repeat("A0\r\n", 300)));
+            first.ActiveTextAreaControl.ScrollTo(first.Document.TotalNumberOfLines - 1);
+            Assert.Equal(first.ActiveTextAreaControl.VScrollBar.Value, Field<VScrollBar>(Field<AlignedEditorsControl>(tab, "editor"), "sharedScrollBar").Value);
             // A document whose last section is pane 1 keeps that pane's text, and nothing of the
             // earlier panes or hash.
             tab.SetText("DETAILS\r\n#1 FIRST\r\nA9\r\n");
