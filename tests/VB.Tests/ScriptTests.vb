@@ -18,6 +18,16 @@ Public Class ScriptTests
         Return reports
     End Function
 
+    ''' <summary>RunScript on another thread; the script must end within 10 seconds.</summary>
+    Private Shared Function RunScriptInTime(ByVal sScript As String, ByRef errors As List(Of String)) As List(Of String)
+        Dim errs As List(Of String) = Nothing
+        Dim r As List(Of String) = Nothing
+        Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(sScript, errs))
+        Assert.True(run.Wait(10000), "the script did not end: " & sScript)
+        errors = errs
+        Return r
+    End Function
+
     <Fact>
     Public Sub ScriptEvaluatesExpressionsThroughTheParser()
         Dim errs As List(Of String) = Nothing
@@ -64,9 +74,7 @@ Public Class ScriptTests
     <Fact>
     Public Sub ErrorInsideDoEndsTheScript()
         Dim errs As List(Of String) = Nothing
-        Dim r As List(Of String) = Nothing
-        Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, "DO", "X = 1", "X = NOSUCH(1)", "LOOP", "REPORT(1)"), errs))
-        Assert.True(run.Wait(10000))
+        Dim r = RunScriptInTime(String.Join(vbCrLf, "DO", "X = 1", "X = NOSUCH(1)", "LOOP", "REPORT(1)"), errs)
         Assert.Empty(r)
         Assert.Equal({"MISSING_FUNCTION@2"}, errs)
     End Sub
@@ -97,9 +105,7 @@ Public Class ScriptTests
         For Each c In {({"DO", "X = 1"}, "DO_WITOUH_LOOP@1"), ({"N = 1", "FOR I = 1 TO 2", "X = 1"}, "FOR_WITHOUT_NEXT@2"),
                        ({"IF 1 > 2 THEN", "REPORT(1)"}, "MISSING_ENDIF@1"), ({"SUB S", "REPORT(1)"}, "")}
             Dim errs As List(Of String) = Nothing
-            Dim r As List(Of String) = Nothing
-            Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, c.Item1), errs))
-            Assert.True(run.Wait(10000), c.Item1(0))
+            Dim r = RunScriptInTime(String.Join(vbCrLf, c.Item1), errs)
             Assert.Empty(r)
             Assert.Equal(c.Item2, String.Join(",", errs))
         Next
@@ -108,9 +114,7 @@ Public Class ScriptTests
     <Fact>
     Public Sub LowercaseLoopsAndUnspacedCommentsRun()
         Dim errs As List(Of String) = Nothing
-        Dim r As List(Of String) = Nothing
-        Dim run = Threading.Tasks.Task.Run(Sub() r = RunScript(String.Join(vbCrLf, "'REPORT(2)", "//REPORT(3)", "do", "exit do", "loop", "REPORT(1)"), errs))
-        Assert.True(run.Wait(10000))
+        Dim r = RunScriptInTime(String.Join(vbCrLf, "'REPORT(2)", "//REPORT(3)", "do", "exit do", "loop", "REPORT(1)"), errs)
         Assert.Empty(errs)
         Assert.Equal({"1"}, r)
     End Sub
