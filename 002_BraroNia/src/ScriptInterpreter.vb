@@ -675,18 +675,25 @@ Public Class ScriptInterpreter
 #Region "Helper functions: Vars, Labels"
     ''' <summary>
     ''' sVar is ByRef and is upper-cased in the caller. Commas in numbers become dots so
-    ''' AddConstants can parse them with the invariant culture.
+    ''' AddConstants can parse them with the invariant culture. An entry of the same name takes
+    ''' the new value, so a second FORM.SHOW replaces the first one's values.
     ''' </summary>
     Private Sub AddVar(ByRef sVar As String, ByRef sValue As String, Optional ByVal Constant As Boolean = False)
         sVar = sVar.ToUpper.Trim
+        Dim iVar As Integer = Vars.Length
+        For i As Integer = Vars.Length - 1 To 0 Step -1
+            If sVar = Vars(i).var Then iVar = i
+        Next
 
-        If Vars.Length = 0 Then
+        If iVar < Vars.Length Then
+            ' The entry of this name is overwritten below.
+        ElseIf Vars.Length = 0 Then
             ReDim Vars(0)
         Else
             ReDim Preserve Vars(Vars.Length)
         End If
 
-        With Vars(Vars.Length - 1)
+        With Vars(iVar)
             .var = sVar
             .value = sValue
 
@@ -1140,9 +1147,7 @@ ThisLine:
                             If DialogResult = System.Windows.Forms.DialogResult.OK Then
                                 Dim i As Integer = 1
                                 ' On OK each text box, radio button and checkbox becomes the
-                                ' constant FORM.<name>. Checked values are -1 or 0. Because AddVar
-                                ' does not replace entries, values from a second FORM.SHOW are
-                                ' shadowed by the first.
+                                ' constant FORM.<name>. Checked values are -1 or 0.
                                 For Each c As Control In Form.Controls
                                     If TypeOf (c) Is TextBox Then
                                         AddVar("FORM." & c.Name, c.Text, True)

@@ -127,4 +127,24 @@ Public Class ScriptTests
         Assert.Equal({"1"}, r)
     End Sub
 
+    <Fact>
+    Public Sub ASecondFormShowGivesItsOwnValues()
+        Dim shown As Integer = 0
+        Dim errs As List(Of String) = Nothing
+        Dim r As List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.OfType(Of ScriptForm).Where(Function(x) x.Visible).ToList
+                                       shown += 1
+                                       f.Controls.OfType(Of CheckBox).Single.Checked = shown = 2
+                                       CType(f.Controls("BtnOk"), Button).PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            r = RunScript(String.Join(vbCrLf, "FORM.ADDCHECKBOX(""C"", ""c"")", "FORM.SHOW", "REPORT(FORM.C)", "FORM.SHOW", "REPORT(FORM.C)"), errs)
+        End Using
+        Assert.Empty(errs)
+        Assert.Equal({"0", "-1"}, r)
+    End Sub
+
 End Class
